@@ -1,0 +1,31 @@
+Imports GongShell.ClsDrawDataClass
+''' <summary>
+''' Undoable command recording which object index becomes active. SetActionCommand fills it and
+''' CloneTo duplicates it.
+''' </summary>
+Public Class ClsSetActiveObjectActionCommand
+    Inherits ClsActionCommand
+    Public ActiveObjectIndex As Long
+    Public Sub New()
+
+    End Sub
+    Public Sub SetActionCommand(ByVal l_ActiveObjectIndex As Long)
+        ActionName = "Set Active Object"
+        ActionDescription = "Set Active Object By Index"
+
+        ActiveObjectIndex = l_ActiveObjectIndex
+    End Sub
+    ''' <summary>
+    ''' Always replaces the caller's reference with a new instance. Members are assigned late-bound
+    ''' through Object.
+    ''' </summary>
+    Public Overrides Sub CloneTo(ByRef l_ActionCommand As Object)
+        l_ActionCommand = Nothing
+        l_ActionCommand = New ClsSetActiveObjectActionCommand
+        l_ActionCommand.ActionName = ActionName
+        l_ActionCommand.ActionDescription = ActionDescription
+        l_ActionCommand.ActionCommandCode = ActionCommandCode
+        l_ActionCommand.ActiveObjectIndex = ActiveObjectIndex
+    End Sub
+
+End Class

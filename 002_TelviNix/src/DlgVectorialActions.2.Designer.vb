@@ -1,0 +1,56 @@
+Partial Class DlgVectorialActions
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents TabControlEffects As System.Windows.Forms.TabControl
+    Friend WithEvents TabPageShadow As System.Windows.Forms.TabPage
+    Friend WithEvents TabPageInnerShadow As System.Windows.Forms.TabPage
+    Friend WithEvents GBShadowProps As System.Windows.Forms.GroupBox
+    Friend WithEvents CtlShadowBlur As CtlCombSilder
+    Friend WithEvents CtlShadowLevel As CtlCombSilder
+    Friend WithEvents CtlShadowAngle As CtlPosMultiAnglePicker
+    Friend WithEvents CtlShadowOpacity As CtlCombSilder
+    Friend WithEvents BtnHelp As CtlPosHelpBtn
+    Friend WithEvents BtnCancel As CtlPosCancelBtn
+    Friend WithEvents BtnOK As CtlPosOKBtn
+    Friend WithEvents GBForeStyle As System.Windows.Forms.GroupBox
+    Friend WithEvents ChkShadowHQ As System.Windows.Forms.CheckBox
+    Friend WithEvents CtlCombinedForeStylePicker1 As CtlCombinedPicker
+    Friend WithEvents GBInnerShadowProps As System.Windows.Forms.GroupBox
+    Friend WithEvents ChkInnerShadowHQ As System.Windows.Forms.CheckBox
+    Friend WithEvents CtlInnerShadowOpacity As CtlCombSilder
+    Friend WithEvents CtlInnerShadowBlur As CtlCombSilder
+    Friend WithEvents CtlInnerShadowLevel As CtlCombSilder
+    Friend WithEvents CtlInnerShadowAngle As CtlPosMultiAnglePicker
+    Friend WithEvents CtlInnerShadowIntensity As CtlCombSilder
+    Friend WithEvents TabPageGlow As System.Windows.Forms.TabPage
+    Friend WithEvents TabPageInnerGlow As System.Windows.Forms.TabPage
+    Friend WithEvents TabPageBevel As System.Windows.Forms.TabPage
+    Friend WithEvents GBGlowProps As System.Windows.Forms.GroupBox
+    Friend WithEvents CtlGlowIntensity As CtlCombSilder
+    Friend WithEvents ChkGlowHQ As System.Windows.Forms.CheckBox
+    Friend WithEvents CtlGlowOpacity As CtlCombSilder
+    Friend WithEvents CtlGlowBlur As CtlCombSilder
+    Friend WithEvents CtlGlowLevel As CtlCombSilder
+    Friend WithEvents CtlGlowAngle As CtlPosMultiAnglePicker
+    Friend WithEvents ChkGlowAllDirections As System.Windows.Forms.CheckBox
+    Friend WithEvents CtlInvertGlowTH As CtlCombSilder
+    Friend WithEvents ChkInvertGlow As System.Windows.Forms.CheckBox
+    Friend WithEvents ChkShadowEnabled As System.Windows.Forms.CheckBox
+    Friend WithEvents ChkInnerShadowEnabled As System.Windows.Forms.CheckBox
+    Friend WithEvents ChkGlowEnabled As System.Windows.Forms.CheckBox
+    Friend WithEvents GBInnerGlowProps As System.Windows.Forms.GroupBox
+    Friend WithEvents ChkInnerGlowEnabled As System.Windows.Forms.CheckBox
+    Friend WithEvents ChkInvertInnerGlow As System.Windows.Forms.CheckBox
+    Friend WithEvents CtlInnerGlowInnerLight As CtlCombSilder
+    Friend WithEvents ChkInnerGlowAllDirections As System.Windows.Forms.CheckBox
+    Friend WithEvents CtlInnerGlowIntensity As CtlCombSilder
+    Friend WithEvents ChkInnerGlowHQ As System.Windows.Forms.CheckBox
+    Friend WithEvents CtlInnerGlowOpacity As CtlCombSilder
+    Friend WithEvents CtlInnerGlowBlur As CtlCombSilder
+    Friend WithEvents CtlInnerGlowLevel As CtlCombSilder
+    Friend WithEvents CtlInnerGlowAngle As CtlPosMultiAnglePicker
+    Friend WithEvents TabPageOutline As System.Windows.Forms.TabPage
+    Friend WithEvents TabPageInline As System.Windows.Forms.TabPage
+    Friend WithEvents GBOutlineProps As System.Windows.Forms.GroupBox
+    Friend WithEvents ChkOutlineEnabled As System.Windows.Forms.CheckBox
+End Class
