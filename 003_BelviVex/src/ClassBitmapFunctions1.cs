@@ -94,7 +94,7 @@ namespace BelviVex
 
 
 
-        public unsafe int PosAlphaMaskBlt24(Bitmap bmpDes, Bitmap bmpSrc, Bitmap bmpSpr, Bitmap bmpMsk, short x, short y, short wid, short hgt, short sx, short sy, short mx, short my, int bmode, int abszoom, int viewmsk)
+        public unsafe int PosAlphaMaskBlt24(Bitmap bmpDes, Bitmap bmpSrc, Bitmap bmpSpr, Bitmap bmpMsk, short x, short y, short wid, short hgt, short sx, short sy, short mx = 0, short my = 0, int bmode = 0, int abszoom = 0, int viewmsk = 0, int opacity = 255, int highlight = 0)
         {
             int offsetX = 0, offsetY = 0;
 
@@ -194,10 +194,14 @@ namespace BelviVex
                 wid = (short)(bmpMsk.Width - xmx);
 
 
-            // Modes 0, 3 and 4 share the mask blend: mask 0 keeps the destination, 255 copies the
-            // sprite, anything else mixes sprite and source.
-            if ((bmode == 0) || (bmode == 3) || (bmode == 4))
+            // Every code but 1001 shares the mask blend: mask 0 keeps the destination, 255 copies the
+            // sprite, anything else mixes sprite and source. Codes other than 0, 3 and 4 (and a
+            // nonzero highlight) first blend each sprite pixel with the source pixel under it, see
+            // BlendPixel24. Opacity (0..255) scales the mask.
+            if (bmode != 0x03E9)
             {
+                bool pixblend = ((bmode != 0) && (bmode != 3) && (bmode != 4)) || (highlight != 0);
+                byte* blendpx = stackalloc byte[3];
 
                 int yy = offsetY + y;
 
@@ -223,16 +227,27 @@ namespace BelviVex
                         // Loop counters are kept as offsets from M_ptr, so a single pointer
                         // increment walks the mask, sprite, source and destination together. Each
                         // other buffer is reached by adding its constant difference to M_ptr.
-                        int looxinit = scan_x - (int)M_ptr;
-                        int scrOffset = (int)P_ptr - (int)M_ptr;
-                        int offset_mul2560 = (int)S_ptr - (int)M_ptr;
-                        int DesOffset = (int)D_ptr - (int)M_ptr;
+                        long looxinit = scan_x - (long)M_ptr;
+                        long scrOffset = (long)P_ptr - (long)M_ptr;
+                        long offset_mul2560 = (long)S_ptr - (long)M_ptr;
+                        long DesOffset = (long)D_ptr - (long)M_ptr;
 
                         // Steps zoom pixels (zfac3 bytes) per iteration, so with zoom above 1 only
                         // every zoom-th pixel and row is drawn.
-                        for (; looxinit + (int)M_ptr < xmaxline; M_ptr = zfac3 + M_ptr)
+                        for (; looxinit + (long)M_ptr < xmaxline; M_ptr = zfac3 + M_ptr)
                         {
                             byte clmsk = *M_ptr;
+
+                            if (opacity != 255)
+                                clmsk = (byte)(clmsk * opacity / 255);
+
+                            byte* sprpx = scrOffset + M_ptr;
+
+                            if (pixblend && (clmsk != 0))
+                            {
+                                BlendPixel24(bmode, sprpx, offset_mul2560 + M_ptr, highlight, blendpx);
+                                sprpx = blendpx;
+                            }
 
                             switch (clmsk)
                             {
@@ -240,9 +255,9 @@ namespace BelviVex
                                     break;  // fully masked
 
                                 case 255: // not masked
-                                    *(DesOffset + M_ptr) = *(scrOffset + M_ptr);
-                                    *(DesOffset + M_ptr + 1) = *(scrOffset + M_ptr + 1);
-                                    *(DesOffset + M_ptr + 2) = *(scrOffset + M_ptr + 2);
+                                    *(DesOffset + M_ptr) = *sprpx;
+                                    *(DesOffset + M_ptr + 1) = *(sprpx + 1);
+                                    *(DesOffset + M_ptr + 2) = *(sprpx + 2);
                                     break;
 
                                 default: // blend sprite and source
@@ -253,13 +268,13 @@ namespace BelviVex
                                     byte oak = (byte)(256 - clmsk);
 
                                     *(sbyte*)(DesOffset + M_ptr) =
-                                        (sbyte)((clmsk * *(byte*)(scrOffset + M_ptr) + oak * *(byte*)(offset_mul2560 + M_ptr)) / 256);
+                                        (sbyte)((clmsk * *sprpx + oak * *(byte*)(offset_mul2560 + M_ptr)) / 256);
 
                                     *(sbyte*)(DesOffset + M_ptr + 1) =
-                                        (sbyte)(((*(byte*)(scrOffset + M_ptr + 1)) * (*M_ptr) + (*(byte*)(offset_mul2560 + M_ptr + 1)) * oak) / 256);
+                                        (sbyte)(((*(sprpx + 1)) * clmsk + (*(byte*)(offset_mul2560 + M_ptr + 1)) * oak) / 256);
 
                                     *(sbyte*)(DesOffset + M_ptr + 2) =
-                                        (sbyte)(((*(byte*)(scrOffset + M_ptr + 2)) * (*M_ptr) + (*(byte*)(offset_mul2560 + M_ptr + 2)) * oak) / 256);
+                                        (sbyte)(((*(sprpx + 2)) * clmsk + (*(byte*)(offset_mul2560 + M_ptr + 2)) * oak) / 256);
 
                                     break;
                             }
@@ -299,20 +314,20 @@ namespace BelviVex
 
                     if (scan_x < xmaxline)
                     {
-                        int looxinit = scan_x - (int)P_ptr;
-                        int srcoffset1 = (int)M_ptr - (int)P_ptr;
-                        int offset_mul2560 = (int)D_ptr - (int)P_ptr;
+                        long looxinit = scan_x - (long)P_ptr;
+                        long srcoffset1 = (long)M_ptr - (long)P_ptr;
+                        long offset_mul2560 = (long)D_ptr - (long)P_ptr;
 
 
-                        for (; (int)P_ptr + looxinit < xmaxline; P_ptr = zfac3 + P_ptr)
+                        for (; (long)P_ptr + looxinit < xmaxline; P_ptr = zfac3 + P_ptr)
                         {
-                            byte clmsk = *(byte*)((int)srcoffset1 + (int)P_ptr);
+                            byte clmsk = *(byte*)((long)srcoffset1 + (long)P_ptr);
 
                             if ((clmsk > 0) && (clmsk > 254))
                             {
-                                *(byte*)(offset_mul2560 + (int)P_ptr) = *P_ptr;
-                                *(byte*)(offset_mul2560 + (int)P_ptr + 1) = *(P_ptr + 1);
-                                *(byte*)(offset_mul2560 + (int)P_ptr + 2) = *(P_ptr + 2);
+                                *(byte*)(offset_mul2560 + (long)P_ptr) = *P_ptr;
+                                *(byte*)(offset_mul2560 + (long)P_ptr + 1) = *(P_ptr + 1);
+                                *(byte*)(offset_mul2560 + (long)P_ptr + 2) = *(P_ptr + 2);
                             }
 
                         }
@@ -348,6 +363,15 @@ namespace BelviVex
                                        short wid, short hgt, short sx, short sy, short mx, short my, int bmode, int abszoom, int viewmsk)
         {
             return PosAlphaMaskBlt24_WithZoom(bmpDes, bmpSrc, bmpSpr, bmpMsk, x, y, wid, hgt, sx, sy, mx, my, bmode, abszoom, viewmsk, 255, 0);
+        }
+
+
+        // Composites as PosAlphaMaskBlt24 does (zoom, blend codes), with the mask scaled by
+        // opacity (0..255) and a nonzero highlight lightening the drawn pixels.
+        public int PosAlphaMaskBlt24_WithZoom(Bitmap bmpDes, Bitmap bmpSrc, Bitmap bmpSpr, Bitmap bmpMsk, short x, short y,
+                                       short wid, short hgt, short sx = 0, short sy = 0, short mx = 0, short my = 0, int bmode = 0, int abszoom = 0, int viewmsk = 0, int opacity = 255, int highlight = 0)
+        {
+            return PosAlphaMaskBlt24(bmpDes, bmpSrc, bmpSpr, bmpMsk, x, y, wid, hgt, sx, sy, mx, my, bmode, abszoom, viewmsk, opacity, highlight);
         }
 
 
@@ -523,6 +547,81 @@ namespace BelviVex
 
             return (byte)((uint)((double)result) & 0xFF);
         }
+
+
+        // The blend codes of the layer blend modes (VObj_BlendMode values up to 2 as they are,
+        // higher ones plus 2). clr1 is the sprite byte, clr2 the source byte under it.
+        private byte BlendByte(int bmode, byte clr1, byte clr2)
+        {
+            switch (bmode)
+            {
+                case 1: return Math.Min(clr1, clr2);                      // Darker
+                case 2: return Math.Max(clr1, clr2);                      // Lighter
+                case 5: return (byte)(clr1 * clr2 / 255);                 // Multiply
+                case 6: return (byte)Math.Min(clr1 + clr2, 255);          // Add
+                case 7: return (byte)Math.Max(clr2 - clr1, 0);            // Subtract
+                case 8: return clr1 > 127 ? clr1 : clr2;                  // Highlight: the sprite's light side only
+                case 9: return clr1 < 128 ? clr1 : clr2;                  // Shadow: the sprite's dark side only
+                case 10: return (clr1 > 63 && clr1 < 192) ? clr1 : clr2;  // Midtone
+                case 11: return ChangeBlendMode(clr1, clr2);              // Compare
+                case 12: return NegativeBlendMode(clr1, clr2);            // DeCompare
+                case 13: return (byte)(clr1 & clr2);                      // And
+                case 14: return (byte)(clr1 | clr2);                      // Or
+                case 15: return (byte)(clr1 ^ clr2);                      // Xor
+                case 16: return Math.Max((byte)(255 - clr1), clr2);       // Negative Lighter
+                case 17: return Math.Min((byte)(255 - clr1), clr2);       // Negative Darker
+                case 20: return SoftAdd(clr1, clr2);
+                case 21: return NegativeBlendMode(clr1, clr2);
+                case 22: return (byte)(clr2 == 255 ? 255 : Math.Min(clr1 * clr1 / (255 - clr2), 255)); // Glow
+                case 23: return ExceptionalBlendMode(clr1, clr2);
+                case 24: return Combo1BlendMode(clr1, clr2);
+                case 25: return Combo2BlendMode(clr1, clr2);
+                case 26: return DivideBlendMode(clr1, clr2);
+                case 27: return ScreenBlendMode(clr1, clr2);
+                case 28: return OverlayBlendMode(clr1, clr2);
+                case 29: return DodgeBlendMode(clr1, clr2);
+                case 30: return BurnBlendMode(clr1, clr2);
+                case 31: return HardLightBlendMode(clr1, clr2);
+                case 32: return SoftLightBlendMode(clr1, clr2);
+                default: return clr1;                                     // Normal
+            }
+        }
+
+
+        // Blends the 24-bit sprite pixel spr over the source pixel src into outpx. Codes 702 and
+        // 703 replace a source pixel brighter (darker) than the sprite pixel, 704 a source pixel
+        // whose green dominates; the other codes go byte by byte through BlendByte. A nonzero
+        // highlight then lightens the result halfway to white.
+        private unsafe void BlendPixel24(int bmode, byte* spr, byte* src, int highlight, byte* outpx)
+        {
+            int k;
+
+            if ((bmode >= 702) && (bmode <= 704))
+            {
+                int lspr = *spr + *(spr + 1) + *(spr + 2);
+                int lsrc = *src + *(src + 1) + *(src + 2);
+                bool replace;
+
+                if (bmode == 702)
+                    replace = lsrc > lspr;
+                else if (bmode == 703)
+                    replace = lsrc < lspr;
+                else
+                    replace = (*(src + 1) > *src) && (*(src + 1) > *(src + 2));
+
+                for (k = 0; k < 3; k++)
+                    *(outpx + k) = replace ? *(spr + k) : *(src + k);
+            }
+            else
+            {
+                for (k = 0; k < 3; k++)
+                    *(outpx + k) = BlendByte(bmode, *(spr + k), *(src + k));
+            }
+
+            if (highlight != 0)
+                for (k = 0; k < 3; k++)
+                    *(outpx + k) = (byte)((*(outpx + k) + 255) / 2);
+        }
         //----------------------------------------------------------
 
 
@@ -573,7 +672,7 @@ namespace BelviVex
             {
                 for (j = y1; j < y2; j++)
                 {
-                    byte* puffu = (byte*)(bits.Stride * j + i + (int)pp);
+                    byte* puffu = (byte*)(bits.Stride * j + i + (long)pp);
 
                     if (*puffu > 0)
                     {
@@ -626,9 +725,9 @@ namespace BelviVex
 
                     offsetx = bits.Stride * i + j;
 
-                    *(sbyte*)(offsetx + (int)pp) = (sbyte)(255 - *(byte*)(offsetx + (int)pp));
-                    *(sbyte*)(1 + offsetx + (int)pp) = (sbyte)(255 - *(byte*)(1 + offsetx + (int)pp));
-                    *(sbyte*)(2 + offsetx + (int)pp) = (sbyte)(255 - *(byte*)(2 + offsetx + (int)pp));
+                    *(sbyte*)(offsetx + (long)pp) = (sbyte)(255 - *(byte*)(offsetx + (long)pp));
+                    *(sbyte*)(1 + offsetx + (long)pp) = (sbyte)(255 - *(byte*)(1 + offsetx + (long)pp));
+                    *(sbyte*)(2 + offsetx + (long)pp) = (sbyte)(255 - *(byte*)(2 + offsetx + (long)pp));
 
                 }
 
@@ -681,7 +780,7 @@ namespace BelviVex
 
             // pscan is the row start already shifted to the chosen channel. Reloading from it each
             // row keeps only that byte of every pixel inverted.
-            byte* pscan = (byte*)((int)p_scan0 + RGBChannel);
+            byte* pscan = (byte*)((long)p_scan0 + RGBChannel);
 
             for (i = 0; i < imageH; i++)
             {
@@ -689,12 +788,12 @@ namespace BelviVex
                 {
                     *(sbyte*)p_scan0 = (sbyte)(255 - *p_scan0);
 
-                    p_scan0 = (byte*)(factor + (int)p_scan0);
+                    p_scan0 = (byte*)(factor + (long)p_scan0);
                 }
 
                 // Rows are reached by stride from the base, not by running on from the row end,
                 // because stride can include padding beyond width*factor.
-                p_scan0 = (byte*)(imageStride * (i + 1) + (int)pscan);
+                p_scan0 = (byte*)(imageStride * (i + 1) + (long)pscan);
 
             }
 
@@ -736,13 +835,13 @@ namespace BelviVex
                 for (j = 0; j < imageW; j = j + factor)
                 {
                     *(sbyte*)p_scan0 = (sbyte)(255 - *p_scan0);
-                    *(sbyte*)(1 + (int)p_scan0) = (sbyte)(255 - *(byte*)(1 + (int)p_scan0));
-                    *(sbyte*)(2 + (int)p_scan0) = (sbyte)(255 - *(byte*)(2 + (int)p_scan0));
+                    *(sbyte*)(1 + (long)p_scan0) = (sbyte)(255 - *(byte*)(1 + (long)p_scan0));
+                    *(sbyte*)(2 + (long)p_scan0) = (sbyte)(255 - *(byte*)(2 + (long)p_scan0));
 
-                    p_scan0 = (byte*)(factor + (int)p_scan0);
+                    p_scan0 = (byte*)(factor + (long)p_scan0);
                 }
 
-                p_scan0 = (byte*)(imageStride * (i + 1) + (int)pscan);
+                p_scan0 = (byte*)(imageStride * (i + 1) + (long)pscan);
 
             }
 
@@ -790,11 +889,11 @@ namespace BelviVex
                     *(p_scan0 + 1) = val;
                     *(p_scan0 + 2) = *p_scan0;
 
-                    p_scan0 = (byte*)(factor + (int)p_scan0);
+                    p_scan0 = (byte*)(factor + (long)p_scan0);
                 }
 
 
-                p_scan0 = (byte*)(imageStride * (i + 1) + (int)pscan);
+                p_scan0 = (byte*)(imageStride * (i + 1) + (long)pscan);
 
             }
 
@@ -833,10 +932,10 @@ namespace BelviVex
                 for (j = 0; j < imageW; j += factor)
                 {
                     pp[0] = (byte)(pp[2]); // R -> B
-                    pp = (byte*)(((int)(factor)) + (int)pp);
+                    pp = (byte*)(((int)(factor)) + (long)pp);
 
                 }
-                pp = (byte*)(bits.Stride * (i + 1) + (int)pp2);
+                pp = (byte*)(bits.Stride * (i + 1) + (long)pp2);
 
             }
 
@@ -898,10 +997,10 @@ namespace BelviVex
                         case 2: *(sbyte*)(p_scan0) = 0; *(sbyte*)(1 + p_scan0) = 0; break;
                     } // select
 
-                    p_scan0 = (byte*)(factor + (int)p_scan0);
+                    p_scan0 = (byte*)(factor + (long)p_scan0);
                 }
 
-                p_scan0 = (byte*)(imageStride * (i + 1) + (int)pscan);
+                p_scan0 = (byte*)(imageStride * (i + 1) + (long)pscan);
 
             }
 
@@ -964,9 +1063,9 @@ namespace BelviVex
                         if (i > minY) minY = i;
                     }
 
-                    pp = (byte*)(factor + (int)pp);
+                    pp = (byte*)(factor + (long)pp);
                 }
-                pp = (byte*)(bits.Stride * (i + 1) + (int)pp2);
+                pp = (byte*)(bits.Stride * (i + 1) + (long)pp2);
 
             }
 
@@ -1014,7 +1113,7 @@ namespace BelviVex
                 for (j = 0; j < bmpSrc.Width * 3; j += 3)
                 {
 
-                    if (*(byte*)(bitsSource.Stride * i + j + (int)pSource) > 0)
+                    if (*(byte*)(bitsSource.Stride * i + j + (long)pSource) > 0)
                     {
                         tempx = j / 3;
 
@@ -1085,12 +1184,10 @@ namespace BelviVex
                     }
 
 
-                    pp = (byte*)(factor + (int)pp);
+                    pp = (byte*)(factor + (long)pp);
                 }
 
-                // The pointer is reset to row i rather than i+1, so row 0 is walked twice and the
-                // final row is never reached. The same pattern appears in several routines below.
-                pp = (byte*)(bits.Stride * i + (int)pp2);
+                pp = (byte*)(bits.Stride * (i + 1) + (long)pp2);
 
             }
 
@@ -1149,10 +1246,10 @@ namespace BelviVex
                         *(sbyte*)pp = 0;
 
 
-                    pp = (byte*)(factor + (int)pp);
+                    pp = (byte*)(factor + (long)pp);
                 }
 
-                pp = (byte*)(bits.Stride * i + (int)pp2);
+                pp = (byte*)(bits.Stride * (i + 1) + (long)pp2);
 
             }
             
@@ -1199,10 +1296,10 @@ namespace BelviVex
                     if (rndf <= disf)
                         *(sbyte*)PColor = 0;
 
-                    PColor = (byte*)(fac + (int)PColor);
+                    PColor = (byte*)(fac + (long)PColor);
                 }
 
-                PColor = (byte*)(bout.Stride * i + (int)PHclr);
+                PColor = (byte*)(bout.Stride * (i + 1) + (long)PHclr);
 
             }
            
@@ -1247,10 +1344,10 @@ namespace BelviVex
                     *(pp + 1) = val;
                     *(pp + 2) = val;
 
-                    pp = (byte*)(factor + (int)pp);
+                    pp = (byte*)(factor + (long)pp);
                 }
 
-                pp = (byte*)(bits.Stride * i + (int)pp2);
+                pp = (byte*)(bits.Stride * (i + 1) + (long)pp2);
 
             }
 
@@ -1300,7 +1397,7 @@ namespace BelviVex
                 if (imageW > 0)
                 {
 
-                    Pc = (byte*)((int)pp + 2);
+                    Pc = (byte*)((long)pp + 2);
 
                     // Pixel count for the row. imageW is width*3 here, so factor is fixed at 3 and
                     // the routine assumes 24-bit data.
@@ -1313,14 +1410,14 @@ namespace BelviVex
                         *(Pc - 1) = *(*(Pc - 1) + glut);
                         *(Pc - 0) = *(*(Pc - 0) + rlut);
 
-                        Pc = (byte*)((factor * 1) + (int)Pc);
+                        Pc = (byte*)((factor * 1) + (long)Pc);
                         n--;
                     }
                     while (n > 0);
 
                 }
 
-                pp = (byte*)(imageStride + (int)pp);
+                pp = (byte*)(imageStride + (long)pp);
                 // Divides by imageH + 1 so the reported progress stays below 100.
                 if (FProg != null) FProg((int)(((float)((uint)i) * 100d / (imageH + 1)))); // call back progress
 
@@ -1339,6 +1436,70 @@ namespace BelviVex
             FuncProgress FProg = null;
             return ApplayHSL(bmp, phue, psat, plum, FProg);
 
+        }
+
+
+        public unsafe int ApplayHSL(Bitmap bmp, int phue, int psat, int plum, FuncProgress FProg)
+        {
+            int factor = 3;
+
+            switch (bmp.PixelFormat)
+            {
+                case PixelFormat.Format24bppRgb: factor = 3; break;
+                case PixelFormat.Format32bppArgb: factor = 4; break;
+            }
+
+            BitmapData bits = bmp.LockBits(
+                               new Rectangle(0, 0, bmp.Width, bmp.Height),
+                               ImageLockMode.ReadWrite, bmp.PixelFormat);
+
+            byte* pp = (byte*)bits.Scan0.ToPointer();
+
+            int imageH = bmp.Height;
+            int imageW = bmp.Width * factor;
+
+            // The hue offset arrives in degrees (-360..360) and is moved to the 0..255 scale of
+            // GetHSL255. Saturation and lightness offsets (-255..255) are already on that scale.
+            float dhue = (float)(phue / 360d * 255d);
+            float H, S, L;
+            int r, g, b;
+            int i, j;
+
+            for (i = 0; i < imageH; i++)
+            {
+                byte* Pc = pp + (long)bits.Stride * i;
+
+                for (j = 0; j < imageW; j += factor, Pc += factor)
+                {
+                    GetHSL255(*(Pc + 2), *(Pc + 1), *Pc, &H, &S, &L);
+
+                    H = H + dhue;
+
+                    while (H < 0)
+                        H = H + 255f;
+
+                    while (H >= 255f)
+                        H = H - 255f;
+
+                    // A grey pixel has no hue, so it keeps saturation 0 and stays grey.
+                    if (S > 0)
+                        S = Math.Max(0f, Math.Min(255f, S + psat));
+
+                    L = Math.Max(0f, Math.Min(255f, L + plum));
+
+                    GetRGBfromHSL255(H, S, L, &r, &g, &b);
+
+                    *(Pc + 2) = (byte)r;
+                    *(Pc + 1) = (byte)g;
+                    *Pc = (byte)b;
+                }
+
+                if (FProg != null) FProg((int)(i * 100d / (imageH + 1))); // call back progress
+            }
+
+            bmp.UnlockBits(bits);
+
+            return 0;
         }
 
 
@@ -1383,9 +1544,9 @@ namespace BelviVex
 
                     offsetx = bits.Stride * i + j;
 
-                    *(sbyte*)(offsetx + (int)pp) = (sbyte)(255 - *(byte*)(offsetx + (int)pp));
-                    *(sbyte*)(1 + offsetx + (int)pp) = (sbyte)(255 - *(byte*)(1 + offsetx + (int)pp));
-                    *(sbyte*)(2 + offsetx + (int)pp) = (sbyte)(255 - *(byte*)(2 + offsetx + (int)pp));
+                    *(sbyte*)(offsetx + (long)pp) = (sbyte)(255 - *(byte*)(offsetx + (long)pp));
+                    *(sbyte*)(1 + offsetx + (long)pp) = (sbyte)(255 - *(byte*)(1 + offsetx + (long)pp));
+                    *(sbyte*)(2 + offsetx + (long)pp) = (sbyte)(255 - *(byte*)(2 + offsetx + (long)pp));
 
                 }
 
@@ -1423,25 +1584,25 @@ namespace BelviVex
             int imageSY2 = y + he;
             int imageX2 = factor * wi + x;
 
-            byte* pscan = (byte*)((int)p_scan0 + x);
-            byte* pscan2 = (byte*)(bits.Stride * y + (int)pscan);
+            byte* pscan = (byte*)((long)p_scan0 + x);
+            byte* pscan2 = (byte*)(bits.Stride * y + (long)pscan);
 
             for (i = y; i < imageSY2; i++)
             {
                 if (x < imageX2)
                 {
-                    int offsetX = (int)(x - (int)pscan2);
+                    long offsetX = x - (long)pscan2;
 
-                    for (; offsetX + (int)pscan2 < imageX2; pscan2 = (byte*)((factor * 1) + (int)pscan2))
+                    for (; offsetX + (long)pscan2 < imageX2; pscan2 = (byte*)((factor * 1) + (long)pscan2))
                     {
                         *(sbyte*)pscan2 = (sbyte)(255 - *pscan2);
-                        *(sbyte*)(1 + (int)pscan2) = (sbyte)(255 - *(byte*)(1 + (int)pscan2));
-                        *(sbyte*)(2 + (int)pscan2) = (sbyte)(255 - *(byte*)(2 + (int)pscan2));
+                        *(sbyte*)(1 + (long)pscan2) = (sbyte)(255 - *(byte*)(1 + (long)pscan2));
+                        *(sbyte*)(2 + (long)pscan2) = (sbyte)(255 - *(byte*)(2 + (long)pscan2));
                     }
 
                 }
 
-                pscan2 = (byte*)(bits.Stride * i + (int)pscan);
+                pscan2 = (byte*)(bits.Stride * (i + 1) + (long)pscan);
 
             }
 
@@ -1498,16 +1659,16 @@ namespace BelviVex
                         // left edge
                         ryw = bmpd.Stride * i + y1;
                         rxw = bmpd.Stride * i + j;
-                        *(byte*)(rxw + (int)pp) = *(byte*)(ryw + (int)pp);
-                        *(byte*)(1 + rxw + (int)pp) = *(byte*)(1 + ryw + (int)pp);
-                        *(byte*)(2 + rxw + (int)pp) = *(byte*)(2 + ryw + (int)pp);
+                        *(byte*)(rxw + (long)pp) = *(byte*)(ryw + (long)pp);
+                        *(byte*)(1 + rxw + (long)pp) = *(byte*)(1 + ryw + (long)pp);
+                        *(byte*)(2 + rxw + (long)pp) = *(byte*)(2 + ryw + (long)pp);
 
                         // right edge
                         ryw = bmpd.Stride * i + y2;
                         rxw = bmpd.Stride * i - j - factor + xs2;
-                        *(byte*)(rxw + (int)pp) = *(byte*)(ryw + (int)pp);
-                        *(byte*)(1 + rxw + (int)pp) = *(byte*)(1 + ryw + (int)pp);
-                        *(byte*)(2 + rxw + (int)pp) = *(byte*)(2 + ryw + (int)pp);
+                        *(byte*)(rxw + (long)pp) = *(byte*)(ryw + (long)pp);
+                        *(byte*)(1 + rxw + (long)pp) = *(byte*)(1 + ryw + (long)pp);
+                        *(byte*)(2 + rxw + (long)pp) = *(byte*)(2 + ryw + (long)pp);
                     }
 
                     // top and bottom narrow with each column, so the edge columns are filled over
@@ -1531,16 +1692,16 @@ namespace BelviVex
                         // top edge
                         ryw = bmpd.Stride * EdgesStretchVal + j;
                         rxw = bmpd.Stride * i + j;
-                        *(byte*)(rxw + (int)pp) = *(byte*)(ryw + (int)pp);
-                        *(byte*)(1 + rxw + (int)pp) = *(byte*)(1 + ryw + (int)pp);
-                        *(byte*)(2 + rxw + (int)pp) = *(byte*)(2 + ryw + (int)pp);
+                        *(byte*)(rxw + (long)pp) = *(byte*)(ryw + (long)pp);
+                        *(byte*)(1 + rxw + (long)pp) = *(byte*)(1 + ryw + (long)pp);
+                        *(byte*)(2 + rxw + (long)pp) = *(byte*)(2 + ryw + (long)pp);
 
                         // bottom edge
                         ryw = bmpd.Stride * (yw1 - EdgesStretchVal) + j;
                         rxw = bmpd.Stride * mirror + j;
-                        *(byte*)(rxw + (int)pp) = *(byte*)(ryw + (int)pp);
-                        *(byte*)(1 + rxw + (int)pp) = *(byte*)(1 + ryw + (int)pp);
-                        *(byte*)(2 + rxw + (int)pp) = *(byte*)(2 + ryw + (int)pp);
+                        *(byte*)(rxw + (long)pp) = *(byte*)(ryw + (long)pp);
+                        *(byte*)(1 + rxw + (long)pp) = *(byte*)(1 + ryw + (long)pp);
+                        *(byte*)(2 + rxw + (long)pp) = *(byte*)(2 + ryw + (long)pp);
                     }
 
                     left = left + factor;
@@ -1601,11 +1762,11 @@ namespace BelviVex
             int finityH = (yin + I_incl_filtersize);
             int hefinityH = finityH - filter_size + he;
 
-            byte* PSrcX = (byte*)(stimator + (int)PColor);
-            byte* POutX = (byte*)(stimator + (int)POutCh);
+            byte* PSrcX = (byte*)(stimator + (long)PColor);
+            byte* POutX = (byte*)(stimator + (long)POutCh);
 
-            byte* PHclr = (byte*)(bits.Stride * finityH + (int)PSrcX);
-            byte* PHOutCh = (byte*)(bout.Stride * (finityH - 1) - k + (int)POutX);
+            byte* PHclr = (byte*)(bits.Stride * finityH + (long)PSrcX);
+            byte* PHOutCh = (byte*)(bout.Stride * (finityH - 1) - k + (long)POutX);
 
             // horizontal pass: source -> work bitmap
             for (i = finityH; i < hefinityH; i++)
@@ -1616,27 +1777,27 @@ namespace BelviVex
                     py = 0;
                     pz = 0;
 
-                    PHclr = (byte*)((int)PHclr - Columperfilter);
+                    PHclr = (byte*)((long)PHclr - Columperfilter);
 
                     for (n = 0; n < filter_size; n++)
                     {
                         px = (*PHclr) + px;
-                        py = (*(byte*)(1 + (int)PHclr)) + py;
-                        pz = (*(byte*)(2 + (int)PHclr)) + pz;
+                        py = (*(byte*)(1 + (long)PHclr)) + py;
+                        pz = (*(byte*)(2 + (long)PHclr)) + pz;
 
-                        PHclr = (byte*)(k + (int)PHclr);
+                        PHclr = (byte*)(k + (long)PHclr);
                     }
 
                     *(sbyte*)PHOutCh = (sbyte)((uint)Math.Round((double)px / filter_sizef) & 0xff);
                     *(sbyte*)(PHOutCh + 1) = (sbyte)((uint)Math.Round((double)py / filter_sizef) & 0xff);
                     *(sbyte*)(PHOutCh + 2) = (sbyte)((uint)Math.Round((double)pz / filter_sizef) & 0xff);
 
-                    PHclr = (byte*)(Columperfilter + (1 - filter_size) * k + (int)PHclr);
-                    PHOutCh = (byte*)(k + (int)PHOutCh);
+                    PHclr = (byte*)(Columperfilter + (1 - filter_size) * k + (long)PHclr);
+                    PHOutCh = (byte*)(k + (long)PHOutCh);
                 }
 
-                PHclr = (byte*)(bits.Stride * i + (int)PSrcX);
-                PHOutCh = (byte*)(bout.Stride * (i - 1) - k + (int)POutX);
+                PHclr = (byte*)(bits.Stride * i + (long)PSrcX);
+                PHOutCh = (byte*)(bout.Stride * (i - 1) - k + (long)POutX);
 
             }
 
@@ -1644,8 +1805,8 @@ namespace BelviVex
             // vertical pass: work bitmap -> source
             for (j = stimator; j < Stimator_With_WIOFFSET; j += k)
             {
-                PHclr = (byte*)(bits.Stride * finityH + j + (int)PColor);
-                PHOutCh = (byte*)(bout.Stride * finityH + j + (int)POutCh);
+                PHclr = (byte*)(bits.Stride * finityH + j + (long)PColor);
+                PHOutCh = (byte*)(bout.Stride * finityH + j + (long)POutCh);
 
                 for (i = finityH; i < hefinityH; i++)
                 {
@@ -1653,23 +1814,23 @@ namespace BelviVex
                     py = 0;
                     pz = 0;
 
-                    PHOutCh = (byte*)((int)PHOutCh - bout.Stride * I_incl_filtersize);
+                    PHOutCh = (byte*)((long)PHOutCh - bout.Stride * I_incl_filtersize);
 
                     for (n = 0; n < filter_size; n++)
                     {
                         px = (*PHOutCh) + px;
-                        py = (*(byte*)(1 + (int)PHOutCh)) + py;
-                        pz = (*(byte*)(2 + (int)PHOutCh)) + pz;
+                        py = (*(byte*)(1 + (long)PHOutCh)) + py;
+                        pz = (*(byte*)(2 + (long)PHOutCh)) + pz;
 
-                        PHOutCh = (byte*)(bout.Stride + (int)PHOutCh);
+                        PHOutCh = (byte*)(bout.Stride + (long)PHOutCh);
                     }
 
-                    *(sbyte*)(0 + (int)PHclr) = (sbyte)((uint)Math.Round((double)px / filter_sizef) & 0xff);
-                    *(sbyte*)(1 + (int)PHclr) = (sbyte)((uint)Math.Round((double)py / filter_sizef) & 0xff);
-                    *(sbyte*)(2 + (int)PHclr) = (sbyte)((uint)Math.Round((double)pz / filter_sizef) & 0xff);
+                    *(sbyte*)(0 + (long)PHclr) = (sbyte)((uint)Math.Round((double)px / filter_sizef) & 0xff);
+                    *(sbyte*)(1 + (long)PHclr) = (sbyte)((uint)Math.Round((double)py / filter_sizef) & 0xff);
+                    *(sbyte*)(2 + (long)PHclr) = (sbyte)((uint)Math.Round((double)pz / filter_sizef) & 0xff);
 
-                    PHOutCh = (byte*)(bout.Stride * (I_incl_filtersize - filter_size + 1) + (int)PHOutCh);
-                    PHclr = (byte*)(bits.Stride + (int)PHclr);
+                    PHOutCh = (byte*)(bout.Stride * (I_incl_filtersize - filter_size + 1) + (long)PHOutCh);
+                    PHclr = (byte*)(bits.Stride + (long)PHclr);
                 }
             }
 
@@ -1757,11 +1918,11 @@ namespace BelviVex
             // minus filter_size plus he.
             int hefinityH = finityH - filter_size + he;
 
-            byte* PSrcX = (byte*)(stimator + (int)PColor);
-            byte* POutX = (byte*)(stimator + (int)POutCh);
+            byte* PSrcX = (byte*)(stimator + (long)PColor);
+            byte* POutX = (byte*)(stimator + (long)POutCh);
 
-            byte* PSrc = (byte*)(bits.Stride * finityH + (int)PSrcX + RGBChannel);
-            byte* POut = (byte*)(bout.Stride * (finityH - 1) - factor + (int)POutX + RGBChannel);
+            byte* PSrc = (byte*)(bits.Stride * finityH + (long)PSrcX + RGBChannel);
+            byte* POut = (byte*)(bout.Stride * (finityH - 1) - factor + (long)POutX + RGBChannel);
 
 
             // cval1 undoes the pointer advance of the full-sum loop. cval2 and cval3 locate the
@@ -1784,21 +1945,21 @@ namespace BelviVex
                     {
                         float pctmp = 0;
 
-                        PSrc = (byte*)((int)PSrc - Columperfilter);
+                        PSrc = (byte*)((long)PSrc - Columperfilter);
 
                         for (n = 0; n < filter_size; n++)
                         {
                             pctmp = *PSrc + pctmp;
-                            PSrc = (byte*)(factor + (int)PSrc);
+                            PSrc = (byte*)(factor + (long)PSrc);
                         }
 
                         frq = pctmp;
-                        PSrc = (byte*)(cval1 + (int)PSrc);
+                        PSrc = (byte*)(cval1 + (long)PSrc);
                     }
                     else
                     {
-                        byte* indiada = (byte*)((int)PSrc - cval2);
-                        byte* neresdi = (byte*)(cval3 + (int)PSrc);
+                        byte* indiada = (byte*)((long)PSrc - cval2);
+                        byte* neresdi = (byte*)(cval3 + (long)PSrc);
 
                         // frq stays a whole-number sum of bytes, so it can never equal the -1
                         // sentinel after the first full sum. The sentinel only marks the start of
@@ -1808,12 +1969,12 @@ namespace BelviVex
 
                     *(sbyte*)POut = (sbyte)((uint)Math.Round(frq / (double)filter_sizef) & 0xff);
 
-                    PSrc = (byte*)(factor + (int)PSrc);
-                    POut = (byte*)(factor + (int)POut);
+                    PSrc = (byte*)(factor + (long)PSrc);
+                    POut = (byte*)(factor + (long)POut);
                 }
 
-                PSrc = (byte*)(bits.Stride * i + (int)PSrcX);
-                POut = (byte*)(bout.Stride * (i - 1) - factor + (int)POutX);
+                PSrc = (byte*)(bits.Stride * i + (long)PSrcX);
+                POut = (byte*)(bout.Stride * (i - 1) - factor + (long)POutX);
 
             }
 
@@ -1829,8 +1990,8 @@ namespace BelviVex
             {
                 frq = -1f;
 
-                PSrc = (byte*)(bits.Stride * finityH + j + RGBChannel + (int)PColor);
-                POut = (byte*)(bout.Stride * finityH + j + RGBChannel + (int)POutCh);
+                PSrc = (byte*)(bits.Stride * finityH + j + RGBChannel + (long)PColor);
+                POut = (byte*)(bout.Stride * finityH + j + RGBChannel + (long)POutCh);
 
                 for (i = finityH; i < hefinityH; i++)
                 {
@@ -1838,26 +1999,26 @@ namespace BelviVex
                     {
                         float pctmp = 0;
 
-                        POut = (byte*)((int)POut - bout.Stride * I_incl_filtersize);
+                        POut = (byte*)((long)POut - bout.Stride * I_incl_filtersize);
 
                         for (n = 0; n < filter_size; n++)
                         {
                             pctmp = *POut + pctmp;
-                            POut = (byte*)(bout.Stride + (int)POut);
+                            POut = (byte*)(bout.Stride + (long)POut);
                         }
 
                         frq = pctmp;
-                        POut = (byte*)(o_cw1 + (int)POut);
+                        POut = (byte*)(o_cw1 + (long)POut);
                     }
                     else
                     {
-                        frq = frq - *(byte*)((int)POut - o_cw2) + *(byte*)(o_cw3 + (int)POut);
+                        frq = frq - *(byte*)((long)POut - o_cw2) + *(byte*)(o_cw3 + (long)POut);
                     }
 
                     *(sbyte*)PSrc = (sbyte)((uint)Math.Round(frq / (double)filter_sizef) & 0xff);
 
-                    POut = (byte*)(bout.Stride + (int)POut);
-                    PSrc = (byte*)(bits.Stride + (int)PSrc);
+                    POut = (byte*)(bout.Stride + (long)POut);
+                    PSrc = (byte*)(bits.Stride + (long)PSrc);
                 }
             }
            
@@ -1921,11 +2082,11 @@ namespace BelviVex
             int finityH = (yin + I_incl_filtersize);
             int hefinityH = finityH - filter_size + he;
 
-            byte* PSrcX = (byte*)(stimator + (int)PColor);
-            byte* POutX = (byte*)(stimator + (int)POutCh);
+            byte* PSrcX = (byte*)(stimator + (long)PColor);
+            byte* POutX = (byte*)(stimator + (long)POutCh);
 
-            byte* PSrc = (byte*)(bits.Stride * finityH + (int)PSrcX);
-            byte* POut = (byte*)(bout.Stride * (finityH - 1) - factor + (int)POutX);
+            byte* PSrc = (byte*)(bits.Stride * finityH + (long)PSrcX);
+            byte* POut = (byte*)(bout.Stride * (finityH - 1) - factor + (long)POutX);
 
             int cval1 = Columperfilter - factor * filter_size;
             int cval2 = Columperfilter + factor;
@@ -1947,7 +2108,7 @@ namespace BelviVex
                     {
                         float pctmp0 = 0, pctmp1 = 0, pctmp2 = 0;
 
-                        PSrc = (byte*)((int)PSrc - Columperfilter);
+                        PSrc = (byte*)((long)PSrc - Columperfilter);
 
                         for (n = 0; n < filter_size; n++)
                         {
@@ -1955,18 +2116,18 @@ namespace BelviVex
                             pctmp1 = *(PSrc + 1) + pctmp1;
                             pctmp2 = *(PSrc + 2) + pctmp2;
 
-                            PSrc = (byte*)(factor + (int)PSrc);
+                            PSrc = (byte*)(factor + (long)PSrc);
                         }
 
                         frq0 = pctmp0;
                         frq1 = pctmp1;
                         frq2 = pctmp2;
-                        PSrc = (byte*)(cval1 + (int)PSrc);
+                        PSrc = (byte*)(cval1 + (long)PSrc);
                     }
                     else
                     {
-                        indiada = (byte*)((int)PSrc - cval2);
-                        neresdi = (byte*)(cval3 + (int)PSrc);
+                        indiada = (byte*)((long)PSrc - cval2);
+                        neresdi = (byte*)(cval3 + (long)PSrc);
 
                         frq0 = frq0 - indiada[0] + neresdi[0];
                         frq1 = frq1 - indiada[1] + neresdi[1];
@@ -1977,12 +2138,12 @@ namespace BelviVex
                     *(sbyte*)(POut + 1) = (sbyte)((uint)Math.Round(frq1 / (double)filter_sizef) & 0xff);
                     *(sbyte*)(POut + 2) = (sbyte)((uint)Math.Round(frq2 / (double)filter_sizef) & 0xff);
 
-                    PSrc = (byte*)(factor + (int)PSrc);
-                    POut = (byte*)(factor + (int)POut);
+                    PSrc = (byte*)(factor + (long)PSrc);
+                    POut = (byte*)(factor + (long)POut);
                 }
 
-                PSrc = (byte*)(bits.Stride * i + (int)PSrcX);
-                POut = (byte*)(bout.Stride * (i - 1) - factor + (int)POutX);
+                PSrc = (byte*)(bits.Stride * i + (long)PSrcX);
+                POut = (byte*)(bout.Stride * (i - 1) - factor + (long)POutX);
             }
 
 
@@ -1997,8 +2158,8 @@ namespace BelviVex
                 frq1 = -1f;
                 frq2 = -1f;
 
-                PSrc = (byte*)(bits.Stride * finityH + j + (int)PColor);
-                POut = (byte*)(bout.Stride * finityH + j + (int)POutCh);
+                PSrc = (byte*)(bits.Stride * finityH + j + (long)PColor);
+                POut = (byte*)(bout.Stride * finityH + j + (long)POutCh);
 
                 for (i = finityH; i < hefinityH; i++)
                 {
@@ -2006,7 +2167,7 @@ namespace BelviVex
                     {
                         float pctmp0 = 0, pctmp1 = 0, pctmp2 = 0;
 
-                        POut = (byte*)((int)POut - bout.Stride * I_incl_filtersize);
+                        POut = (byte*)((long)POut - bout.Stride * I_incl_filtersize);
 
                         for (n = 0; n < filter_size; n++)
                         {
@@ -2014,18 +2175,18 @@ namespace BelviVex
                             pctmp1 = *(POut + 1) + pctmp1;
                             pctmp2 = *(POut + 2) + pctmp2;
 
-                            POut = (byte*)(bout.Stride + (int)POut);
+                            POut = (byte*)(bout.Stride + (long)POut);
                         }
 
                         frq0 = pctmp0;
                         frq1 = pctmp1;
                         frq2 = pctmp2;
-                        POut = (byte*)(o_cw1 + (int)POut);
+                        POut = (byte*)(o_cw1 + (long)POut);
                     }
                     else
                     {
-                        indiada = (byte*)((int)POut - o_cw2);
-                        neresdi = (byte*)(o_cw3 + (int)POut);
+                        indiada = (byte*)((long)POut - o_cw2);
+                        neresdi = (byte*)(o_cw3 + (long)POut);
 
                         frq0 = frq0 - indiada[0] + neresdi[0];
                         frq1 = frq1 - indiada[1] + neresdi[1];
@@ -2036,8 +2197,8 @@ namespace BelviVex
                     *(sbyte*)(PSrc + 1) = (sbyte)((uint)Math.Round(frq1 / (double)filter_sizef) & 0xff);
                     *(sbyte*)(PSrc + 2) = (sbyte)((uint)Math.Round(frq2 / (double)filter_sizef) & 0xff);
 
-                    POut = (byte*)(bout.Stride + (int)POut);
-                    PSrc = (byte*)(bits.Stride + (int)PSrc);
+                    POut = (byte*)(bout.Stride + (long)POut);
+                    PSrc = (byte*)(bits.Stride + (long)PSrc);
                 }
             }
 
@@ -2742,10 +2903,10 @@ namespace BelviVex
                         *(sbyte*)(1 + pc) = (sbyte)nn1;
                         *(sbyte*)(2 + pc) = (sbyte)nn2;
 
-                        pc = (byte*)(factor + (int)pc);
+                        pc = (byte*)(factor + (long)pc);
                     }
 
-                    pc = (byte*)(stride * ypoz + (int)tempC);
+                    pc = (byte*)(stride * ypoz + (long)tempC);
                 }
 
 
@@ -2796,7 +2957,7 @@ namespace BelviVex
             int imageH = bmp.Height;
             int imageW = bmp.Width * factor;
 
-            byte* pscan0 = (byte*)((int)p_scan0 + RGBChannel);
+            byte* pscan0 = (byte*)((long)p_scan0 + RGBChannel);
 
             byte tv;
 
@@ -2814,10 +2975,10 @@ namespace BelviVex
                         *(sbyte*)p_scan0 = (sbyte)(255 - tv);
 
 
-                    p_scan0 = (byte*)(factor + (int)p_scan0);
+                    p_scan0 = (byte*)(factor + (long)p_scan0);
                 }
 
-                p_scan0 = (byte*)(bits.Stride * i + (int)pscan0);
+                p_scan0 = (byte*)(bits.Stride * (i + 1) + (long)pscan0);
 
             }
 
@@ -2864,7 +3025,7 @@ namespace BelviVex
             int imageH = bmp.Height;
             int imageW = bmp.Width * factor;
 
-            byte* pscan0 = (byte*)((int)p_scan0 + RGBChannel);
+            byte* pscan0 = (byte*)((long)p_scan0 + RGBChannel);
 
 
 
@@ -2874,10 +3035,10 @@ namespace BelviVex
                 {
                     *(sbyte*)p_scan0 = (sbyte)((*p_scan0 <= 64) ? 0 : 255);
 
-                    p_scan0 = (byte*)(factor + (int)p_scan0);
+                    p_scan0 = (byte*)(factor + (long)p_scan0);
                 }
 
-                p_scan0 = (byte*)(bits.Stride * i + (int)pscan0);
+                p_scan0 = (byte*)(bits.Stride * (i + 1) + (long)pscan0);
 
             }
 
@@ -2927,7 +3088,7 @@ namespace BelviVex
             int imageH = bmp.Height;
             int imageW = bmp.Width * factor;
 
-            byte* pscan0 = (byte*)((int)p_scan0 + RGBChannel);
+            byte* pscan0 = (byte*)((long)p_scan0 + RGBChannel);
 
 
 
@@ -2937,10 +3098,10 @@ namespace BelviVex
                 {
                     *(sbyte*)p_scan0 = (sbyte)((*p_scan0 <= THValue) ? 0 : 255);
 
-                    p_scan0 = (byte*)(factor + (int)p_scan0);
+                    p_scan0 = (byte*)(factor + (long)p_scan0);
                 }
 
-                p_scan0 = (byte*)(bits.Stride * i + (int)pscan0);
+                p_scan0 = (byte*)(bits.Stride * (i + 1) + (long)pscan0);
 
             }
 
@@ -2988,7 +3149,7 @@ namespace BelviVex
             int imageH = bmp.Height;
             int imageW = bmp.Width * factor;
 
-            byte* pscan0 = (byte*)((int)p_scan0 + RGBChannel);
+            byte* pscan0 = (byte*)((long)p_scan0 + RGBChannel);
 
 
 
@@ -3000,10 +3161,10 @@ namespace BelviVex
                     if (*p_scan0 < Th)
                         *(sbyte*)p_scan0 = 0;
 
-                    p_scan0 = (byte*)(factor + (int)p_scan0);
+                    p_scan0 = (byte*)(factor + (long)p_scan0);
                 }
 
-                p_scan0 = (byte*)(bits.Stride * i + (int)pscan0);
+                p_scan0 = (byte*)(bits.Stride * (i + 1) + (long)pscan0);
 
             }
 
@@ -3475,7 +3636,7 @@ namespace BelviVex
                     tp = (byte*)(factor + tp);
                 }
 
-                tp = (byte*)(bits.Stride * ypoz + (int)PHclr);
+                tp = (byte*)(bits.Stride * (ypoz + 1) + (long)PHclr);
 
             }
 
@@ -3526,7 +3687,7 @@ namespace BelviVex
             int WINHeightStride = strideHXSell * win_size;
 
             int ypoz = 0;
-            byte* p_scan0_N = (byte*)((int)(p_scan0) + 1);
+            byte* p_scan0_N = (byte*)((long)(p_scan0) + 1);
 
             int xpoz;
             if (0 < win2)
@@ -3542,7 +3703,7 @@ namespace BelviVex
 
                         do
                         {
-                            uint radf = (uint)*(byte*)((int)pcc2 - 1);
+                            uint radf = (uint)*(byte*)((long)pcc2 - 1);
                             uint r = radf;
 
                             uint gradf = *(byte*)(pcc2 + 0);
@@ -3567,22 +3728,22 @@ namespace BelviVex
 
                                         do
                                         {
-                                            *(byte*)((int)p_stemper - 1) = (byte)r;
+                                            *(byte*)((long)p_stemper - 1) = (byte)r;
                                             *p_stemper = (byte)g;
                                             *(byte*)(p_stemper + 1) = (byte)b;
 
-                                            p_stemper = (byte*)(factor * 1 + (int)p_stemper);
+                                            p_stemper = (byte*)(factor * 1 + (long)p_stemper);
                                             tvr = factor + tvr;
                                         } while (tvr < win4);
                                     }
 
-                                    pg1 = (byte*)(strideHXSell + (int)pg1);
+                                    pg1 = (byte*)(strideHXSell + (long)pg1);
 
                                 } // for win_size
                             } // if win_size
 
 
-                            pcc2 = (byte*)(win4 + (int)pcc2);
+                            pcc2 = (byte*)(win4 + (long)pcc2);
                             xpoz = win4 + xpoz;
                         } while (xpoz < win3);
                     }
@@ -3590,7 +3751,7 @@ namespace BelviVex
 
                     ypoz = win_size + ypoz;
 
-                    p_scan0_N = (byte*)(WINHeightStride + (int)p_scan0_N);
+                    p_scan0_N = (byte*)(WINHeightStride + (long)p_scan0_N);
 
                 } while (ypoz < win2);
 
@@ -3642,11 +3803,11 @@ namespace BelviVex
                     *(sbyte*)(p_scan0 + 2) = 0;
 
 
-                    p_scan0 = (byte*)(factor + (int)p_scan0);
+                    p_scan0 = (byte*)(factor + (long)p_scan0);
                 }
 
 
-                p_scan0 = (byte*)(bits.Stride * (i + 1) + (int)pp_scan0);
+                p_scan0 = (byte*)(bits.Stride * (i + 1) + (long)pp_scan0);
 
 
 
@@ -3662,7 +3823,7 @@ namespace BelviVex
 
 
         public unsafe int ColorAnuReplace(Bitmap bmpSrc, int phue, int psat, int plum,
-                                           int pstarthueval, int ptol, int pedge, int pr, int pg, int pb, int hsltype)
+                                           int pstarthueval, int ptol, int pedge, int pr = -999, int pg = -999, int pb = -999, int hsltype = 0)
         {
             int R, G, B, Vmax, Vmin, Vdif, V, qV;
             int Hue = 0;
@@ -3944,14 +4105,14 @@ namespace BelviVex
                         }
 
 
-                        pSource = (byte*)(factor + (int)pSource);
+                        pSource = (byte*)(factor + (long)pSource);
                         xpy = xpy - 1;
                     } while (xpy != 0);
                 } // if Picture Scan Area
 
 
 
-                pSource = (byte*)(bitsSource.Stride * (outterheyya + 1) + (int)pBase);
+                pSource = (byte*)(bitsSource.Stride * (outterheyya + 1) + (long)pBase);
 
             }
 
@@ -3985,8 +4146,8 @@ namespace BelviVex
                     *PTmpY = tvar;
 
                     // Advances by 4 bytes, the size of one float.
-                    PTmpX = (float*)(4 + (int)PTmpX);
-                    PTmpY = (float*)(4 + (int)PTmpY);
+                    PTmpX = (float*)(4 + (long)PTmpX);
+                    PTmpY = (float*)(4 + (long)PTmpY);
                 }
 
 
@@ -4080,8 +4241,8 @@ namespace BelviVex
                                 *pMY = (float)(1.0 / (PColC / (PColC - (SrcHf - X1C) * BClRight)) * X1C);
 
 
-                                pMX = (float*)(4 + (int)pMX);
-                                pMY = (float*)(4 + (int)pMY);
+                                pMX = (float*)(4 + (long)pMX);
+                                pMY = (float*)(4 + (long)pMY);
 
                                 j2--;
                             } while (j2 > 0);
@@ -4128,8 +4289,8 @@ namespace BelviVex
                                 *(float*)pMX = (float)((X2C - BClLeft * XPersC) * tmps);
                                 *(float*)(pMY) = (float)(tmps * X1C);
 
-                                pMX = (float*)(4 + (int)pMX);
-                                pMY = (float*)(4 + (int)pMY);
+                                pMX = (float*)(4 + (long)pMX);
+                                pMY = (float*)(4 + (long)pMY);
 
 
                                 k1--;
@@ -4180,8 +4341,8 @@ namespace BelviVex
                                 *mVar = (float)((X1C - X2C * BClTop) * SrcHf / (SrcHf - X2C * BClBottom));
 
 
-                                vVar = (float*)(4 + (int)vVar);
-                                mVar = (float*)(4 + (int)mVar);
+                                vVar = (float*)(4 + (long)vVar);
+                                mVar = (float*)(4 + (long)mVar);
 
                                 j2--;
                             }
@@ -4228,8 +4389,8 @@ namespace BelviVex
 
                                 *mVar = (float)((X1C - BClTop * XPersC) * SrcHf / ddivden);
 
-                                vVar = (float*)(4 + (int)vVar);
-                                mVar = (float*)(4 + (int)mVar);
+                                vVar = (float*)(4 + (long)vVar);
+                                mVar = (float*)(4 + (long)mVar);
 
                                 k1--;
                             }
@@ -4365,8 +4526,8 @@ namespace BelviVex
                                 *pMY = (float)(((double)tBDbl - tParam3) / XResf - cxtmper + szindicatorx05);
 
 
-                                pMX = (float*)(4 + (int)pMX);
-                                pMY = (float*)(4 + (int)pMY);
+                                pMX = (float*)(4 + (long)pMX);
+                                pMY = (float*)(4 + (long)pMY);
                                 MIW--;
                             }
                             while (MIW > 0);
@@ -4411,8 +4572,8 @@ namespace BelviVex
 
                                 *(float*)pMY = (float)(GetWaveValue(WaveModeY, wv23_pos, MatW, WavesFreqY, WaveAmplitudeY) + (((double)tBDbl - tParam3) / XResf - cxtmper + szindicatorx05));
 
-                                pMX = (float*)(4 + (int)pMX);
-                                pMY = (float*)(4 + (int)pMY);
+                                pMX = (float*)(4 + (long)pMX);
+                                pMY = (float*)(4 + (long)pMY);
 
 
                                 wv23_pos = wv23_pos + 1;
@@ -4500,8 +4661,8 @@ namespace BelviVex
                     *(float*)(pMY) = (float)(ransiny + (((double)tmpCaly - trmpY) / ResizeFactorf));
 
 
-                    pMX = (float*)(4 + (int)pMX);
-                    pMY = (float*)(4 + (int)pMY);
+                    pMX = (float*)(4 + (long)pMX);
+                    pMY = (float*)(4 + (long)pMY);
 
                 }
 
@@ -4546,8 +4707,8 @@ namespace BelviVex
                 *(float*)pMX = (float)(tmpCalx / XResf);
                 *(float*)pMY = (float)(tmpCaly / XResf);
 
-                pMX = (float*)(4 + (int)pMX);
-                pMY = (float*)(4 + (int)pMY);
+                pMX = (float*)(4 + (long)pMX);
+                pMY = (float*)(4 + (long)pMY);
             }
 
         }
