@@ -515,35 +515,35 @@ namespace AxImageEnXLibrary {
         /// the call on another thread could still cause a null call.
         /// </summary>
         internal void RaiseOnOnMouseWheel(object sender, AxImageEnXLibrary.IImageEnXEvents_OnMouseWheelEvent e){
-            if ((this.a != null)) {
-                this.a(sender, e);
+            if ((this.onMouseWheelEvent != null)) {
+                this.onMouseWheelEvent(sender, e);
             }
         }
 
         internal void RaiseOnOnKeyDown(object sender, AxImageEnXLibrary.IImageEnXEvents_OnKeyDownEvent e){
-            if ((this.c != null)) {
-                this.c(sender, e);
+            if ((this.onKeyDownEvent != null)) {
+                this.onKeyDownEvent(sender, e);
             }
         }
 
         internal void RaiseOnOnVirtualKey(object sender, AxImageEnXLibrary.IImageEnXEvents_OnVirtualKeyEvent e){
-            if ((this.d != null)) {
-                this.d(sender, e);
+            if ((this.onVirtualKeyEvent != null)) {
+                this.onVirtualKeyEvent(sender, e);
             }
         }
 
         internal void RaiseOnOnLayerNotify(object sender, AxImageEnXLibrary.IImageEnXEvents_OnLayerNotifyEvent e){
-            if ((this.f != null)) {
-                this.f(sender, e);
+            if ((this.onLayerNotifyEvent != null)) {
+                this.onLayerNotifyEvent(sender, e);
             }
         }
 
         /// <summary>
-        /// Passes the progress value on to the handler in h unchanged.
+        /// Passes the progress value on to the handler in onProgressEvent unchanged.
         /// </summary>
         internal void RaiseOnOnProgress(object sender, AxImageEnXLibrary.IImageEnXEvents_OnProgressEvent e){
-            if ((this.h != null)) {
-                this.h(sender, e);
+            if ((this.onProgressEvent != null)) {
+                this.onProgressEvent(sender, e);
             }
         }
 
@@ -558,8 +558,8 @@ namespace AxImageEnXLibrary {
         }
 
         internal void RaiseOnOnMeasureHint(object sender, AxImageEnXLibrary.IImageEnXEvents_OnMeasureHintEvent e){
-            if ((this.j != null)) {
-                this.j(sender, e);
+            if ((this.onMeasureHintEvent != null)) {
+                this.onMeasureHintEvent(sender, e);
             }
         }
 
@@ -573,14 +573,14 @@ namespace AxImageEnXLibrary {
         /// The length value travels unchanged in the event arguments.
         /// </summary>
         internal void RaiseOnOnDragLenEnd(object sender, AxImageEnXLibrary.IImageEnXEvents_OnDragLenEndEvent e){
-            if ((this.l != null)) {
-                this.l(sender, e);
+            if ((this.onDragLenEndEvent != null)) {
+                this.onDragLenEndEvent(sender, e);
             }
         }
 
         internal void RaiseOnOnViewChange(object sender, AxImageEnXLibrary.IImageEnXEvents_OnViewChangeEvent e){
-            if ((this.m != null)) {
-                this.m(sender, e);
+            if ((this.onViewChangeEvent != null)) {
+                this.onViewChangeEvent(sender, e);
             }
         }
 
@@ -613,50 +613,50 @@ namespace AxImageEnXLibrary {
         }
 
         internal void RaiseOnOnClick(object sender, System.EventArgs e){
-            if ((this.s != null)) {
-                this.s(sender, e);
+            if ((this.onClickEvent != null)) {
+                this.onClickEvent(sender, e);
             }
         }
 
         internal void RaiseOnOnDblClick(object sender, System.EventArgs e){
-            if ((this.t != null)) {
-                this.t(sender, e);
+            if ((this.onDblClickEvent != null)) {
+                this.onDblClickEvent(sender, e);
             }
         }
 
         internal void RaiseOnOnKeyPress(object sender, AxImageEnXLibrary.IImageEnXEvents_OnKeyPressEvent e){
-            if ((this.u != null)) {
-                this.u(sender, e);
+            if ((this.onKeyPressEvent != null)) {
+                this.onKeyPressEvent(sender, e);
             }
         }
 
         internal void RaiseOnOnNewObject(object sender, AxImageEnXLibrary.IImageEnXEvents_OnNewObjectEvent e){
-            if ((this.v != null)) {
-                this.v(sender, e);
+            if ((this.onNewObjectEvent != null)) {
+                this.onNewObjectEvent(sender, e);
             }
         }
 
         internal void RaiseOnOnMouseMove(object sender, AxImageEnXLibrary.IImageEnXEvents_OnMouseMoveEvent e){
-            if ((this.w != null)) {
-                this.w(sender, e);
+            if ((this.onMouseMoveEvent != null)) {
+                this.onMouseMoveEvent(sender, e);
             }
         }
 
         internal void RaiseOnOnMouseDown(object sender, AxImageEnXLibrary.IImageEnXEvents_OnMouseDownEvent e){
-            if ((this.z != null)) {
-                this.z(sender, e);
+            if ((this.onMouseDownEvent != null)) {
+                this.onMouseDownEvent(sender, e);
             }
         }
 
         internal void RaiseOnOnMouseUp(object sender, AxImageEnXLibrary.IImageEnXEvents_OnMouseUpEvent e){
-            if ((this.aa != null)) {
-                this.aa(sender, e);
+            if ((this.onMouseUpEvent != null)) {
+                this.onMouseUpEvent(sender, e);
             }
         }
 
         internal void RaiseOnOnKeyUp(object sender, AxImageEnXLibrary.IImageEnXEvents_OnKeyUpEvent e){
-            if ((this.ab != null)) {
-                this.ab(sender, e);
+            if ((this.onKeyUpEvent != null)) {
+                this.onKeyUpEvent(sender, e);
             }
         }
 
@@ -665,14 +665,14 @@ namespace AxImageEnXLibrary {
         /// this method does not read it back.
         /// </summary>
         internal void RaiseOnOnSpecialKey(object sender, AxImageEnXLibrary.IImageEnXEvents_OnSpecialKeyEvent e){
-            if ((this.ac != null)) {
-                this.ac(sender, e);
+            if ((this.onSpecialKeyEvent != null)) {
+                this.onSpecialKeyEvent(sender, e);
             }
         }
 
         internal void RaiseOnOnTextKeyDown(object sender, AxImageEnXLibrary.IImageEnXEvents_OnTextKeyDownEvent e){
-            if ((this.ad != null)) {
-                this.ad(sender, e);
+            if ((this.onTextKeyDownEvent != null)) {
+                this.onTextKeyDownEvent(sender, e);
             }
         }
 
@@ -689,8 +689,8 @@ namespace AxImageEnXLibrary {
         }
 
         internal void RaiseOnOnUserSelectObject(object sender, AxImageEnXLibrary.IImageEnXEvents_OnUserSelectObjectEvent e){
-            if ((this.ag != null)) {
-                this.ag(sender, e);
+            if ((this.onUserSelectObjectEvent != null)) {
+                this.onUserSelectObjectEvent(sender, e);
             }
         }
 
@@ -698,8 +698,8 @@ namespace AxImageEnXLibrary {
         /// Pairs with RaiseOnOnUserSelectObject and uses the same hobj handle type.
         /// </summary>
         internal void RaiseOnOnUserDeselectObject(object sender, AxImageEnXLibrary.IImageEnXEvents_OnUserDeselectObjectEvent e){
-            if ((this.ah != null)) {
-                this.ah(sender, e);
+            if ((this.onUserDeselectObjectEvent != null)) {
+                this.onUserDeselectObjectEvent(sender, e);
             }
         }
 

@@ -58,6 +58,11 @@ namespace AxImageEnXLibrary
         System.EventHandler onClickEvent;
         System.EventHandler onChangeEvent;
         System.EventHandler exposeEvents;
+        /// <summary>
+        /// Handler fields of the events that have none above, under the names their events and
+        /// RaiseOnOn* methods use.
+        /// </summary>
+        System.EventHandler i, k, n, o, p, q, ae, af, ai, aj, ak, al;
 
         /// <summary>
         /// The CLSID passed here must match the ClsidAttribute on the class, or the host would

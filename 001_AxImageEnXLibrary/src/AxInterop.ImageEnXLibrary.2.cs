@@ -10,6 +10,141 @@ namespace AxImageEnXLibrary
     /// </summary>
     public partial class AxImageEnX : System.Windows.Forms.AxHost
     {
+		/// <summary>
+		/// Occurs on OnMouseWheel event from ImageEnX
+		/// </summary>
+		public event IImageEnXEvents_OnMouseWheelEventHandler OnMouseWheel
+		{
+			add { onMouseWheelEvent += value; }
+			remove { onMouseWheelEvent -= value; }
+		}
+
+		/// <summary>
+		/// Occurs on OnKeyDown event from ImageEnX
+		/// </summary>
+		public event IImageEnXEvents_OnKeyDownEventHandler OnKeyDown
+		{
+			add { onKeyDownEvent += value; }
+			remove { onKeyDownEvent -= value; }
+		}
+
+		/// <summary>
+		/// Occurs on OnVirtualKey event from ImageEnX
+		/// </summary>
+		public event IImageEnXEvents_OnVirtualKeyEventHandler OnVirtualKey
+		{
+			add { onVirtualKeyEvent += value; }
+			remove { onVirtualKeyEvent -= value; }
+		}
+
+		/// <summary>
+		/// Occurs on OnLayerNotify event from ImageEnX
+		/// </summary>
+		public event IImageEnXEvents_OnLayerNotifyEventHandler OnLayerNotify
+		{
+			add { onLayerNotifyEvent += value; }
+			remove { onLayerNotifyEvent -= value; }
+		}
+
+		/// <summary>
+		/// Occurs on OnProgress event from ImageEnX
+		/// </summary>
+		public event IImageEnXEvents_OnProgressEventHandler OnProgress
+		{
+			add { onProgressEvent += value; }
+			remove { onProgressEvent -= value; }
+		}
+
+		/// <summary>
+		/// Occurs on OnSelectObject event from ImageEnX
+		/// </summary>
+		public event System.EventHandler OnSelectObject
+		{
+			add { i += value; }
+			remove { i -= value; }
+		}
+
+		/// <summary>
+		/// Occurs on OnMeasureHint event from ImageEnX
+		/// </summary>
+		public event IImageEnXEvents_OnMeasureHintEventHandler OnMeasureHint
+		{
+			add { onMeasureHintEvent += value; }
+			remove { onMeasureHintEvent -= value; }
+		}
+
+		/// <summary>
+		/// Occurs on OnVectorialChanged event from ImageEnX
+		/// </summary>
+		public event System.EventHandler OnVectorialChanged
+		{
+			add { k += value; }
+			remove { k -= value; }
+		}
+
+		/// <summary>
+		/// Occurs on OnDragLenEnd event from ImageEnX
+		/// </summary>
+		public event IImageEnXEvents_OnDragLenEndEventHandler OnDragLenEnd
+		{
+			add { onDragLenEndEvent += value; }
+			remove { onDragLenEndEvent -= value; }
+		}
+
+		/// <summary>
+		/// Occurs on OnViewChange event from ImageEnX
+		/// </summary>
+		public event IImageEnXEvents_OnViewChangeEventHandler OnViewChange
+		{
+			add { onViewChangeEvent += value; }
+			remove { onViewChangeEvent -= value; }
+		}
+
+		/// <summary>
+		/// Occurs on OnImageChange event from ImageEnX
+		/// </summary>
+		public event System.EventHandler OnImageChange
+		{
+			add { n += value; }
+			remove { n -= value; }
+		}
+
+		/// <summary>
+		/// Occurs on OnSelectionChange event from ImageEnX
+		/// </summary>
+		public event System.EventHandler OnSelectionChange
+		{
+			add { o += value; }
+			remove { o -= value; }
+		}
+
+		/// <summary>
+		/// Occurs on OnSelectionChanging event from ImageEnX
+		/// </summary>
+		public event System.EventHandler OnSelectionChanging
+		{
+			add { p += value; }
+			remove { p -= value; }
+		}
+
+		/// <summary>
+		/// Occurs on OnMouseInSel event from ImageEnX
+		/// </summary>
+		public event System.EventHandler OnMouseInSel
+		{
+			add { q += value; }
+			remove { q -= value; }
+		}
+
+		/// <summary>
+		/// Occurs on OnClick event from ImageEnX
+		/// </summary>
+		public event System.EventHandler OnClick
+		{
+			add { onClickEvent += value; }
+			remove { onClickEvent -= value; }
+		}
+
         /// <summary>
 		/// Occurs on OnDblClick event from ImageEnX
 		/// </summary>
@@ -18,8 +153,8 @@ namespace AxImageEnXLibrary
 			// Adding and removing handlers use delegate combine and remove. Removing a handler
 			// that was never added has no effect, and adding the same handler twice makes it run
 			// twice.
-			add { t += value; }
-			remove { t -= value; }
+			add { onDblClickEvent += value; }
+			remove { onDblClickEvent -= value; }
 		}
 
 		/// <summary>
@@ -27,8 +162,8 @@ namespace AxImageEnXLibrary
 		/// </summary>
 		public event IImageEnXEvents_OnKeyPressEventHandler OnKeyPress
 		{
-			add { u += value; }
-			remove { u -= value; }
+			add { onKeyPressEvent += value; }
+			remove { onKeyPressEvent -= value; }
 		}
 
 		/// <summary>
@@ -36,8 +171,8 @@ namespace AxImageEnXLibrary
 		/// </summary>
 		public event IImageEnXEvents_OnNewObjectEventHandler OnNewObject
 		{
-			add { v += value; }
-			remove { v -= value; }
+			add { onNewObjectEvent += value; }
+			remove { onNewObjectEvent -= value; }
 		}
 
 		/// <summary>
@@ -45,8 +180,8 @@ namespace AxImageEnXLibrary
 		/// </summary>
 		public event IImageEnXEvents_OnMouseMoveEventHandler OnMouseMove
 		{
-			add { w += value; }
-			remove { w -= value; }
+			add { onMouseMoveEvent += value; }
+			remove { onMouseMoveEvent -= value; }
 		}
 
 		/// <summary>
@@ -54,8 +189,8 @@ namespace AxImageEnXLibrary
 		/// </summary>
 		public event IImageEnXEvents_OnMouseDownEventHandler OnMouseDown
 		{
-			add { z += value; }
-			remove { z -= value; }
+			add { onMouseDownEvent += value; }
+			remove { onMouseDownEvent -= value; }
 		}
 
 		/// <summary>
@@ -63,8 +198,8 @@ namespace AxImageEnXLibrary
 		/// </summary>
 		public event IImageEnXEvents_OnMouseUpEventHandler OnMouseUp
 		{
-			add { aa += value; }
-			remove { aa -= value; }
+			add { onMouseUpEvent += value; }
+			remove { onMouseUpEvent -= value; }
 		}
 
 		/// <summary>
@@ -72,8 +207,8 @@ namespace AxImageEnXLibrary
 		/// </summary>
 		public event IImageEnXEvents_OnKeyUpEventHandler OnKeyUp
 		{
-			add { ab += value; }
-			remove { ab -= value; }
+			add { onKeyUpEvent += value; }
+			remove { onKeyUpEvent -= value; }
 		}
 
 		/// <summary>
@@ -81,8 +216,8 @@ namespace AxImageEnXLibrary
 		/// </summary>
 		public event IImageEnXEvents_OnSpecialKeyEventHandler OnSpecialKey
 		{
-			add { ac += value; }
-			remove { ac -= value; }
+			add { onSpecialKeyEvent += value; }
+			remove { onSpecialKeyEvent -= value; }
 		}
 
 		/// <summary>
@@ -90,8 +225,8 @@ namespace AxImageEnXLibrary
 		/// </summary>
 		public event IImageEnXEvents_OnTextKeyDownEventHandler OnTextKeyDown
 		{
-			add { ad += value; }
-			remove { ad -= value; }
+			add { onTextKeyDownEvent += value; }
+			remove { onTextKeyDownEvent -= value; }
 		}
 
 		/// <summary>
@@ -117,8 +252,8 @@ namespace AxImageEnXLibrary
 		/// </summary>
 		public event IImageEnXEvents_OnUserSelectObjectEventHandler OnUserSelectObject
 		{
-			add { ag += value; }
-			remove { ag -= value; }
+			add { onUserSelectObjectEvent += value; }
+			remove { onUserSelectObjectEvent -= value; }
 		}
 
 		/// <summary>
@@ -126,8 +261,8 @@ namespace AxImageEnXLibrary
 		/// </summary>
 		public event IImageEnXEvents_OnUserDeselectObjectEventHandler OnUserDeselectObject
 		{
-			add { ah += value; }
-			remove { ah -= value; }
+			add { onUserDeselectObjectEvent += value; }
+			remove { onUserDeselectObjectEvent -= value; }
 		}
 
 		/// <summary>
