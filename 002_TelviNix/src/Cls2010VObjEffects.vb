@@ -379,10 +379,10 @@ Partial Public Class Cls2010VObjEffects
         Shadow_HighQuality = False
         Shadow_BlendMode = VObj_BlendMode.VObj_Blend_Normal
         Shadow_Density = 100
-        ' The per-effect contour curve sets use the Master channel and 0.5. EffectsCurvesSet,
-        ' further down, uses the RGB channel instead.
-        Shadow_ContourCurvesSet = New ClsPPPCurvesSet("Custom Curves Set", "Default Curve", PPPCommonCurveTypes.PPPCommonCurveType_ALLChannels, PPPCustomCurveChannel.PPPCustomCurveChannel_Master,
-                                                       PPPCustomCurveChannel.PPPCustomCurveChannel_Master, 0.5, , Nothing)
+        ' The per-effect contour curve sets start as the identity curve on the brightness channel,
+        ' with tension 0.5, so an enabled contour changes nothing until it is edited.
+        Shadow_ContourCurvesSet = New ClsPPPCurvesSet("Custom Curves Set", "Default Curve", PPPCommonCurveTypes.OutEqualToIn, PPPCustomCurveChannel.Brightness,
+                                                       PPPCustomCurveChannel.Brightness, 0.5, , Nothing)
         ' Contour curves start enabled even though the effect itself starts disabled.
         Shadow_ContourCurvesSet_Enabled = True
 
@@ -399,8 +399,8 @@ Partial Public Class Cls2010VObjEffects
         InnerShadow_HighQuality = False
         InnerShadow_BlendMode = VObj_BlendMode.VObj_Blend_Normal
         InnerShadow_Density = 100
-        InnerShadow_ContourCurvesSet = New ClsPPPCurvesSet("Custom Curves Set", "Default Curve", PPPCommonCurveTypes.PPPCommonCurveType_ALLChannels, PPPCustomCurveChannel.PPPCustomCurveChannel_Master,
-                                                       PPPCustomCurveChannel.PPPCustomCurveChannel_Master, 0.5, , Nothing)
+        InnerShadow_ContourCurvesSet = New ClsPPPCurvesSet("Custom Curves Set", "Default Curve", PPPCommonCurveTypes.OutEqualToIn, PPPCustomCurveChannel.Brightness,
+                                                       PPPCustomCurveChannel.Brightness, 0.5, , Nothing)
         InnerShadow_ContourCurvesSet_Enabled = True
 
         Glow_Enabled = False
@@ -422,8 +422,8 @@ Partial Public Class Cls2010VObjEffects
         Glow_BlendMode = VObj_BlendMode.VObj_Blend_Normal
         Glow_Density = 100
         Glow_CountorTens = 1
-        Glow_ContourCurvesSet = New ClsPPPCurvesSet("Custom Curves Set", "Default Curve", PPPCommonCurveTypes.PPPCommonCurveType_ALLChannels, PPPCustomCurveChannel.PPPCustomCurveChannel_Master,
-                                                       PPPCustomCurveChannel.PPPCustomCurveChannel_Master, 0.5, , Nothing)
+        Glow_ContourCurvesSet = New ClsPPPCurvesSet("Custom Curves Set", "Default Curve", PPPCommonCurveTypes.OutEqualToIn, PPPCustomCurveChannel.Brightness,
+                                                       PPPCustomCurveChannel.Brightness, 0.5, , Nothing)
         Glow_ContourCurvesSet_Enabled = True
 
         InnerGlow_Enabled = False
@@ -443,8 +443,8 @@ Partial Public Class Cls2010VObjEffects
         InnerGlow_BlendMode = VObj_BlendMode.VObj_Blend_Normal
         InnerGlow_Density = 100
         InnerGlow_CountorTens = 1
-        InnerGlow_ContourCurvesSet = New ClsPPPCurvesSet("Custom Curves Set", "Default Curve", PPPCommonCurveTypes.PPPCommonCurveType_ALLChannels, PPPCustomCurveChannel.PPPCustomCurveChannel_Master,
-                                                       PPPCustomCurveChannel.PPPCustomCurveChannel_Master, 0.5, , Nothing)
+        InnerGlow_ContourCurvesSet = New ClsPPPCurvesSet("Custom Curves Set", "Default Curve", PPPCommonCurveTypes.OutEqualToIn, PPPCustomCurveChannel.Brightness,
+                                                       PPPCustomCurveChannel.Brightness, 0.5, , Nothing)
         InnerGlow_ContourCurvesSet_Enabled = True
 
         Outline_Enabled = False
@@ -458,8 +458,8 @@ Partial Public Class Cls2010VObjEffects
         Outline_BlendMode = VObj_BlendMode.VObj_Blend_Normal
         Outline_Density = 100
         Outline_CountorTens = 1
-        Outline_ContourCurvesSet = New ClsPPPCurvesSet("Custom Curves Set", "Default Curve", PPPCommonCurveTypes.PPPCommonCurveType_ALLChannels, PPPCustomCurveChannel.PPPCustomCurveChannel_Master,
-                                                       PPPCustomCurveChannel.PPPCustomCurveChannel_Master, 0.5, , Nothing)
+        Outline_ContourCurvesSet = New ClsPPPCurvesSet("Custom Curves Set", "Default Curve", PPPCommonCurveTypes.OutEqualToIn, PPPCustomCurveChannel.Brightness,
+                                                       PPPCustomCurveChannel.Brightness, 0.5, , Nothing)
         Outline_ContourCurvesSet_Enabled = True
 
         Inline_Enabled = False
@@ -473,8 +473,8 @@ Partial Public Class Cls2010VObjEffects
         Inline_BlendMode = VObj_BlendMode.VObj_Blend_Normal
         Inline_Density = 100
         Inline_CountorTens = 1
-        Inline_ContourCurvesSet = New ClsPPPCurvesSet("Custom Curves Set", "Default Curve", PPPCommonCurveTypes.PPPCommonCurveType_ALLChannels, PPPCustomCurveChannel.PPPCustomCurveChannel_Master,
-                                                       PPPCustomCurveChannel.PPPCustomCurveChannel_Master, 0.5, , Nothing)
+        Inline_ContourCurvesSet = New ClsPPPCurvesSet("Custom Curves Set", "Default Curve", PPPCommonCurveTypes.OutEqualToIn, PPPCustomCurveChannel.Brightness,
+                                                       PPPCustomCurveChannel.Brightness, 0.5, , Nothing)
         Inline_ContourCurvesSet_Enabled = True
 
         d3D_Enabled = False
@@ -538,8 +538,8 @@ Partial Public Class Cls2010VObjEffects
         Emboss_CountourSmoothFactor = 0
         Ebmoss_Invert = False
         Emboss_CountorTens = 1
-        Ebmoss_ContourCurvesSet = New ClsPPPCurvesSet("Custom Curves Set", "Default Curve", PPPCommonCurveTypes.PPPCommonCurveType_ALLChannels, PPPCustomCurveChannel.PPPCustomCurveChannel_Master,
-                                                       PPPCustomCurveChannel.PPPCustomCurveChannel_Master, 0.5, , Nothing)
+        Ebmoss_ContourCurvesSet = New ClsPPPCurvesSet("Custom Curves Set", "Default Curve", PPPCommonCurveTypes.OutEqualToIn, PPPCustomCurveChannel.Brightness,
+                                                       PPPCustomCurveChannel.Brightness, 0.5, , Nothing)
         Ebmoss_ContourCurvesSet_Enabled = True
 
         Paint_Enabled = False
@@ -559,11 +559,10 @@ Partial Public Class Cls2010VObjEffects
         TransforomObjectBGStyle = New Cls2010Styles(False)
         SetSolidColorStyle(TransforomObjectBGStyle, System.Drawing.Color.FromArgb(255, 255, 255, 255))
 
-        ' Curves start enabled. Their channel is RGB, which differs from the Master channel used
-        ' by the per-effect contour sets.
+        ' Curves start enabled, as the same identity curve as the per-effect contour sets.
         CurvesSet_Enabled = True
-        EffectsCurvesSet = New ClsPPPCurvesSet("Custom Curves Set", "Default Curve", PPPCommonCurveTypes.PPPCommonCurveType_ALLChannels, PPPCustomCurveChannel.PPPCustomCurveChannel_RGB,
-                                                       PPPCustomCurveChannel.PPPCustomCurveChannel_RGB, 0.5, , Nothing)
+        EffectsCurvesSet = New ClsPPPCurvesSet("Custom Curves Set", "Default Curve", PPPCommonCurveTypes.OutEqualToIn, PPPCustomCurveChannel.Brightness,
+                                                       PPPCustomCurveChannel.Brightness, 0.5, , Nothing)
     End Sub
 
 End Class

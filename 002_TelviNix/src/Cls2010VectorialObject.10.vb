@@ -221,7 +221,7 @@ Partial Public Class Cls2010VectorialObject
                 l_RealImageBmp = CType(hDib_PicBfr.Clone, Bitmap)
                 l_RealMaskBmp = CType(hDIB_PicMsk.Clone, Bitmap)
             Else
-                RenderObjectTobitmap(l_RealImageBmp, l_RealMaskBmp, VObj_RenderState.VObj_RenderState_Preview, True, Nothing, False)
+                RenderObjectTobitmap(l_RealImageBmp, l_RealMaskBmp, VObj_RenderState.VObj_RenderNormal, True, Nothing, False)
             End If
 
             Dim l_BmRect As Rectangle
@@ -259,7 +259,7 @@ Partial Public Class Cls2010VectorialObject
             MaskLockMode = l_LastMaskLockMode
             ' The inner buffers are re-rendered from the new bitmap unless the caller opts out.
             If (RenderToInnerBuffersAfterRasterize = True) Then
-                RenderObjectToInnerBuffers(VObj_RenderState.VObj_RenderState_Preview, True, Nothing, False)
+                RenderObjectToInnerBuffers(VObj_RenderState.VObj_RenderNormal, True, Nothing, False)
             End If
 
             ' The sticky need flag is cleared only here, after the rebuild.

@@ -162,7 +162,7 @@ Partial Public Class Cls2010VectorialObject
             Else
                 EdgeDetectFast(lEDec, Feather / 1.5, Color.Black, False, 0, , 1, FilterQuality.LowestQuality, EdgeDetectFilterAlgorithm.AutoSelect)
             End If
-            BelviVex.MdlBitmapMemoryBltFunctions.BitBltHighValueFast(lMsk, lEDec, 0, 0, lEDec.Width, lEDec.Height, 0, 0, 0)
+            MdlBitmapMemoryBltFunctions.BitBltHighValueFast(lMsk, lEDec, 0, 0, lEDec.Width, lEDec.Height, 0, 0, 0)
             lEDec = Nothing
             Dim tclr As Color
             If SharpFeather = 0 Then
@@ -170,7 +170,7 @@ Partial Public Class Cls2010VectorialObject
             Else
                 BlurGaussianFast(Feather, lMsk, tclr, ChannelMask.Blue_Channel)
             End If
-            BelviVex.MdlBitmapMemoryBltFunctions.BitBltHighValueFast(lMsk, lEDec1, 0, 0, lEDec1.Width, lEDec1.Height, 0, 0, 0)
+            MdlBitmapMemoryBltFunctions.BitBltHighValueFast(lMsk, lEDec1, 0, 0, lEDec1.Width, lEDec1.Height, 0, 0, 0)
             lEDec1 = Nothing
         End If
 
@@ -286,7 +286,10 @@ Partial Public Class Cls2010VectorialObject
 
             ' The thumbnail is converted to 32bpp ARGB so the mask thumbnail can be written into
             ' its alpha channel.
-            PreviewImageThumb = PreviewImageThumb.Clone(New Rectangle(0, 0, PreviewImageThumb.Width, PreviewImageThumb.Height), Imaging.PixelFormat.Format32bppArgb)
+            ' It is drawn into a new 32bpp bitmap: Mono's Clone keeps the source format.
+            Dim l_Thumb32 As New Bitmap(PreviewImageThumb.Width, PreviewImageThumb.Height, Imaging.PixelFormat.Format32bppArgb)
+            Graphics.FromImage(l_Thumb32).DrawImage(PreviewImageThumb, New Rectangle(0, 0, l_Thumb32.Width, l_Thumb32.Height))
+            PreviewImageThumb = l_Thumb32
             SetSrcBitmap_As_DesBitmap_AlphaChannel_AnyBitmapSlow(PreviewImageThumb, lMskThumb, 0, 0, lMskThumb.Width, lMskThumb.Height, 0, 0, 0)
         End If
 
@@ -344,14 +347,14 @@ Partial Public Class Cls2010VectorialObject
             Dim gMsk As Graphics = Graphics.FromImage(lMsk)
             Dim tlSB As New SolidBrush(Color.FromArgb(255, 0, 0, 0))
             If BorderClipings.Cliping_BorderLeftABS_WithFlip > 0 Then
-                gMsk.FillRectangle(tlSB, 0, 0, BorderClipings.Cliping_BorderLeftABS_WithFlip + ExtraMargins, lMsk.Height)
+                gMsk.FillRectangle(tlSB, 0, 0, CInt(BorderClipings.Cliping_BorderLeftABS_WithFlip + ExtraMargins), lMsk.Height)
             End If
             If BorderClipings.Cliping_BorderRightABS_WithFlip > 0 Then
                 ' The fill width runs past the right edge, and GDI+ clips it to the bitmap.
                 gMsk.FillRectangle(tlSB, lMsk.Width - CInt(BorderClipings.Cliping_BorderRightABS_WithFlip + ExtraMargins), 0, lMsk.Width, lMsk.Height)
             End If
             If BorderClipings.Cliping_BorderTopABS_WithFlip > 0 Then
-                gMsk.FillRectangle(tlSB, 0, 0, lMsk.Width, BorderClipings.Cliping_BorderTopABS_WithFlip + ExtraMargins)
+                gMsk.FillRectangle(tlSB, 0, 0, lMsk.Width, CInt(BorderClipings.Cliping_BorderTopABS_WithFlip + ExtraMargins))
             End If
             If BorderClipings.Cliping_BorderBottomABS_WithFlip > 0 Then
                 gMsk.FillRectangle(tlSB, 0, lMsk.Height - CInt(BorderClipings.Cliping_BorderBottomABS_WithFlip + ExtraMargins), lMsk.Width, lMsk.Height)

@@ -327,7 +327,7 @@ Partial Public Class Cls2010VectorialObject
         If ObjectType <> SelectionObjectType.type_VectorialBitmap Then Exit Sub
         If vVecBitmap Is Nothing Then Exit Sub
 
-        vVecBitmap.SetBitmapAndMask(Pic_Hdc, Nothing, xSrc, ySrc, WiSrc, HeSrc, StyleWarpMode.WM_Clamp)
+        vVecBitmap.SetBitmapAndMask(Pic_Hdc, CType(Nothing, Bitmap), xSrc, ySrc, WiSrc, HeSrc, StyleWarpMode.WM_Clamp)
 
     End Sub
 
@@ -453,7 +453,7 @@ Partial Public Class Cls2010VectorialObject
             ' are left untouched.
             PrevObjMouseDown = New Cls2010VectorialObject
             CloneTo(PrevObjMouseDown, True, True, True, True)
-            PrevObjMouseDown.RenderObjectToInnerBuffers(VObj_RenderState.VObj_RenderMouseDown, True, Nothing, False)
+            PrevObjMouseDown.RenderObjectToInnerBuffers(VObj_RenderState.VObj_RenderOnMouseDown, True, Nothing, False)
             If PrevObjMouseDown.PicBfr_Width > PrevW Then PrevW = PrevObjMouseDown.PicBfr_Width
             If PrevObjMouseDown.PicBfr_Height > PrevH Then PrevH = PrevObjMouseDown.PicBfr_Height
         End If
@@ -461,7 +461,7 @@ Partial Public Class Cls2010VectorialObject
         If HTML_Action_OnMouseOver = HTML_SCRIPT_Action.Effects_ScriptAction Then
             PrevObjMouseOver = New Cls2010VectorialObject
             CloneTo(PrevObjMouseOver, True, True, True, True)
-            PrevObjMouseOver.RenderObjectToInnerBuffers(VObj_RenderState.VObj_RenderMouseOver, True, Nothing, False)
+            PrevObjMouseOver.RenderObjectToInnerBuffers(VObj_RenderState.VObj_RenderOnMouseOver, True, Nothing, False)
             If PrevObjMouseOver.PicBfr_Width > PrevW Then PrevW = PrevObjMouseOver.PicBfr_Width
             If PrevObjMouseOver.PicBfr_Height > PrevH Then PrevH = PrevObjMouseOver.PicBfr_Height
         End If
@@ -558,7 +558,7 @@ Partial Public Class Cls2010VectorialObject
 
     End Function
 
-    Private Sub VObjEffects_UpdateRelatedCtlObjEffectsPanel()
+    Private Sub VObjEffects_UpdateRelatedCtlObjEffectsPanel() Handles VObjEffects.UpdateRelatedCtlObjEffectsPanel
 
         RaiseEvent VObjUpdateRelatedCtlObjEffectsPanel()
 

@@ -193,7 +193,7 @@ Partial Public Class Cls2010VectorialObject
         ' other render members to Nothing. Called after CreateVShape, it would erase the default
         ' shape. It also replaces the three effects collections created just above.
         ResetObject()
-        Me.CreateVShape(100, 100, 1, 100, 0, 100, 100, 1, ShapeDrawStyle.OutlineAndFill, pathType.NoPath, "0", Nothing, Nothing, 0, Drawing2D.DashStyle.Solid, Drawing2D.DashCap.Flat)
+        Me.CreateVShape(100, 100, 1, 100, 0, 100, 100, 1, ShapeDrawStyle.ShapeDrawStyle_FilledAndOutlined, pathType.Geometric, "0", Nothing, Nothing, 0, Drawing2D.DashStyle.Solid, Drawing2D.DashCap.Flat)
     End Sub
 
     ''Restableceo todos lo miembros a sus valores predeterminados

@@ -28,6 +28,56 @@ Public Partial Class ClsPPPCustomCurve
     Private l_CurveEnabled As Boolean
     Private l_CurveRenderMode As CurveRenderMode
 
+    ''' <summary>
+    ''' An empty curve over the 0..255 axes, as SetClassDataFromString fills it in. The path is kept
+    ''' in curve units, because RenderCurve and the graph scale it themselves.
+    ''' </summary>
+    Public Sub New()
+        CurveVectorialPath = New Cls2010PathVectorial
+        CurveVectorialPath.ScaleMode = PathScaleMode.Mode_ZoomScale
+        X_AxisMin = 0 : X_AxisMax = 255
+        Y_AxisMin = 0 : Y_AxisMax = 255
+        CurveTens = 0.5
+    End Sub
+
+    ''' <summary>
+    ''' A curve of one of the common shapes, mapping ChannelIn to ChannelOut. The axis captions
+    ''' follow the channels.
+    ''' </summary>
+    Public Sub New(ByVal NewCurveName As String, ByVal NewCurveShape As PPPCommonCurveTypes, ByVal ChannelIn As PPPCustomCurveChannel, ByVal ChannelOut As PPPCustomCurveChannel, ByVal cTens As Single, ByVal InitCurveEnabled As Boolean)
+        Me.New()
+        CurveName = NewCurveName
+        AutoSetAxisCaption = True
+        InputChannel = ChannelIn
+        OutputChannel = ChannelOut
+        CurveTens = cTens
+        CurveEnabled = InitCurveEnabled
+        SetCustomCurvePoints(GetCommonCurvePoints(NewCurveShape))
+    End Sub
+
+    ''' <summary>
+    ''' Control points of the common shapes, in axis units from 0 to 255, ascending in X.
+    ''' </summary>
+    Private Function GetCommonCurvePoints(ByVal CurveShape As PPPCommonCurveTypes) As PointF()
+        Select Case CurveShape
+            Case PPPCommonCurveTypes.OutEqualToMax
+                Return New PointF() {New PointF(0, 255), New PointF(255, 255)}
+            Case PPPCommonCurveTypes.S_ShapedCurve
+                Return New PointF() {New PointF(0, 0), New PointF(64, 48), New PointF(192, 208), New PointF(255, 255)}
+            Case PPPCommonCurveTypes.Bell_ShapedCurve1
+                Return New PointF() {New PointF(0, 0), New PointF(128, 255), New PointF(255, 0)}
+            Case PPPCommonCurveTypes.Bell_ShapedCurve2
+                Return New PointF() {New PointF(0, 255), New PointF(128, 0), New PointF(255, 255)}
+            Case PPPCommonCurveTypes.InvertOutputCurve
+                Return New PointF() {New PointF(0, 255), New PointF(255, 0)}
+            Case PPPCommonCurveTypes.CutoffTresholdCurve
+                Return New PointF() {New PointF(0, 0), New PointF(127, 0), New PointF(128, 255), New PointF(255, 255)}
+            Case Else
+                ' OutEqualToIn: the identity line.
+                Return New PointF() {New PointF(0, 0), New PointF(255, 255)}
+        End Select
+    End Function
+
     Public Overrides Function ToString() As String
         Return CurveName
     End Function

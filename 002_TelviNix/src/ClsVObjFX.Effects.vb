@@ -69,7 +69,7 @@ Partial Public Class Cls2010VObjEffects
                                 ' slot and the second slot is empty. The light comes from all
                                 ' directions and the bevel factor is fixed at -1, so d3D_Angle and
                                 ' d3D_SloopFactor have no effect here.
-                                EffectsSpace1.ApplyBevelEffect(lPic, lMsk, d3D_Level, 0, d3D_Level, d3D_Light - 200, d3D_BevelBackColor, d3D_BevelBackStyle, Nothing, Nothing, d3d_BevelHighQuality, BelviVex.Effects_Directions.EffectDirection_All, -1, False, 50, d3D_BlendMode, False, d3D_Density)
+                                EffectsSpace1.ApplyBevelEffect(lPic, lMsk, d3D_Level, 0, d3D_Level, d3D_Light - 200, d3D_BevelBackColor, d3D_BevelBackStyle, Nothing, Nothing, d3d_BevelHighQuality, Effects_Directions.EffectDirection_All, -1, False, 50, d3D_BlendMode, False, d3D_Density)
 
                             ' Brightness is changed before the bevel, so the bevel works on the
                             ' brightened picture. A d3D_Light of 255 leaves the brightness
@@ -177,7 +177,7 @@ Partial Public Class Cls2010VObjEffects
                     End If
                 Case VectorialEffectTypes.Curves
                     If Me.CurvesSet_Enabled = True Then
-                        Me.EffectsCurvesSet.RenderSet(lPic, lMsk, Ctls2010Lib.CurveRenderMode.RenderOnActiveLayer)
+                        Me.EffectsCurvesSet.RenderSet(lPic, lMsk, CurveRenderMode.RenderOnActiveLayer)
                         vRet = True
                     End If
                 Case VectorialEffectTypes.Prespective
@@ -309,7 +309,7 @@ Partial Public Class Cls2010VObjEffects
                     BevelFact = (d3D_Level / 5) / ((d3D_SloopFactor / 10) + 0.5)
                     EffectsSpace1.ApplyBevelEffect(lPic, lMsk, d3D_Level, EffectOpacity, d3D_Level, EffectValueOffset, d3D_BevelForeColor, d3D_BevelForeStyle, d3D_BevelBackColor, d3D_BevelBackStyle, d3d_BevelHighQuality, d3D_Angle + 180, BevelFact, False, 50, d3D_BlendMode, False, d3D_Density)
                 Case d3DBevelTypes.Bevel3D_OneShade
-                    EffectsSpace1.ApplyBevelEffect(lPic, lMsk, d3D_Level, 0, d3D_Level, d3D_Light - 200, d3D_BevelBackColor, d3D_BevelBackStyle, Nothing, Nothing, d3d_BevelHighQuality, BelviVex.Effects_Directions.EffectDirection_All, -1, False, 50, d3D_BlendMode, False, d3D_Density)
+                    EffectsSpace1.ApplyBevelEffect(lPic, lMsk, d3D_Level, 0, d3D_Level, d3D_Light - 200, d3D_BevelBackColor, d3D_BevelBackStyle, Nothing, Nothing, d3d_BevelHighQuality, Effects_Directions.EffectDirection_All, -1, False, 50, d3D_BlendMode, False, d3D_Density)
 
                 Case d3DBevelTypes.Bevel3D_VB6Original
                     BevelFact = (d3D_Level / 5) / ((d3D_SloopFactor / 10) + 0.5)
@@ -372,7 +372,7 @@ Partial Public Class Cls2010VObjEffects
             vRet = True
         End If
         If Me.CurvesSet_Enabled = True Then
-            Me.EffectsCurvesSet.RenderSet(lPic, lMsk, Ctls2010Lib.CurveRenderMode.RenderOnActiveLayer)
+            Me.EffectsCurvesSet.RenderSet(lPic, lMsk, CurveRenderMode.RenderOnActiveLayer)
             vRet = True
         End If
 

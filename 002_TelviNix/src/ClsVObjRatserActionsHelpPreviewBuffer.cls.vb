@@ -46,7 +46,7 @@ Public Class ClsVObjRatserActionsHelpPreviewBuffer
         Else
             ' Otherwise the object renders afresh. The mask it fills is dropped, and only the
             ' picture is kept.
-            l_pVObj.RenderObjectTobitmap(l_PicBuffer, l_MskBuffer, VObj_RenderState.FullRender, True, Nothing, False)
+            l_pVObj.RenderObjectTobitmap(l_PicBuffer, l_MskBuffer, VObj_RenderState.VObj_RenderNormal, True, Nothing, False)
             l_MskBuffer = Nothing
         End If
     End Sub

@@ -222,7 +222,7 @@ Public Class CtlCustomFunctionsBrowser
                 l_DynamicFilterMe.ApplyConvolutionFilterToBitmap(l_PreviewBmp)
             Case CtlPosThumbMultiView.ThumbMultiView_GraphicFilterType.CurvesOnly
                 ' The curve set is built with default settings and then loaded from the file.
-                Dim l_TmpTypicalCurvesSet As ClsPPPCurvesSet = New ClsPPPCurvesSet("Custom Curves Set", "Default Curve", PPPCommonCurveTypes.Trio_Curve, PPPCustomCurveChannel.PPP__Master, PPPCustomCurveChannel.PPP__Master, 0.5F, True, Nothing)
+                Dim l_TmpTypicalCurvesSet As ClsPPPCurvesSet = New ClsPPPCurvesSet("Custom Curves Set", "Default Curve", PPPCommonCurveTypes.OutEqualToIn, PPPCustomCurveChannel.Brightness, PPPCustomCurveChannel.Brightness, 0.5F, True, Nothing)
 
                 l_TmpTypicalCurvesSet.LoadCurvesSet(l_FilePath)
 

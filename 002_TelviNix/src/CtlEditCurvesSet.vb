@@ -17,12 +17,12 @@ Public Class CtlEditCurvesSet
 
     Public Event CurveSetPointMoveStarted()
     Public Event CurveSetPointMoveEnded()
-    Public Event CurveSetPointMoving(ByRef l_CurveSet As BelviVex.IpTypesDefs.ClsPPPCurvesSet)
+    Public Event CurveSetPointMoving(ByRef l_CurveSet As ClsPPPCurvesSet)
     Public Event BtnCancelClicked(ByVal NeedRefreshPreview As Boolean)
     Public Event BtnOKClicked(ByRef l_EditedCurveSet As ClsPPPCurvesSet, ByVal l_CurveSetNameChanged As Boolean, ByVal l_NewCurveSetCreated As Boolean)
     Public Event BtnLoadClicked(ByRef l_EditedCurveSet As ClsPPPCurvesSet)
     Public Event BtnSaveClicked(ByRef l_EditedCurveSet As ClsPPPCurvesSet)
-    Public Event CurveSetChanged(ByRef l_CurveSet As BelviVex.IpTypesDefs.ClsPPPCurvesSet)
+    Public Event CurveSetChanged(ByRef l_CurveSet As ClsPPPCurvesSet)
     Public Event CurvesSetEnabledChanged(ByVal CurvesSetEnable As Boolean)
 
     Public Sub New()
@@ -50,7 +50,7 @@ Public Class CtlEditCurvesSet
             l_CurveSet.CloneTo(ControlCurveSet)
         Else
             ' With no set passed, a default set is built so the editor has a curve to show.
-            ControlCurveSet = New ClsPPPCurvesSet("Custom Curves Set", "Default Curve", CType(2, BelviVex.IpTypesDefs.PPPCommonCurveTypes), CType(0, BelviVex.IpTypesDefs.PPPCustomCurveChannel), CType(0, BelviVex.IpTypesDefs.PPPCustomCurveChannel), 0.5, True, Nothing)
+            ControlCurveSet = New ClsPPPCurvesSet("Custom Curves Set", "Default Curve", CType(2, PPPCommonCurveTypes), CType(0, PPPCustomCurveChannel), CType(0, PPPCustomCurveChannel), 0.5, True, Nothing)
         End If
         ActiveCurveIDX = 1
         CurveSetWasEdit = False
@@ -185,7 +185,7 @@ Public Class CtlEditCurvesSet
         End If
     End Sub
 
-    Private Sub CtlPPPCurveEdit1_CurveUpdatedStable(ByRef ChangedCurve As BelviVex.IpTypesDefs.ClsPPPCustomCurve) Handles CtlPPPCurveEdit1.CurveUpdatedStable
+    Private Sub CtlPPPCurveEdit1_CurveUpdatedStable(ByRef ChangedCurve As ClsPPPCustomCurve) Handles CtlPPPCurveEdit1.CurveUpdatedStable
         ' The change is written into the set and into the list entry, and the host is told at once
         ' without the timer.
         ControlCurveSet.SetCurve(ActiveCurveIDX, ChangedCurve)
@@ -200,7 +200,7 @@ Public Class CtlEditCurvesSet
     Private Sub CtlPPPCurveEdit1_CurvePointMoveEnded() Handles CtlPPPCurveEdit1.CurvePointMoveEnded
         RaiseEvent CurveSetPointMoveEnded()
     End Sub
-    Private Sub CtlPPPCurveEdit1_CurvePointMoving(ByRef ChangedCurve As BelviVex.IpTypesDefs.ClsPPPCustomCurve) Handles CtlPPPCurveEdit1.CurvePointMoving
+    Private Sub CtlPPPCurveEdit1_CurvePointMoving(ByRef ChangedCurve As ClsPPPCustomCurve) Handles CtlPPPCurveEdit1.CurvePointMoving
         ControlCurveSet.SetCurve(ActiveCurveIDX, ChangedCurve)
         ChangedCurve.CloneTo(CurvesCheckedListBox.SelectedItem)
         CurveSetWasEdit = True

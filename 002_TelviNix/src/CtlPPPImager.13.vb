@@ -308,7 +308,7 @@ NextObj:
     Public Sub MoveObjectCenterByXY(ByVal ObjRealXDiff As Double, ByVal ObjRealYDiff As Double, Optional ByVal AddSelectActionToHistory As Boolean = False, Optional ByVal RefreshView As Boolean = True)
 
         Dim l_ActionCommand As New ClsChangeObjectPropertiesActionCommand
-        l_ActionCommand.SetActionCommand(ClsChangeObjectPropertiesActionCommand.ObjectChangeMode.Change_A, New System.Drawing.PointF(ObjRealXDiff, ObjRealYDiff), ClsChangeObjectPropertiesActionCommand.ObjectPropertyType.ObjectLocation)
+        l_ActionCommand.SetActionCommand(ClsChangeObjectPropertiesActionCommand.ObjectChangeMode.RelativeChange, New System.Drawing.PointF(ObjRealXDiff, ObjRealYDiff), ClsChangeObjectPropertiesActionCommand.ObjectPropertyType.ObjectLocation)
         MoveObjectCenterByXY(l_ActionCommand, AddSelectActionToHistory, True)
 
         l_ActionCommand = Nothing

@@ -210,7 +210,7 @@ Partial Public Class CtlPPPImager
 
         ' The buffers are re-rendered before the after-rectangle is read. The refresh then draws
         ' the rotated shape.
-        l_Vobj.RenderObjectToInnerBuffers(VObj_RenderState.Normal, True, Nothing, False)
+        l_Vobj.RenderObjectToInnerBuffers(VObj_RenderState.VObj_RenderNormal, True, Nothing, False)
 
 
         'for the moment i will change this behavior ... and will leave the reset active point only at the Rotation function becose first just fill the complete Point from and rende the object again (so the Result is identical when  you rotate object more then angle 360 and the curve points was modified in the meantime)
@@ -591,7 +591,7 @@ Partial Public Class CtlPPPImager
 
         ' During a mouse-move preview the inner buffers are not re-rendered.
         If Mode_PreviewForMouseMoveEvent = False Then
-            l_Vobj.RenderObjectToInnerBuffers(VObj_RenderState.Normal, True, Nothing, False)
+            l_Vobj.RenderObjectToInnerBuffers(VObj_RenderState.VObj_RenderNormal, True, Nothing, False)
         End If
 
         If l_Vobj.Angle Mod 360 = 0 And l_Vobj.RelatedGroupClassID = 0 Then

@@ -296,7 +296,7 @@ Partial Public Class CtlPPPImager
 
         ' The last two numeric arguments are 0 here. The clipping overload fills those slots with
         ' the preview flag and the object index.
-        ActionCommand.SetActionCommand(ClsChangeObjectPropertiesActionCommand.ObjectChangeMode.ChangeByDelta _
+        ActionCommand.SetActionCommand(ClsChangeObjectPropertiesActionCommand.ObjectChangeMode.RelativeChange _
                            , New Point(ObjDelta_Wi, ObjDelta_He), KeepAspectRatio, TransformAction, SrcObj_NegativeWi, SrcObj_NegativeHe _
                            , ClsChangeObjectPropertiesActionCommand.ObjectPropertyType.ObjectSize, 0R, 0R)
 
@@ -644,7 +644,7 @@ Partial Public Class CtlPPPImager
 
         ' CInt throws an OverflowException for deltas outside the Integer range. The preview flag
         ' travels as -1 or 0 in the first numeric slot, and the object index in the second.
-        ActionCommand.SetActionCommand(ClsChangeObjectPropertiesActionCommand.ObjectChangeMode.ChangeByDelta _
+        ActionCommand.SetActionCommand(ClsChangeObjectPropertiesActionCommand.ObjectChangeMode.RelativeChange _
                            , New Point(CInt(ObjDelta_Wi), CInt(ObjDelta_He)), KeepAspectRatio_WhenResizeFromCorners, TransformAction, SrcObj_NegativeWi, SrcObj_NegativeHe _
                            , ClsChangeObjectPropertiesActionCommand.ObjectPropertyType.ObjectClipings, CDbl(If(Mode_PreviewForMouseMoveEvent, -1, 0)), l_VObjIDX)
 

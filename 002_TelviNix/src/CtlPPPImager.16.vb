@@ -451,7 +451,7 @@ SkipThisOne:
         Dim HG As New ClsHourGlass
         Dim l_ActionCommand As New ClsChangeObjectPropertiesActionCommand
 
-        l_ActionCommand.SetActionCommand(PropertyToChange, NewPropertyValue)
+        l_ActionCommand.SetActionCommand(CType(PropertyToChange, ClsChangeObjectPropertiesActionCommand.ObjectPropertyType), NewPropertyValue)
 
         SetObjectCommonProperties = SetObjectCommonProperties(l_ActionCommand, RefreshView, AddChangeToHistory)
 
@@ -614,7 +614,7 @@ SkipThisOne:
         Dim HG As New ClsHourGlass
         Dim l_ActionCommand As New ClsChangeObjectPropertiesActionCommand
 
-        l_ActionCommand.SetActionCommand(PropertyToChange, NewPropertyValue)
+        l_ActionCommand.SetActionCommand(CType(PropertyToChange, ClsChangeObjectPropertiesActionCommand.ObjectPropertyType), NewPropertyValue)
 
         SetObjectLineProperties = SetObjectLineProperties(l_ActionCommand, RefreshView, AddChangeToHistory)
         l_ActionCommand = Nothing
@@ -760,7 +760,7 @@ SkipThisOne:
         Dim HG As New ClsHourGlass
         Dim l_ActionCommand As New ClsChangeObjectPropertiesActionCommand
 
-        l_ActionCommand.SetActionCommand(PropertyToChange, NewPropertyValue1, NewPropertyValue2)
+        l_ActionCommand.SetActionCommand(CType(PropertyToChange, ClsChangeObjectPropertiesActionCommand.ObjectPropertyType), NewPropertyValue1, NewPropertyValue2)
 
         SetObjectShapeProperties = SetObjectShapeProperties(l_ActionCommand, RefreshView, AddChangeToHistory)
         l_ActionCommand = Nothing

@@ -89,7 +89,7 @@ Partial Public Class CtlPPPImager
 
         ' Rendering has to follow the flag change so the inner buffers reflect the new effect
         ' state.
-        l_Vobj.RenderObjectToInnerBuffers(VObj_RenderState.VObj_RenderState_Normal, True, Nothing, False)
+        l_Vobj.RenderObjectToInnerBuffers(VObj_RenderState.VObj_RenderNormal, True, Nothing, False)
 
         ' Bounds are read again after rendering so the refresh covers the object as it is now
         ' drawn.
@@ -210,7 +210,7 @@ Partial Public Class CtlPPPImager
             l_Vobj.VObjEffects.Shadow_Color = ShadowColor
         End If
 
-        l_Vobj.RenderObjectToInnerBuffers(VObj_RenderState.VObj_RenderState_Normal, True, Nothing, False)
+        l_Vobj.RenderObjectToInnerBuffers(VObj_RenderState.VObj_RenderNormal, True, Nothing, False)
 
         Dim sRectA As Rectangle = l_Vobj.Get_bmScreenRect
         If RefreshView Then RefresfPartOfViewRect_ViaRealCoards(GetTotalRect(srect, sRectA, AdditionalFrameBorderToRefresh), False)
@@ -364,7 +364,7 @@ Partial Public Class CtlPPPImager
             l_Vobj.VObjEffects.InnerShadow_Color = ShadowColor
         End If
 
-        l_Vobj.RenderObjectToInnerBuffers(VObj_RenderState.VObj_RenderState_Normal, True, Nothing, False)
+        l_Vobj.RenderObjectToInnerBuffers(VObj_RenderState.VObj_RenderNormal, True, Nothing, False)
 
         Dim sRectA As Rectangle = l_Vobj.Get_bmScreenRect
         If RefreshView Then RefresfPartOfViewRect_ViaRealCoards(GetTotalRect(srect, sRectA, AdditionalFrameBorderToRefresh), False)
@@ -516,7 +516,7 @@ Partial Public Class CtlPPPImager
             l_Vobj.VObjEffects.Glow_Color = GlowColor
         End If
 
-        l_Vobj.RenderObjectToInnerBuffers(VObj_RenderState.VObj_RenderState_Normal, True, Nothing, False)
+        l_Vobj.RenderObjectToInnerBuffers(VObj_RenderState.VObj_RenderNormal, True, Nothing, False)
 
         Dim sRectA As Rectangle = l_Vobj.Get_bmScreenRect
         If RefreshView Then RefresfPartOfViewRect_ViaRealCoards(GetTotalRect(srect, sRectA, AdditionalFrameBorderToRefresh), False)
@@ -688,7 +688,7 @@ Partial Public Class CtlPPPImager
         l_Vobj.VObjEffects.Deep3D_DethSoftenGuassianFilter = DethSoftenGuassianFilter
 
         ' Rendering comes after every depth setting so the buffers use the final values.
-        l_Vobj.RenderObjectToInnerBuffers(VObj_RenderState.VObj_RenderState_Normal, True, Nothing, False)
+        l_Vobj.RenderObjectToInnerBuffers(VObj_RenderState.VObj_RenderNormal, True, Nothing, False)
 
         Dim sRectA As Rectangle = l_Vobj.Get_bmScreenRect
         If RefreshView Then RefresfPartOfViewRect_ViaRealCoards(GetTotalRect(srect, sRectA, AdditionalFrameBorderToRefresh), False)

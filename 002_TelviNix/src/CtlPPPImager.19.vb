@@ -109,7 +109,7 @@ Partial Public Class CtlPPPImager
 
         ' Rendering happens before l_rcAfter is read, so the second rectangle reflects the new
         ' settings.
-        l_Vobj.RenderObjectToInnerBuffers(VObj_RenderState.Render_State_Final, True, Nothing, False)
+        l_Vobj.RenderObjectToInnerBuffers(VObj_RenderState.VObj_RenderNormal, True, Nothing, False)
 
         l_rcAfter = l_Vobj.Get_bmScreenRect
 
@@ -219,7 +219,7 @@ Optional ByVal BevelAngle As Integer = 45, Optional ByVal BevelType As d3DBevelT
             ForeStyle.CloneStyleTo(l_Vobj.VObjEffects.d3D_BevelForeStyle)
         End If
 
-        l_Vobj.RenderObjectToInnerBuffers(VObj_RenderState.Render_State_Final, True, Nothing, False)
+        l_Vobj.RenderObjectToInnerBuffers(VObj_RenderState.VObj_RenderNormal, True, Nothing, False)
 
         l_rcAfter = l_Vobj.Get_bmScreenRect
 
@@ -302,7 +302,7 @@ Optional ByVal BevelAngle As Integer = 45, Optional ByVal BevelType As d3DBevelT
         ' with the new parameters.
         l_Vobj.VObjEffects.TransformMatrix_RefreshNextRender = True
 
-        l_Vobj.RenderObjectToInnerBuffers(VObj_RenderState.Render_State_Final, True, Nothing, False)
+        l_Vobj.RenderObjectToInnerBuffers(VObj_RenderState.VObj_RenderNormal, True, Nothing, False)
 
         l_rcAfter = l_Vobj.Get_bmScreenRect
 
@@ -402,7 +402,7 @@ Optional ByVal BevelAngle As Integer = 45, Optional ByVal BevelType As d3DBevelT
         l_Vobj.VObjEffects.Emboss_CountourSmoothFactor = EmbossCountourSmoothFactor
         l_Vobj.VObjEffects.Ebmoss_Invert = EbmossInvert
 
-        l_Vobj.RenderObjectToInnerBuffers(VObj_RenderState.Render_State_Final, True, Nothing, False)
+        l_Vobj.RenderObjectToInnerBuffers(VObj_RenderState.VObj_RenderNormal, True, Nothing, False)
 
         l_rcAfter = l_Vobj.Get_bmScreenRect
 
@@ -490,7 +490,7 @@ Optional ByVal BevelAngle As Integer = 45, Optional ByVal BevelType As d3DBevelT
             l_Vobj.VObjEffects.SetSolidColorStyle(l_Vobj.VObjEffects.TransforomObjectBGStyle, Color.FromArgb(255, 255, 255, 255))
         End If
 
-        l_Vobj.RenderObjectToInnerBuffers(VObj_RenderState.Render_State_Final, True, Nothing, False)
+        l_Vobj.RenderObjectToInnerBuffers(VObj_RenderState.VObj_RenderNormal, True, Nothing, False)
 
         l_rcAfter = l_Vobj.Get_bmScreenRect
 

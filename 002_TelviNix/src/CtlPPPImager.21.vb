@@ -78,7 +78,7 @@ Partial Public Class CtlPPPImager
         ' The zero arguments are passed as they stand. The object is rendered again right away so
         ' the new bitmap is visible on the next refresh.
         l_Vobj.VObjBitmap_SetBitmap(l_Bmp, 0, 0, 0, 0)
-        l_Vobj.RenderObjectToInnerBuffers(VObj_RenderState.VObj_RenderState_PPPImgRelated, True, Nothing, False)
+        l_Vobj.RenderObjectToInnerBuffers(VObj_RenderState.VObj_RenderNormal, True, Nothing, False)
 
         If RefreshView Then
             NewRct = l_Vobj.Get_bmScreenRect()
@@ -362,7 +362,7 @@ Partial Public Class CtlPPPImager
         End Select
         ' Effects are rendered only when RenderEffectsDuringTransform allows it. This keeps
         ' interactive dragging cheaper when partial refresh is in use.
-        l_VObj.RenderObjectToInnerBuffers(VObj_RenderState.VObj_RenderState_PPPImgRelated, Me.RenderEffectsDuringTransform, Nothing, False)
+        l_VObj.RenderObjectToInnerBuffers(VObj_RenderState.VObj_RenderNormal, Me.RenderEffectsDuringTransform, Nothing, False)
 
         Me.RefresfPartOfViewRect_RefreshObjectRect(l_VObj, True)
     End Function

@@ -22,7 +22,7 @@ Partial Public Class CtlPPPImager
     '*********************************************************************************
     'MAIN MAG WAND SELECTION FUCTIONS
     '*********************************************************************************
-    Public Sub MagicWand_SelectArea_07072014(ByRef l_ActionCommand As ClsMagicWandSelectAreaAction, Optional ByVal AddSelectActionToHistory As Boolean = True)
+    Public Sub MagicWand_SelectArea(ByRef l_ActionCommand As ClsMagicWandSelectAreaAction, Optional ByVal AddSelectActionToHistory As Boolean = True)
 
         '*********************************************************************************
         'LAYER HIT, SEARCH FOR ALL SELECTION SETTINGS IN ACTION COMMAND

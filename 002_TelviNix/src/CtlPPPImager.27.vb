@@ -426,7 +426,7 @@ EndMagicWand:
         WS.PosStyleType_SelectedStyle = PosStyleType.PosStyleType_SolidColor
         WS.PosStyleType_m_SolidColor = Color.FromArgb(255, 255, 255, 255)
         ' A rectangle covering the full real image size, fixed at origin 0,0 below.
-        AreaObj.CreateVShape(PPPImgActiveFrame.ImageRealWidth, PPPImgActiveFrame.ImageRealHeight, 0, 100, 0, 100, 100, 1, ShapeDrawStyle.VSDStyleRectangle, MdlPaths.pathType.closed, 0, WS, Nothing, 0, Drawing2D.DashStyle.Solid, Drawing2D.DashCap.Flat)
+        AreaObj.CreateVShape(PPPImgActiveFrame.ImageRealWidth, PPPImgActiveFrame.ImageRealHeight, 0, 100, 0, 100, 100, 1, ShapeDrawStyle.ShapeDrawStyle_Filled, MdlPaths.pathType.Geometric, 0, WS, Nothing, 0, Drawing2D.DashStyle.Solid, Drawing2D.DashCap.Flat)
         AreaObj.x1 = 0
         AreaObj.y1 = 0
         ' History is bracketed: a B entry before the change and an A entry with the command after

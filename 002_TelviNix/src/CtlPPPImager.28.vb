@@ -286,7 +286,7 @@ Partial Public Class CtlPPPImager
                         If (srcBmpPic IsNot Nothing) And (srcBmpMsk IsNot Nothing) Then GoTo skiprender
                     End If
 
-                    vObj.RenderObjectTobitmap(srcBmpPic, srcBmpMsk, VObj_RenderState.VObjRenderState_Complete, True, Nothing, False)
+                    vObj.RenderObjectTobitmap(srcBmpPic, srcBmpMsk, VObj_RenderState.VObj_RenderNormal, True, Nothing, False)
                     FreeLoadedSrcBmpPic = True
                     FreeLoadedSrcBmpMsk = True
 

@@ -322,7 +322,7 @@ Partial Public Class CtlPPPImager
 
         ' The mode selects between deleting and clearing the selection content. The remaining
         ' arguments are passed on unchanged.
-        Me.ApplyRasterAction(RasterActionType.DeleteSelectionContent, SaveActionToHistory, "Delete/Clear Selected Area", RefreshSelAreaMask, Nothing, VObj_BlendMode.Normal, False, 255, 0, 0, 0, 0, 0, 0, l_RunCommandMode, l_BGStyle, ShowRaterizeMessageAlert, RefreshView, 0, 0, 0, 0)
+        Me.ApplyRasterAction(RasterActionType.ClearBitmapArea, SaveActionToHistory, "Delete/Clear Selected Area", RefreshSelAreaMask, Nothing, VObj_BlendMode.VObj_Blend_Normal, False, 255, 0, 0, 0, 0, 0, 0, l_RunCommandMode, l_BGStyle, ShowRaterizeMessageAlert, RefreshView, 0, 0, 0, 0)
 
     End Sub
 
@@ -423,7 +423,7 @@ Partial Public Class CtlPPPImager
 
 
         'We will remove the visible data of the area ..
-        Me.DeleteOrClearSelectedArea(RasterActionMode.ClearImageLayersContent, , False, False, False, SaveActionToHistory)
+        Me.DeleteOrClearSelectedArea(RasterActionMode.RunActionOnObjectBitmapANDMask, , False, False, False, SaveActionToHistory)
         Me.SetONautoRunLastHistoryAction()
 
         ' Both bitmaps were captured before the clear above removed the data. The selection is
@@ -546,7 +546,7 @@ Partial Public Class CtlPPPImager
             Next
         End If
         'We will remove ALL visible layer data ...
-        Me.DeleteOrClearSelectedArea(RasterActionMode.ClearImageLayersContent, , False, False, False, False)
+        Me.DeleteOrClearSelectedArea(RasterActionMode.RunActionOnObjectBitmapANDMask, , False, False, False, False)
 
 
         'We Invert the selection area , so area that will be cropped is active.After the Invert we do have the left+top+bottom+right parts

@@ -36,7 +36,7 @@ Partial Public Class CtlPPPImager
         Bm1 = New Bitmap("c:\Photo024.jpg")
         NewVecObj.ObjectName = "Dana & Lee Image"
         NewVecObj.CreateVecBitmap(Bm1, NewTestStyle, 0, 0, 100, 0, 0, 0, 0, 0, 0, 0, 0, StyleWarpMode.WM_Clamp)
-        NewVecObj.RenderObjectToInnerBuffers(VObj_RenderState.VObj_RenderForNormalImages, True, Nothing, False)
+        NewVecObj.RenderObjectToInnerBuffers(VObj_RenderState.VObj_RenderNormal, True, Nothing, False)
         NewVecObj.x1 = 100
         NewVecObj.y1 = 100
         Bm1 = Nothing
@@ -46,7 +46,7 @@ Partial Public Class CtlPPPImager
         Bm1 = New Bitmap("c:\Photo024.jpg")
         NewVecObj.ObjectName = "123"
         NewVecObj.CreateVecBitmap(Bm1, NewTestStyle, 0, 0, 100, 0, 0, 0, 0, 0, 0, 0, 0, StyleWarpMode.WM_Clamp)
-        NewVecObj.RenderObjectToInnerBuffers(VObj_RenderState.VObj_RenderForNormalImages, True, Nothing, False)
+        NewVecObj.RenderObjectToInnerBuffers(VObj_RenderState.VObj_RenderNormal, True, Nothing, False)
         NewVecObj.x1 = 200
         NewVecObj.y1 = 200
         Bm1 = Nothing
@@ -64,8 +64,8 @@ Partial Public Class CtlPPPImager
         Dim Bm1 As New Bitmap("c:\Photo024.jpg")
         NewVecObj.ObjectName = "Photo024.jpg BMP"
 
-        NewVecObj.CreateVecBitmap(Bm1, Nothing, 0, 0, 50, 0, 0, 0, 0, 0, 0, 0, 0, StyleWarpMode.WM_Clamp)
-        NewVecObj.RenderObjectToInnerBuffers(VObj_RenderState.VObj_RenderForNormalImages, True, Nothing, False)
+        NewVecObj.CreateVecBitmap(Bm1, CType(Nothing, Bitmap), 0, 0, 50, 0, 0, 0, 0, 0, 0, 0, 0, StyleWarpMode.WM_Clamp)
+        NewVecObj.RenderObjectToInnerBuffers(VObj_RenderState.VObj_RenderNormal, True, Nothing, False)
         NewVecObj.x1 = 500
         NewVecObj.y1 = 500
         Bm1 = Nothing

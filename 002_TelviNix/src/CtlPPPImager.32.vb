@@ -168,12 +168,12 @@ Partial Public Class CtlPPPImager
                             Select Case l_PreviewCommandMode
                                 Case RasterActionMode.RunActionOnObjectBitmap, _
                                      RasterActionMode.RunActionOnObjectBitmapANDMask
-                                    CurrentVObj.RenderObjectTobitmap(VO_b_Pic, VO_b_PicANDMask, VObj_RenderState.VObj_Render_On_Layer_Bitmap, True, Nothing, False)
+                                    CurrentVObj.RenderObjectTobitmap(VO_b_Pic, VO_b_PicANDMask, VObj_RenderState.VObj_RenderNormal, True, Nothing, False)
                                 Case RasterActionMode.RunActionOnObjectMask
                                     ' The two output arguments are in the opposite order to the
                                     ' bitmap case, so in mask mode VO_b_Pic is the buffer that
                                     ' gets filtered.
-                                    CurrentVObj.RenderObjectTobitmap(VO_b_PicANDMask, VO_b_Pic, VObj_RenderState.VObj_Render_On_Layer_Bitmap, True, Nothing, False)
+                                    CurrentVObj.RenderObjectTobitmap(VO_b_PicANDMask, VO_b_Pic, VObj_RenderState.VObj_RenderNormal, True, Nothing, False)
                             End Select
                             VO_b_PicANDMask = Nothing
                         End If
@@ -376,9 +376,9 @@ Partial Public Class CtlPPPImager
                         Select Case l_PreviewCommandMode
                             Case RasterActionMode.RunActionOnObjectBitmap, _
                                  RasterActionMode.RunActionOnObjectBitmapANDMask
-                                PPPImgActiveFrame_ActiveObject.RenderObjectTobitmap(VO_b_Pic, VO_b_PicANDMask, VObj_RenderState.VObj_Render_On_Layer_Bitmap, True, Nothing, False)
+                                PPPImgActiveFrame_ActiveObject.RenderObjectTobitmap(VO_b_Pic, VO_b_PicANDMask, VObj_RenderState.VObj_RenderNormal, True, Nothing, False)
                             Case RasterActionMode.RunActionOnObjectMask
-                                PPPImgActiveFrame_ActiveObject.RenderObjectTobitmap(VO_b_PicANDMask, VO_b_Pic, VObj_RenderState.VObj_Render_On_Layer_Bitmap, True, Nothing, False)
+                                PPPImgActiveFrame_ActiveObject.RenderObjectTobitmap(VO_b_PicANDMask, VO_b_Pic, VObj_RenderState.VObj_RenderNormal, True, Nothing, False)
                         End Select
                         VO_b_PicANDMask = Nothing
                     End If

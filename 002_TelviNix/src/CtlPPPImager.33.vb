@@ -66,7 +66,7 @@ Partial Public Class CtlPPPImager
                     ScaledPreviewMaskChannelBG.Dispose() : ScaledPreviewMaskChannelBG = Nothing
 
                 Else
-                    l_NewLayer.CreateVecBitmap(NewLayerProperties.Style, , NewLayerProperties.Dimenstions.X_InPixels, NewLayerProperties.Dimenstions.Y_InPixels, 0)
+                    l_NewLayer.CreateVecBitmap(NewLayerProperties.Style, Nothing, NewLayerProperties.Dimenstions.X_InPixels, NewLayerProperties.Dimenstions.Y_InPixels, 0)
                 End If
                 l_NewLayer.bmScreenLeft = 0
                 l_NewLayer.bmScreenTop = 0
@@ -461,14 +461,15 @@ Partial Public Class CtlPPPImager
         Dim x1 As Integer = l_Vobj.bmScreenLeft, y1 As Integer = l_Vobj.bmScreenTop
 
         ' Drawing onto the layer takes two raster passes. The image pass uses the object's blend
-        ' mode and does not refresh the screen. The mask pass then uses erase mode and refreshes
-        ' once. Opacity is scaled from 0–100 to 0–255, so 50 gives 127.5.
-        ApplyRasterAction(RasterActionType.ActiveFrame_Layer_Image, AddActionToHistory, Msg_AddAction, True, Nothing, l_Vobj.BlendMode, False, l_Vobj.FillOpacity / 100 * 255, x1, y1, 0, 0, 0, 0, RasterActionMode.RefreshObjImageDontRefreshScreen, l_Vobj, True, False, 0, 0, 0, 0)
+        ' mode and does not refresh the screen. The mask pass then keeps the lighter of the layer's
+        ' and the object's mask, so the layer gains the object's coverage, and refreshes once.
+        ' Opacity is scaled from 0–100 to 0–255, so 50 gives 127.5.
+        ApplyRasterAction(RasterActionType.ObjectOverlay, AddActionToHistory, Msg_AddAction, True, Nothing, l_Vobj.BlendMode, False, l_Vobj.FillOpacity / 100 * 255, x1, y1, 0, 0, 0, 0, RasterActionMode.RunActionOnObjectBitmap, l_Vobj, True, False, 0, 0, 0, 0)
         ' This is called between the two passes, right after the image pass has added its history
         ' entry.
         SetONautoRunLastHistoryAction()
 
-        ApplyRasterAction(RasterActionType.ActiveFrame_Layer_Mask, AddActionToHistory, Msg_AddAction, True, Nothing, VObj_BlendMode.VObj_BlendMode_Erase, False, l_Vobj.FillOpacity / 100 * 255, x1, y1, 0, 0, 0, 0, RasterActionMode.RefreshObjImageRefreshScreen, l_Vobj, True, True, 0, 0, 0, 0)
+        ApplyRasterAction(RasterActionType.ObjectMASKOverlay, AddActionToHistory, Msg_AddAction, True, Nothing, VObj_BlendMode.VObj_Blend_Lighter, False, l_Vobj.FillOpacity / 100 * 255, x1, y1, 0, 0, 0, 0, RasterActionMode.RunActionOnObjectMask, l_Vobj, True, True, 0, 0, 0, 0)
 
         l_Vobj = Nothing
 

@@ -105,7 +105,7 @@ Partial Public Class CtlPPPImager
                 l_PPPImgObj.PathTensPre = l_PPPDataCollection("PPPSelectedObjectsClc.(" & i1 & ").PathTensPre").FieldValue
                 ' Re-rendered into its inner buffers after every property is set, so the buffers
                 ' show the restored state, drawn as active.
-                l_PPPImgObj.RenderObjectToInnerBuffers(VObj_RenderState.ObjStateAsActive, True, Nothing, False)
+                l_PPPImgObj.RenderObjectToInnerBuffers(VObj_RenderState.VObj_RenderNormal, True, Nothing, False)
                 l_PPPImgObj = Nothing
             Next
         End If
@@ -158,7 +158,7 @@ Partial Public Class CtlPPPImager
                     l_PPPImgActiveObj.FontTextOverPath = l_PPPImgFrameObj_Font
                     l_PPPImgActiveObj.PathInsetPre = l_PPPDataCollection("PPPImgActiveFrame_ActiveObject.PathInsetPre").FieldValue
                     l_PPPImgActiveObj.PathTensPre = l_PPPDataCollection("PPPImgActiveFrame_ActiveObject.PathTensPre").FieldValue
-                    l_PPPImgActiveObj.RenderObjectToInnerBuffers(VObj_RenderState.ObjStateAsActive, True, Nothing, False)
+                    l_PPPImgActiveObj.RenderObjectToInnerBuffers(VObj_RenderState.VObj_RenderNormal, True, Nothing, False)
                     l_PPPImgActiveObj = Nothing
                 End If
                 ' Only the first layer with a matching key is used. If no layer matches, no object

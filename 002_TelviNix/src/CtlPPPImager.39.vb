@@ -128,7 +128,7 @@ Partial Public Class CtlPPPImager
                 ' Width, height, angle, clipping, curve points and line widths change the rendered
                 ' look, so the inner buffers are rebuilt here. The centre-only restore below skips
                 ' this step.
-                N_reg_layer.RenderObjectToInnerBuffers(VObj_RenderState.Normal, True, Nothing, False)
+                N_reg_layer.RenderObjectToInnerBuffers(VObj_RenderState.VObj_RenderNormal, True, Nothing, False)
 
                 N_reg_layer = Nothing
             Next

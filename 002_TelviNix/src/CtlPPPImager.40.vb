@@ -77,7 +77,7 @@ Partial Public Class CtlPPPImager
 
 
                 'Render the object to its inner buffers
-                TmpSelVObj.RenderObjectToInnerBuffers(VObj_RenderState.VObjRender_All, True, Nothing, False)
+                TmpSelVObj.RenderObjectToInnerBuffers(VObj_RenderState.VObj_RenderNormal, True, Nothing, False)
 
                 TmpSelVObj = Nothing
 
@@ -112,7 +112,7 @@ Partial Public Class CtlPPPImager
 
                 TmpActiveObject.VObjEffects.SetVObjEffectsDataFromString(l_SelectedObjectsNoRenderNeedPropertiesCollection("PPPImgActiveFrame_ActiveObject.VObjEffects").FieldValue)
 
-                TmpActiveObject.RenderObjectToInnerBuffers(VObj_RenderState.VObjRender_All, True, Nothing, False)
+                TmpActiveObject.RenderObjectToInnerBuffers(VObj_RenderState.VObj_RenderNormal, True, Nothing, False)
                 TmpActiveObject = Nothing
                 Exit For
             End If
@@ -304,7 +304,7 @@ Partial Public Class CtlPPPImager
                 End If
 
                 TmpSelVObj.SetVObjDataFromString(l_SelectedObjectsNoRenderNeedPropertiesCollection("PPPSelectedObjectsClc.(" & SelObjItm & ").ObjDataString").FieldValue, True, False)
-                TmpSelVObj.RenderObjectToInnerBuffers(VObj_RenderState.VObjRender_All, True, Nothing, False)
+                TmpSelVObj.RenderObjectToInnerBuffers(VObj_RenderState.VObj_RenderNormal, True, Nothing, False)
 
                 AddObjectToActiveFrameCollection(TmpSelVObj, False, False, -1)
 
@@ -358,7 +358,7 @@ Partial Public Class CtlPPPImager
 
             Dim TmpActiveObject As New Cls2010VectorialObject
             TmpActiveObject.SetVObjDataFromString(l_SelectedObjectsNoRenderNeedPropertiesCollection("PPPImgActiveFrame_ActiveObject.ObjDataString").FieldValue, True, False)
-            TmpActiveObject.RenderObjectToInnerBuffers(VObj_RenderState.VObjRender_All, True, Nothing, False)
+            TmpActiveObject.RenderObjectToInnerBuffers(VObj_RenderState.VObj_RenderNormal, True, Nothing, False)
 
             AddObjectToActiveFrameCollection(TmpActiveObject, False, False, -1)
 
@@ -626,7 +626,7 @@ Partial Public Class CtlPPPImager
 
 
                 'Render the object to its inner buffers
-                TmpSelVObj.RenderObjectToInnerBuffers(VObj_RenderState.VObjRender_All, True, Nothing, False)
+                TmpSelVObj.RenderObjectToInnerBuffers(VObj_RenderState.VObj_RenderNormal, True, Nothing, False)
 
                 TmpSelVObj = Nothing
 
@@ -658,7 +658,7 @@ Partial Public Class CtlPPPImager
 
                 TmpActiveObject.FillStyle.SetClassDataFromString(l_SelectedObjectsNoRenderNeedPropertiesCollection("PPPImgActiveFrame_ActiveObject.FillStyle").FieldValue, True)
 
-                TmpActiveObject.RenderObjectToInnerBuffers(VObj_RenderState.VObjRender_All, True, Nothing, False)
+                TmpActiveObject.RenderObjectToInnerBuffers(VObj_RenderState.VObj_RenderNormal, True, Nothing, False)
                 TmpActiveObject = Nothing
                 Exit For
 

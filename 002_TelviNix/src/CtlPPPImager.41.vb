@@ -154,7 +154,7 @@ Partial Public Class CtlPPPImager
 
                 ' Each object is re-rendered to its own buffers before the screen refresh below,
                 ' which shows the result.
-                l_CurrVOBJ.RenderObjectToInnerBuffers(VObj_RenderState.UpdatingSelectionRectangle, True, Nothing, False)
+                l_CurrVOBJ.RenderObjectToInnerBuffers(VObj_RenderState.VObj_RenderNormal, True, Nothing, False)
 
                 l_CurrVOBJ = Nothing
 
@@ -190,7 +190,7 @@ Partial Public Class CtlPPPImager
                 l_CurrRstrObj.VectBitmapMaskStyle.SetClassDataFromString(l_SelectedObjectsCollection("PPPImgActiveFrame_ActiveObject.VectBitmapMaskStyle").FieldValue, True)
 
 
-                l_CurrRstrObj.RenderObjectToInnerBuffers(VObj_RenderState.UpdatingSelectionRectangle, True, Nothing, False)
+                l_CurrRstrObj.RenderObjectToInnerBuffers(VObj_RenderState.VObj_RenderNormal, True, Nothing, False)
 
                 l_CurrRstrObj = Nothing
 
@@ -344,7 +344,7 @@ Partial Public Class CtlPPPImager
                 l_CurrVOBJ.ShapeOutlineStyle.SetClassDataFromString(l_SelectedObjectsCollection("PPPSelectedObjectsClc.(" & l_CNTR_LayerIDX & ").ShapeOutlineStyle").FieldValue, True)
 
 
-                l_CurrVOBJ.RenderObjectToInnerBuffers(VObj_RenderState.UpdatingSelectionRectangle, True, Nothing, False)
+                l_CurrVOBJ.RenderObjectToInnerBuffers(VObj_RenderState.VObj_RenderNormal, True, Nothing, False)
 
                 l_CurrVOBJ = Nothing
 
@@ -374,7 +374,7 @@ Partial Public Class CtlPPPImager
 
                 l_CurrRstrObj.ShapeOutlineStyle.SetClassDataFromString(l_SelectedObjectsCollection("PPPImgActiveFrame_ActiveObject.ShapeOutlineStyle").FieldValue, True)
 
-                l_CurrRstrObj.RenderObjectToInnerBuffers(VObj_RenderState.UpdatingSelectionRectangle, True, Nothing, False)
+                l_CurrRstrObj.RenderObjectToInnerBuffers(VObj_RenderState.VObj_RenderNormal, True, Nothing, False)
 
                 l_CurrRstrObj = Nothing
 

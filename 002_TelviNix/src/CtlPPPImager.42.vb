@@ -78,7 +78,7 @@ Partial Public Class CtlPPPImager
 
                 ' The object is re-rendered after all three style sets are loaded, so its buffers
                 ' match the restored styles before the view is redrawn.
-                l_ObjRef.RenderObjectToInnerBuffers(VObj_RenderState.RenderState_Normal, True, Nothing, False)
+                l_ObjRef.RenderObjectToInnerBuffers(VObj_RenderState.VObj_RenderNormal, True, Nothing, False)
                 l_ObjRef = Nothing
             Next
         End If
@@ -111,7 +111,7 @@ Partial Public Class CtlPPPImager
                         l_ActiveObjectRef.ShapeOutlineStyle.SetClassDataFromString(l_HistScript("PPPImgActiveFrame_ActiveObject.ShapeOutlineStyle").FieldValue, True)
                     End If
                     l_ActiveObjectRef.VObjEffects.SetVObjEffectsDataFromString(l_HistScript("PPPImgActiveFrame_ActiveObject.VObjEffects").FieldValue)
-                    l_ActiveObjectRef.RenderObjectToInnerBuffers(VObj_RenderState.RenderState_Normal, True, Nothing, False)
+                    l_ActiveObjectRef.RenderObjectToInnerBuffers(VObj_RenderState.VObj_RenderNormal, True, Nothing, False)
                     l_ActiveObjectRef = Nothing
                 End If
                 Exit For
@@ -229,7 +229,7 @@ Partial Public Class CtlPPPImager
                 End If
                 'END 
                 l_ObjRef.VectBitmapMaskStyle.SetClassDataFromString(l_HistScript("PPPSelectedObjectsClc.(" & j & ").VectBitmapMaskStyle").FieldValue, True)
-                l_ObjRef.RenderObjectToInnerBuffers(VObj_RenderState.RenderState_Normal, True, Nothing, False)
+                l_ObjRef.RenderObjectToInnerBuffers(VObj_RenderState.VObj_RenderNormal, True, Nothing, False)
                 l_ObjRef = Nothing
             Next
         End If
@@ -251,7 +251,7 @@ Partial Public Class CtlPPPImager
                 'END 
                 If (l_HistScript("PPPImgActiveFrame_ActiveObject.RestoreProperties").FieldValue = "Yes") Then
                     l_ActiveObjectRef.VectBitmapMaskStyle.SetClassDataFromString(l_HistScript("PPPImgActiveFrame_ActiveObject.VectBitmapMaskStyle").FieldValue, True)
-                    l_ActiveObjectRef.RenderObjectToInnerBuffers(VObj_RenderState.RenderState_Normal, True, Nothing, False)
+                    l_ActiveObjectRef.RenderObjectToInnerBuffers(VObj_RenderState.VObj_RenderNormal, True, Nothing, False)
                     l_ActiveObjectRef = Nothing
                 End If
                 Exit For

@@ -490,7 +490,7 @@ Partial Public Class CtlPPPImager
         Dim HourGlass As New ClsHourGlass
 
         l_ActionCommand = New ClsChangeObjectPropertiesActionCommand
-        l_ActionCommand.SetActionCommand(PropertyToChange, NewPropertyValue1, NewPropertyValue2)
+        l_ActionCommand.SetActionCommand(CType(PropertyToChange, ClsChangeObjectPropertiesActionCommand.ObjectPropertyType), NewPropertyValue1, NewPropertyValue2)
 
         SetObjectRTFTextProperties = SetObjectRTFTextProperties(l_ActionCommand, RefreshView, AddChangeToHistory)
 

@@ -514,7 +514,7 @@ Partial Public Class CtlPPPImager
             .SharpFeather = TextOverPathProperties.SharpFeather
             ' The object is rendered to its inner buffers before it is added to the image and
             ' history.
-            .RenderObjectToInnerBuffers(VObj_RenderState.Normal, True, Nothing, False)
+            .RenderObjectToInnerBuffers(VObj_RenderState.VObj_RenderNormal, True, Nothing, False)
 
         End With
 
@@ -660,30 +660,30 @@ Partial Public Class CtlPPPImager
 
                     Case TextOverPathObjectPropertyName.PathTextBold
                         If NewPropertyValue2 = 1 Then
-                            l_FNT.Style = l_FNT.Style Or MdlDeclare1.FontStyle.Bold
+                            l_FNT.Style = l_FNT.Style Or FontStyle.Bold
                         Else
-                            l_FNT.Style = l_FNT.Style And (Not MdlDeclare1.FontStyle.Bold)
+                            l_FNT.Style = l_FNT.Style And (Not FontStyle.Bold)
                         End If
 
                     Case TextOverPathObjectPropertyName.PathTextItalic
                         If NewPropertyValue2 = 1 Then
-                            l_FNT.Style = l_FNT.Style Or MdlDeclare1.FontStyle.Italic
+                            l_FNT.Style = l_FNT.Style Or FontStyle.Italic
                         Else
-                            l_FNT.Style = l_FNT.Style And (Not MdlDeclare1.FontStyle.Italic)
+                            l_FNT.Style = l_FNT.Style And (Not FontStyle.Italic)
                         End If
 
                     Case TextOverPathObjectPropertyName.PathTextUnderLine
                         If NewPropertyValue2 = 1 Then
-                            l_FNT.Style = l_FNT.Style Or MdlDeclare1.FontStyle.Underline
+                            l_FNT.Style = l_FNT.Style Or FontStyle.Underline
                         Else
-                            l_FNT.Style = l_FNT.Style And (Not MdlDeclare1.FontStyle.Underline)
+                            l_FNT.Style = l_FNT.Style And (Not FontStyle.Underline)
                         End If
 
                     Case TextOverPathObjectPropertyName.PathTextStrikeout
                         If NewPropertyValue2 = 1 Then
-                            l_FNT.Style = l_FNT.Style Or MdlDeclare1.FontStyle.Strikeout
+                            l_FNT.Style = l_FNT.Style Or FontStyle.Strikeout
                         Else
-                            l_FNT.Style = l_FNT.Style And (Not MdlDeclare1.FontStyle.Strikeout)
+                            l_FNT.Style = l_FNT.Style And (Not FontStyle.Strikeout)
                         End If
 
                     Case TextOverPathObjectPropertyName.PathFontFamilyName
@@ -711,7 +711,7 @@ Partial Public Class CtlPPPImager
                 l_Vobj.FontTextOverPath = l_FNT
                 ' FontTextOverPath is written back just above for every property, including the
                 ' ones that don't touch the font, before the object is re-rendered.
-                l_Vobj.RenderObjectToInnerBuffers(VObj_RenderState.Normal, True, Nothing, False)
+                l_Vobj.RenderObjectToInnerBuffers(VObj_RenderState.VObj_RenderNormal, True, Nothing, False)
 
                 If RefreshView Then
 
@@ -734,7 +734,7 @@ Partial Public Class CtlPPPImager
 
         Dim l_ActionCommand As New ClsChangeObjectPropertiesActionCommand
 
-        l_ActionCommand.SetActionCommand(PropertyToChange, NewPropertyValue1, NewPropertyValue2)
+        l_ActionCommand.SetActionCommand(CType(PropertyToChange, ClsChangeObjectPropertiesActionCommand.ObjectPropertyType), NewPropertyValue1, NewPropertyValue2)
 
         ' Wraps the values in an action command so a direct call and a replayed history command
         ' both run through the same overload.

@@ -512,7 +512,7 @@ Partial Public Class CtlPPPImager
         If CorpRect.Width > 0 And CorpRect.Height > 0 And (CorpRect.Width < (ActiveFrameWidthPx - 5) Or CorpRect.Height < (ActiveFrameHeightPx - 5)) Then
             Dim CropVObj As New Cls2010VectorialObject
             CropVObj.SystemObjectType = Cls2010VectorialObject.SystemObjects.CropRectFrame
-            CropVObj.CreateVShape(CorpRect.Width, CorpRect.Height, 1, 100, 0, 100, 100, 1, ShapeDrawStyle.DrawStyleFillAndOutline, pathType.path_None, "0", Nothing, Nothing, 0, DashStyle.Solid, DashCap.Flat)
+            CropVObj.CreateVShape(CorpRect.Width, CorpRect.Height, 1, 100, 0, 100, 100, 1, ShapeDrawStyle.ShapeDrawStyle_FilledAndOutlined, pathType.Geometric, "0", Nothing, Nothing, 0, DashStyle.Solid, DashCap.Flat)
             CropVObj.x1 = CorpRect.X
             CropVObj.y1 = CorpRect.Y
             CropVObj.Angle = 0
@@ -637,7 +637,7 @@ Partial Public Class CtlPPPImager
             CTitleShpStyle.PosStyleType_m_SolidColor = Color.FromArgb(&HFF, &HFF, &HFF, &HFF)
             VirtualCropRealRect = New Cls2010VectorialObject
             VirtualCropRealRect.SystemObjectType = Cls2010VectorialObject.SystemObjects.CropRectFrame
-            VirtualCropRealRect.CreateVShape(CropRect_RealWi, CropRect_RealHe, 1, 100, 0, 100, 100, 1, ShapeDrawStyle.DrawStyleFillAndOutline, pathType.path_None, "0", CTitleShpStyle, Nothing, 0, DashStyle.Solid, DashCap.Flat)
+            VirtualCropRealRect.CreateVShape(CropRect_RealWi, CropRect_RealHe, 1, 100, 0, 100, 100, 1, ShapeDrawStyle.ShapeDrawStyle_FilledAndOutlined, pathType.Geometric, "0", CTitleShpStyle, Nothing, 0, DashStyle.Solid, DashCap.Flat)
             VirtualCropRealRect.x1 = CropRect_RealX
             VirtualCropRealRect.y1 = CropRect_RealY
             VirtualCropRealRect.Angle = CropRectAngle
@@ -698,7 +698,7 @@ Partial Public Class CtlPPPImager
             Dim TransMaskView As Bitmap
             Dim TransDrawView As Bitmap
 
-            VisibleCropViewRect.RenderObjectTobitmap(TransMaskView, TransDrawView, VObj_RenderState.RenderState_Normal, True, Nothing, False)
+            VisibleCropViewRect.RenderObjectTobitmap(TransMaskView, TransDrawView, VObj_RenderState.VObj_RenderNormal, True, Nothing, False)
             TransMaskView = Nothing
 
             Dim ViewPortBitmap As Bitmap = New Bitmap(PicImgV.Width, PicImgV.Height, PixelFormat.Format24bppRgb)

@@ -317,7 +317,7 @@ Partial Public Class CtlPPPImager
             Select Case Me.l_ToolMoveRotateResizeTool_ExtraInterface
                 Case ExtraVObjectInterfaceType.ScrollImage
                     Dim NewCursor As New Bitmap(ImgLstToosIcons.Images("Pan.png"))
-                    ResizeBitmap(NewCursor, 75, InterpolationMode.Bilinear)
+                    ResizeBitmap(NewCursor, 75, Drawing2D.InterpolationMode.Bilinear)
                     Me.l_ActiveToolDefaultCursor = Nothing
                     Me.l_ActiveToolDefaultCursor = New Cursor(NewCursor.GetHicon())
                     PicImgV.Cursor = Me.l_ActiveToolDefaultCursor

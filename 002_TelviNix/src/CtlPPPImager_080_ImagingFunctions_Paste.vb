@@ -419,7 +419,7 @@ Partial Public Class CtlPPPImager
             ' point, but only when requested and exactly one curve object with an active point is
             ' selected. Otherwise the selected objects are deleted.
             If SelectedArea Then
-                DeleteOrClearSelectedArea(RasterActionMode.Delete_Selected_Area, Nothing, True, True, True, True)
+                DeleteOrClearSelectedArea(RasterActionMode.RunActionOnObjectBitmapANDMask, Nothing, True, True, True, True)
 
             ElseIf SelectedObjectsCount = 1 Then
 
@@ -457,7 +457,7 @@ Partial Public Class CtlPPPImager
         ActiveVObjRef.DeleteCurvePoint(CInt(l_ActionCommand.ActionExtraDBLParm1))
         ' The curve is re-rendered to its buffers before the refresh, so the view shows the curve
         ' without the point.
-        ActiveVObjRef.RenderObjectToInnerBuffers(VObj_RenderState.VObj_RenderState_Normal, True, Nothing, False)
+        ActiveVObjRef.RenderObjectToInnerBuffers(VObj_RenderState.VObj_RenderNormal, True, Nothing, False)
 
         If RefreshView Then
             RefresfPartOfViewRect_RefreshObjectRect(ActiveVObjRef, True)

@@ -58,7 +58,7 @@ Public Class CtlPosAngleSelect
         l_VobjBG.Width = Me.Width - 5
         l_VobjBG.Height = Me.Height - 5
         Dim l_VObjBmp As Bitmap, l_VObjMaskBmp As Bitmap
-        l_VobjBG.RenderObjectTobitmap(l_VObjBmp, l_VObjMaskBmp, VObj_RenderState.VobjRenderState_Normal, True, Nothing, False)
+        l_VobjBG.RenderObjectTobitmap(l_VObjBmp, l_VObjMaskBmp, VObj_RenderState.VObj_RenderNormal, True, Nothing, False)
         PicMain.Image = Nothing
         PicMain.Image = New System.Drawing.Bitmap(PicMain.Width, PicMain.Height, Imaging.PixelFormat.Format24bppRgb)
         Dim mobjGraphics As Graphics = Graphics.FromImage(PicMain.Image)

@@ -18,7 +18,7 @@ Public Class CtlPosShape
         l_VObj.Width = l_Vobj_L * (IIf(Me.FlipH = False, 1, -1))
         l_VObj.Height = l_Vobj_H * (IIf(Me.FlipV = False, 1, -1))
         Dim l_VObjBmp As Bitmap, l_VObjMaskBmp As Bitmap
-        l_VObj.RenderObjectTobitmap(l_VObjBmp, l_VObjMaskBmp, VObj_RenderState.VobjRenderState_Normal, True, Nothing, False)
+        l_VObj.RenderObjectTobitmap(l_VObjBmp, l_VObjMaskBmp, VObj_RenderState.VObj_RenderNormal, True, Nothing, False)
         ' Cloned to 32bppArgb so the buffer has an alpha channel for the mask copied next.
         Me.BufferBmp = l_VObjBmp.Clone(New Rectangle(0, 0, l_VObjBmp.Width, l_VObjBmp.Height), Imaging.PixelFormat.Format32bppArgb)
         MdlBitmapFunctions.SetSrcBitmap_As_DesBitmap_AlphaChannel_AnyBitmapSlow(BufferBmp, l_VObjMaskBmp, 0, 0, l_VObjMaskBmp.Width, l_VObjMaskBmp.Height, 0, 0, 0)
@@ -30,7 +30,7 @@ Public Class CtlPosShape
         ' Replaces the object made when the field was initialised, so anything set on it before
         ' Load is lost.
         l_VObj = New Cls2010VectorialObject
-        l_VObj.CreateVShape(100, 100, 1, 100, 0, 100, 100, 1, ShapeDrawStyle.ShapeDrawStyle_FilledOnly, MdlPaths.pathType.Geometric, "0", Nothing, Nothing, 0, Drawing2D.DashStyle.Solid, Drawing2D.DashCap.Flat)
+        l_VObj.CreateVShape(100, 100, 1, 100, 0, 100, 100, 1, ShapeDrawStyle.ShapeDrawStyle_Filled, MdlPaths.pathType.Geometric, "0", Nothing, Nothing, 0, Drawing2D.DashStyle.Solid, Drawing2D.DashCap.Flat)
         l_VObj.ShapeLibrary = MdlPaths.pathType.Geometric
         l_VObj.ShapeID = 3
     End Sub

@@ -60,7 +60,7 @@ Public Class CtlTexturePatternBrowser
             ' The rectangle is 4 px larger than the imager and placed at -2,-2, so it overhangs
             ' every edge by 2 px. For the 110x110 imager the shape spans -2..112 and no border
             ' shows in the preview.
-            l_VObj.CreateVShape(CtlPPPImager1.Width + 4, CtlPPPImager1.Height + 4, 1, 100, 0, 100, 100, 1, ShapeDrawStyle.sdsSimpleRectangle, pathType.pt_Custom_pooints_path, "0", l_LPreviewNewStyle, Nothing, 0, System.Drawing.Drawing2D.DashStyle.Solid, System.Drawing.Drawing2D.DashCap.Flat)
+            l_VObj.CreateVShape(CtlPPPImager1.Width + 4, CtlPPPImager1.Height + 4, 1, 100, 0, 100, 100, 1, ShapeDrawStyle.ShapeDrawStyle_Filled, pathType.Geometric, "0", l_LPreviewNewStyle, Nothing, 0, System.Drawing.Drawing2D.DashStyle.Solid, System.Drawing.Drawing2D.DashCap.Flat)
             l_VObj.x1 = -2
             l_VObj.y1 = -2
             l_VObj.ObjectLock = Cls2010VectorialObject.VObj_Lock_Type.LockObject_MoveRotateResize
@@ -80,7 +80,7 @@ Public Class CtlTexturePatternBrowser
             l_PosStyleType = CtlPPPImager1.ActiveVObjRef.FillStyle.PosStyleType_SelectedStyle
             l_LPreviewNewStyle.CloneStyleTo(CtlPPPImager1.ActiveVObjRef.FillStyle)
             CtlPPPImager1.ActiveVObjRef.FillStyle.PosStyleType_SelectedStyle = l_PosStyleType
-            CtlPPPImager1.ActiveVObjRef.RenderObjectToInnerBuffers(VObj_RenderState.RenderState_Normal, True, Nothing, False)
+            CtlPPPImager1.ActiveVObjRef.RenderObjectToInnerBuffers(VObj_RenderState.VObj_RenderNormal, True, Nothing, False)
         End If
         l_LPreviewNewStyle = Nothing
     End Sub
@@ -90,7 +90,7 @@ Public Class CtlTexturePatternBrowser
         If CtlPPPImager1.ImageIsLoadedInTheOntrol Then
             ' Pass True after any fill change. The imager draws from the shape's inner buffers,
             ' which are only updated by rendering.
-            If ReRenderObject Then CtlPPPImager1.ActiveVObjRef.RenderObjectToInnerBuffers(VObj_RenderState.RenderState_Normal, True, Nothing, False)
+            If ReRenderObject Then CtlPPPImager1.ActiveVObjRef.RenderObjectToInnerBuffers(VObj_RenderState.VObj_RenderNormal, True, Nothing, False)
             CtlPPPImager1.ActiveEditingTool = CtlPPPImager.EditingToolType.ToolMoveRotateResize
             CtlPPPImager1.ToolMoveRotateResizeTool_ExtraInterface = CtlPPPImager.ExtraVObjectInterfaceType.EditStyleInterface
             CtlPPPImager1.RefreshView(False)

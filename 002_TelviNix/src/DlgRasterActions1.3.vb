@@ -50,9 +50,9 @@ Partial Public Class DlgRasterActions1
         CmbBlendMode.SelectedIndex = 0
 
         CmbFuncMode.Items.Clear()
-        i = New ClsPPPComboItem("Run on Image", CtlPPPImager.RasterActionMode.RunActionOnObjectBitmap)
-        j = New ClsPPPComboItem("Run on Mask", CtlPPPImager.RasterActionMode.RunActionOnObjectMask)
-        k = New ClsPPPComboItem("Run on Image & Mask", CtlPPPImager.RasterActionMode.RunActionOnObjectBitmapANDMask)
+        i = New ClsPPPComboItem("Run on Image", RasterActionMode.RunActionOnObjectBitmap)
+        j = New ClsPPPComboItem("Run on Mask", RasterActionMode.RunActionOnObjectMask)
+        k = New ClsPPPComboItem("Run on Image & Mask", RasterActionMode.RunActionOnObjectBitmapANDMask)
         CmbFuncMode.Items.Add(i)
         CmbFuncMode.Items.Add(j)
         CmbFuncMode.Items.Add(k)
@@ -1130,7 +1130,7 @@ Partial Public Class DlgRasterActions1
                 'fill the cmbMode with the convertions modes
                 CmbExtraMode1.Items.Clear()
                 'Add to the mode non continues 
-                Dim NewItem1 As New ClsPPPComboItem("Continues", CtlPPPImager.RasterActionMode.RunActionOnObjectBitmap)
+                Dim NewItem1 As New ClsPPPComboItem("Continues", RasterActionMode.RunActionOnObjectBitmap)
                 ' The first item carries a RasterActionMode value, while the step items below
                 ' carry their count as a String, such as "50". Whatever reads the value must
                 ' handle both.
@@ -1198,7 +1198,7 @@ Partial Public Class DlgRasterActions1
 
                 'Add to the mode non continues 
                 CmbExtraMode1.Items.Clear()
-                Dim NewItem1 As New ClsPPPComboItem("Continues", CtlPPPImager.RasterActionMode.RunActionOnObjectBitmap)
+                Dim NewItem1 As New ClsPPPComboItem("Continues", RasterActionMode.RunActionOnObjectBitmap)
                 CmbExtraMode1.Items.Add(NewItem1)
                 NewItem1 = Nothing
 
@@ -1516,7 +1516,7 @@ Partial Public Class DlgRasterActions1
                 CtlFunctionsBrowser.BrowseCustomFunctionDirectory( _
                 AppFiltersPath, _
                 FiltersFatherFolder, _
-                CtlPosThumbMultiView.ThumbMultiView_GraphicFilterType.PPPConvolutionFilter, _
+                CtlPosThumbMultiView.ThumbMultiView_GraphicFilterType.FiltersOnly, _
                 l_PPPImageControl.GetFlatFrameThumnail(120, True, False), Nothing)
 
                 ' Switching the timer off and on again restarts its interval from now.
@@ -1538,7 +1538,7 @@ Partial Public Class DlgRasterActions1
                 CtlFunctionsBrowser.BrowseCustomFunctionDirectory( _
                 AppCurvesPath, _
                 CurvesFatherFolder, _
-                CtlPosThumbMultiView.ThumbMultiView_GraphicFilterType.PPPColorsCurvesFilter, _
+                CtlPosThumbMultiView.ThumbMultiView_GraphicFilterType.CurvesOnly, _
                 l_PPPImageControl.GetFlatFrameThumnail(120, True, False), _
                 Nothing)
 

@@ -622,7 +622,7 @@ Partial Public Class DlgRasterActions1
             AdditionalFunctionSpecialParms = New ClsConvolutionFilter(CtlFunctionsBrowser.CurrentFile, False)
         End If
         If l_UserInterfaceRasterAction = CtlPPPImager.RasterActionType.PPPCustomRasterCurvesSet Then
-            AdditionalFunctionSpecialParms = New ClsPPPCurvesSet("Custom Curves Set", "Default Curve", PPPCommonCurveTypes.Curve1D_EX_LIMITED_VALUES, PPPCustomCurveChannel.RGB, PPPCustomCurveChannel.Master, 0.5, True, Nothing)
+            AdditionalFunctionSpecialParms = New ClsPPPCurvesSet("Custom Curves Set", "Default Curve", PPPCommonCurveTypes.OutEqualToIn, PPPCustomCurveChannel.Brightness, PPPCustomCurveChannel.Brightness, 0.5, True, Nothing)
             CType(AdditionalFunctionSpecialParms, ClsPPPCurvesSet).LoadCurvesSet(CtlFunctionsBrowser.CurrentFile)
         End If
         Dim l_HourGlass As New ClsHourGlass
@@ -637,7 +637,7 @@ Partial Public Class DlgRasterActions1
             AdditionalFunctionSpecialParms = New ClsConvolutionFilter(FunctionFilePath, False)
         End If
         If l_UserInterfaceRasterAction = CtlPPPImager.RasterActionType.PPPCustomRasterCurvesSet Then
-            AdditionalFunctionSpecialParms = New ClsPPPCurvesSet("Custom Curves Set", "Default Curve", PPPCommonCurveTypes.Curve1D_EX_LIMITED_VALUES, PPPCustomCurveChannel.RGB, PPPCustomCurveChannel.Master, 0.5, True, Nothing)
+            AdditionalFunctionSpecialParms = New ClsPPPCurvesSet("Custom Curves Set", "Default Curve", PPPCommonCurveTypes.OutEqualToIn, PPPCustomCurveChannel.Brightness, PPPCustomCurveChannel.Brightness, 0.5, True, Nothing)
             CType(AdditionalFunctionSpecialParms, ClsPPPCurvesSet).LoadCurvesSet(FunctionFilePath)
         End If
         Dim l_HourGlass As New ClsHourGlass
@@ -651,7 +651,7 @@ Partial Public Class DlgRasterActions1
             AdditionalFunctionSpecialParms = New ClsConvolutionFilter(FunctionFilePath, False)
         End If
         If l_UserInterfaceRasterAction = CtlPPPImager.RasterActionType.PPPCustomRasterCurvesSet Then
-            AdditionalFunctionSpecialParms = New ClsPPPCurvesSet("Custom Curves Set", "Default Curve", PPPCommonCurveTypes.Curve1D_EX_LIMITED_VALUES, PPPCustomCurveChannel.RGB, PPPCustomCurveChannel.Master, 0.5, True, Nothing)
+            AdditionalFunctionSpecialParms = New ClsPPPCurvesSet("Custom Curves Set", "Default Curve", PPPCommonCurveTypes.OutEqualToIn, PPPCustomCurveChannel.Brightness, PPPCustomCurveChannel.Brightness, 0.5, True, Nothing)
             CType(AdditionalFunctionSpecialParms, ClsPPPCurvesSet).LoadCurvesSet(FunctionFilePath)
         End If
 
@@ -684,7 +684,7 @@ Partial Public Class DlgRasterActions1
         End If
         ' A curves set always switches to its editor.
         If l_UserInterfaceRasterAction = CtlPPPImager.RasterActionType.PPPCustomRasterCurvesSet Then
-            Dim l_CurveSet As New ClsPPPCurvesSet("Custom Curves Set", "Default Curve", PPPCommonCurveTypes.Curve1D_EX_LIMITED_VALUES, PPPCustomCurveChannel.RGB, PPPCustomCurveChannel.Master, 0.5, True, Nothing)
+            Dim l_CurveSet As New ClsPPPCurvesSet("Custom Curves Set", "Default Curve", PPPCommonCurveTypes.OutEqualToIn, PPPCustomCurveChannel.Brightness, PPPCustomCurveChannel.Brightness, 0.5, True, Nothing)
             l_CurveSet.LoadCurvesSet(FunctionFilePath)
             CtlFunctionCurvesSetEditor.LinkToPPPCurvesSet(l_CurveSet, False, False, True)
             CtlFunctionsBrowser.BreakBrowse()

@@ -80,10 +80,10 @@ Partial Public Class DlgRasterActions1
         If l_UserInterfaceRasterAction = CtlPPPImager.RasterActionType.PPPCustomRasterCurvesSet Then
 
             Dim CurveSetName As String = "Custom Curves Set"
-            Dim DefaultCurveMode As PPPCommonCurveTypes = PPPCommonCurveTypes.VBezier_Curve
+            Dim DefaultCurveMode As PPPCommonCurveTypes = PPPCommonCurveTypes.OutEqualToIn
             Dim DefaultCurve As String = "Default Curve"
-            Dim CurveSetApplyMode As PPPCustomCurveChannel = PPPCustomCurveChannel.PPPComposition
-            Dim CurveSetSplitChannel As PPPCustomCurveChannel = PPPCustomCurveChannel.PPPComposition
+            Dim CurveSetApplyMode As PPPCustomCurveChannel = PPPCustomCurveChannel.Brightness
+            Dim CurveSetSplitChannel As PPPCustomCurveChannel = PPPCustomCurveChannel.Brightness
             Dim CurveSplitValue As Single = 0.5
             Dim CurveShowCurve As Boolean = True
 
@@ -176,7 +176,7 @@ Partial Public Class DlgRasterActions1
         If NeedRefreshPreview Then
             Dim l_TempHourGlass As ClsHourGlass
             l_TempHourGlass = New ClsHourGlass
-            AdditionalFunctionSpecialParms = New ClsPPPCurvesSet("Custom Curves Set", "Default Curve", PPPCommonCurveTypes.VBezier_Curve, PPPCustomCurveChannel.PPPComposition, PPPCustomCurveChannel.PPPComposition, 0.5, True, Nothing)
+            AdditionalFunctionSpecialParms = New ClsPPPCurvesSet("Custom Curves Set", "Default Curve", PPPCommonCurveTypes.OutEqualToIn, PPPCustomCurveChannel.Brightness, PPPCustomCurveChannel.Brightness, 0.5, True, Nothing)
             CType(AdditionalFunctionSpecialParms, ClsPPPCurvesSet).LoadCurvesSet(CtlFunctionsBrowser.CurrentFile)
             PreformRasterActionPreview()
         End If

@@ -6,16 +6,6 @@ Imports GongSolutions
 Partial Public Class DlgVectorialActions
     Inherits System.Windows.Forms.Form
 
-    ''' <summary>
-    ''' Each mode has an explicit number, so reordering the members leaves 0, 1 and 2 as they are,
-    ''' and a field of this type that is never set holds 0.
-    ''' </summary>
-    Public Enum VectorialActionHookMode As Integer
-        VAH_HOOKED_TO_VECTORIAL_IMAGER = 0
-        VAH_HOOKED_TO_CURVES_SET = 1
-        VAH_HOOKED_TO_NOTHING = 2
-    End Enum
-
     'Required by the Windows Form Designer
     Private components As System.ComponentModel.IContainer
 
@@ -44,9 +34,8 @@ Partial Public Class DlgVectorialActions
     Friend WithEvents CtlOutineEdgeType As TelviNix.CtlPosEdgeFilterContourMode
 
     ''' <summary>
-    ''' Left unassigned, this field is zero, which is VAH_HOOKED_TO_VECTORIAL_IMAGER rather than
-    ''' VAH_HOOKED_TO_NOTHING, so any code that reads it before a mode is chosen sees the imager
-    ''' mode.
+    ''' Left unassigned, this field is zero, which is HookToPPPImageCtl, so any code that reads it
+    ''' before a mode is chosen sees the imager mode.
     ''' </summary>
     Private ControlHookMode As VectorialActionHookMode
     Private l_PPPImageCtl As CtlPPPImager

@@ -578,6 +578,11 @@ End Enum
 #Region "cCtlObjectPanel_Enums"
 
 Public Enum LineObjectProperyName
+    'Density, feather and contrast: the layer values of ObjectPropertyType
+    ObjectStrechDensity = 110
+    ObjectFeather = 120
+    ObjectOnSofttContrast = 121
+    ObjectOnSharpContrast = 122
     'Thickness
     LineThickness = 2000
     'Start and End Cap

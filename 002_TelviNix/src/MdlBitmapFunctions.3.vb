@@ -198,7 +198,7 @@ Partial Public Module MdlBitmapFunctions
             ' giving brightness -20 and contrast +20, while 50 gives 0 and the step is skipped.
             EffectIntensity = EffectIntensity - 50
             If EffectIntensity <> 0 Then ApplyBrightnessContrast(TmpBMP1, -EffectIntensity, EffectIntensity) 'B/C
-            ApplyImageOverlay(l_Bmp, TmpBMP1, , 0, 0, , , , , EffectLevel, 1)
+            ApplyImageOverlay(l_Bmp, TmpBMP1, Nothing, 0, 0, , , , , EffectLevel, 1)
 
         Else
 
@@ -212,7 +212,7 @@ Partial Public Module MdlBitmapFunctions
             EffectIntensity = EffectIntensity - 50
             If EffectIntensity <> 0 Then ApplyBrightnessContrast(TmpBMP3, -EffectIntensity, EffectIntensity) 'B/C
 
-            ApplyImageOverlay(TmpBMP2, TmpBMP3, , 0, 0, , , , , EffectLevel, 1)
+            ApplyImageOverlay(TmpBMP2, TmpBMP3, Nothing, 0, 0, , , , , EffectLevel, 1)
 
             If l_Msk Is Nothing Then l_Msk = New Bitmap(TmpBMP2.Width, TmpBMP2.Height, Imaging.PixelFormat.Format24bppRgb) : ClsBmp(l_Msk, Color.White)
             tmp_ModafX = 0 : tmp_ModafY = 0

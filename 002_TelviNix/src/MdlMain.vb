@@ -281,7 +281,8 @@ l0:
         ' This temp path is shared by Get_Bitmap_ImageJpegString, Get_Bitmap_ImagePNGString and
         ' SetImageFromString. Calls to these must not overlap, or one call reads another call's
         ' bytes.
-        TmpFilePath = AppDataRoot & "\~VObjTempBitmapsInfo"
+        ' The full path has the system's separators, which the image codecs need on Mono.
+        TmpFilePath = IO.Path.GetFullPath(AppDataRoot & "\~VObjTempBitmapsInfo")
 
         Dim myImageCodecInfo As System.Drawing.Imaging.ImageCodecInfo
         Dim myEncoder As System.Drawing.Imaging.Encoder
@@ -376,7 +377,8 @@ l0:     Resume Next
         'Save resized image ...
         Dim TmpFilePath As String
 
-        TmpFilePath = AppDataRoot & "\~VObjTempBitmapsInfo"
+        ' The full path has the system's separators, which the image codecs need on Mono.
+        TmpFilePath = IO.Path.GetFullPath(AppDataRoot & "\~VObjTempBitmapsInfo")
 
         l_Bitmap.Save(TmpFilePath, Imaging.ImageFormat.Png)
         FileOpen(1, TmpFilePath, OpenMode.Binary)
@@ -420,7 +422,8 @@ l0:     Resume Next
         'Create a tmp bitmap
         Dim TmpFilePath As String
 
-        TmpFilePath = AppDataRoot & "\~VObjTempBitmapsInfo"
+        ' The full path has the system's separators, which the image codecs need on Mono.
+        TmpFilePath = IO.Path.GetFullPath(AppDataRoot & "\~VObjTempBitmapsInfo")
         ' The old temp file is deleted first because FilePut in Binary mode writes from the start
         ' without truncating. Without the delete, a shorter image would keep the tail bytes of a
         ' longer earlier one.

@@ -87,7 +87,7 @@ Partial Public Class CtlPPPImager
         ' When the command flags quick actions, the inner buffers are not re-rendered here and
         ' only the view refresh below runs.
         If Not l_RefreshAfterQuickActions Then
-            dsVobj.RenderObjectToInnerBuffers(VObj_RenderState.VOR_AllBuffersNeedsRefresh, True, Nothing, False)
+            dsVobj.RenderObjectToInnerBuffers(VObj_RenderState.VObj_RenderNormal, True, Nothing, False)
         End If
 
         If RefreshView Then
@@ -197,7 +197,7 @@ Partial Public Class CtlPPPImager
         End If
 
         ' Inner buffers are re-rendered even when nothing changed.
-        l_Vobj.RenderObjectToInnerBuffers(VObj_RenderState.VOR_AllBuffersNeedsRefresh, True, Nothing, False)
+        l_Vobj.RenderObjectToInnerBuffers(VObj_RenderState.VObj_RenderNormal, True, Nothing, False)
 
         If RefreshView Then
             l_NewScreenRect = l_Vobj.Get_bmScreenRect       'Get Filled Rect After modifying object
@@ -600,7 +600,7 @@ NoObject:
 
         ' Toggling the alpha mask changes the rendered pixels, so inner buffers are rebuilt before
         ' the view refresh. This is why the history entry uses the render-needed type.
-        l_Vobj.RenderObjectToInnerBuffers(VObj_RenderState.VOR_AllBuffersNeedsRefresh, True, Nothing, False)
+        l_Vobj.RenderObjectToInnerBuffers(VObj_RenderState.VObj_RenderNormal, True, Nothing, False)
 
         If RefreshView Then
             l_NewScreenRect = l_Vobj.Get_bmScreenRect       'Get Filled Rect After modifying object

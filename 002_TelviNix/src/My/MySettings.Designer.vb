@@ -39,4 +39,14 @@ Namespace My
             End Set
         End Property
     End Class
+
+    <Global.Microsoft.VisualBasic.HideModuleNameAttribute()>  _
+    Friend Module MySettingsProperty
+
+        Friend ReadOnly Property Settings() As Global.TelviNix.My.MySettings
+            Get
+                Return Global.TelviNix.My.MySettings.Default
+            End Get
+        End Property
+    End Module
 End Namespace

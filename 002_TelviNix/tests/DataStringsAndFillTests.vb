@@ -1,0 +1,167 @@
+' Styles, effects chains and vector objects written to their data strings and read back, as undo,
+' the clipboard and the files do; the flood fill tool; a curve made by its constructor.
+Public Class DataStringsAndFillTests
+
+    ' Images inside data strings pass through a file in the program's data folder, which the
+    ' program makes at its start.
+    Public Sub New()
+        IO.Directory.CreateDirectory(CStr(GetType(CtlPPPImager).Assembly.GetType("TelviNix.MdlMain").GetField("AppDataRoot").GetValue(Nothing)))
+    End Sub
+
+    Private Shared Function StripesBitmap(ByVal ParamArray Stripes() As Color) As Bitmap
+        Dim Bmp As New Bitmap(10 * Stripes.Length, 8, Imaging.PixelFormat.Format24bppRgb)
+        Using G As Graphics = Graphics.FromImage(Bmp)
+            For i As Integer = 0 To Stripes.Length - 1
+                Using B As New SolidBrush(Stripes(i))
+                    G.FillRectangle(B, 10 * i, 0, 10, 8)
+                End Using
+            Next
+        End Using
+        Return Bmp
+    End Function
+
+    Private Shared Sub AssertColor(ByVal Expected As Color, ByVal Actual As Color)
+        Assert.True(Expected.R = Actual.R AndAlso Expected.G = Actual.G AndAlso Expected.B = Actual.B, "Expected " & Expected.ToString() & " but got " & Actual.ToString())
+    End Sub
+
+    <Fact>
+    Public Sub Style_WrittenAndRead_IsTheSameStyle_WithItsEffectsAndImage()
+        Dim Style As New Cls2010Styles(True)
+        Style.PosStyleType_m_GradColors = PosStyleGradColorsType.PosStyleGradColorsType_3ColorsGrad
+        Style.c3ColorsGrad_Clr2 = Color.FromArgb(255, 10, 200, 30)
+        Style.RefreshGrads()
+        Style.PosStyleType_m_GradShape = PosStyleGradShapeMode.PosStyleGradShapeMode_GradMode_Radial
+        Style.PosStyleType_GradRotateAngle = 33
+        Style.GridHatchStyle = Drawing2D.HatchStyle.Cross
+        Style.PosStyle_Texture.lDepth = 7
+        Style.PosStyle_RelatedEffectsBuffer = New Cls2010VObjEffects
+        Style.PosStyle_RelatedEffectsBuffer.Shadow_Enabled = True
+        Style.PosStyle_RelatedEffectsBuffer.Shadow_OffsetX = 9
+
+        Dim Copy As New Cls2010Styles(True)
+        Assert.True(Copy.SetClassDataFromString(Style.GetClassDataToString(False, False), True))
+        Assert.Equal(Style.GetClassDataToString(False, False), Copy.GetClassDataToString(False, False))
+        Assert.Equal(9L, Copy.PosStyle_RelatedEffectsBuffer.Shadow_OffsetX)
+
+        ' A custom image travels inside the string.
+        Style.PosStyleType_SelectedStyle = PosStyleType.PosStyleType_Custom_Image
+        Style.StyleCustomImage = StripesBitmap(Color.Red, Color.Blue)
+        Dim ImageCopy As New Cls2010Styles(True)
+        Assert.True(ImageCopy.SetClassDataFromString(Style.GetClassDataToString(False, False), False))
+        Assert.Equal(PosStyleType.PosStyleType_Custom_Image, ImageCopy.PosStyleType_SelectedStyle)
+        AssertColor(Color.Blue, ImageCopy.StyleCustomImage.GetPixel(15, 4))
+        Assert.Null(ImageCopy.PosStyle_RelatedEffectsBuffer)
+
+        Assert.False(New Cls2010Styles(True).SetClassDataFromString("not a style record", True))
+    End Sub
+
+    <Fact>
+    Public Sub EffectsChain_WrittenAndRead_IsTheSameChain()
+        Dim Fx As New Cls2010VObjEffects
+        Fx.Glow_Enabled = True
+        Fx.Glow_Level = 7
+        Fx.Set2ColorsGradStyle(Fx.Glow_StyleHolder, Color.Yellow, Color.Green, 45)
+        Fx.Emboss_Enabled = True
+        Fx.Emboss_Angle = 135
+        Fx.Glow_ContourCurvesSet.AddCurve(New ClsPPPCustomCurve("Second", PPPCommonCurveTypes.Bell_ShapedCurve1, PPPCustomCurveChannel.Red, PPPCustomCurveChannel.Red, 0.3, False))
+        Fx.ResetEffectsRenderSqeunce("11,10,9,8,7,6,5,4,3,2,1,0")
+        Fx.Shadow_Blur = 3
+
+        Dim Copy As New Cls2010VObjEffects
+        Assert.True(Copy.SetVObjEffectsDataFromString(Fx.GetVObjEffectsDataToString(True)))
+        Assert.Equal(Fx.GetVObjEffectsDataToString(True), Copy.GetVObjEffectsDataToString(True))
+        Assert.Equal(2, Copy.Glow_ContourCurvesSet.CurvesCount)
+
+        ' Without the disabled effects, the disabled shadow comes back with its defaults.
+        Dim EnabledOnly As New Cls2010VObjEffects
+        Assert.True(EnabledOnly.SetVObjEffectsDataFromString(Fx.GetVObjEffectsDataToString(False)))
+        Assert.Equal(7L, EnabledOnly.Glow_Level)
+        Assert.Equal(New Cls2010VObjEffects().Shadow_Blur, EnabledOnly.Shadow_Blur)
+    End Sub
+
+    <Fact>
+    Public Sub VectorObject_WrittenAndRead_IsTheSameObject()
+        Dim Fill As New Cls2010Styles(True)
+        Fill.PosStyleType_SelectedStyle = PosStyleType.PosStyleType_SolidColor
+        Fill.PosStyleType_m_SolidColor = Color.Orange
+        Dim Shape As New Cls2010VectorialObject
+        Shape.CreateVShape(120, 80, 1, 90, 2, 75, 100, 3, ShapeDrawStyle.ShapeDrawStyle_FilledAndOutlined, MdlPaths.pathType.Geometric, "2", Fill, Nothing, 30)
+        Shape.xCenter = 200 : Shape.yCenter = 150
+        Shape.ObjectName = "Sun"
+        Shape.BlendMode = VObj_BlendMode.VObj_Blend_Normal
+        Shape.VObjEffects.Outline_Enabled = True
+        Shape.VObjEffects.Outline_Level = 4
+
+        Dim Data As String = Shape.GetVObjDataToString(False, False, True, PPP_InnerFileCompresstionFormat.PPP_CompresstionFormat_PNG, True)
+        Dim Copy As New Cls2010VectorialObject
+        Assert.True(Copy.SetVObjDataFromString(Data, True, False))
+        Assert.Equal(Data, Copy.GetVObjDataToString(False, False, True, PPP_InnerFileCompresstionFormat.PPP_CompresstionFormat_PNG, True))
+
+        ' A bitmap layer brings its pixels, and a grouped one its group.
+        Dim Layer As New Cls2010VectorialObject
+        Layer.CreateVecBitmap(StripesBitmap(Color.Red, Color.Lime, Color.Blue), StripesBitmap(Color.White, Color.White, Color.White), 0, 0, 100, 0)
+        Dim Members As New Collection
+        Members.Add(Layer)
+        Dim Group As New ClsGroupVObj
+        Assert.True(Group.CreateGroup(Members, 1, 0))
+        Data = Layer.GetVObjDataToString(False, False, True, PPP_InnerFileCompresstionFormat.PPP_CompresstionFormat_PNG, True)
+
+        Dim Pasted As New Cls2010VectorialObject
+        Assert.True(Pasted.SetVObjDataFromString(Data, False, True))
+        Assert.Equal(SelectionObjectType.type_VectorialBitmap, Pasted.ObjectType)
+        Assert.Equal(30.0, Pasted.Width)
+        AssertColor(Color.Lime, Pasted.FillStyle.StyleCustomImage.GetPixel(15, 4))
+        Assert.Equal(CStr(Group.GroupClassID), Pasted.TransformedGroupID)
+        Assert.Equal(Group.GroupClassID, Pasted.RelatedGroupClassID)
+        Assert.NotEqual(Layer.ObjectKEY, Pasted.ObjectKEY)
+
+        Dim Loaded As New Cls2010VectorialObject
+        Assert.True(Loaded.SetVObjDataFromString(Data, False, False))
+        Assert.Equal(0L, Loaded.RelatedGroupClassID)
+
+        Assert.False(New Cls2010VectorialObject().SetVObjDataFromString("<VOI>something else", False, False))
+    End Sub
+
+    <Fact>
+    Public Sub FloodFill_PaintsExactlyTheClickedRegion_AndUndoTakesItBack()
+        Using Imager As New CtlPPPImager()
+            ' Red, white and red again: the two red stripes do not touch.
+            Assert.True(Imager.CreateNewImage(StripesBitmap(Color.Red, Color.White, Color.Red)))
+            Dim Blue As New Cls2010Styles(True)
+            Blue.PosStyleType_SelectedStyle = PosStyleType.PosStyleType_SolidColor
+            Blue.PosStyleType_m_SolidColor = Color.Blue
+
+            Imager.FloodFillPaintArea(3, 3, CtlPPPImager.MagiWandMatchMode.Mode_MatchRGB, 10, 0, 0, 0, CtlPPPImager.MagicWandSelectAreaMode.SelectArea_ByAutoDetectLayer,
+                                      CtlPPPImager.MagicWandSelectAreaMethod.SelectArea_MethodNormal, 0, False, Blue, 100, 100, VObj_BlendMode.VObj_Blend_Normal, False, True)
+
+            Dim Bmp As Bitmap = Nothing
+            Imager.RenderImageToOuterBitmap(Bmp)
+            For Each X As Integer In {0, 5, 9}
+                AssertColor(Color.Blue, Bmp.GetPixel(X, 4))
+            Next
+            AssertColor(Color.White, Bmp.GetPixel(10, 4))
+            AssertColor(Color.White, Bmp.GetPixel(19, 4))
+            AssertColor(Color.Red, Bmp.GetPixel(20, 4))
+            AssertColor(Color.Red, Bmp.GetPixel(29, 7))
+
+            Imager.HistoryUndo()
+            Bmp = Nothing
+            Imager.RenderImageToOuterBitmap(Bmp)
+            AssertColor(Color.Red, Bmp.GetPixel(5, 4))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Curve_FromItsConstructor_InvertsTheRedChannel()
+        Dim Curve As New ClsPPPCustomCurve("Invert", PPPCommonCurveTypes.InvertOutputCurve, PPPCustomCurveChannel.Red, PPPCustomCurveChannel.Red, 0.5, True)
+        Assert.Equal("Red Channel", Curve.X_AxisName)
+        Dim Bmp As Bitmap = StripesBitmap(Color.FromArgb(40, 100, 200))
+        Dim Msk As Bitmap = StripesBitmap(Color.White)
+        Curve.RenderCurve(Bmp, Msk)
+        Dim Px As Color = Bmp.GetPixel(5, 5)
+        Assert.InRange(CInt(Px.R), 213, 218)
+        Assert.Equal(100, CInt(Px.G))
+        Assert.Equal(200, CInt(Px.B))
+    End Sub
+
+End Class

@@ -1,0 +1,74 @@
+' The raster adjustments of MdlIEvolutionRelateds1, run as the raster actions dialog runs them:
+' CtlPPPImager.ApplyRasterAction on the active layer of an image made here.
+Public Class IEvolutionRasterActionsTests
+
+    ' A picture of vertical stripes, one a colour, each W / Colours.Length pixels wide.
+    Private Shared Function Stripes(ByVal W As Integer, ByVal H As Integer, ByVal ParamArray Colours As Color()) As Bitmap
+        Dim Bmp As New Bitmap(W, H, Imaging.PixelFormat.Format24bppRgb)
+        Using G As Graphics = Graphics.FromImage(Bmp)
+            For i As Integer = 0 To Colours.Length - 1
+                Using Br As New SolidBrush(Colours(i))
+                    G.FillRectangle(Br, i * W \ Colours.Length, 0, W \ Colours.Length, H)
+                End Using
+            Next
+        End Using
+        Return Bmp
+    End Function
+
+    Private Shared Function Apply(ByVal Pic As Bitmap, ByVal Action As CtlPPPImager.RasterActionType, Optional ByVal Param1 As Double = 0, Optional ByVal Param2 As Double = 0, Optional ByVal ExtraMode As Double = 0, Optional ByVal SelectLeftHalf As Boolean = False) As Bitmap
+        Using Imager As New CtlPPPImager()
+            Assert.True(Imager.CreateNewImage(Pic))
+            If SelectLeftHalf Then Imager.SelectShapedArea(0, 0, Pic.Width \ 2, Pic.Height, AddActionToHistory:=False)
+            Imager.ApplyRasterAction(Action, Param1:=Param1, Param2:=Param2, ExtraModeParam1:=ExtraMode, ShowRaterizeMessageAlert:=False)
+            Dim Out As Bitmap = Nothing
+            Imager.RenderImageToOuterBitmap(Out)
+            Return Out
+        End Using
+    End Function
+
+    Private Shared Sub AssertColor(ByVal Expected As Color, ByVal Actual As Color, Optional ByVal Tolerance As Integer = 1)
+        Assert.True(Math.Abs(CInt(Expected.R) - Actual.R) <= Tolerance AndAlso Math.Abs(CInt(Expected.G) - Actual.G) <= Tolerance AndAlso Math.Abs(CInt(Expected.B) - Actual.B) <= Tolerance,
+                    "Expected " & Expected.ToString() & " but got " & Actual.ToString())
+    End Sub
+
+    <Fact>
+    Public Sub HistogramStretch_WidensANarrowRangeToTheFullRange()
+        Dim Out As Bitmap = Apply(Stripes(20, 10, Color.FromArgb(100, 110, 120), Color.FromArgb(140, 150, 160)), CtlPPPImager.RasterActionType.HistogramView)
+        AssertColor(Color.FromArgb(0, 42, 85), Out.GetPixel(2, 5))
+        AssertColor(Color.FromArgb(170, 212, 255), Out.GetPixel(17, 5))
+    End Sub
+
+    <Fact>
+    Public Sub GreyWorld_MakesATintedGreyNeutral()
+        Dim Out As Bitmap = Apply(Stripes(20, 10, Color.FromArgb(120, 100, 80), Color.FromArgb(180, 150, 120)), CtlPPPImager.RasterActionType.IEWhiteBalanceGrayWorld)
+        AssertColor(Color.FromArgb(100, 100, 100), Out.GetPixel(2, 5))
+        AssertColor(Color.FromArgb(150, 150, 150), Out.GetPixel(17, 5))
+    End Sub
+
+    <Fact>
+    Public Sub ColourCount_OfAThreeColourImage_IsThree()
+        Using Imager As New CtlPPPImager()
+            Assert.True(Imager.CreateNewImage(Stripes(30, 10, Color.Red, Color.FromArgb(0, 128, 0), Color.Blue)))
+            Assert.Equal(3, Imager.GetImageColorsCount())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ReductionToTwoColours_LeavesTwoColours()
+        Dim Out As Bitmap = Apply(Stripes(40, 10, Color.FromArgb(250, 10, 10), Color.FromArgb(240, 20, 20), Color.FromArgb(10, 10, 250), Color.FromArgb(20, 20, 240)),
+                                  CtlPPPImager.RasterActionType.IEConvertToCustomColorNum, 2)
+        AssertColor(Color.FromArgb(245, 15, 15), Out.GetPixel(2, 5))
+        AssertColor(Color.FromArgb(245, 15, 15), Out.GetPixel(12, 5))
+        AssertColor(Color.FromArgb(15, 15, 245), Out.GetPixel(22, 5))
+        AssertColor(Color.FromArgb(15, 15, 245), Out.GetPixel(32, 5))
+    End Sub
+
+    <Fact>
+    Public Sub ThresholdInsideASelection_ChangesOnlyTheSelectedArea()
+        ' Luminance of (200, 60, 20) is 97, under the threshold 128: it turns black.
+        Dim Out As Bitmap = Apply(Stripes(20, 10, Color.FromArgb(200, 60, 20)), CtlPPPImager.RasterActionType.IEConvertToBWCustom, 128, 2, IEConvertToBWMode.ModeThreshold, True)
+        AssertColor(Color.Black, Out.GetPixel(2, 5))
+        AssertColor(Color.FromArgb(200, 60, 20), Out.GetPixel(17, 5))
+    End Sub
+
+End Class

@@ -1,0 +1,114 @@
+''' <summary>
+''' The layers panel's effects tab, the slider popup manager, the style type selector and the
+''' password and new-curve dialogs. Modal dialogs are answered from a timer.
+''' </summary>
+Public Class PanelsAndPopupsTests
+
+    ''' <summary>
+    ''' Shows the dialog through Ask and, once it is up, sets it with Fill and clicks the named button.
+    ''' </summary>
+    Private Shared Function AnswerDialog(Of T)(ByVal Dlg As Form, ByVal Fill As Action, ByVal ButtonName As String, ByVal Ask As Func(Of T)) As T
+        Using Answer As New Timer With {.Interval = 50}
+            AddHandler Answer.Tick, Sub()
+                                        If Not Dlg.Visible Then Exit Sub
+                                        Answer.Stop()
+                                        Fill()
+                                        CType(Dlg.Controls.Find(ButtonName, True)(0), Button).PerformClick()
+                                    End Sub
+            Answer.Start()
+            Return Ask()
+        End Using
+    End Function
+
+    <Fact>
+    Public Sub EffectsPanelSwitchesEffectOfActiveLayerAndAsksToEditOne()
+        Using Imager As New CtlPPPImager(), Host As New Form(), Layers As New CtlLayersManage()
+            Assert.True(Imager.CreateNewImage(120, 80, Color.White, 255))
+            Host.Controls.Add(Layers) : Host.Show()
+            Layers.HookToPPPImgCtl(Imager)
+            Dim Panel = CType(Layers.Controls.Find("CtlEffectsPanel1", True)(0), CtlEffectsPanel)
+            CType(Panel.Parent.Parent, TabControl).SelectedTab = CType(Panel.Parent, TabPage)
+
+            CType(Panel.Controls.Find("ChkGlow", True)(0), CheckBox).Checked = True
+            Assert.True(Imager.ActiveVObjRef.VObjEffects.Glow_Enabled)
+            ' A switch made on the layer itself shows in the panel.
+            Imager.ActiveVObjRef.VObjEffects.Glow_Enabled = False
+            Assert.False(Panel.Glow_Enabled)
+
+            Dim Edited As New List(Of VectorialEffectTypes)
+            AddHandler Layers.EditEffect, Sub(E) Edited.Add(E)
+            CType(Panel.Controls.Find("BtnEditBevel", True)(0), Button).PerformClick()
+            Assert.Equal(VectorialEffectTypes.d3DBevel, Assert.Single(Edited))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub PopupManagerReportsOpeningAndClosingOfItsControl()
+        Using Host As New Form(), Caller As New Button(), Shown As New ListBox()
+            Host.Controls.Add(Caller) : Host.Show()
+            Dim Popup As New CtlPosPopup(Shown, Caller)
+            Dim Events As New List(Of String)
+            AddHandler Popup.DropDown, Sub(s, e) Events.Add("DropDown " & Shown.Visible)
+            AddHandler Popup.DropDownClosed, Sub(s, e) Events.Add("Closed " & (Shown.Parent Is Nothing))
+
+            Popup.Show()
+            Dim PopupForm = Shown.FindForm()
+            Assert.IsType(Of FrmPosPopup)(PopupForm)
+            Assert.Equal(Caller.PointToScreen(New Point(0, Caller.Height)), PopupForm.Location)
+            PopupForm.Hide()
+
+            Assert.Equal({"DropDown True", "Closed True"}, Events)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub PopupManagerAlignsRightEdgesForBottomRight()
+        Using Host As New Form(), Caller As New Button(), Shown As New ListBox()
+            Host.Controls.Add(Caller) : Caller.Left = 150 : Host.Show()
+            Dim Popup As New CtlPosPopup(Shown, Caller) With {.mPlacement = CtlPosPopup.ePlacement.BottomRight}
+            Popup.Show()
+            Dim PopupForm = Shown.FindForm()
+            Assert.Equal(Caller.PointToScreen(New Point(Caller.Width, 0)).X, PopupForm.Right)
+            PopupForm.Hide()
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub StyleTypeSelectorReportsOnlyAUserPick()
+        Using Selector As New CtlStyleTypePopupSelector()
+            Dim Picked As New List(Of MdlPosStyler.PosStyleType)
+            AddHandler Selector.NewStyleTypeSelected, Sub(T) Picked.Add(T)
+            Selector.SelectedStyleType = MdlPosStyler.PosStyleType.PosStyleType_Custom_Pattern
+
+            Dim MenuGradient = CType(GetType(CtlStyleTypePopupSelector).GetProperty("MenuGradient", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(Selector), ToolStripMenuItem)
+            MenuGradient.PerformClick()
+
+            Assert.Equal(MdlPosStyler.PosStyleType.PosStyleType_Custom_Gradient, Assert.Single(Picked))
+            Assert.Equal(MdlPosStyler.PosStyleType.PosStyleType_Custom_Gradient, Selector.SelectedStyleType)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub PasswordBoxReturnsTypedTextOrEmptyWhenCancelled()
+        Using Box As New FrmPasswordInput()
+            Dim Typing As Action = Sub() Box.Controls.Find("TxtPassword", True)(0).Text = "s3cret"
+            Assert.Equal("s3cret", AnswerDialog(Box, Typing, "BtnOK", Function() Box.PasswordInput("Project password:", "Open")))
+            Assert.Equal("", AnswerDialog(Box, Typing, "BtnCancel", Function() Box.PasswordInput("Project password:", "Open")))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub NewCurveDialogBuildsTheChosenCurveOrNothing()
+        Using Dlg As New FrmNewCurvesSet()
+            Dim PickRed As Action = Sub()
+                                        Dim Cmb = CType(Dlg.Controls.Find("CmbChannelIn", True)(0), ComboBox)
+                                        Cmb.SelectedIndex = Cmb.Items.Cast(Of ClsPPPComboItem)().ToList().FindIndex(Function(I) I.Value = PPPCustomCurveChannel.Red)
+                                    End Sub
+            Dim Curve = AnswerDialog(Dlg, PickRed, "BtnOK", Function() Dlg.CreateNewPPPCustomCurve())
+            Assert.Equal(PPPCustomCurveChannel.Red, Curve.InputChannel)
+            Assert.Equal(PPPCustomCurveChannel.Brightness, Curve.OutputChannel)
+            Assert.Null(AnswerDialog(Dlg, PickRed, "BtnCancel", Function() Dlg.CreateNewPPPCustomCurve()))
+        End Using
+    End Sub
+
+End Class
