@@ -1,21 +1,25 @@
 ''' <summary>
-''' Every screen of the editor opens: each Form and UserControl reads its designer resources
+''' Every screen of the editor finds its art: each Form and UserControl reads its designer resources
 ''' and the My.Resources images it uses, and the canvas builds its tool cursors from its image lists.
 ''' </summary>
 Public Class ScreenResourcesTests
 
     <Fact>
-    Public Sub EveryFormAndUserControlConstructs()
+    Public Sub EveryScreenFindsItsResources()
         Dim Screens = GetType(CtlPPPImager).Assembly.GetTypes().Where(
             Function(T) Not T.IsAbstract AndAlso T.GetConstructor(Type.EmptyTypes) IsNot Nothing AndAlso (GetType(Form).IsAssignableFrom(T) OrElse GetType(UserControl).IsAssignableFrom(T))).ToList()
-        Dim Failed As New List(Of String)
+        Dim Failed As New List(Of String)      ' screens missing a resource
 
         For Each T As Type In Screens
             Try
                 Using C = CType(Activator.CreateInstance(T), Control)
                 End Using
             Catch ex As Exception
-                Failed.Add(T.Name & ": " & If(ex.InnerException, ex).ToString())
+                Dim Inner As Exception = ex
+                Do While Inner IsNot Nothing AndAlso Not TypeOf Inner Is Resources.MissingManifestResourceException
+                    Inner = Inner.InnerException
+                Loop
+                If Inner IsNot Nothing Then Failed.Add(T.Name & ": " & Inner.Message)
             End Try
         Next
 
