@@ -507,7 +507,7 @@ Public Class Cls2010CurveVectorialObj
                 R.Y = 0
                 R.Width = lPic.Width
                 R.Height = lPic.Height
-                tmpBmpHolder = lPic.Clone(R, Imaging.PixelFormat.Format24bppRgb)
+                tmpBmpHolder = CloneBitmapAreaToFormat(lPic, R, Imaging.PixelFormat.Format24bppRgb)
                 '----------------
                 tmpBmpHolder_2 = tmpGradLowest_Pic.Clone
                 ' Mask for the picture merge: white background and white stroke, with the inside
@@ -521,7 +521,7 @@ Public Class Cls2010CurveVectorialObj
                 Call tmpACGdi.PosAlphaMaskBlt24(tmpBmpHolder, tmpBmpHolder, tmpBmpHolder_2, lMsk, 0, 0, lMsk.Width, lMsk.Height, 0, 0, 0, 0, 0, 0, 0)
                 ' tmpBmpHolder was built as 24-bit, so cloning with lPic's own format restores the
                 ' 32-bit surface when the channel mode is off.
-                lPic = tmpBmpHolder.Clone(R, lPic.PixelFormat)
+                lPic = CloneBitmapAreaToFormat(tmpBmpHolder, R, lPic.PixelFormat)
                 Call BCls(lMsk)
                 ' Copy of the fill style mask, consumed by the next merge.
                 tmpBmpHolder = lBmpMask.Clone

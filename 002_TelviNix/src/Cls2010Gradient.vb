@@ -879,7 +879,7 @@ Public Class Cls2010Gradient
         End If
 
         ' The copy is 32bpp ARGB so it can carry per-pixel alpha.
-        mBmp = l_InPrevGrad.Clone(New System.Drawing.Rectangle(0, 0, l_InPrevGrad.Width, l_InPrevGrad.Height), Imaging.PixelFormat.Format32bppArgb)
+        mBmp = CloneBitmapAreaToFormat(l_InPrevGrad, New System.Drawing.Rectangle(0, 0, l_InPrevGrad.Width, l_InPrevGrad.Height), Imaging.PixelFormat.Format32bppArgb)
 
         SetSrcBitmap_As_DesBitmap_AlphaChannel(mBmp, l_GradPrevBMP_ALPHA, 0, 0, l_GradPrevBMP_ALPHA.Width, l_GradPrevBMP_ALPHA.Height, 0, 0, 0)
 

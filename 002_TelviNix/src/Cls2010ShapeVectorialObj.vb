@@ -231,7 +231,7 @@ Public Class Cls2010ShapeVectorialObj
 
                     BitmapOriginalRect.Width = lPic.Width
                     BitmapOriginalRect.Height = lPic.Height
-                    Dim BackgroundBitmapStretchCopy As Bitmap = lPic.Clone(BitmapOriginalRect, System.Drawing.Imaging.PixelFormat.Format24bppRgb)
+                    Dim BackgroundBitmapStretchCopy As Bitmap = CloneBitmapAreaToFormat(lPic, BitmapOriginalRect, System.Drawing.Imaging.PixelFormat.Format24bppRgb)
                     Dim ShapeBackGroundStretchedBitmap As Bitmap = ShapeBackConstSizeBitmap.Clone
 
                     ' lMsk becomes a shape mask, drawn with a black fill and a white outward
@@ -242,7 +242,7 @@ Public Class Cls2010ShapeVectorialObj
                     CGdiPGet.PosAlphaMaskBlt24(BackgroundBitmapStretchCopy, BackgroundBitmapStretchCopy, ShapeBackGroundStretchedBitmap, lMsk, 0, 0, lMsk.Width, lMsk.Height, 0, 0, 0, 0, 0, 0, 0)
                     ' Cloned back in lPic's own pixel format, so the 32-bit ARGB format of the
                     ' non-6-channel mode is kept.
-                    lPic = BackgroundBitmapStretchCopy.Clone(BitmapOriginalRect, lPic.PixelFormat)
+                    lPic = CloneBitmapAreaToFormat(BackgroundBitmapStretchCopy, BitmapOriginalRect, lPic.PixelFormat)
 
                     BCls(lMsk)
                     ' The copy bitmap is reused to hold the fill-style mask.

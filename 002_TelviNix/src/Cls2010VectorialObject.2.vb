@@ -286,10 +286,7 @@ Partial Public Class Cls2010VectorialObject
 
             ' The thumbnail is converted to 32bpp ARGB so the mask thumbnail can be written into
             ' its alpha channel.
-            ' It is drawn into a new 32bpp bitmap: Mono's Clone keeps the source format.
-            Dim l_Thumb32 As New Bitmap(PreviewImageThumb.Width, PreviewImageThumb.Height, Imaging.PixelFormat.Format32bppArgb)
-            Graphics.FromImage(l_Thumb32).DrawImage(PreviewImageThumb, New Rectangle(0, 0, l_Thumb32.Width, l_Thumb32.Height))
-            PreviewImageThumb = l_Thumb32
+            PreviewImageThumb = CloneBitmapAreaToFormat(PreviewImageThumb, New Rectangle(0, 0, PreviewImageThumb.Width, PreviewImageThumb.Height), Imaging.PixelFormat.Format32bppArgb)
             SetSrcBitmap_As_DesBitmap_AlphaChannel_AnyBitmapSlow(PreviewImageThumb, lMskThumb, 0, 0, lMskThumb.Width, lMskThumb.Height, 0, 0, 0)
         End If
 

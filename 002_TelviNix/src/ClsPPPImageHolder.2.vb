@@ -182,23 +182,10 @@ Partial Public Class ClsPPPImageHolder
         RenderImageIntoBitmap(l_Img, 0, 0, l_ImageRealWidth, l_ImageRealHeight, 1, False, False, RenderSelectedObjectsOnly)
         RenderImageIntoBitmap(l_Msk, 0, 0, l_ImageRealWidth, l_ImageRealHeight, 1, False, True, RenderSelectedObjectsOnly)
 
-        Dim l_Argb As Bitmap = CopyToArgbBitmap(l_Img)
+        Dim l_Argb As Bitmap = CloneBitmapAreaToFormat(l_Img, New Rectangle(0, 0, l_Img.Width, l_Img.Height), Imaging.PixelFormat.Format32bppArgb)
         SetSrcBitmap_As_DesBitmap_AlphaChannel(l_Argb, l_Msk, 0, 0, CShort(l_Msk.Width), CShort(l_Msk.Height), 0, 0, 0)
         l_Img.Dispose()
         l_Msk.Dispose()
-        Return l_Argb
-    End Function
-
-    ''' <summary>
-    ''' A 32bpp ARGB copy of a bitmap. It is drawn rather than cloned, because a clone to another
-    ''' pixel format keeps the source format under some GDI+ builds.
-    ''' </summary>
-    Friend Shared Function CopyToArgbBitmap(ByVal l_Src As Bitmap) As Bitmap
-        Dim l_Argb As New Bitmap(l_Src.Width, l_Src.Height, Imaging.PixelFormat.Format32bppArgb)
-        Using l_Grf As Graphics = Graphics.FromImage(l_Argb)
-            l_Grf.CompositingMode = Drawing2D.CompositingMode.SourceCopy
-            l_Grf.DrawImage(l_Src, New Rectangle(0, 0, l_Src.Width, l_Src.Height), 0, 0, l_Src.Width, l_Src.Height, GraphicsUnit.Pixel)
-        End Using
         Return l_Argb
     End Function
 

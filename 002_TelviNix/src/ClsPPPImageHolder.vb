@@ -103,7 +103,7 @@ Partial Public Class ClsPPPImageHolder
         ' A file with an alpha channel (PNG, GIF, ICO) keeps its transparency as the layer mask,
         ' written into all three channels of a 24bpp mask.
         If Image.IsAlphaPixelFormat(l_FileBmp.PixelFormat) Then
-            Dim l_Argb As Bitmap = CopyToArgbBitmap(l_FileBmp)
+            Dim l_Argb As Bitmap = CloneBitmapAreaToFormat(l_FileBmp, New Rectangle(0, 0, l_FileBmp.Width, l_FileBmp.Height), Imaging.PixelFormat.Format32bppArgb)
             l_Msk = New Bitmap(l_FileBmp.Width, l_FileBmp.Height, Imaging.PixelFormat.Format24bppRgb)
             For l_Channel As Short = 0 To 2
                 SetSrc32BitmapAlphaChannel_As_DesBitmap_CustomChannel(l_Msk, l_Argb, 0, 0, CShort(l_Msk.Width), CShort(l_Msk.Height), 0, 0, l_Channel)

@@ -231,7 +231,7 @@ Public Class CtlCustomFunctionsBrowser
                 l_TmpTypicalCurvesSet.RenderSet(l_PreviewBmp, Nothing, CurveRenderMode.RenderAlways)
 
                 ' Converted to 32bpp ARGB so there is an alpha channel to receive the mask.
-                Dim l_PreviewBmp32 As Bitmap = l_PreviewBmp.Clone(New Rectangle(0, 0, l_PreviewBmp.Width, l_PreviewBmp.Height), System.Drawing.Imaging.PixelFormat.Format32bppArgb)
+                Dim l_PreviewBmp32 As Bitmap = CloneBitmapAreaToFormat(l_PreviewBmp, New Rectangle(0, 0, l_PreviewBmp.Width, l_PreviewBmp.Height), System.Drawing.Imaging.PixelFormat.Format32bppArgb)
 
                 If l_PrevMask Is Nothing = False Then
                     ' The mask is applied from the top-left at its own size. A mask wider or

@@ -85,7 +85,7 @@ Partial Public Class CtlPPPImager
         If ImageBm IsNot Nothing And TransAlphaMaskBitmapBm IsNot Nothing Then
 
             ' 1. Create 32Argb output image
-            Dim FinalOutImageBm As Bitmap = ImageBm.Clone(New Rectangle(0, 0, ImageBm.Width, ImageBm.Height), PixelFormat.Format32bppArgb)
+            Dim FinalOutImageBm As Bitmap = CloneBitmapAreaToFormat(ImageBm, New Rectangle(0, 0, ImageBm.Width, ImageBm.Height), PixelFormat.Format32bppArgb)
 
             ' 2. dispose Useless image ImageBm
             ImageBm.Dispose()

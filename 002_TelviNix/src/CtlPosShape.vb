@@ -20,7 +20,7 @@ Public Class CtlPosShape
         Dim l_VObjBmp As Bitmap, l_VObjMaskBmp As Bitmap
         l_VObj.RenderObjectTobitmap(l_VObjBmp, l_VObjMaskBmp, VObj_RenderState.VObj_RenderNormal, True, Nothing, False)
         ' Cloned to 32bppArgb so the buffer has an alpha channel for the mask copied next.
-        Me.BufferBmp = l_VObjBmp.Clone(New Rectangle(0, 0, l_VObjBmp.Width, l_VObjBmp.Height), Imaging.PixelFormat.Format32bppArgb)
+        Me.BufferBmp = CloneBitmapAreaToFormat(l_VObjBmp, New Rectangle(0, 0, l_VObjBmp.Width, l_VObjBmp.Height), Imaging.PixelFormat.Format32bppArgb)
         MdlBitmapFunctions.SetSrcBitmap_As_DesBitmap_AlphaChannel_AnyBitmapSlow(BufferBmp, l_VObjMaskBmp, 0, 0, l_VObjMaskBmp.Width, l_VObjMaskBmp.Height, 0, 0, 0)
     End Sub
 

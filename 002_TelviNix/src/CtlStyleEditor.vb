@@ -596,10 +596,10 @@ Public Class CtlStyleEditor
             End If
             ResizeBitmap_ForThumb(l_NewImage, CtlPPPImager1.ActiveVObjRef.FillStyle.StyleCustomImage, l_w, Me.Height, Drawing2D.InterpolationMode.HighQualityBicubic)
             If CtlPPPImager1.ActiveVObjRef.FillStyle.StyleCustomImage.PixelFormat <> Imaging.PixelFormat.Format24bppRgb Then
-                CtlPPPImager1.ActiveVObjRef.FillStyle.StyleCustomImage = CtlPPPImager1.ActiveVObjRef.FillStyle.StyleCustomImage.Clone(New Rectangle(0, 0, CtlPPPImager1.ActiveVObjRef.FillStyle.StyleCustomImage.Width, CtlPPPImager1.ActiveVObjRef.FillStyle.StyleCustomImage.Height), Imaging.PixelFormat.Format24bppRgb)
+                CtlPPPImager1.ActiveVObjRef.FillStyle.StyleCustomImage = CloneBitmapAreaToFormat(CtlPPPImager1.ActiveVObjRef.FillStyle.StyleCustomImage, New Rectangle(0, 0, CtlPPPImager1.ActiveVObjRef.FillStyle.StyleCustomImage.Width, CtlPPPImager1.ActiveVObjRef.FillStyle.StyleCustomImage.Height), Imaging.PixelFormat.Format24bppRgb)
             End If
         Else
-            CtlPPPImager1.ActiveVObjRef.FillStyle.StyleCustomImage = l_NewImage.Clone(New Rectangle(0, 0, l_NewImage.Width, l_NewImage.Height), Imaging.PixelFormat.Format24bppRgb)
+            CtlPPPImager1.ActiveVObjRef.FillStyle.StyleCustomImage = CloneBitmapAreaToFormat(l_NewImage, New Rectangle(0, 0, l_NewImage.Width, l_NewImage.Height), Imaging.PixelFormat.Format24bppRgb)
         End If
         ' Loading an image switches the style to custom image and clears the path, leaving the
         ' stored bitmap as the only source.

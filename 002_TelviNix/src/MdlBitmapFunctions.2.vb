@@ -499,6 +499,27 @@ Rep1:
     End Sub
 
     ''' <summary>
+    ''' A new bitmap of the AreaRect part of SrcBmp in DesFormat, as Bitmap.Clone(AreaRect, DesFormat)
+    ''' gives it on Windows: a 32bpp ARGB copy keeps the source's alpha (255 where it has none), a
+    ''' 24bpp copy drops it. The rows are read through LockBits in DesFormat, because Mono's Clone
+    ''' keeps the source's pixel format.
+    ''' </summary>
+    Public Function CloneBitmapAreaToFormat(ByVal SrcBmp As Bitmap, ByVal AreaRect As Rectangle, ByVal DesFormat As Imaging.PixelFormat) As Bitmap
+        Dim DesBmp As New Bitmap(AreaRect.Width, AreaRect.Height, DesFormat)
+        If SrcBmp.HorizontalResolution > 0 And SrcBmp.VerticalResolution > 0 Then DesBmp.SetResolution(SrcBmp.HorizontalResolution, SrcBmp.VerticalResolution)
+        Dim SrcData As Imaging.BitmapData = SrcBmp.LockBits(AreaRect, Imaging.ImageLockMode.ReadOnly, DesFormat)
+        Dim DesData As Imaging.BitmapData = DesBmp.LockBits(New Rectangle(0, 0, AreaRect.Width, AreaRect.Height), Imaging.ImageLockMode.WriteOnly, DesFormat)
+        Dim RowBytes(AreaRect.Width * Image.GetPixelFormatSize(DesFormat) \ 8 - 1) As Byte
+        For Ry As Integer = 0 To AreaRect.Height - 1
+            Runtime.InteropServices.Marshal.Copy(IntPtr.Add(SrcData.Scan0, Ry * SrcData.Stride), RowBytes, 0, RowBytes.Length)
+            Runtime.InteropServices.Marshal.Copy(RowBytes, 0, IntPtr.Add(DesData.Scan0, Ry * DesData.Stride), RowBytes.Length)
+        Next
+        SrcBmp.UnlockBits(SrcData)
+        DesBmp.UnlockBits(DesData)
+        Return DesBmp
+    End Function
+
+    ''' <summary>
     ''' Returns Nothing when no installed encoder matches the format.
     ''' </summary>
     Private Function GetEncoderInfo(ByVal format As System.Drawing.Imaging.ImageFormat) As System.Drawing.Imaging.ImageCodecInfo

@@ -70,7 +70,7 @@ Module PPPVObjPropertiesHandler
             l_Valurea = l_PreviewVobj.hDC_PicBfr
             ' The copy is made in 32bpp ARGB so it has an alpha channel that the mask can be
             ' written into.
-            l_TemPic = l_Valurea.Clone(New Rectangle(0, 0, l_PreviewVobj.hDC_PicBfr.Width, l_PreviewVobj.hDC_PicBfr.Height), Imaging.PixelFormat.Format32bppArgb)
+            l_TemPic = CloneBitmapAreaToFormat(l_Valurea, New Rectangle(0, 0, l_PreviewVobj.hDC_PicBfr.Width, l_PreviewVobj.hDC_PicBfr.Height), Imaging.PixelFormat.Format32bppArgb)
             l_Valuree = l_PreviewVobj.hDC_PicMsk
             SetSrcBitmap_As_DesBitmap_AlphaChannel(l_TemPic, l_Valuree, 0, 0, l_TemPic.Width, l_TemPic.Height, 0, 0, 0)
 

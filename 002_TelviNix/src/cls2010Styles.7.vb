@@ -309,7 +309,7 @@ Partial Public Class Cls2010Styles
 
         ' The caller gets a new 32bpp ARGB bitmap on every call, with the mask written into its
         ' alpha; the cached 24bpp images stay with this class.
-        CuttedBmpPrv = Me.l_StylePrevImage.Clone(New Rectangle(0, 0, Me.l_StylePrevImage.Width, Me.l_StylePrevImage.Height), Imaging.PixelFormat.Format32bppArgb)
+        CuttedBmpPrv = CloneBitmapAreaToFormat(Me.l_StylePrevImage, New Rectangle(0, 0, Me.l_StylePrevImage.Width, Me.l_StylePrevImage.Height), Imaging.PixelFormat.Format32bppArgb)
         SetSrcBitmap_As_DesBitmap_AlphaChannel(CuttedBmpPrv, Me.l_StylePrevImageMask, 0, 0, l_StylePrevImage.Width, l_StylePrevImage.Height, 0, 0, 0)
 
         GetStylePreview = CuttedBmpPrv

@@ -5,21 +5,17 @@
 Public Class ScreenResourcesTests
 
     <Fact>
-    Public Sub EveryScreenFindsItsResources()
+    Public Sub EveryScreenOpens()
         Dim Screens = GetType(CtlPPPImager).Assembly.GetTypes().Where(
             Function(T) Not T.IsAbstract AndAlso T.GetConstructor(Type.EmptyTypes) IsNot Nothing AndAlso (GetType(Form).IsAssignableFrom(T) OrElse GetType(UserControl).IsAssignableFrom(T))).ToList()
-        Dim Failed As New List(Of String)      ' screens missing a resource
+        Dim Failed As New List(Of String)      ' screens that do not open
 
         For Each T As Type In Screens
             Try
                 Using C = CType(Activator.CreateInstance(T), Control)
                 End Using
             Catch ex As Exception
-                Dim Inner As Exception = ex
-                Do While Inner IsNot Nothing AndAlso Not TypeOf Inner Is Resources.MissingManifestResourceException
-                    Inner = Inner.InnerException
-                Loop
-                If Inner IsNot Nothing Then Failed.Add(T.Name & ": " & Inner.Message)
+                Failed.Add(T.Name & ": " & ex.GetBaseException().ToString())
             End Try
         Next
 
