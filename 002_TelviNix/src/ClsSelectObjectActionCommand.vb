@@ -37,15 +37,16 @@ Public Class ClsSelectObjectActionCommand
         AutoSelectGroup = l_AutoSelectGroup
     End Sub
     ''' <summary>
-    ''' Discards whatever l_ActionCommand held and builds a new instance. Members are set late-bound
-    ''' through Object, so a misspelt member fails only at run time.
+    ''' Discards whatever l_ActionCommand held and builds a new instance. The inherited protected
+    ''' fields are set through the class, which late binding cannot reach; the others are set
+    ''' late-bound through Object, so a misspelt member fails only at run time.
     ''' </summary>
     Public Overrides Sub CloneTo(ByRef l_ActionCommand As Object)
         l_ActionCommand = Nothing
         l_ActionCommand = New ClsSelectObjectActionCommand
-        l_ActionCommand.ActionName = ActionName
-        l_ActionCommand.ActionDescription = ActionDescription
-        l_ActionCommand.ActionCommandCode = ActionCommandCode
+        CType(l_ActionCommand, ClsSelectObjectActionCommand).ActionName = ActionName
+        CType(l_ActionCommand, ClsSelectObjectActionCommand).ActionDescription = ActionDescription
+        CType(l_ActionCommand, ClsSelectObjectActionCommand).ActionCommandCode = ActionCommandCode
         l_ActionCommand.ObjIdx = ObjIdx
         l_ActionCommand.MultiSelect = MultiSelect
         l_ActionCommand.InMultiSelect_AllowCancelObjectSelect = InMultiSelect_AllowCancelObjectSelect

@@ -24,9 +24,9 @@ Public Class ClsSelectShapedAreaAction
     Public Overrides Sub CloneTo(ByRef l_ActionCommand As Object)
         l_ActionCommand = Nothing
         l_ActionCommand = New ClsSelectShapedAreaAction
-        l_ActionCommand.ActionName = ActionName
-        l_ActionCommand.ActionDescription = ActionDescription
-        l_ActionCommand.ActionCommandCode = ActionCommandCode
+        CType(l_ActionCommand, ClsSelectShapedAreaAction).ActionName = ActionName
+        CType(l_ActionCommand, ClsSelectShapedAreaAction).ActionDescription = ActionDescription
+        CType(l_ActionCommand, ClsSelectShapedAreaAction).ActionCommandCode = ActionCommandCode
         l_ActionCommand.l_SelectAreaActionInfo = l_SelectAreaActionInfo
     End Sub
 

@@ -16,15 +16,16 @@ Public Class ClsSetActiveObjectActionCommand
         ActiveObjectIndex = l_ActiveObjectIndex
     End Sub
     ''' <summary>
-    ''' Always replaces the caller's reference with a new instance. Members are assigned late-bound
+    ''' Always replaces the caller's reference with a new instance. The inherited protected fields
+    ''' are assigned through the class, which late binding cannot reach; the others late-bound
     ''' through Object.
     ''' </summary>
     Public Overrides Sub CloneTo(ByRef l_ActionCommand As Object)
         l_ActionCommand = Nothing
         l_ActionCommand = New ClsSetActiveObjectActionCommand
-        l_ActionCommand.ActionName = ActionName
-        l_ActionCommand.ActionDescription = ActionDescription
-        l_ActionCommand.ActionCommandCode = ActionCommandCode
+        CType(l_ActionCommand, ClsSetActiveObjectActionCommand).ActionName = ActionName
+        CType(l_ActionCommand, ClsSetActiveObjectActionCommand).ActionDescription = ActionDescription
+        CType(l_ActionCommand, ClsSetActiveObjectActionCommand).ActionCommandCode = ActionCommandCode
         l_ActionCommand.ActiveObjectIndex = ActiveObjectIndex
     End Sub
 

@@ -143,7 +143,7 @@ Public Class CtlHistoryManage
     Private Sub l_ActiveHistoryPPPImgCtl_HistoryListNeedFullRefresh() Handles l_ActiveHistoryPPPImgCtl.HistoryListNeedFullRefresh
         RefreshHistoryList()
     End Sub
-    Public Sub ActiveHistoryPPPImgCtl_RefreshUndoRedoButtons(ByVal HistoryCanUndo As Boolean, ByVal HistoryCanRedo As Boolean, ByVal HistoryUndoActionDescription As String, ByVal HistoryRedoActionDescription As String)
+    Public Sub ActiveHistoryPPPImgCtl_RefreshUndoRedoButtons(ByVal HistoryCanUndo As Boolean, ByVal HistoryCanRedo As Boolean, ByVal HistoryUndoActionDescription As String, ByVal HistoryRedoActionDescription As String) Handles l_ActiveHistoryPPPImgCtl.RefreshUndoRedoButtons
 
         TSBtnUndo.Enabled = HistoryCanUndo
         TSBtnUndo.ToolTipText = HistoryUndoActionDescription

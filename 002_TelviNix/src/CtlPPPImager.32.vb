@@ -578,7 +578,8 @@ Partial Public Class CtlPPPImager
         ' Switch_AutoFocusObjectOnPreviewlessFunction is True.
         If CInt(RatsreAction) >= 5000 And CInt(RatsreAction) < 6000 Or Switch_AutoFocusObjectOnPreviewlessFunction = True Then AutoFocusAndFit(False)
 
-        Filter_DLG.PreformRasterAction(Me, RatsreAction)
+        ' An action without parameters shows no dialog and is run here.
+        If Not Filter_DLG.PreformRasterAction(Me, RatsreAction) Then ApplyRasterAction(RatsreAction, True, Replace(RatsreAction.ToString, "_", " "))
         Filter_DLG = Nothing
     End Sub
 

@@ -154,7 +154,7 @@ Public Class CtlStylePicker
 
         If Not AlwaysHookToIdleStyle Then
             If l_ActivePPPImageControlPoiner IsNot Nothing Then
-                If l_ActivePPPImageControlPoiner.SelectedObjectsCount > 0 And l_ActivePPPImageControlPoiner.ActiveVObjRef.LinkVObjToStylePicker Then
+                If l_ActivePPPImageControlPoiner.SelectedObjectsCount > 0 AndAlso l_ActivePPPImageControlPoiner.ActiveVObjRef.LinkVObjToStylePicker Then
                     'Si la imagen de objeyos heredera esta disponible
 
                     Select Case l_HookStyleMode

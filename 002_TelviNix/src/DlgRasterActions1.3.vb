@@ -11,7 +11,8 @@ Partial Public Class DlgRasterActions1
     ''' Sets the dialog up for one raster action and shows it modally over the parent form of the
     ''' given image control. Actions that take no parameters leave through Exit Function inside the
     ''' Select. For them the dialog is never shown, no handlers are attached and BaseFormHeight is
-    ''' not updated.
+    ''' not updated, and the result is False, so the caller runs them straight away. True when the
+    ''' dialog was shown.
     ''' </summary>
     Public Function PreformRasterAction(ByRef l_PPPImageControl As CtlPPPImager, ByVal ExecuteRasterAction As RasterActionType) As Boolean
 
@@ -1681,6 +1682,7 @@ Partial Public Class DlgRasterActions1
         AddHandler CmbExtraMode2.SelectedIndexChanged, AddressOf CmbExtraMode_SelectedIndexChanged
 
         ' Blocks until the dialog closes. The owner is the image control's parent form.
+        PreformRasterAction = True
         Me.ShowDialog(l_ActivePPPImageControlPoiner.ParentForm)
 
 

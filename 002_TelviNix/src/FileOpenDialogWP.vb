@@ -36,7 +36,7 @@ Public Class FileOpenDialogWP
         End If
         Return SelectedFilesList
     End Function
-    Private Sub CtlPreviewDialog1_CancelOpen()
+    Private Sub CtlPreviewDialog1_CancelOpen() Handles CtlPreviewDialog1.CancelOpen
         Me.Hide()
     End Sub
     ''' <summary>

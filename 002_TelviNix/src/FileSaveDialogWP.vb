@@ -38,7 +38,7 @@ Public Class FileSaveDialogWP
         SaveDialogSettings()
         Return SelectedFile
     End Function
-    Private Sub CtlPreviewDialog1_CancelOpen()
+    Private Sub CtlPreviewDialog1_CancelOpen() Handles CtlPreviewDialog1.CancelOpen
         Me.Hide()
     End Sub
     ''' <summary>

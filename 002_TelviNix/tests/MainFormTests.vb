@@ -1,0 +1,378 @@
+''' <summary>
+''' The program's start and its main window as a user drives it: the menus, the tool strip and the
+''' panels on a real canvas. A timer answers the modal dialogs they open and hides any left open.
+''' </summary>
+Public Class MainFormTests
+
+    Private Shared ReadOnly Dir As String = IO.Path.Combine(IO.Path.GetTempPath(), "tnx-main-" & Guid.NewGuid().ToString("N"))
+
+    ' The images inside project files pass through the program's data folder, made at its start.
+    Shared Sub New()
+        IO.Directory.CreateDirectory(Dir)
+        IO.Directory.CreateDirectory(CStr(ModuleField("AppDataRoot")))
+    End Sub
+
+    Private Shared Function ModuleField(ByVal Name As String) As Object
+        Return GetType(FrmMain).Assembly.GetType("TelviNix.MdlMain").GetField(Name).GetValue(Nothing)
+    End Function
+
+    Private Shared Function Find(Of T)(ByVal Root As Control, ByVal Name As String) As T
+        Return CType(CObj(Root.Controls.Find(Name, True)(0)), T)
+    End Function
+
+    Private Shared Function AllControls(ByVal Root As Control) As IEnumerable(Of Control)
+        Return Root.Controls.Cast(Of Control)().SelectMany(Function(C) {C}.Concat(AllControls(C)))
+    End Function
+
+    Private Shared Function MenuItem(ByVal Main As Form, ByVal Name As String) As ToolStripItem
+        Return AllItems(Main.MainMenuStrip.Items).First(Function(I) I.Name = Name)
+    End Function
+
+    Private Shared Function AllItems(ByVal Items As ToolStripItemCollection) As IEnumerable(Of ToolStripItem)
+        Return Items.Cast(Of ToolStripItem)().SelectMany(Function(I) {I}.Concat(If(TypeOf I Is ToolStripDropDownItem, AllItems(CType(I, ToolStripDropDownItem).DropDownItems), {})))
+    End Function
+
+    Private Shared Sub Click(ByVal Main As Form, ByVal Name As String)
+        MenuItem(Main, Name).PerformClick()
+    End Sub
+
+    ''' <summary>
+    ''' Runs Job. The first modal dialog it opens is given to Answer once it has been up for three
+    ''' ticks (its own first-tick set-up done), then hidden if still open; any later one is hidden
+    ''' at once and fails the test, so an error box cannot hang it.
+    ''' </summary>
+    Private Shared Sub Answering(ByVal Job As Action, ByVal Answer As Action(Of Form))
+        Dim Ticks As Integer = 0, Answered As Boolean = False, Unexpected As New List(Of String)
+        Using Timer As New Timer With {.Interval = 100}
+            AddHandler Timer.Tick,
+                Sub()
+                    Dim Dlg As Form = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(F) F.Visible AndAlso F.Modal)
+                    If Dlg Is Nothing Then Return
+                    If Answered Then Unexpected.Add(Dlg.Text) : Dlg.Hide() : Return
+                    Ticks += 1
+                    If Ticks < 3 Then Return
+                    Answered = True
+                    Try
+                        Answer(Dlg)
+                    Finally
+                        If Dlg.Visible Then Dlg.Hide()
+                    End Try
+                End Sub
+            Timer.Start()
+            Job()
+        End Using
+        ' The program's message loop goes idle once the dialog is gone.
+        Application.RaiseIdle(EventArgs.Empty)
+        Assert.True(Answered, "no dialog opened")
+        Assert.Empty(Unexpected)
+    End Sub
+
+    Private Shared Sub ClickAnswering(ByVal Main As Form, ByVal Name As String, ByVal Answer As Action(Of Form))
+        Answering(Sub() Click(Main, Name), Answer)
+    End Sub
+
+    Private Shared Sub Press(ByVal Dlg As Form, ByVal ButtonText As String)
+        AllControls(Dlg).OfType(Of Button)().First(Function(B) B.Text.Replace("&", "") = ButtonText).PerformClick()
+    End Sub
+
+    Private Shared Sub Enter(ByVal Dlg As Form, ByVal Box As String, ByVal Text As String)
+        Find(Of TextBox)(Dlg, Box).Text = Text
+        Press(Dlg, "OK")
+    End Sub
+
+    ''' <summary>
+    ''' Answers the open or save dialog with the file at Path.
+    ''' </summary>
+    Private Shared Sub ChooseFile(ByVal Dlg As Form, ByVal Path As String)
+        If TypeOf Dlg Is FileSaveDialogWP Then
+            ' A save dialog takes the folder and the name from a full path.
+            AllControls(Dlg).OfType(Of CtlPreviewDialog)().First().CurrentFolder = Path
+        Else
+            Find(Of Control)(Dlg, "fileNameCombo").Text = Path
+        End If
+        Find(Of Button)(Dlg, "openButton").PerformClick()
+    End Sub
+
+    Private Shared Function ShowMain(ByRef Imager As CtlPPPImager) As FrmMain
+        Dim Main As New FrmMain
+        Main.Show()
+        Imager = Find(Of CtlPPPImager)(Main, "Imager")
+        Return Main
+    End Function
+
+    Private Shared Sub NewImage(ByVal Main As Form, ByVal Size As String)
+        ClickAnswering(Main, "MnuNew", Sub(Dlg)
+                                           AllControls(Dlg).OfType(Of TextBox)().First().Text = Size
+                                           Press(Dlg, "OK")
+                                       End Sub)
+    End Sub
+
+    Private Shared Function Frame(ByVal Imager As CtlPPPImager) As ClsPPPImageHolder
+        Dim F As ClsPPPImageHolder = Nothing
+        Imager.GetActiveFrame(F)
+        Return F
+    End Function
+
+    Private Shared Function LayerLines(ByVal Main As Form) As Integer
+        Return Find(Of Panel)(Main, "PanleLayersList").Controls.Count
+    End Function
+
+    Private Shared Function Pixel(ByVal Imager As CtlPPPImager, ByVal X As Integer, ByVal Y As Integer) As Integer
+        Dim Out As Bitmap = Nothing
+        Imager.RenderImageToOuterBitmap(Out)
+        Return Out.GetPixel(X, Y).ToArgb()
+    End Function
+
+    ''' <summary>
+    ''' A press and release of the left button at the middle of the view.
+    ''' </summary>
+    Private Shared Sub ClickView(ByVal Imager As CtlPPPImager)
+        Dim View = Find(Of Control)(Imager, "PicImgV")
+        Dim At As New MouseEventArgs(MouseButtons.Left, 1, View.Width \ 2, View.Height \ 2, 0)
+        For Each Happening In {"OnMouseMove", "OnMouseDown", "OnMouseUp"}
+            GetType(Control).GetMethod(Happening, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(View, {At})
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub Start_InitialisesTheProgram_AndMakesTheMainWindow()
+        Dim AppType As Type = GetType(FrmMain).Assembly.GetType("TelviNix.My.MyApplication")
+        Dim App As Object = Activator.CreateInstance(AppType, True)
+        Const Inside As Reflection.BindingFlags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance
+        AppType.GetMethod("OnCreateMainForm", Inside).Invoke(App, Nothing)
+        Using Main = CType(AppType.GetProperty("MainForm", Inside).GetValue(App), Form)
+            Assert.IsType(Of FrmMain)(Main)
+            Assert.Contains("*.png", CStr(ModuleField("MainPattren")))
+            Assert.Contains("Hist_Session_", CStr(ModuleField("AppHistoryPath")))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub New_AsksTheSize_AndShowsTheImageAndItsLayer()
+        Dim Imager As CtlPPPImager = Nothing
+        Using Main = ShowMain(Imager)
+            Assert.False(MenuItem(Main, "MnuUndo").Enabled)
+            NewImage(Main, "120 x 80")
+            Assert.Equal(120, Frame(Imager).ImageRealWidth)
+            Assert.Equal(80, Frame(Imager).ImageRealHeight)
+            Assert.Equal("120 x 80 px", Find(Of StatusStrip)(Main, "StsMain").Items("LblWiHe").Text)
+            Assert.Equal(1, LayerLines(Main))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Open_LoadsThePngChosen_AndCancelClosesTheDialog()
+        Dim Png As String = IO.Path.Combine(Dir, "red.png")
+        Using Bmp As New Bitmap(30, 20), G As Graphics = Graphics.FromImage(Bmp)
+            G.Clear(Color.Red)
+            Bmp.Save(Png, Imaging.ImageFormat.Png)
+        End Using
+        Dim Imager As CtlPPPImager = Nothing
+        Using Main = ShowMain(Imager)
+            ClickAnswering(Main, "MnuOpen", Sub(Dlg) ChooseFile(Dlg, Png))
+            Assert.Equal(30, Frame(Imager).ImageRealWidth)
+            Assert.Equal(Color.Red.ToArgb(), Pixel(Imager, 5, 5))
+            Assert.Equal(1, LayerLines(Main))
+            Assert.StartsWith("red.png", Main.Text)
+
+            Dim ClosedByCancel As Boolean = False
+            ClickAnswering(Main, "MnuOpen", Sub(Dlg)
+                                                Press(Dlg, "Cancel")
+                                                ClosedByCancel = Not Dlg.Visible
+                                            End Sub)
+            Assert.True(ClosedByCancel)
+            Assert.Equal(30, Frame(Imager).ImageRealWidth)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub SaveAs_WritesAProject_ThatOpensWithItsLayers_AndSaveKeepsToIt()
+        Dim Project As String = IO.Path.Combine(Dir, "two layers.fpos")
+        Dim Imager As CtlPPPImager = Nothing
+        Using Main = ShowMain(Imager)
+            NewImage(Main, "60 x 40")
+            Click(Main, "MnuCloneLayer")
+            Dim ClosedByCancel As Boolean = False
+            ClickAnswering(Main, "MnuSaveAs", Sub(Dlg)
+                                                  Press(Dlg, "Cancel")
+                                                  ClosedByCancel = Not Dlg.Visible
+                                              End Sub)
+            Assert.True(ClosedByCancel)
+            ClickAnswering(Main, "MnuSaveAs", Sub(Dlg) ChooseFile(Dlg, Project))
+            Assert.True(IO.File.Exists(Project))
+            Assert.False(Imager.ImageChangedSinceLastSave)
+
+            ClickAnswering(Main, "MnuOpen", Sub(Dlg) ChooseFile(Dlg, Project))
+            Assert.Equal(2L, Frame(Imager).GetLayersCount())
+            Assert.Equal(2, LayerLines(Main))
+
+            ' Save goes to the file being edited without asking.
+            IO.File.Delete(Project)
+            Click(Main, "MnuSave")
+            Assert.True(IO.File.Exists(Project))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub UndoAndRedo_FollowTheHistory_InTheMenuAndTheHistoryList()
+        Dim Imager As CtlPPPImager = Nothing
+        Using Main = ShowMain(Imager)
+            NewImage(Main, "60 x 40")
+            Assert.False(MenuItem(Main, "MnuUndo").Enabled)
+            Click(Main, "MnuNegativeBitmap")
+            Dim History = Find(Of ListView)(Main, "LVHistory")
+            Assert.Equal(1, History.SelectedIndices(0))
+
+            Click(Main, "MnuUndo")
+            Assert.Equal(Color.White.ToArgb(), Pixel(Imager, 5, 5))
+            Assert.Equal(0, History.SelectedIndices(0))
+            Assert.False(MenuItem(Main, "MnuUndo").Enabled)
+
+            Click(Main, "MnuRedo")
+            Assert.Equal(Color.Black.ToArgb(), Pixel(Imager, 5, 5))
+            Assert.Equal(1, History.SelectedIndices(0))
+            Assert.False(MenuItem(Main, "MnuRedo").Enabled)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub LayersPanelNewButton_AddsALayer_AndDeleteLayerRemovesIt()
+        Dim Imager As CtlPPPImager = Nothing
+        Using Main = ShowMain(Imager)
+            NewImage(Main, "60 x 40")
+            Dim NewLayerButton = AllControls(Find(Of Control)(Main, "CtlLayersManage1")).OfType(Of ToolStrip)().SelectMany(Function(S) S.Items.Cast(Of ToolStripItem)()).First(Function(I) I.Name = "TSBtnNewLayer")
+            Answering(Sub() NewLayerButton.PerformClick(), Sub(Dlg) Press(Dlg, "OK"))
+            Assert.Equal(2L, Frame(Imager).GetLayersCount())
+            Assert.Equal(2, LayerLines(Main))
+
+            Click(Main, "MnuDeleteLayer")
+            Assert.Equal(1L, Frame(Imager).GetLayersCount())
+            Assert.Equal(1, LayerLines(Main))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub RasterActions_RunWithTheirDialog_OrAtOnceWhenTheyTakeNoParameters()
+        Dim Imager As CtlPPPImager = Nothing
+        Using Main = ShowMain(Imager)
+            NewImage(Main, "40 x 30")
+            Click(Main, "MnuNegativeBitmap")
+            Assert.Equal(Color.Black.ToArgb(), Pixel(Imager, 5, 5))
+
+            ClickAnswering(Main, "MnuBrightnessContrast", Sub(Dlg)
+                                                              Find(Of CtlCombSilder)(Dlg, "CtlCombSilderParam1").Value = 50
+                                                              Press(Dlg, "OK")
+                                                          End Sub)
+            Assert.NotEqual(Color.Black.ToArgb(), Pixel(Imager, 5, 5))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub LayerEffects_FromTheMenuAndFromTheLayersPanel_AreSwitchedOnByTheirDialog()
+        Dim Imager As CtlPPPImager = Nothing
+        Using Main = ShowMain(Imager)
+            NewImage(Main, "60 x 40")
+            ClickAnswering(Main, "MnuShadowEffect", Sub(Dlg) Press(Dlg, "OK"))
+            Assert.True(Imager.ActiveVObjRef.VObjEffects.Shadow_Enabled)
+
+            Dim EditBevel = Find(Of Button)(Main, "BtnEditBevel")
+            CType(EditBevel.Parent.Parent.Parent, TabControl).SelectedTab = CType(EditBevel.Parent.Parent, TabPage)
+            Answering(Sub() EditBevel.PerformClick(), Sub(Dlg) Press(Dlg, "OK"))
+            Assert.True(Imager.ActiveVObjRef.VObjEffects.d3D_Enabled)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ResizeAndCanvasSize_TakeTheWidthEntered()
+        Dim Imager As CtlPPPImager = Nothing
+        Using Main = ShowMain(Imager)
+            NewImage(Main, "60 x 40")
+            ClickAnswering(Main, "MnuResize", Sub(Dlg) Enter(Dlg, "CtlWiVal", "30"))
+            Assert.Equal(30, Frame(Imager).ImageRealWidth)
+
+            ClickAnswering(Main, "MnuCanvasSize", Sub(Dlg) Enter(Dlg, "CtlWiVal", "50"))
+            Assert.Equal(50, Frame(Imager).ImageRealWidth)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Crop_ToTheFrame_AndToTheSelection()
+        Dim Imager As CtlPPPImager = Nothing
+        Using Main = ShowMain(Imager)
+            NewImage(Main, "60 x 40")
+            Imager.CreateCropRect(10, 10, 30, 20)
+            Click(Main, "MnuCrop")
+            Assert.Equal(30, Frame(Imager).ImageRealWidth)
+            Assert.Equal(20, Frame(Imager).ImageRealHeight)
+
+            ' The crop takes the selection's mask box, which the canvas pads around the area.
+            Imager.SelectShapedArea(5, 5, 10, 8)
+            Click(Main, "MnuCroptoSelection")
+            Assert.InRange(Frame(Imager).ImageRealWidth, 10, 29)
+            Assert.InRange(Frame(Imager).ImageRealHeight, 8, 19)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub SelectAllInvertAndNone_SetTheSelectedArea()
+        Dim Imager As CtlPPPImager = Nothing
+        Using Main = ShowMain(Imager)
+            NewImage(Main, "60 x 40")
+            Click(Main, "MnuSelectAll")
+            Assert.True(Imager.SelectedArea)
+            Click(Main, "MnuInvertSelection")
+            Assert.False(Imager.SelectedArea)
+            Click(Main, "MnuSelectAll")
+            Click(Main, "MnuSelectNone")
+            Assert.False(Imager.SelectedArea)
+        End Using
+    End Sub
+
+    ' Mono's clipboard carries no bitmap within one process, so the paste is of text.
+    <Fact>
+    Public Sub PasteAsObject_MakesATextLayerOfTheClipboardText()
+        Dim Imager As CtlPPPImager = Nothing
+        Using Main = ShowMain(Imager)
+            NewImage(Main, "60 x 40")
+            Clipboard.SetText("Pasted words")
+            Click(Main, "MnuPasteasObject")
+            Assert.Equal(2L, Frame(Imager).GetLayersCount())
+            Assert.Equal(SelectionObjectType.type_RegularText, Imager.ActiveVObjRef.ObjectType)
+            Assert.Equal(2, LayerLines(Main))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ColourSamplerAndFloodFill_FromTheToolStrip_PickAndPaintTheFillColour()
+        Dim Imager As CtlPPPImager = Nothing
+        Using Main = ShowMain(Imager)
+            NewImage(Main, "60 x 40")
+            Dim Tools = Find(Of ToolStrip)(Main, "TSTools")
+            Click(Main, "MnuNegativeBitmap")
+            Tools.Items("TSBtnToolColorSampler").PerformClick()
+            Assert.True(CType(Tools.Items("TSBtnToolColorSampler"), ToolStripButton).Checked)
+            ClickView(Imager)
+            Assert.Equal(Color.Black.ToArgb(), Find(Of CtlStylePicker)(Main, "PickerFill").ActiveStyle.PosStyleType_m_SolidColor.ToArgb())
+
+            Click(Main, "MnuUndo")
+            Assert.Equal(Color.White.ToArgb(), Pixel(Imager, 30, 20))
+            Tools.Items("TSBtnToolFloodFill").PerformClick()
+            ClickView(Imager)
+            Assert.Equal(Color.Black.ToArgb(), Pixel(Imager, 30, 20))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Exit_AsksToSaveChanges_AndCancelKeepsTheWindow()
+        Dim Imager As CtlPPPImager = Nothing
+        Using Main = ShowMain(Imager)
+            NewImage(Main, "60 x 40")
+            Click(Main, "MnuCloneLayer")
+            ClickAnswering(Main, "MnuExit", Sub(Dlg) Press(Dlg, "Cancel"))
+            Assert.True(Main.Visible)
+            ClickAnswering(Main, "MnuExit", Sub(Dlg) Press(Dlg, "No"))
+            Assert.False(Main.Visible)
+        End Using
+    End Sub
+
+End Class
