@@ -200,8 +200,8 @@ Partial Public Class CtlPPPImager
         ' Toolbar and listeners are updated only after the A entry; a lone B entry notifies
         ' nobody.
         If MoneHistory Mod 2 = 0 Then
-            TbrHistoryEnable()
             RaiseEvent HistoryListAddNewAction(ActionDescription, "")
+            TbrHistoryEnable()
         End If
 
         GC.Collect()
