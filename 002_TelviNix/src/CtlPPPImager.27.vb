@@ -470,8 +470,9 @@ EndMagicWand:
         Dim ImgSelArea As New Bitmap(ActiveFrameWidthPx, ActiveFrameHeightPx, Imaging.PixelFormat.Format24bppRgb)
         Dim g As Graphics = Graphics.FromImage(ImgSelArea)
         ' The mask is drawn at its own location on a frame-sized black bitmap. Pixels outside the
-        ' mask stay black and become selected after the negative.
-        g.DrawImage(SelAreaMsk_RealMaskBuffer, SelAreaMsk_RealMaskSizeLocation.X, SelAreaMsk_RealMaskSizeLocation.Y)
+        ' mask stay black and become selected after the negative. With no area there is no mask
+        ' (RefreshSelectAreaChange drops it), so the whole frame becomes selected.
+        If SelAreaMsk_RealMaskBuffer IsNot Nothing Then g.DrawImage(SelAreaMsk_RealMaskBuffer, SelAreaMsk_RealMaskSizeLocation.X, SelAreaMsk_RealMaskSizeLocation.Y)
         Dim mBmF As New ClassBitmapFunctions1
         mBmF.NegativeBitmap(ImgSelArea, 0)
         Dim InvertSelBoundRect As Rectangle = mBmF.SelectionRectBoundDetect(ImgSelArea)

@@ -90,15 +90,15 @@ Partial Public Class CtlPPPImager
     End Sub
 
     Public Sub CloneLayer(Optional ByVal AddToHistory As Boolean = True, Optional ByVal RefreshView As Boolean = True)
-        ' The entry before the clone and the one after it bracket the operation. The action
-        ' command goes only into the second.
-        If AddToHistory = True Then AddActionToHistory(HistoryAddActionType.Object_ActiveSelectedObjs_Deleted_A, "Clone Layer/Object")
-
         Dim l_ActionCommand As New ClsActionCommand
         l_ActionCommand.SetActionCommand("CloneLayer", "Clone Layer", GeneralActionTypes.CloneLayer, ExecuteActionMode.DefAutoExecute)
         ' The clone runs directly; the command object is only stored for history.
         CloneLayer_ViaAction(RefreshView)
 
+        ' As for a paste through the same routine, the pair is written once the clones are added
+        ' and selected (after the selection steps it records): undoing its first entry deletes
+        ' them, and the second carries the action command.
+        If AddToHistory = True Then AddActionToHistory(HistoryAddActionType.Object_ActiveSelectedObjs_Deleted_A, "Clone Layer/Object")
         If AddToHistory = True Then AddActionToHistory(HistoryAddActionType.ObjectChangedByActionCommand_Change_A, "Clone Layer/Object", l_ActionCommand)
         l_ActionCommand = Nothing
     End Sub

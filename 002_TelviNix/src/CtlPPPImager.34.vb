@@ -469,7 +469,7 @@ Partial Public Class CtlPPPImager
             Dim l_PPPImgBMPFG As New Bitmap(l_BoundSizeLoc.Width, l_BoundSizeLoc.Height, Imaging.PixelFormat.Format24bppRgb)
             PPPImgActiveFrame.RenderImageIntoBitmap(l_PPPImgBMPFG, l_BoundSizeLoc.X, l_BoundSizeLoc.Y, l_PPPImgBMP.Width, l_PPPImgBMP.Height, 1, False, True, True)
 
-            Clipboard.SetImage(l_PPPImgBMP)
+            SetClipboardImage(l_PPPImgBMP)
 
             Dim l__CopyString As String = GetActiveOrSelectedObjectsDataString(False)
 
@@ -512,7 +512,7 @@ Partial Public Class CtlPPPImager
             MdlMain.Glbl_CopyHelpBuffer = New ClsClipboardCopyHelper
             ' An area copy stores only the two images and no object data string.
             MdlMain.Glbl_CopyHelpBuffer.SetData(l_PPPImgBMPFG, l_PPPImgBMP)
-            Clipboard.SetImage(l_PPPImgBMP)
+            SetClipboardImage(l_PPPImgBMP)
         End If
 
         If AddSelectActionToHistory = True Then
@@ -568,7 +568,7 @@ Partial Public Class CtlPPPImager
             MdlMain.Glbl_CopyHelpBuffer = Nothing
             MdlMain.Glbl_CopyHelpBuffer = New ClsClipboardCopyHelper
             MdlMain.Glbl_CopyHelpBuffer.SetData(l_PPPImgBMPFG, l_PPPImgBMP)
-            Clipboard.SetImage(l_PPPImgBMP)
+            SetClipboardImage(l_PPPImgBMP)
         Else
             RefreshSelectedAreaRealMask()
             Dim l_PPPImgBMP As New Bitmap(SelAreaMsk_RealMaskSizeLocation.Width, SelAreaMsk_RealMaskSizeLocation.Height, Imaging.PixelFormat.Format24bppRgb)
@@ -591,7 +591,7 @@ Partial Public Class CtlPPPImager
             MdlMain.Glbl_CopyHelpBuffer = Nothing
             MdlMain.Glbl_CopyHelpBuffer = New ClsClipboardCopyHelper
             MdlMain.Glbl_CopyHelpBuffer.SetData(l_PPPImgBMPFG, l_PPPImgBMP)
-            Clipboard.SetImage(l_PPPImgBMP)
+            SetClipboardImage(l_PPPImgBMP)
         End If
 
         If AddSelectActionToHistory = True Then

@@ -24,7 +24,7 @@ Partial Public Class CtlPPPImager
         ClipBitmap = If(ActiveVObjRef.hDib_PicBfr Is Nothing = False, _
                                      CType(ActiveVObjRef.hDib_PicBfr.Clone, Bitmap), _
                                      New Bitmap(1, 1, Imaging.PixelFormat.Format24bppRgb))
-        Clipboard.SetImage(ClipBitmap)
+        SetClipboardImage(ClipBitmap)
         l_WinClipText = GetActiveObjectPropertiesDataString(CType(l_ActionCommand.ActionType, CopyObjectPropertiesMode))
         ' Only one helper exists at a time, so each copy replaces the text and style data from the
         ' last copy.
@@ -104,7 +104,7 @@ Partial Public Class CtlPPPImager
     End Sub
     Public Sub PasteIntoCurrentImage_ViaAction(ByRef l_ActionCommand As ClsActionCommand, Optional ByRef l_DefFillStyle As Cls2010Styles = Nothing, Optional ByVal SavePasteActionToHistory As Boolean = True, Optional ByVal RefreshView As Boolean = True)
 
-        Dim IData As IDataObject = Clipboard.GetDataObject()
+        Dim IData As IDataObject = GetClipboardDataObject()
         If IData.GetDataPresent(DataFormats.Bitmap) = True Or _
             IData.GetDataPresent(DataFormats.Text) = True Or _
             IData.GetDataPresent(DataFormats.Rtf) = True Then
@@ -254,7 +254,7 @@ Partial Public Class CtlPPPImager
     End Sub
     Public Sub PasteAsNewOutlinedSelection_ViaAction(ByRef l_ActionCommand As ClsActionCommand, Optional ByVal SavePasteActionToHistory As Boolean = True, Optional ByVal RefreshView As Boolean = True)
 
-        Dim IData As IDataObject = Clipboard.GetDataObject()
+        Dim IData As IDataObject = GetClipboardDataObject()
         ' Nothing happens, and nothing is recorded, unless the clipboard holds a bitmap, a helper
         ' exists and it returns a mask.
         If IData.GetDataPresent(DataFormats.Bitmap) = True Then
@@ -312,7 +312,7 @@ Partial Public Class CtlPPPImager
     End Sub
     Public Sub PasteIntoCurrentSelectedArea_ViaAction(ByRef l_ActionCommand As ClsActionCommand, Optional ByVal SavePasteActionToHistory As Boolean = True, Optional ByVal RefreshView As Boolean = True)
 
-        Dim IData As IDataObject = Clipboard.GetDataObject()
+        Dim IData As IDataObject = GetClipboardDataObject()
         ' This needs an existing selected area, because the pasted image is clipped to that area's
         ' mask.
         If IData.GetDataPresent(DataFormats.Bitmap) = True And SelectedArea Then
@@ -375,7 +375,7 @@ Partial Public Class CtlPPPImager
     End Sub
     Public Sub PasteObjectPropertiesStyle_ViaAction(ByRef l_ActionCommand As ClsActionCommand, Optional ByVal SavePasteActionToHistory As Boolean = True, Optional ByVal RefreshView As Boolean = True)
 
-        Dim IData As IDataObject = Clipboard.GetDataObject()
+        Dim IData As IDataObject = GetClipboardDataObject()
         If IData.GetDataPresent(DataFormats.Bitmap) = True Or _
             IData.GetDataPresent(DataFormats.Text) = True Or _
             IData.GetDataPresent(DataFormats.Rtf) = True Then

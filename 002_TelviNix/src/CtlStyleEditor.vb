@@ -727,14 +727,14 @@ Public Class CtlStyleEditor
         ' Glbl_CopyHelpBuffer. Pasting needs both.
         Dim l_ThumbImage As New Bitmap(100, 100, Imaging.PixelFormat.Format24bppRgb)
         CtlPPPImager1.ActiveVObjRef.FillStyle.SetPosStyler_Style_To_Bitmap(l_ThumbImage, 0, 0, 100, 100, CGdiPDraw_GradStretchMode.CGdiPDraw_GradsStretchMode_Smart_Fit, False, False, False, 0, -1, -1, Drawing2D.InterpolationMode.Default)
-        Clipboard.SetImage(l_ThumbImage)
+        SetClipboardImage(l_ThumbImage)
         l_StyleString = CtlPPPImager1.ActiveVObjRef.FillStyle.GetClassDataToString(False, True, False, False)
         Glbl_CopyHelpBuffer = Nothing : Glbl_CopyHelpBuffer = New ClsClipboardCopyHelper
         Glbl_CopyHelpBuffer.SetData(l_StyleString, l_ThumbImage, CopyHelperDataType.StylePropertiesString)
     End Sub
 
     Private Sub TSBtnPasteStyle_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TSBtnPasteStyle.Click
-        Dim dataObj As IDataObject = Clipboard.GetDataObject
+        Dim dataObj As IDataObject = GetClipboardDataObject()
         ' Paste works only when the clipboard holds a bitmap and Glbl_CopyHelpBuffer holds style
         ' text. The pasted bitmap is passed to GetObjectStringData, and an empty result leaves the
         ' style unchanged.

@@ -2176,6 +2176,30 @@ l0:
     End Sub
 
     ''' <summary>
+    ''' The last image this program put on the clipboard. Mono's X11 clipboard carries text only:
+    ''' after SetImage it reports an image (ContainsImage) yet hands none back, even in this process.
+    ''' </summary>
+    Private Glbl_LastClipboardImage As Bitmap
+
+    Public Sub SetClipboardImage(ByVal l_Image As Bitmap)
+        Clipboard.SetImage(l_Image)
+        Glbl_LastClipboardImage = l_Image
+    End Sub
+
+    ''' <summary>
+    ''' The clipboard's data; when it has nothing readable but still reports an image (nothing else
+    ''' was copied since, here or elsewhere), a copy of the kept image, for pasting may dispose it.
+    ''' Readable data, such as text copied since, always comes first.
+    ''' </summary>
+    Public Function GetClipboardDataObject() As IDataObject
+        Dim l_Data As IDataObject = Clipboard.GetDataObject()
+        If l_Data IsNot Nothing AndAlso l_Data.GetFormats().Length > 0 Then Return l_Data
+        If Glbl_LastClipboardImage IsNot Nothing AndAlso Clipboard.ContainsImage() Then Return New DataObject(DataFormats.Bitmap, Glbl_LastClipboardImage.Clone())
+        ' Mono gives Nothing for an empty clipboard, where Windows gives an empty data object.
+        Return If(l_Data, New DataObject)
+    End Function
+
+    ''' <summary>
     ''' Values are stored under the form's Name, exactly as they are at call time.
     ''' </summary>
     Public Sub SaveFormSizeAndLocation(ByRef l_Frm As System.Windows.Forms.Form)

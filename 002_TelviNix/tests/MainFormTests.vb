@@ -325,15 +325,39 @@ Public Class MainFormTests
             Click(Main, "MnuSelectAll")
             Click(Main, "MnuSelectNone")
             Assert.False(Imager.SelectedArea)
+            ' With nothing selected, the inverse is the whole image.
+            Click(Main, "MnuInvertSelection")
+            Assert.True(Imager.SelectedArea)
+            Assert.Equal("Selection Invert", Find(Of ListView)(Main, "LVHistory").SelectedItems(0).Text)
         End Using
     End Sub
 
-    ' Mono's clipboard carries no bitmap within one process, so the paste is of text.
+    <Fact>
+    Public Sub CloneLayer_IsUndoneAndRedone_AsOneStep_WithItsRowInTheHistoryList()
+        Dim Imager As CtlPPPImager = Nothing
+        Using Main = ShowMain(Imager)
+            NewImage(Main, "60 x 40")
+            Click(Main, "MnuCloneLayer")
+            Assert.Equal(2L, Frame(Imager).GetLayersCount())
+            Assert.Equal("Clone Layer/Object", Find(Of ListView)(Main, "LVHistory").SelectedItems(0).Text)
+
+            Click(Main, "MnuUndo")
+            Assert.Equal(1L, Frame(Imager).GetLayersCount())
+            Assert.Equal(1, LayerLines(Main))
+
+            Click(Main, "MnuRedo")
+            Assert.Equal(2L, Frame(Imager).GetLayersCount())
+            Assert.Equal(2, LayerLines(Main))
+        End Using
+    End Sub
+
+    ' Text copied after an image is what pastes, not the image kept for Mono's text-only clipboard.
     <Fact>
     Public Sub PasteAsObject_MakesATextLayerOfTheClipboardText()
         Dim Imager As CtlPPPImager = Nothing
         Using Main = ShowMain(Imager)
             NewImage(Main, "60 x 40")
+            Click(Main, "MnuCopy")
             Clipboard.SetText("Pasted words")
             Click(Main, "MnuPasteasObject")
             Assert.Equal(2L, Frame(Imager).GetLayersCount())
