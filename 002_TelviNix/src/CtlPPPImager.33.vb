@@ -96,8 +96,8 @@ Partial Public Class CtlPPPImager
         CloneLayer_ViaAction(RefreshView)
 
         ' As for a paste through the same routine, the pair is written once the clones are added
-        ' and selected (after the selection steps it records): undoing its first entry deletes
-        ' them, and the second carries the action command.
+        ' and selected: undoing its first entry deletes them, and the second carries the action
+        ' command.
         If AddToHistory = True Then AddActionToHistory(HistoryAddActionType.Object_ActiveSelectedObjs_Deleted_A, "Clone Layer/Object")
         If AddToHistory = True Then AddActionToHistory(HistoryAddActionType.ObjectChangedByActionCommand_Change_A, "Clone Layer/Object", l_ActionCommand)
         l_ActionCommand = Nothing

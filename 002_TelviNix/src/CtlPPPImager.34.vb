@@ -159,7 +159,7 @@ Partial Public Class CtlPPPImager
                 Dim k As Cls2010VectorialObject = l_TempPastedClc.Item(iCounter)
                 ' Pasted objects are found again by their frame index, because grouping above may
                 ' have changed their position in the frame.
-                Me.SelectObjectsByIndex(PPPImgActiveFrame.GetObjectIndex(k), True, False, , , True)
+                Me.SelectObjectsByIndex(PPPImgActiveFrame.GetObjectIndex(k), True, False, , False, True)
                 k = Nothing
             Next
 

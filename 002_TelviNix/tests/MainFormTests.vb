@@ -348,6 +348,7 @@ Public Class MainFormTests
             Click(Main, "MnuRedo")
             Assert.Equal(2L, Frame(Imager).GetLayersCount())
             Assert.Equal(2, LayerLines(Main))
+            Assert.Equal("Clone Layer/Object", Find(Of ListView)(Main, "LVHistory").SelectedItems(0).Text)
         End Using
     End Sub
 
