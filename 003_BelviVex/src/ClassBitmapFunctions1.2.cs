@@ -509,19 +509,9 @@ namespace BelviVex
                     bool red = false;
 
                     // Greys have no hue and are never red.
-                    if (vdif > 0)
+                    double hue = PointHue(R, G, B);
+                    if (hue >= 0)
                     {
-                        double hue;
-                        if (vmax == R)
-                            hue = (double)(G - B) / vdif * 60d;
-                        else if (vmax == G)
-                            hue = ((double)(B - R) / vdif + 2d) * 60d;
-                        else
-                            hue = ((double)(R - G) / vdif + 4d) * 60d;
-
-                        if (hue < 0)
-                            hue += 360d;
-
                         double fromRed = Math.Min(hue, 360d - hue);
                         double sat = (double)vdif / vmax * 100d;
                         double val = vmax / 255d * 100d;
@@ -792,8 +782,8 @@ namespace BelviVex
             return marked;
         }
 
-        // Hue as the editor's GetPointHSL gives it on the 255 scale; -1 for greys, which have none.
-        private static int WandHue255(int r, int g, int b)
+        // Hue in degrees (0..360) as the editor's GetPointHSL gives it; -1 for greys, which have none.
+        private static double PointHue(int r, int g, int b)
         {
             int vmax = Math.Max(r, Math.Max(g, b)), vmin = Math.Min(r, Math.Min(g, b));
             int delta = vmax - vmin;
@@ -812,7 +802,14 @@ namespace BelviVex
             if (h < 0)
                 h += 360d;
 
-            return (int)Math.Round(h / 360d * 255d);
+            return h;
+        }
+
+        // PointHue on the 255 scale; -1 for greys.
+        private static int WandHue255(int r, int g, int b)
+        {
+            double h = PointHue(r, g, b);
+            return h < 0 ? -1 : (int)Math.Round(h / 360d * 255d);
         }
 
         private static bool WithinEach(int c1, int c2, int tol)

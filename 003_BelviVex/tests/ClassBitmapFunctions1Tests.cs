@@ -1,6 +1,5 @@
 using System;
 using System.Drawing;
-using System.Drawing.Imaging;
 using BelviVex;
 using Xunit;
 
@@ -8,14 +7,7 @@ public class ClassBitmapFunctions1Tests
 {
     private readonly ClassBitmapFunctions1 f = new ClassBitmapFunctions1();
 
-    private static Bitmap Fill(int w, int h, Color c)
-    {
-        var bmp = new Bitmap(w, h, PixelFormat.Format24bppRgb);
-        for (int y = 0; y < h; y++)
-            for (int x = 0; x < w; x++)
-                bmp.SetPixel(x, y, c);
-        return bmp;
-    }
+    private static Bitmap Fill(int w, int h, Color c) => ClassBitmapFunctions1_2Tests.Paint(w, h, (x, y) => c);
 
     private static void Near(int expected, int actual) => Assert.InRange(actual, expected - 2, expected + 2);
 
