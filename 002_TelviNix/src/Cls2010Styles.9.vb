@@ -85,11 +85,9 @@ Partial Public Class Cls2010Styles
         ReadPatternTextureItems(Itms, "PosStyle_Texture.", PosStyle_Texture)
         ReadPatternTextureItems(Itms, "PosStyle_Pattern.", PosStyle_Pattern)
 
-        If Me.PosStyle_EnableStyleSupport = True Then
-            PosStyle_RelatedEffectsBuffer_Enabled = CBool(StyleItem(Itms, "PosStyle_RelatedEffectsBuffer_Enabled"))
-        End If
-        l_ItemStr = StyleItem(Itms, "PosStyle_RelatedEffectsBuffer")
         If LoadSetStyleEffectsIfPossible = True And Me.PosStyle_EnableStyleSupport = True Then
+            PosStyle_RelatedEffectsBuffer_Enabled = CBool(StyleItem(Itms, "PosStyle_RelatedEffectsBuffer_Enabled"))
+            l_ItemStr = StyleItem(Itms, "PosStyle_RelatedEffectsBuffer")
             If l_ItemStr <> "" Then
                 ' The writer swapped the style splitters inside the effects record for the
                 ' temporary ones; both swaps are undone here.

@@ -339,9 +339,8 @@ Partial Public Class ClsPPPImageHolder
 
         For i As Integer = 1 To l_LayersCount
             Dim l_VObj As New Cls2010VectorialObject
+            ' The object joins no group here; membership is rebuilt below from the groups of this file.
             l_VObj.SetVObjDataFromString(l_Items("Layer.(" & i & ").VObjData").FieldValue, False, False)
-            ' Group membership is rebuilt below from the groups of this file.
-            l_VObj.ReleaseObjectFromGroup()
             l_VObj.VobjInnerCollection_KeyID = l_Items("Layer.(" & i & ").VobjInnerCollection_KeyID").FieldValue
             l_VObj.RenderObjectToInnerBuffers(VObj_RenderState.VObj_RenderNormal, True, Nothing, False)
             l_NewLayers.Add(l_VObj)
