@@ -19,14 +19,7 @@ Public Class FrmNewCurvesSet
 
         ' Both channel lists hold the channels of the curve editor's channel menus.
         For Each l_Cmb As ComboBox In New ComboBox() {CmbChannelIn, CmbChannelOut}
-            l_Cmb.Items.Add(New ClsPPPComboItem(PPPCustomCurveChannel.Brightness.ToString(), PPPCustomCurveChannel.Brightness))
-            l_Cmb.Items.Add(New ClsPPPComboItem(PPPCustomCurveChannel.Red.ToString(), PPPCustomCurveChannel.Red))
-            l_Cmb.Items.Add(New ClsPPPComboItem(PPPCustomCurveChannel.Green.ToString(), PPPCustomCurveChannel.Green))
-            l_Cmb.Items.Add(New ClsPPPComboItem(PPPCustomCurveChannel.Blue.ToString(), PPPCustomCurveChannel.Blue))
-            l_Cmb.Items.Add(New ClsPPPComboItem("Alpha (Transparency)", PPPCustomCurveChannel.Alpha))
-            l_Cmb.Items.Add(New ClsPPPComboItem("Hue (Tint)", PPPCustomCurveChannel.Hue))
-            l_Cmb.Items.Add(New ClsPPPComboItem("Saturation", PPPCustomCurveChannel.Sat))
-            l_Cmb.Items.Add(New ClsPPPComboItem("Luminance", PPPCustomCurveChannel.Lum))
+            FillChannelCombo(l_Cmb)
             SearchPPPComboItemValue(l_Cmb, PPPCustomCurveChannel.Brightness)
         Next
     End Sub

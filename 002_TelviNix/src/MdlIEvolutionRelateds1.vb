@@ -335,12 +335,8 @@ Public Module MdlIEvolutionRelateds1
                 Exit Sub
             Case IEConvertToBWMode.ModeAutoLocalThreshold, IEConvertToBWMode.ModeLocalMean, IEConvertToBWMode.ModeLocalMedian, IEConvertToBWMode.ModeLocalMeanMinMax
                 Dim Mn As Byte() = RankPlane(L, W, H, R, False), Mx As Byte() = RankPlane(L, W, H, R, True)
-                Dim Mean As Double() = BoxMean(L.Select(Function(v) CDbl(v)).ToArray(), W, H, R)
-                Dim Local As Double() = Mean
-                If Mode = IEConvertToBWMode.ModeAutoLocalThreshold Then
-                    Dim Sq As Double() = BoxMean(L.Select(Function(v) CDbl(v) * v).ToArray(), W, H, R)
-                    Local = Mean.Select(Function(m, n) m - 0.2 * Math.Sqrt(Math.Max(0, Sq(n) - m * m))).ToArray()
-                ElseIf Mode = IEConvertToBWMode.ModeLocalMedian Then
+                Dim Local As Double()
+                If Mode = IEConvertToBWMode.ModeLocalMedian Then
                     Using Grey As New Bitmap(W, H, Imaging.PixelFormat.Format24bppRgb), Med As New Bitmap(W, H, Imaging.PixelFormat.Format24bppRgb)
                         SetPlanes(Grey, L)
                         Call New BelviVex.ClassBitmapFunctions1().AppalyMedianFilter(Grey, Med, 2 * R + 1, 2 * R + 1)
@@ -348,6 +344,14 @@ Public Module MdlIEvolutionRelateds1
                     End Using
                 ElseIf Mode = IEConvertToBWMode.ModeLocalMeanMinMax Then
                     Local = Mn.Select(Function(v, n) (CDbl(v) + Mx(n)) / 2).ToArray()
+                Else
+                    ' The window mean is only worked out for the two modes that use it.
+                    Dim Mean As Double() = BoxMean(L.Select(Function(v) CDbl(v)).ToArray(), W, H, R)
+                    Local = Mean
+                    If Mode = IEConvertToBWMode.ModeAutoLocalThreshold Then
+                        Dim Sq As Double() = BoxMean(L.Select(Function(v) CDbl(v) * v).ToArray(), W, H, R)
+                        Local = Mean.Select(Function(m, n) m - 0.2 * Math.Sqrt(Math.Max(0, Sq(n) - m * m))).ToArray()
+                    End If
                 End If
                 For n As Integer = 0 To L.Length - 1
                     Th(n) = If(Mx(n) - Mn(n) < 16, CustomTH, Local(n))

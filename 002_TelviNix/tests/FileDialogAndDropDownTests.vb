@@ -23,13 +23,13 @@ Public Class FileDialogAndDropDownTests
                 Dim dlg As FileOpenDialogWP = Application.OpenForms.OfType(Of FileOpenDialogWP)().FirstOrDefault()
                 If dlg Is Nothing OrElse Not dlg.Visible Then Return
                 ' The dialog puts its image filter in place on its own first tick.
-                If FindAll(Of GongSolutions.Shell.FileFilterComboBox)(dlg)(0).Items.Count < 2 AndAlso ticks < 25 Then Return
+                If AllControls(dlg).OfType(Of GongSolutions.Shell.FileFilterComboBox)().First().Items.Count < 2 AndAlso ticks < 25 Then Return
                 user.Stop()
                 Try
-                    Dim files As ListView = FindAll(Of ListView)(FindAll(Of GongSolutions.Shell.ShellView)(dlg)(0))(0)
+                    Dim files As ListView = AllControls(AllControls(dlg).OfType(Of GongSolutions.Shell.ShellView)().First()).OfType(Of ListView)().First()
                     listed = files.Items.Cast(Of ListViewItem)().Select(Function(i) i.Text).ToArray()
-                    FindAll(Of GongSolutions.Shell.FileNameComboBox)(dlg)(0).Text = "b.jpg"
-                    FindAll(Of Button)(dlg).First(Function(b) b.Text = "&Open").PerformClick()
+                    AllControls(dlg).OfType(Of GongSolutions.Shell.FileNameComboBox)().First().Text = "b.jpg"
+                    AllControls(dlg).OfType(Of Button)().First(Function(b) b.Text = "&Open").PerformClick()
                 Finally
                     If dlg.Visible Then dlg.Hide()
                 End Try
@@ -49,7 +49,7 @@ Public Class FileDialogAndDropDownTests
             Dim fore As New Cls2010Styles(True), back As New Cls2010Styles(True)
             picker.InitForeBackStyles(fore, back, True)
             AddHandler picker.SelectedStyleChanged, AddressOf StyleChanged
-            Dim entries As Telerik.WinControls.UI.RadDropDownList = FindAll(Of Telerik.WinControls.UI.RadDropDownList)(picker)(0)
+            Dim entries As Telerik.WinControls.UI.RadDropDownList = AllControls(picker).OfType(Of Telerik.WinControls.UI.RadDropDownList)().First()
 
             entries.SelectedIndex = 2
             Assert.Equal(PosStyleType.PosStyleType_Transparent, raisedStyle.PosStyleType_SelectedStyle)
@@ -61,13 +61,4 @@ Public Class FileDialogAndDropDownTests
     Private Sub StyleChanged(ByRef l_NewStyle As Cls2010Styles)
         raisedStyle = l_NewStyle
     End Sub
-
-    Private Shared Function FindAll(Of T As Control)(root As Control) As List(Of T)
-        Dim found As New List(Of T)
-        For Each c As Control In root.Controls
-            If TypeOf c Is T Then found.Add(DirectCast(c, T))
-            found.AddRange(FindAll(Of T)(c))
-        Next
-        Return found
-    End Function
 End Class

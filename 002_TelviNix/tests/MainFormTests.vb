@@ -16,14 +16,6 @@ Public Class MainFormTests
         Return GetType(FrmMain).Assembly.GetType("TelviNix.MdlMain").GetField(Name).GetValue(Nothing)
     End Function
 
-    Private Shared Function Find(Of T)(ByVal Root As Control, ByVal Name As String) As T
-        Return CType(CObj(Root.Controls.Find(Name, True)(0)), T)
-    End Function
-
-    Private Shared Function AllControls(ByVal Root As Control) As IEnumerable(Of Control)
-        Return Root.Controls.Cast(Of Control)().SelectMany(Function(C) {C}.Concat(AllControls(C)))
-    End Function
-
     Private Shared Function MenuItem(ByVal Main As Form, ByVal Name As String) As ToolStripItem
         Return AllItems(Main.MainMenuStrip.Items).First(Function(I) I.Name = Name)
     End Function

@@ -13,7 +13,7 @@ Public Class PanelsAndPopupsTests
                                         If Not Dlg.Visible Then Exit Sub
                                         Answer.Stop()
                                         Fill()
-                                        CType(Dlg.Controls.Find(ButtonName, True)(0), Button).PerformClick()
+                                        Find(Of Button)(Dlg, ButtonName).PerformClick()
                                     End Sub
             Answer.Start()
             Return Ask()
@@ -26,10 +26,10 @@ Public Class PanelsAndPopupsTests
             Assert.True(Imager.CreateNewImage(120, 80, Color.White, 255))
             Host.Controls.Add(Layers) : Host.Show()
             Layers.HookToPPPImgCtl(Imager)
-            Dim Panel = CType(Layers.Controls.Find("CtlEffectsPanel1", True)(0), CtlEffectsPanel)
+            Dim Panel = Find(Of CtlEffectsPanel)(Layers, "CtlEffectsPanel1")
             CType(Panel.Parent.Parent, TabControl).SelectedTab = CType(Panel.Parent, TabPage)
 
-            CType(Panel.Controls.Find("ChkGlow", True)(0), CheckBox).Checked = True
+            Find(Of CheckBox)(Panel, "ChkGlow").Checked = True
             Assert.True(Imager.ActiveVObjRef.VObjEffects.Glow_Enabled)
             ' A switch made on the layer itself shows in the panel.
             Imager.ActiveVObjRef.VObjEffects.Glow_Enabled = False
@@ -37,7 +37,7 @@ Public Class PanelsAndPopupsTests
 
             Dim Edited As New List(Of VectorialEffectTypes)
             AddHandler Layers.EditEffect, Sub(E) Edited.Add(E)
-            CType(Panel.Controls.Find("BtnEditBevel", True)(0), Button).PerformClick()
+            Find(Of Button)(Panel, "BtnEditBevel").PerformClick()
             Assert.Equal(VectorialEffectTypes.d3DBevel, Assert.Single(Edited))
         End Using
     End Sub
@@ -91,7 +91,7 @@ Public Class PanelsAndPopupsTests
     <Fact>
     Public Sub PasswordBoxReturnsTypedTextOrEmptyWhenCancelled()
         Using Box As New FrmPasswordInput()
-            Dim Typing As Action = Sub() Box.Controls.Find("TxtPassword", True)(0).Text = "s3cret"
+            Dim Typing As Action = Sub() Find(Of TextBox)(Box, "TxtPassword").Text = "s3cret"
             Assert.Equal("s3cret", AnswerDialog(Box, Typing, "BtnOK", Function() Box.PasswordInput("Project password:", "Open")))
             Assert.Equal("", AnswerDialog(Box, Typing, "BtnCancel", Function() Box.PasswordInput("Project password:", "Open")))
         End Using
@@ -101,7 +101,7 @@ Public Class PanelsAndPopupsTests
     Public Sub NewCurveDialogBuildsTheChosenCurveOrNothing()
         Using Dlg As New FrmNewCurvesSet()
             Dim PickRed As Action = Sub()
-                                        Dim Cmb = CType(Dlg.Controls.Find("CmbChannelIn", True)(0), ComboBox)
+                                        Dim Cmb = Find(Of ComboBox)(Dlg, "CmbChannelIn")
                                         Cmb.SelectedIndex = Cmb.Items.Cast(Of ClsPPPComboItem)().ToList().FindIndex(Function(I) I.Value = PPPCustomCurveChannel.Red)
                                     End Sub
             Dim Curve = AnswerDialog(Dlg, PickRed, "BtnOK", Function() Dlg.CreateNewPPPCustomCurve())

@@ -10,19 +10,15 @@ Public Class SizingAndVersionTests
         End Using
     End Sub
 
-    Private Shared Function Find(ByVal Dlg As Form, ByVal Name As String) As Control
-        Return Dlg.Controls.Find(Name, True)(0)
-    End Function
-
     <Fact>
     Public Sub ResizeDialog_InPercent_ResizesTheImage()
         Using Imager As New CtlPPPImager()
             Assert.True(Imager.CreateNewImage(80, 60, Color.Red, 255))
             ResizeThroughDialog(Imager, Sub(Dlg)
-                                            CType(Find(Dlg, "CmbChangeMode"), ComboBox).SelectedIndex = 3
-                                            Find(Dlg, "CtlWiVal").Text = "50"
-                                            Find(Dlg, "CtlHeVal").Text = "25"
-                                            CType(Find(Dlg, "BtnOK"), Button).PerformClick()
+                                            Find(Of ComboBox)(Dlg, "CmbChangeMode").SelectedIndex = 3
+                                            Find(Of Control)(Dlg, "CtlWiVal").Text = "50"
+                                            Find(Of Control)(Dlg, "CtlHeVal").Text = "25"
+                                            Find(Of Button)(Dlg, "BtnOK").PerformClick()
                                         End Sub)
             Assert.Equal(40, Imager.ActiveFrameWidthPx)
             Assert.Equal(15, Imager.ActiveFrameHeightPx)
@@ -34,8 +30,8 @@ Public Class SizingAndVersionTests
         Using Imager As New CtlPPPImager()
             Assert.True(Imager.CreateNewImage(80, 60, Color.Red, 255))
             ResizeThroughDialog(Imager, Sub(Dlg)
-                                            Find(Dlg, "CtlWiVal").Text = "10"
-                                            CType(Find(Dlg, "BtnCancel"), Button).PerformClick()
+                                            Find(Of Control)(Dlg, "CtlWiVal").Text = "10"
+                                            Find(Of Button)(Dlg, "BtnCancel").PerformClick()
                                         End Sub)
             Assert.Equal(80, Imager.ActiveFrameWidthPx)
             Assert.Equal(60, Imager.ActiveFrameHeightPx)
