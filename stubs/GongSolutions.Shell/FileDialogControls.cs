@@ -32,8 +32,7 @@ namespace GongSolutions.Shell
                 Items.Clear();
                 for (int i = 0; i + 1 < parts.Length; i += 2) Items.Add(new FilterItem(parts[i], parts[i + 1]));
                 if (Items.Count == 0) return;
-                SelectedIndex = 0;
-                Filter = ((FilterItem)Items[0]).Filter;
+                SelectedIndex = 0; // OnSelectedIndexChanged takes up its Filter
             }
         }
 

@@ -110,7 +110,7 @@ namespace GongSolutions.Shell
             try
             {
                 foreach (DirectoryInfo d in new DirectoryInfo(((ShellItem)node.Tag).FileSystemPath).GetDirectories()
-                             .Where(d => (d.Attributes & (FileAttributes.Hidden | FileAttributes.System)) == 0)
+                             .Where(ShellView.Shown)
                              .OrderBy(d => d.Name, StringComparer.OrdinalIgnoreCase))
                     node.Nodes.Add(NewNode(new ShellItem(d), d.Name));
             }

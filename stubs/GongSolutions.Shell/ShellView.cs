@@ -10,14 +10,13 @@ using System.Windows.Forms;
 
 namespace GongSolutions.Shell
 {
-    public enum ShellViewStyle { LargeIcon, SmallIcon, List, Details, Thumbnail }
+    public enum ShellViewStyle { Thumbnail }
 
     public class ShellView : Control
     {
         readonly ListView list = new ListView { Dock = DockStyle.Fill, HideSelection = false, View = System.Windows.Forms.View.LargeIcon };
         ShellItem currentFolder;
         Regex[] filter = { };
-        ShellViewStyle view = ShellViewStyle.LargeIcon;
         StatusBar statusBar;
 
         public event EventHandler SelectionChanged;
@@ -25,7 +24,6 @@ namespace GongSolutions.Shell
 
         public ShellView()
         {
-            list.SmallImageList = Glyphs(16);
             list.LargeImageList = Glyphs(32);
             list.SelectedIndexChanged += (s, e) => SelectionChanged?.Invoke(this, EventArgs.Empty);
             list.DoubleClick += (s, e) => { if (list.SelectedItems.Count > 0 && !NavigateSelectedFolder()) OnDoubleClick(e); };
@@ -53,18 +51,8 @@ namespace GongSolutions.Shell
         /// <summary>Receives the number of items shown.</summary>
         public StatusBar StatusBar { get => statusBar; set { statusBar = value; ShowCount(); } }
 
-        public ShellViewStyle View
-        {
-            get => view;
-            set
-            {
-                view = value;
-                list.View = value == ShellViewStyle.SmallIcon ? System.Windows.Forms.View.SmallIcon
-                    : value == ShellViewStyle.List ? System.Windows.Forms.View.List
-                    : value == ShellViewStyle.Details ? System.Windows.Forms.View.Details
-                    : System.Windows.Forms.View.LargeIcon;
-            }
-        }
+        /// <summary>The one style the callers set; thumbnails are shown as large icons.</summary>
+        public ShellViewStyle View { get; set; }
 
         /// <summary>Opens the first selected item when it is a folder, and says whether it did.</summary>
         public bool NavigateSelectedFolder()
@@ -114,7 +102,7 @@ namespace GongSolutions.Shell
             ShowCount();
         }
 
-        static bool Shown(FileSystemInfo i) => (i.Attributes & (FileAttributes.Hidden | FileAttributes.System)) == 0;
+        internal static bool Shown(FileSystemInfo i) => (i.Attributes & (FileAttributes.Hidden | FileAttributes.System)) == 0;
 
         void ShowCount()
         {

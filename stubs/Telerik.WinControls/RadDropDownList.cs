@@ -1,7 +1,6 @@
 // Stand-in for the RadDropDownList control of the Telerik.WinControls library (commercial, not on any package registry):
 // a plain owner-drawn ComboBox whose items show their image and text. Only the members the Visual Basic part uses.
 using System;
-using System.Collections.ObjectModel;
 using System.ComponentModel;
 using System.Drawing;
 using System.Windows.Forms;
@@ -9,15 +8,13 @@ using Telerik.WinControls.UI.Data;
 
 namespace Telerik.WinControls
 {
-    public enum RadDropDownStyle { DropDown, DropDownList }
+    public enum RadDropDownStyle { DropDownList }
 }
 
 namespace Telerik.WinControls.UI.Data
 {
     public class PositionChangedEventArgs : EventArgs
     {
-        public PositionChangedEventArgs(int position) => Position = position;
-        public int Position { get; }
     }
 
     public delegate void PositionChangedEventHandler(object sender, PositionChangedEventArgs e);
@@ -28,28 +25,27 @@ namespace Telerik.WinControls.UI
     public class RadListDataItem
     {
         public RadListDataItem(string text) => Text = text;
-        public string Text { get; set; }
+        public string Text { get; }
         public Image Image { get; set; }
         public override string ToString() => Text;
     }
 
-    /// <summary>The items of a RadDropDownList, kept in step with the list it shows.</summary>
-    public class RadListDataItemCollection : Collection<RadListDataItem>
+    /// <summary>The items of a RadDropDownList: the items of the list it shows.</summary>
+    public class RadListDataItemCollection
     {
         readonly ComboBox combo;
         internal RadListDataItemCollection(ComboBox combo) => this.combo = combo;
 
+        public RadListDataItem this[int index] => (RadListDataItem)combo.Items[index];
+
         public RadListDataItem Add(string text)
         {
             var item = new RadListDataItem(text);
-            Add(item);
+            combo.Items.Add(item);
             return item;
         }
 
-        protected override void InsertItem(int index, RadListDataItem item) { base.InsertItem(index, item); combo.Items.Insert(index, item); }
-        protected override void SetItem(int index, RadListDataItem item) { base.SetItem(index, item); combo.Items[index] = item; }
-        protected override void RemoveItem(int index) { base.RemoveItem(index); combo.Items.RemoveAt(index); }
-        protected override void ClearItems() { base.ClearItems(); combo.Items.Clear(); }
+        public void Clear() => combo.Items.Clear();
     }
 
     public class RadDropDownList : Control, ISupportInitialize
@@ -62,7 +58,7 @@ namespace Telerik.WinControls.UI
         {
             Items = new RadListDataItemCollection(combo);
             combo.DrawItem += DrawItem;
-            combo.SelectedIndexChanged += (s, e) => SelectedIndexChanged?.Invoke(this, new PositionChangedEventArgs(combo.SelectedIndex));
+            combo.SelectedIndexChanged += (s, e) => SelectedIndexChanged?.Invoke(this, new PositionChangedEventArgs());
             Controls.Add(combo);
         }
 
@@ -70,11 +66,8 @@ namespace Telerik.WinControls.UI
 
         public int SelectedIndex { get => combo.SelectedIndex; set => combo.SelectedIndex = value; }
 
-        public RadDropDownStyle DropDownStyle
-        {
-            get => combo.DropDownStyle == ComboBoxStyle.DropDownList ? RadDropDownStyle.DropDownList : RadDropDownStyle.DropDown;
-            set => combo.DropDownStyle = value == RadDropDownStyle.DropDownList ? ComboBoxStyle.DropDownList : ComboBoxStyle.DropDown;
-        }
+        /// <summary>The one style the callers set; the list is always a drop-down list.</summary>
+        public RadDropDownStyle DropDownStyle { get; set; }
 
         /// <summary>As tall as the list's own box, whatever height the layout asks for.</summary>
         protected override void SetBoundsCore(int x, int y, int width, int height, BoundsSpecified specified) =>
