@@ -75,7 +75,13 @@ Public Class FrmMain
         l_EffectsItem.DropDownItems.AddRange(EnumItems(Of VectorialEffectTypes)(Nothing, AddressOf ApplyEffect))
         MnuLayer.DropDownItems.AddRange({Item("&New Layer...", Keys.Control Or Keys.Shift Or Keys.N, AddressOf CtlLayersManage1_CreateNewLayerButtonClicked),
                                          Item("&Clone Layer", Keys.Control Or Keys.J, Sub() Imager.CloneLayer()),
-                                         Item("&Delete Layer", Keys.None, Sub() Imager.DeleteActiveAndSelectedObjects()),
+                                         Item("&Delete Layer", Keys.None, Sub()
+                                                                              Try
+                                                                                  Imager.DeleteActiveAndSelectedObjects()
+                                                                              Catch ex As Exception
+                                                                                  MsgBox(ex.Message)
+                                                                              End Try
+                                                                          End Sub),
                                          Item("&Group", Keys.Control Or Keys.G, Sub() Imager.GroupSelectedObjects()),
                                          Item("&Ungroup", Keys.Control Or Keys.Shift Or Keys.G, Sub() Imager.UnGroupSelectedObjects()),
                                          Item("&Rasterize", Keys.None, AddressOf RasterizeLayer),
