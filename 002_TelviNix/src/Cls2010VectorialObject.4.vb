@@ -594,7 +594,7 @@ Partial Public Class Cls2010VectorialObject
     '==============================================
     Public Property FontTextOverPath As StdFont
         Get
-            ' Returns Nothing while no path-text object exists; a font set before then is
+            ' Returns an empty font while no path-text object exists; a font set before then is
             ' dropped, because it has no local field.
             FontTextOverPath = Nothing
             If vTextOverPath Is Nothing = True Then Exit Property

@@ -513,7 +513,7 @@ Partial Public Class ClsPPPImageHolder
                         l_VObj.RtfText = ScaleRtfFontSizes(l_VObj.RtfText, l_Ratio)
                     Case SelectionObjectType.type_TextOverPath
                         Dim l_Font As StdFont = l_VObj.FontTextOverPath
-                        If l_Font IsNot Nothing Then
+                        If l_Font.Name IsNot Nothing Then
                             l_Font.Size = CSng(Math.Max(l_Font.Size * l_Ratio, 1))
                             l_VObj.FontTextOverPath = l_Font
                         End If

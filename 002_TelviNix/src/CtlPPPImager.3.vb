@@ -286,6 +286,16 @@ Partial Public Class CtlPPPImager
     End Function
 
     ''' <summary>
+    ''' Mono hands a letter to the window's mnemonics, the menus' too, before the view gets it.
+    ''' While a selected regular-text object takes the keys, the letter is left for
+    ''' ProcessKeyPreview to forward to the RTF editor.
+    ''' </summary>
+    Protected Overrides Function ProcessDialogChar(ByVal charCode As Char) As Boolean
+        If AllowTextEdit() Then Return False
+        Return MyBase.ProcessDialogChar(charCode)
+    End Function
+
+    ''' <summary>
     ''' Each image key must exist in its image list, or the Bitmap constructor throws. The
     ''' style-rotate cursor reuses the rotate cursor image.
     ''' </summary>

@@ -94,8 +94,6 @@ Partial Public Class CtlPPPImager
                 l_PPPImgObj.AntiAlias = l_PPPDataCollection("PPPSelectedObjectsClc.(" & i1 & ").AntiAlias").FieldValue
                 l_PPPImgObj.TextPath = l_PPPDataCollection("PPPSelectedObjectsClc.(" & i1 & ").TextPath").FieldValue
                 l_PPPImgObj.TextOverPath_Path = l_PPPDataCollection("PPPSelectedObjectsClc.(" & i1 & ").TextOverPath_Path").FieldValue
-                ' A new StdFont for each object, so no two objects end up holding the same font
-                ' instance.
                 Dim l_PPPImgObj_Font As New StdFont
                 l_PPPImgObj_Font.Style = l_PPPDataCollection("PPPSelectedObjectsClc.(" & i1 & ").FontTextOverPath.Style").FieldValue
                 l_PPPImgObj_Font.Size = l_PPPDataCollection("PPPSelectedObjectsClc.(" & i1 & ").FontTextOverPath.Size").FieldValue

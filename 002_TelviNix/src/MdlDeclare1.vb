@@ -19,13 +19,14 @@ Public Module MdlDeclare1
 
     ''' <summary>
     ''' Font of a text-over-path object, kept as family, size and style so each part can be
-    ''' changed alone and stored in history scripts (Name.Name, Size, Style).
+    ''' changed alone and stored in history scripts (Name.Name, Size, Style). A value, so an
+    ''' object with no path text gives an empty one: no Name, size 0.
     ''' </summary>
-    Public Class StdFont
+    Public Structure StdFont
         Public Name As FontFamily
         Public Size As Single
         Public Style As System.Drawing.FontStyle
-    End Class
+    End Structure
 
     ''' <summary>
     ''' The values are the item indexes of the mode combos in FrmBoardSize and FrmResizeImage.

@@ -40,4 +40,58 @@ Public Class EditingJobsTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub RegularText_TypedIntoADraggedBox_IsTheLayersText()
+        Dim Imager As CtlPPPImager = Nothing
+        Dim Errors As New List(Of Exception)
+        Dim OnError As Threading.ThreadExceptionEventHandler = Sub(s, e) Errors.Add(e.Exception)
+        AddHandler Application.ThreadException, OnError
+        Try
+            Using Main = ShowMain(Imager)
+                NewImage(Main, "200 x 100")
+                Find(Of ToolStrip)(Main, "TSTools").Items("TSBtnRegularText").PerformClick()
+                Dim View = Find(Of Control)(Imager, "PicImgV")
+                Dim X As Integer = View.Width \ 2, Y As Integer = View.Height \ 2
+                Mouse(View, "OnMouseMove", X - 90, Y - 40)
+                Mouse(View, "OnMouseDown", X - 90, Y - 40)
+                Mouse(View, "OnMouseMove", X + 90, Y + 40)
+                Mouse(View, "OnMouseUp", X + 90, Y + 40)
+                Assert.Equal(SelectionObjectType.type_RegularText, Imager.ActiveVObjRef.ObjectType)
+
+                TypeKeys(View, "Hello 123")
+                ' The canvas takes the text, a step of the history, once typing has paused for its timer.
+                Dim History = Find(Of ListView)(Main, "LVHistory")
+                Dim Until As Date = Now.AddSeconds(5)
+                While Now < Until AndAlso Errors.Count = 0 AndAlso History.Items(History.Items.Count - 1).Text <> "Text(s) Changed"
+                    Application.DoEvents()
+                End While
+                Assert.Empty(Errors)
+                Assert.Equal("Text(s) Changed", History.Items(History.Items.Count - 1).Text)
+                Assert.Contains("Hello 123", Imager.ActiveVObjRef.RtfText)
+                Assert.Equal(2L, Frame(Imager).GetLayersCount())
+            End Using
+        Finally
+            RemoveHandler Application.ThreadException, OnError
+        End Try
+    End Sub
+
+    Private Shared Sub Mouse(ByVal View As Control, ByVal Happening As String, ByVal X As Integer, ByVal Y As Integer)
+        Dim At As New MouseEventArgs(If(Happening = "OnMouseMove", MouseButtons.None, MouseButtons.Left), 1, X, Y, 0)
+        GetType(Control).GetMethod(Happening, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(View, {At})
+    End Sub
+
+    ''' <summary>
+    ''' Each character as the message loop brings a key to the focused view: key down, the
+    ''' character, key up, each first offered to the window's own key processing.
+    ''' </summary>
+    Private Shared Sub TypeKeys(ByVal View As Control, ByVal Text As String)
+        For Each Ch As Char In Text
+            Dim Key As Integer = AscW(Char.ToUpper(Ch))
+            For Each Msg In {(256, Key), (258, AscW(Ch)), (257, Key)}
+                Dim M As Message = Message.Create(View.Handle, Msg.Item1, New IntPtr(Msg.Item2), IntPtr.Zero)
+                If Not View.PreProcessMessage(M) Then MdlDeclare1.SendMessage(View.Handle, M.Msg, M.WParam, M.LParam)
+            Next
+        Next
+    End Sub
+
 End Class
