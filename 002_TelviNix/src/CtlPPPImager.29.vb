@@ -472,9 +472,10 @@ Partial Public Class CtlPPPImager
 
     ''' <summary>
     ''' Crop steps: invert the selection and clear everything outside the original area on all
-    ''' objects, then invert back. Next, shrink the board to the mask bounds and shift the content
-    ''' to the origin. Example: an area bounded at (30,40), 200x100 in size, gives a 200x100 board
-    ''' with the content moved by (-30,-40). Returns True only when the crop runs to the end.
+    ''' objects, then invert back. Next, shrink the board to the box of the selected pixels and
+    ''' shift the content to the origin. Example: an area bounded at (30,40), 200x100 in size,
+    ''' gives a 200x100 board with the content moved by (-30,-40). Returns True only when the crop
+    ''' runs to the end.
     ''' </summary>
     Function CropSelectedArea_ViaAction(ByRef l_ActionCommand As ClsActionCommand, Optional ByVal RefreshView As Boolean = True, _
                              Optional ByVal AddSelectActionToHistory As Boolean = True, _
@@ -558,10 +559,12 @@ Partial Public Class CtlPPPImager
 
 
         'We must adjust the image board size ( according to rigiop the image region)
-        Me.PPPImgActiveFrame.AdjustBoardSize(Me.SelAreaMsk_RealMaskSizeLocation.Width, Me.SelAreaMsk_RealMaskSizeLocation.Height, -Me.SelAreaMsk_RealMaskSizeLocation.X, -Me.SelAreaMsk_RealMaskSizeLocation.Y)
+        ' The invert left one area, the box of the selected pixels; the mask box is padded around it.
+        Dim l_CropRect As Rectangle = DirectCast(Me.PPPSelectedAreasClc.Item(1), Cls2010VectorialObject).Get_bmScreenRect
+        Me.PPPImgActiveFrame.AdjustBoardSize(l_CropRect.Width, l_CropRect.Height, -l_CropRect.X, -l_CropRect.Y)
 
         'And the move the area to the topo-left of the image phiscaly
-        Me.MoveSelectedAreaGroupCenterByXY(-Me.SelAreaMsk_RealMaskSizeLocation.X, -Me.SelAreaMsk_RealMaskSizeLocation.Y, False)
+        Me.MoveSelectedAreaGroupCenterByXY(-l_CropRect.X, -l_CropRect.Y, False)
 
         'We will select the original Active vobjformat ... so the new conversion is the URRENT active object
         If Me.ImageObjectsCount > 1 Then

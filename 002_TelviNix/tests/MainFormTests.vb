@@ -175,11 +175,11 @@ Public Class MainFormTests
             Assert.Equal(30, Frame(Imager).ImageRealWidth)
             Assert.Equal(20, Frame(Imager).ImageRealHeight)
 
-            ' The crop takes the selection's mask box, which the canvas pads around the area.
+            ' The area drawn from (5,5) to (15,13) selects the pixels at both ends: 11 x 9.
             Imager.SelectShapedArea(5, 5, 10, 8)
             Click(Main, "MnuCroptoSelection")
-            Assert.InRange(Frame(Imager).ImageRealWidth, 10, 29)
-            Assert.InRange(Frame(Imager).ImageRealHeight, 8, 19)
+            Assert.Equal(11, Frame(Imager).ImageRealWidth)
+            Assert.Equal(9, Frame(Imager).ImageRealHeight)
         End Using
     End Sub
 
