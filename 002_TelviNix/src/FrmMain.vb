@@ -71,8 +71,9 @@ Public Class FrmMain
 
         Dim l_FlipItem As New ToolStripMenuItem("&Flip")
         l_FlipItem.DropDownItems.AddRange(EnumItems(Of FlipMode)(Nothing, Sub(f) Imager.FlipObject(f)))
+        ' The effects dialog has no page for curves: a layer's curves are edited in the layers panel.
         Dim l_EffectsItem As New ToolStripMenuItem("&Effects")
-        l_EffectsItem.DropDownItems.AddRange(EnumItems(Of VectorialEffectTypes)(Nothing, AddressOf ApplyEffect))
+        l_EffectsItem.DropDownItems.AddRange(EnumItems(Of VectorialEffectTypes)(Function(l_Effect) l_Effect <> VectorialEffectTypes.Curves, AddressOf ApplyEffect))
         MnuLayer.DropDownItems.AddRange({Item("&New Layer...", Keys.Control Or Keys.Shift Or Keys.N, AddressOf CtlLayersManage1_CreateNewLayerButtonClicked),
                                          Item("&Clone Layer", Keys.Control Or Keys.J, Sub() Imager.CloneLayer()),
                                          Item("&Delete Layer", Keys.None, Sub()
@@ -95,6 +96,8 @@ Public Class FrmMain
                                         Item("&Axis Lines", Keys.None, Sub() Imager.Switch_AxisLines = Not Imager.Switch_AxisLines)})
 
         For Each l_Tool As CtlPPPImager.EditingToolType In [Enum].GetValues(GetType(CtlPPPImager.EditingToolType))
+            ' The canvas has no gradient, pattern or texture sampler.
+            If l_Tool >= CtlPPPImager.EditingToolType.ToolGradientSampler And l_Tool <= CtlPPPImager.EditingToolType.ToolTextureSampler Then Continue For
             Dim l_Button As New ToolStripButton(Replace(l_Tool.ToString, "Tool", ""))
             l_Button.Name = "TSBtn" & l_Tool.ToString
             l_Button.Tag = l_Tool
