@@ -383,10 +383,11 @@ Partial Public Class ClsPPPImageHolder
 
     ''' <summary>
     ''' With a text, the group whose GroupInnerCollection_KeyID it is; a key of no group raises an
-    ''' error. With a number, the group whose GroupClassID it is, or Nothing when there is none.
+    ''' error. With a number, or the text of one as the "~" lists of group IDs hold it, the group
+    ''' whose GroupClassID it is, or Nothing when there is none.
     ''' </summary>
     Public Function GetGroupRef(ByVal GroupKeyOrClassID As Object) As ClsGroupVObj
-        If TypeOf GroupKeyOrClassID Is String Then
+        If TypeOf GroupKeyOrClassID Is String AndAlso Not IsNumeric(GroupKeyOrClassID) Then
             Dim l_Idx As Integer = FindGroupIndexByKey(CStr(GroupKeyOrClassID))
             If l_Idx < 1 Then Throw New ArgumentException("No group has the key """ & CStr(GroupKeyOrClassID) & """.")
             Return l_Groups(l_Idx - 1)

@@ -295,8 +295,7 @@ SkipThisOne:
             ' - 1.
             For l_GroupIndex = 0 To UBound(l_GroupListArray) - 1
 
-                ' The list holds group class IDs; as text GetGroupRef would take them for keys.
-                l_GrpObject = PPPImgActiveFrame.GetGroupRef(CLng(l_GroupListArray(l_GroupIndex)))
+                l_GrpObject = PPPImgActiveFrame.GetGroupRef(l_GroupListArray(l_GroupIndex))
 
                 ' A single-axis flip mirrors the group angle: 30 becomes 330. A flip on both axes
                 ' leaves the angle unchanged.
