@@ -49,6 +49,8 @@ Public Class EditingJobsTests
         Try
             Using Main = ShowMain(Imager)
                 NewImage(Main, "200 x 100")
+                ' The text takes the fill style, white, so it is typed on black.
+                Click(Main, "MnuNegativeBitmap")
                 Find(Of ToolStrip)(Main, "TSTools").Items("TSBtnRegularText").PerformClick()
                 Dim View = Find(Of Control)(Imager, "PicImgV")
                 Dim X As Integer = View.Width \ 2, Y As Integer = View.Height \ 2
@@ -68,6 +70,9 @@ Public Class EditingJobsTests
                 Assert.Empty(Errors)
                 Assert.Equal("Text(s) Changed", History.Items(History.Items.Count - 1).Text)
                 Assert.Contains("Hello 123", Imager.ActiveVObjRef.RtfText)
+                Dim Out As Bitmap = Nothing
+                Imager.RenderImageToOuterBitmap(Out)
+                Assert.True(Enumerable.Range(0, Out.Width).Any(Function(Px) Enumerable.Range(0, Out.Height).Any(Function(Py) Out.GetPixel(Px, Py).ToArgb() <> Color.Black.ToArgb())), "the text draws nothing")
                 Assert.Equal(2L, Frame(Imager).GetLayersCount())
             End Using
         Finally

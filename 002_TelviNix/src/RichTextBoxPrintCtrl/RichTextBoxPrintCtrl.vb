@@ -58,6 +58,21 @@ Public Class RichTextBoxPrintCtrl
             .cpMax = Len(Text)
         End With
 
+        ' Mono's rich text box takes no EM_FORMATRANGE: there the box, sized to the rectangle,
+        ' paints its own text, which is then drawn at the rectangle's place.
+        If Type.GetType("Mono.Runtime") IsNot Nothing Then
+            BorderStyle = Windows.Forms.BorderStyle.None
+            ScrollBars = RichTextBoxScrollBars.None
+            Using l_Gfx As Graphics = Graphics.FromImage(l_Bitmap)
+                Size = New Size(CInt(Wi * l_Gfx.DpiX / 100), CInt(He * l_Gfx.DpiY / 100))
+                Using l_Text As New Bitmap(Width, Height)
+                    DrawToBitmap(l_Text, New Rectangle(0, 0, Width, Height))
+                    l_Gfx.DrawImageUnscaled(l_Text, CInt(x * l_Gfx.DpiX / 100), CInt(y * l_Gfx.DpiY / 100))
+                End Using
+            End Using
+            Return TextLength
+        End If
+
         Dim FoRi As FORMATRANGE
         Dim rHdc As IntPtr
         Dim wPara As New RECT
