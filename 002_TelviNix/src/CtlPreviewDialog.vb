@@ -109,7 +109,7 @@ Public Class CtlPreviewDialog
                 End If
             Case CtlPreviewDialog_DialogType.SaveDialog
                 Dim fname As String
-                fname = CurrentFolder & "\" & fileNameCombo.Text
+                fname = Path.Combine(CurrentFolder, fileNameCombo.Text)
                 Dim l_ext As String
                 l_ext = MdlMain.GetFileExt(fname)
                 Dim l_DefExt As String
@@ -214,9 +214,10 @@ Public Class CtlPreviewDialog
         End Get
         Set(ByVal value As String)
             Try
-                ' In save mode the value is a full file path: its name fills the file name box and
-                ' its parent becomes the folder. If the parent does not exist, nothing changes.
-                If l_DialogType = CtlPreviewDialog_DialogType.SaveDialog Then
+                ' In save mode a full file path's name fills the file name box and its parent
+                ' becomes the folder; if the parent does not exist, nothing changes. A folder, such
+                ' as the one kept from the last save, is opened as it is.
+                If l_DialogType = CtlPreviewDialog_DialogType.SaveDialog AndAlso Not FileIO.FileSystem.DirectoryExists(value) Then
                     Try
                         If FileIO.FileSystem.DirectoryExists(FileIO.FileSystem.GetParentPath(value)) Then
                             fileNameCombo.Text = FileIO.FileSystem.GetName(value)

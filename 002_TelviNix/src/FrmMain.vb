@@ -35,6 +35,7 @@ Public Class FrmMain
                                         Item("&Open...", Keys.Control Or Keys.O, Sub() Imager.LoadImageFromFile()),
                                         Item("&Save", Keys.Control Or Keys.S, Sub() SaveImage()),
                                         Item("Save &As...", Keys.Control Or Keys.Shift Or Keys.S, Sub() Imager.SaveAsImageToFile(InEditFilePath)),
+                                        Item("Project &Password...", Keys.None, AddressOf SetProjectPassword),
                                         New ToolStripSeparator,
                                         Item("E&xit", Keys.None, AddressOf Close)})
 
@@ -179,6 +180,15 @@ Public Class FrmMain
         Imager.SaveImageToFile(InEditFilePath)
         Return True
     End Function
+
+    ''' <summary>
+    ''' Asks for the password that saving puts on the project, and that opening it will ask for.
+    ''' Cancel, or an empty box, keeps the password the image has.
+    ''' </summary>
+    Private Sub SetProjectPassword()
+        Dim l_Password As String = PasswordInputBox("Password for the project, asked for when it is opened:", "Project Password")
+        If l_Password <> "" Then Imager.PPPImageFilePW = l_Password
+    End Sub
 
     ''' <summary>
     ''' Turns the active layer into pixels, recorded for undo.
