@@ -728,8 +728,8 @@ Partial Public Class CtlPPPImager
             CY = CLng((Me.Height - 0 - TmpRulerWiHePredictive - FitedHeight) / 2 - 1)
         End If
 
-        ' This is a 24-bit view buffer with no alpha channel.
-        Dim TmpBmp As New Bitmap(FitedWidth, FitedHeight, PixelFormat.Format24bppRgb)
+        ' A 32-bit view buffer with no alpha channel: libgdiplus shows a 24-bit one as nothing.
+        Dim TmpBmp As New Bitmap(FitedWidth, FitedHeight, PixelFormat.Format32bppRgb)
 
         PicImgV.Image = Nothing
 

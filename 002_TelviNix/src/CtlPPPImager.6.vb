@@ -714,7 +714,10 @@ Partial Public Class CtlPPPImager
 
             Dim BmpDraw As New BelviVex.ClassBitmapFunctions1
             BmpDraw.NegativeBitmap(ViewPortBitmap)
-            BmpDraw.PosAlphaMaskBlt24_WithZoom(PicImgV.Image, PicImgV.Image, TransAlphaMaskBitmapBm, ViewPortBitmap, 0, 0, PicImgV.Image.Width, PicImgV.Image.Height, 0, 0, 0, 0, 5, 1, 0, 220, 0)
+            ' The blend walks 24-bit rows, so it runs on a 24-bit copy of the view that is drawn back.
+            Dim ViewBitmap24 As Bitmap = CloneBitmapAreaToFormat(PicImgV.Image, New Rectangle(0, 0, PicImgV.Image.Width, PicImgV.Image.Height), PixelFormat.Format24bppRgb)
+            BmpDraw.PosAlphaMaskBlt24_WithZoom(ViewBitmap24, ViewBitmap24, TransAlphaMaskBitmapBm, ViewPortBitmap, 0, 0, PicImgV.Image.Width, PicImgV.Image.Height, 0, 0, 0, 0, 5, 1, 0, 220, 0)
+            Graphics.FromImage(PicImgV.Image).DrawImageUnscaled(ViewBitmap24, 0, 0)
             BmpDraw = Nothing
         End If
 

@@ -36,7 +36,7 @@ Public Class CtlStyleHolder
         Dim GdiPlusDraw As New Cls2010GdiPlusDraw
         ' The pattern goes into BackgroundImage and the style picture into Image, so the pattern
         ' shows through the transparent parts of the 32bpp preview.
-        Dim v_BgBmp As New Bitmap(Me.PicStylePreview.Width, Me.PicStylePreview.Height, Imaging.PixelFormat.Format24bppRgb)
+        Dim v_BgBmp As New Bitmap(Me.PicStylePreview.Width, Me.PicStylePreview.Height, Imaging.PixelFormat.Format32bppRgb)
         GdiPlusDraw.SetImageBitmap(v_BgBmp)
         GdiPlusDraw.DrawTransparentBG_Bmp(0, 0, v_BgBmp.Width, v_BgBmp.Height, 1, 10, 10, Nothing, Nothing, 0, 0)
         GdiPlusDraw = Nothing

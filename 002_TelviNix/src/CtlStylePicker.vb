@@ -63,7 +63,7 @@ Public Class CtlStylePicker
 
         ' A fresh bitmap at the current box size is drawn with the transparency background each
         ' time, so the preview follows control resizes.
-        Dim l_Bitmap As New Bitmap(PicStylePrev.Width, PicStylePrev.Height, PixelFormat.Format24bppRgb)
+        Dim l_Bitmap As New Bitmap(PicStylePrev.Width, PicStylePrev.Height, PixelFormat.Format32bppRgb)
         l_GdiPlusDraw.SetImageBitmap(l_Bitmap)
         l_GdiPlusDraw.DrawTransparentBG_Bmp(0, 0, l_Bitmap.Width, l_Bitmap.Height, 1, 20, 20, Nothing, Nothing, 0, 0)
         l_GdiPlusDraw = Nothing
