@@ -41,7 +41,9 @@ Partial Public Class ClsPPPImageHolder
             ' The pattern is anchored to the image origin, so it stays put while the view scrolls.
             Dim l_BGDraw As New Cls2010GdiPlusDraw
             l_BGDraw.SetImageBitmap(l_Work)
-            l_BGDraw.DrawTransparentBG_Bmp(0, 0, RealWi, RealHe, l_AbsZoom, 16, 16, Nothing, Nothing, -RealX, -RealY)
+            ' Zoomed out, the tile is (box + 2 x zoom) x |zoom|, shown |zoom| times smaller: a 16 box
+            ' shows 12 at -2 and 2 at -7; below -7 the box grows to keep that 2-pixel tile.
+            l_BGDraw.DrawTransparentBG_Bmp(0, 0, RealWi, RealHe, l_AbsZoom, Math.Max(16, 2 - 2 * l_AbsZoom), Math.Max(16, 2 - 2 * l_AbsZoom), Nothing, Nothing, -RealX, -RealY)
             l_BGDraw = Nothing
         End If
 
