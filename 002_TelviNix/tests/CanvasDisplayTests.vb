@@ -1,0 +1,51 @@
+''' <summary>
+''' The canvas as it reaches the screen: the opened image shown in the view, and zooming out to the
+''' lowest zoom.
+''' </summary>
+Public Class CanvasDisplayTests
+
+    ''' <summary>
+    ''' True when one of the five screen pixels from X, Y onward has the colour (the striped overlay
+    ''' darkens up to two columns in every five).
+    ''' </summary>
+    Private Shared Function OnScreen(ByVal Shot As Bitmap, ByVal X As Integer, ByVal Y As Integer, ByVal Wanted As Color) As Boolean
+        Return Enumerable.Range(X, 5).Select(Function(I) Shot.GetPixel(I, Y)).Any(Function(C) Math.Abs(CInt(C.R) - Wanted.R) < 40 AndAlso Math.Abs(CInt(C.G) - Wanted.G) < 40 AndAlso Math.Abs(CInt(C.B) - Wanted.B) < 40)
+    End Function
+
+    <Fact>
+    Public Sub OpenedImage_IsOnTheDisplay()
+        Dim Png As String = IO.Path.Combine(Dir, "halves.png")
+        Using Bmp As New Bitmap(400, 300), G As Graphics = Graphics.FromImage(Bmp)
+            G.Clear(Color.Blue)
+            G.FillRectangle(Brushes.Red, 0, 0, 200, 300)
+            Bmp.Save(Png, Imaging.ImageFormat.Png)
+        End Using
+        Dim Imager As CtlPPPImager = Nothing
+        Using Main = ShowMain(Imager)
+            ClickAnswering(Main, "MnuOpen", Sub(Dlg) ChooseFile(Dlg, Png))
+            Dim View = Find(Of Control)(Imager, "PicImgV")
+            View.Refresh()
+            Application.DoEvents()
+            Using Shot As New Bitmap(View.Width, View.Height)
+                Using G As Graphics = Graphics.FromImage(Shot)
+                    G.CopyFromScreen(View.PointToScreen(Point.Empty), Point.Empty, View.Size)
+                End Using
+                Assert.True(OnScreen(Shot, View.Width \ 4, View.Height \ 2, Color.Red), "no red on the left of the view on screen")
+                Assert.True(OnScreen(Shot, View.Width * 3 \ 4, View.Height \ 2, Color.Blue), "no blue on the right of the view on screen")
+            End Using
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ZoomOut_ReachesTheLowestZoom()
+        Dim Imager As CtlPPPImager = Nothing
+        Using Main = ShowMain(Imager)
+            NewImage(Main, "300 x 200")
+            For Steps As Integer = 1 To 10
+                Click(Main, "MnuZoomOut")
+            Next
+            Assert.Equal(10.0, Imager.Zoom)
+        End Using
+    End Sub
+
+End Class
