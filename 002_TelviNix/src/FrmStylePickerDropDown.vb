@@ -170,8 +170,8 @@ Public Class FrmStylePickerDropDown
 
         ' Each swatch samples the centre of its cell in the colour table image. For example, an
         ' image 240 wide over 24 columns gives ColWidth 10, so column 1 samples x = 10 - 5 = 5.
-        ColWidth = PicColorTbl1.Width / Me.TblSolidColors.ColumnCount
-        RowHeight = PicColorTbl1.Height / Me.TblSolidColors.RowCount
+        ColWidth = tmpBmp.Width / Me.TblSolidColors.ColumnCount
+        RowHeight = tmpBmp.Height / Me.TblSolidColors.RowCount
 
         For icolor = 1 To Me.TblSolidColors.ColumnCount
             For irow = 1 To Me.TblSolidColors.RowCount
