@@ -31,7 +31,8 @@ Public Class CtlPosHatchStyleCombo
     Private Sub CtlPosImageCombo_DrawItem(ByVal sender As Object, ByVal e As System.Windows.Forms.DrawItemEventArgs) Handles Me.DrawItem
         If e.Index = -1 Then Return
 
-        Me.ItemHeight = ImageHe
+        ' Setting the height repaints the box, which draws the item again, so it is set only when it differs.
+        If Me.ItemHeight <> ImageHe Then Me.ItemHeight = ImageHe
 
         e.DrawBackground()
 
