@@ -111,7 +111,8 @@ Public Class CtlPosThubmView
       End Try
     Else
       Try
-        l_PrevBmp = New Bitmap(l_FilePath)
+        ' The full path has the system's separators, which the image codecs need on Mono.
+        l_PrevBmp = New Bitmap(IO.Path.GetFullPath(l_FilePath))
         If l_PrevBmp IsNot Nothing Then
           CloneBitmapUsingGraphics(l_PrevBmp, PicPreview.Image, PicPreview.Width, PicPreview.Height, True)
           l_PrivewedImageInfo.ImageName = FileIO.FileSystem.GetName(l_FilePath)

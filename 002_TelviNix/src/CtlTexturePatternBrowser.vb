@@ -278,8 +278,9 @@ L0:
     End Sub
 
     Private Sub CtlPosThumbMultiView1_SelectedIndexChanged(NewSelectedIndex As Integer) Handles CtlPosThumbMultiView1.SelectedIndexChanged
-        ' Loads the full image file into the fill. A file that GDI+ cannot read throws here.
-        CtlPPPImager1.ActiveVObjRef.FillStyle.PosStyle_Pattern.lImage = New Bitmap(CtlPosThumbMultiView1.SelectedFilePath)
+        ' Loads the full image file into the fill. A file that GDI+ cannot read throws here. The
+        ' full path has the system's separators, which the image codecs need on Mono.
+        CtlPPPImager1.ActiveVObjRef.FillStyle.PosStyle_Pattern.lImage = New Bitmap(IO.Path.GetFullPath(CtlPosThumbMultiView1.SelectedFilePath))
         RefreshPreview(True)
         TimerStablePreivewSelected.Enabled = False
         TimerStablePreivewSelected.Enabled = True
