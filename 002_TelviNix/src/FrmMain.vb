@@ -105,6 +105,13 @@ Public Class FrmMain
         CtlHistoryManage1.HookToPPPImgCtl((Imager))
         PickerFill.HookToPPPImager((Imager), CtlStylePicker.HookStyleMode.HookToFillStyle)
         PickerOutline.HookToPPPImager((Imager), CtlStylePicker.HookStyleMode.HookToOutlineStyle)
+        ' The drop-downs list and browse the style, gradient and pattern libraries the other style
+        ' pickers are given; a new data folder gets them empty.
+        For Each l_Picker As CtlStylePicker In {PickerFill, PickerOutline}
+            l_Picker.DropDownDefStyleDir = IO.Directory.CreateDirectory(AppDataRoot & "\Creative Contents\Styles\Misc").FullName
+            l_Picker.DropDownDefGradientsDir = IO.Directory.CreateDirectory(AppDataRoot & "\Creative Contents\Gradients\Linear").FullName
+            l_Picker.DropDownDefPatternsDir = IO.Directory.CreateDirectory(AppDataRoot & "\Creative Contents\Patterns\Image Based").FullName
+        Next
         Imager_ActiveEditingToolChanged()
         AddHandler Application.Idle, AddressOf Application_Idle
     End Sub
@@ -115,10 +122,14 @@ Public Class FrmMain
 
     ''' <summary>
     ''' Mono gives back the windows a modal dialog disabled only when the dialog closes, and the
-    ''' dialogs here end by hiding; so the window takes its input back once no modal dialog is up.
+    ''' dialogs here end by hiding; so the windows take their input back once no modal dialog is up:
+    ''' this one and the style pickers' drop-downs, whose editors open dialogs of their own.
     ''' </summary>
     Private Sub Application_Idle(ByVal sender As Object, ByVal e As EventArgs)
-        If Not Me.Enabled AndAlso Not Application.OpenForms.Cast(Of Form)().Any(Function(l_Form) l_Form.Visible AndAlso l_Form.Modal) Then Me.Enabled = True
+        If Application.OpenForms.Cast(Of Form)().Any(Function(l_Form) l_Form.Visible AndAlso l_Form.Modal) Then Exit Sub
+        For Each l_Form As Form In Application.OpenForms
+            If Not l_Form.Enabled Then l_Form.Enabled = True
+        Next
     End Sub
 
     ''' <summary>
