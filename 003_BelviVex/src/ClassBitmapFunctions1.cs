@@ -106,9 +106,9 @@ namespace BelviVex
 
             BitmapData bits_Src;
 
-            // When source and destination are the same bitmap it is locked only once, because GDI+
-            // refuses a second LockBits on an already locked bitmap. The matching unlock below is
-            // skipped for the same case.
+            // Each distinct bitmap is locked only once, because GDI+ refuses a second LockBits on an
+            // already locked bitmap (source and sprite may be the destination). The matching unlocks
+            // below are skipped for the same cases.
             if (bmpSrc != bmpDes)
                 bits_Src = bmpSrc.LockBits(
                     new Rectangle(0, 0, bmpSrc.Width, bmpSrc.Height),
@@ -116,9 +116,15 @@ namespace BelviVex
             else
                 bits_Src = bits_Des;
 
-            BitmapData bits_Spr = bmpSpr.LockBits(
-                new Rectangle(0, 0, bmpSpr.Width, bmpSpr.Height),
-                ImageLockMode.ReadWrite, bmpSpr.PixelFormat);
+            BitmapData bits_Spr;
+            if (bmpSpr == bmpDes)
+                bits_Spr = bits_Des;
+            else if (bmpSpr == bmpSrc)
+                bits_Spr = bits_Src;
+            else
+                bits_Spr = bmpSpr.LockBits(
+                    new Rectangle(0, 0, bmpSpr.Width, bmpSpr.Height),
+                    ImageLockMode.ReadWrite, bmpSpr.PixelFormat);
 
             BitmapData bits_Msk = bmpMsk.LockBits(
                 new Rectangle(0, 0, bmpMsk.Width, bmpMsk.Height),
@@ -350,7 +356,8 @@ namespace BelviVex
             if (bmpSrc != bmpDes)
                 bmpSrc.UnlockBits(bits_Src);
 
-            bmpSpr.UnlockBits(bits_Spr);
+            if (bmpSpr != bmpDes && bmpSpr != bmpSrc)
+                bmpSpr.UnlockBits(bits_Spr);
 
             bmpMsk.UnlockBits(bits_Msk);
 
@@ -931,7 +938,9 @@ namespace BelviVex
             {
                 for (j = 0; j < imageW; j += factor)
                 {
-                    pp[0] = (byte)(pp[2]); // R -> B
+                    byte b = pp[0];
+                    pp[0] = pp[2]; // R -> B
+                    pp[2] = b; // B -> R
                     pp = (byte*)(((int)(factor)) + (long)pp);
 
                 }

@@ -61,6 +61,16 @@ public class ClassBitmapFunctions1Tests
     }
 
     [Fact]
+    public void RgbToBgr_SwapsRedAndBlue()
+    {
+        using (var bmp = Fill(2, 2, Color.FromArgb(248, 0, 6)))
+        {
+            f.RGBtoBGR(bmp);
+            Assert.Equal(Color.FromArgb(6, 0, 248).ToArgb(), bmp.GetPixel(1, 1).ToArgb());
+        }
+    }
+
+    [Fact]
     public void OmittedArguments_TakeDefaults()
     {
         // Eight arguments: the whole sprite at full opacity.
