@@ -240,7 +240,8 @@ Public Class CtlPPPGraph
         If ((PicGraph.Width < 1) Or (PicGraph.Height < 1)) Then
             Exit Sub
         End If
-        PicGraph.Image = New Bitmap(PicGraph.Width, PicGraph.Height, Imaging.PixelFormat.Format24bppRgb)
+        ' 32-bit, because libgdiplus shows a 24-bit image in a PictureBox as nothing on screen.
+        PicGraph.Image = New Bitmap(PicGraph.Width, PicGraph.Height, Imaging.PixelFormat.Format32bppArgb)
         Dim g As Drawing.Graphics
         g = Drawing.Graphics.FromImage(PicGraph.Image)
         ' 1.5 times the offset leaves a full margin on the near side and a half margin on the far

@@ -1503,6 +1503,9 @@ Partial Public Class DlgRasterActions1
                 Me.Text = "Custom Filters"
                 Call SetPPPConvolutionFilter_Layout(AdvanceHeight)
 
+                ' The browser keeps its home folder and lists every image there when the folder
+                ' it is given does not exist, as on a first run; so the folder is made first.
+                FileIO.FileSystem.CreateDirectory(AppFiltersPath)
                 Dim FiltersFatherFolder As String
                 Try
                     ' If GetParentPath throws, the error is ignored and the parent folder passed
@@ -1528,6 +1531,7 @@ Partial Public Class DlgRasterActions1
                 Me.Text = "Colors Curves"
                 Call SetPPPColorsCurvesSets_Layout(AdvanceHeight)
 
+                FileIO.FileSystem.CreateDirectory(AppCurvesPath)
                 Dim CurvesFatherFolder As String
                 Try
                     ' As with filters, a failed GetParentPath leaves the parent folder Nothing.

@@ -115,10 +115,15 @@ Public Class FrmMain
 
     ''' <summary>
     ''' Mono gives back the windows a modal dialog disabled only when the dialog closes, and the
-    ''' dialogs here end by hiding; so the window takes its input back once no modal dialog is up.
+    ''' dialogs here end by hiding; so the last modal dialog still up takes its input back, and
+    ''' every open window does once no modal dialog is up.
     ''' </summary>
     Private Sub Application_Idle(ByVal sender As Object, ByVal e As EventArgs)
-        If Not Me.Enabled AndAlso Not Application.OpenForms.Cast(Of Form)().Any(Function(l_Form) l_Form.Visible AndAlso l_Form.Modal) Then Me.Enabled = True
+        Dim l_Forms As List(Of Form) = Application.OpenForms.Cast(Of Form)().ToList
+        Dim l_TopDialog As Form = l_Forms.LastOrDefault(Function(l_Form) l_Form.Visible AndAlso l_Form.Modal)
+        For Each l_Form As Form In l_Forms
+            If Not l_Form.Enabled AndAlso (l_TopDialog Is Nothing OrElse l_Form Is l_TopDialog) Then l_Form.Enabled = True
+        Next
     End Sub
 
     ''' <summary>
