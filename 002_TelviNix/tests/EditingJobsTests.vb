@@ -54,10 +54,10 @@ Public Class EditingJobsTests
                 Find(Of ToolStrip)(Main, "TSTools").Items("TSBtnRegularText").PerformClick()
                 Dim View = Find(Of Control)(Imager, "PicImgV")
                 Dim X As Integer = View.Width \ 2, Y As Integer = View.Height \ 2
-                Mouse(View, "OnMouseMove", X - 90, Y - 40)
-                Mouse(View, "OnMouseDown", X - 90, Y - 40)
-                Mouse(View, "OnMouseMove", X + 90, Y + 40)
-                Mouse(View, "OnMouseUp", X + 90, Y + 40)
+                Mouse(View, "OnMouseMove", New Point(X - 90, Y - 40), MouseButtons.None)
+                Mouse(View, "OnMouseDown", New Point(X - 90, Y - 40))
+                Mouse(View, "OnMouseMove", New Point(X + 90, Y + 40), MouseButtons.None)
+                Mouse(View, "OnMouseUp", New Point(X + 90, Y + 40))
                 Assert.Equal(SelectionObjectType.type_RegularText, Imager.ActiveVObjRef.ObjectType)
 
                 TypeKeys(View, "Hello 123")
@@ -78,11 +78,6 @@ Public Class EditingJobsTests
         Finally
             RemoveHandler Application.ThreadException, OnError
         End Try
-    End Sub
-
-    Private Shared Sub Mouse(ByVal View As Control, ByVal Happening As String, ByVal X As Integer, ByVal Y As Integer)
-        Dim At As New MouseEventArgs(If(Happening = "OnMouseMove", MouseButtons.None, MouseButtons.Left), 1, X, Y, 0)
-        GetType(Control).GetMethod(Happening, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(View, {At})
     End Sub
 
     ''' <summary>

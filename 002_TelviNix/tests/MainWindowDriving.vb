@@ -120,10 +120,32 @@ Friend Module MainWindowDriving
     ''' </summary>
     Friend Sub ClickView(ByVal Imager As CtlPPPImager)
         Dim View = Find(Of Control)(Imager, "PicImgV")
-        Dim At As New MouseEventArgs(MouseButtons.Left, 1, View.Width \ 2, View.Height \ 2, 0)
         For Each Happening In {"OnMouseMove", "OnMouseDown", "OnMouseUp"}
-            GetType(Control).GetMethod(Happening, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(View, {At})
+            Mouse(View, Happening, New Point(View.Width \ 2, View.Height \ 2))
         Next
+    End Sub
+
+    ''' <summary>
+    ''' Raises one of a control's own events (OnClick, OnMouseDown, ...) as the message loop does.
+    ''' </summary>
+    Friend Sub Happen(ByVal Target As Control, ByVal Name As String, ByVal e As EventArgs)
+        GetType(Control).GetMethod(Name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Target, {e})
+    End Sub
+
+    Friend Sub Mouse(ByVal Target As Control, ByVal Happening As String, ByVal At As Point, Optional ByVal Button As MouseButtons = MouseButtons.Left)
+        Happen(Target, Happening, New MouseEventArgs(Button, 1, At.X, At.Y, 0))
+    End Sub
+
+    ''' <summary>
+    ''' Runs the message loop until Done, for at most ten seconds.
+    ''' </summary>
+    Friend Sub WaitFor(ByVal Done As Func(Of Boolean))
+        Dim Until As Date = Now.AddSeconds(10)
+        Do Until Done()
+            Assert.True(Now < Until, "timed out")
+            Application.DoEvents()
+            Threading.Thread.Sleep(20)
+        Loop
     End Sub
 
 End Module

@@ -4,8 +4,6 @@
 ''' </summary>
 Public Class RasterMenuTests
 
-    Private Const Inside As Reflection.BindingFlags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance
-
     Private Shared Function ToolButton(ByVal Dlg As Form, ByVal Name As String) As ToolStripItem
         Return AllControls(Dlg).OfType(Of ToolStrip)().SelectMany(Function(T) T.Items.Cast(Of ToolStripItem)()).First(Function(I) I.Name = Name)
     End Function
@@ -19,10 +17,6 @@ Public Class RasterMenuTests
             Application.DoEvents()
             Threading.Thread.Sleep(20)
         End While
-    End Sub
-
-    Private Shared Sub Mouse(ByVal Target As Control, ByVal Happening As String, ByVal At As Point, Optional ByVal Button As MouseButtons = MouseButtons.Left)
-        GetType(Control).GetMethod(Happening, Inside).Invoke(Target, {New MouseEventArgs(Button, 1, At.X, At.Y, 0)})
     End Sub
 
     ''' <summary>
@@ -122,7 +116,7 @@ Public Class RasterMenuTests
                         Pump(500)
                         Dim Thumb = AllControls(Dlg).OfType(Of CtlPosThubmViewExtended)().Single()
                         Assert.Equal("CustomFilter.flt", IO.Path.GetFileName(Thumb.CurFileName.Replace("\", "/")))
-                        GetType(Control).GetMethod("OnClick", Inside).Invoke(Thumb, {EventArgs.Empty})
+                        Happen(Thumb, "OnClick", EventArgs.Empty)
                         Pump(500)
                         Press(Dlg, "OK")
                     End Sub)

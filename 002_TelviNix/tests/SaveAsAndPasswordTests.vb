@@ -61,7 +61,7 @@ Public Class SaveAsAndPasswordTests
         ' The project dropped on the empty canvas of a new main window opens after the password.
         Using Main = ShowMain(Imager)
             Dim Drop As New DragEventArgs(New DataObject(DataFormats.FileDrop, {Project}), 0, 0, 0, DragDropEffects.All, DragDropEffects.Copy)
-            Answering(Sub() GetType(Control).GetMethod("OnDragDrop", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Imager, {Drop}),
+            Answering(Sub() Happen(Imager, "OnDragDrop", Drop),
                       Sub(Dlg) Enter(Dlg, "TxtPassword", "open sesame"))
             Assert.Equal(50, Frame(Imager).ImageRealWidth)
             Assert.Equal(1, LayerLines(Main))

@@ -124,26 +124,10 @@ Public Class StylePickerTests
         Find(Of ToolStrip)(Main, "TSTools").Items("TSBtnToolShape").PerformClick()
         Dim View = Find(Of Control)(Imager, "PicImgV")
         Dim X As Integer = View.Width \ 2, Y As Integer = View.Height \ 2
-        Happen(View, "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, X - 20, Y - 12, 0))
-        Happen(View, "OnMouseMove", New MouseEventArgs(MouseButtons.Left, 0, X, Y, 0))
-        Happen(View, "OnMouseMove", New MouseEventArgs(MouseButtons.Left, 0, X + 20, Y + 12, 0))
-        Happen(View, "OnMouseUp", New MouseEventArgs(MouseButtons.Left, 1, X + 20, Y + 12, 0))
-    End Sub
-
-    Private Sub Happen(ByVal Target As Control, ByVal Name As String, ByVal e As EventArgs)
-        GetType(Control).GetMethod(Name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Target, {e})
-    End Sub
-
-    ''' <summary>
-    ''' Runs the message loop until Done, for at most ten seconds.
-    ''' </summary>
-    Private Sub WaitFor(ByVal Done As Func(Of Boolean))
-        Dim Until As Date = Now.AddSeconds(10)
-        Do Until Done()
-            Assert.True(Now < Until, "timed out")
-            Application.DoEvents()
-            Threading.Thread.Sleep(20)
-        Loop
+        Mouse(View, "OnMouseDown", New Point(X - 20, Y - 12))
+        Mouse(View, "OnMouseMove", New Point(X, Y))
+        Mouse(View, "OnMouseMove", New Point(X + 20, Y + 12))
+        Mouse(View, "OnMouseUp", New Point(X + 20, Y + 12))
     End Sub
 
 End Class
