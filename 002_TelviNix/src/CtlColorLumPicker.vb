@@ -29,7 +29,7 @@ Public Class CtlColorLumPicker
             PicLum1.Image.Dispose()
             PicLum1.Image = Nothing
         End If
-        PicLum1.Image = New Bitmap(PicLum1.Width, PicLum1.Height, Imaging.PixelFormat.Format24bppRgb)
+        PicLum1.Image = New Bitmap(PicLum1.Width, PicLum1.Height, Imaging.PixelFormat.Format32bppRgb)
 
         Dim l_Hue As Single, l_Sat As Single
         Call GetPointHSL(l_BaseColor.R, l_BaseColor.G, l_BaseColor.B, l_Hue, l_Sat, 0, False)

@@ -38,8 +38,9 @@ Public Class CtlColorWheel
             colors(CInt(i)) = System.Drawing.Color.FromArgb(GetRGB_VB2GDIP(HSLToRGB(i, 100, 100), 255))
             i += 1
         Loop
-        ' 24bpp has no alpha, so every pixel read back is opaque.
-        Me.PicColorWheel.Image = New System.Drawing.Bitmap(PicColorWheel.Width, PicColorWheel.Height, System.Drawing.Imaging.PixelFormat.Format24bppRgb)
+        ' 32-bit with no alpha, so every pixel read back is opaque; libgdiplus shows a 24-bit one
+        ' as nothing.
+        Me.PicColorWheel.Image = New System.Drawing.Bitmap(PicColorWheel.Width, PicColorWheel.Height, System.Drawing.Imaging.PixelFormat.Format32bppRgb)
         Dim g As Graphics
         g = Graphics.FromImage(PicColorWheel.Image)
         g.SmoothingMode = SmoothingMode.AntiAlias

@@ -60,7 +60,7 @@ Public Class CtlPPPGradPreview
         l_GradPrevBMP_ALPHA = Nothing
         l_GradPrevBMP_ALPHA = New Bitmap(PicGradPrev1.Width, PicGradPrev1.Height, PixelFormat.Format24bppRgb)
         PicGradPrev1.Image = Nothing
-        PicGradPrev1.Image = New Bitmap(PicGradPrev1.Width, PicGradPrev1.Height, PixelFormat.Format24bppRgb)
+        PicGradPrev1.Image = New Bitmap(PicGradPrev1.Width, PicGradPrev1.Height, PixelFormat.Format32bppRgb)
 
         RefreshGradPrevBMP()
         RefreshGradView()
@@ -76,7 +76,7 @@ Public Class CtlPPPGradPreview
         End If
 
         If PicGradPrev1.Image Is Nothing Then
-            PicGradPrev1.Image = New Bitmap(PicGradPrev1.Width, PicGradPrev1.Height, PixelFormat.Format24bppRgb)
+            PicGradPrev1.Image = New Bitmap(PicGradPrev1.Width, PicGradPrev1.Height, PixelFormat.Format32bppRgb)
         End If
 
         If l_InPrevGrad Is Nothing Then
@@ -173,14 +173,18 @@ Public Class CtlPPPGradPreview
         End With
 
         Dim l_B2B As New ClassBitmapFunctions1
+        ' The image is 32-bit (libgdiplus shows a 24-bit one as nothing) and the blend walks 24-bit
+        ' rows, so it runs on a 24-bit copy of the image that is drawn back.
+        Dim l_Image24 As Bitmap = CloneBitmapAreaToFormat(PicGradPrev1.Image, New Rectangle(0, 0, PicGradPrev1.Image.Width, PicGradPrev1.Image.Height), PixelFormat.Format24bppRgb)
 
         ' Otherwise only the bottom strip is blended. With a height of 43 and a value of 10, that
         ' is rows 33 to 42, and the rest stays checkerboard.
         If DrawGradientPreivew_ONLY_Below_HorizontalSplitter = False Then
-            l_B2B.PosAlphaMaskBlt24(DirectCast(PicGradPrev1.Image, Bitmap), DirectCast(PicGradPrev1.Image, Bitmap), l_GradPrevBMP_RGB, l_GradPrevBMP_ALPHA, 0, 0, PicGradPrev1.Width, PicGradPrev1.Height, 0, 0, 0, 0, 0, 1, 0)
+            l_B2B.PosAlphaMaskBlt24(l_Image24, l_Image24, l_GradPrevBMP_RGB, l_GradPrevBMP_ALPHA, 0, 0, PicGradPrev1.Width, PicGradPrev1.Height, 0, 0, 0, 0, 0, 1, 0)
         Else
-            l_B2B.PosAlphaMaskBlt24(DirectCast(PicGradPrev1.Image, Bitmap), DirectCast(PicGradPrev1.Image, Bitmap), l_GradPrevBMP_RGB, l_GradPrevBMP_ALPHA, 0, PicGradPrev1.Height - HorizontalAreaSpliterValue, PicGradPrev1.Width, HorizontalAreaSpliterValue, 0, 0, 0, 0, 0, 1, 0)
+            l_B2B.PosAlphaMaskBlt24(l_Image24, l_Image24, l_GradPrevBMP_RGB, l_GradPrevBMP_ALPHA, 0, PicGradPrev1.Height - HorizontalAreaSpliterValue, PicGradPrev1.Width, HorizontalAreaSpliterValue, 0, 0, 0, 0, 0, 1, 0)
         End If
+        Graphics.FromImage(PicGradPrev1.Image).DrawImageUnscaled(l_Image24, 0, 0)
 
 
 

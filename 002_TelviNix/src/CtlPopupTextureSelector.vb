@@ -96,7 +96,7 @@ Public Class CtlPopupTextureSelector
 
         ' The preview bitmap matches the picture box's current size, for example 63 by 46 at
         ' design size. It is rebuilt on each refresh so it follows resizing.
-        Pic1.Image = New Bitmap(Pic1.Width, Pic1.Height, Drawing.Imaging.PixelFormat.Format24bppRgb)
+        Pic1.Image = New Bitmap(Pic1.Width, Pic1.Height, Drawing.Imaging.PixelFormat.Format32bppRgb)
 
         With l_MiniStyler
             .SetPosStyler_Style_To_Bitmap(Pic1.Image, 0, 0, Pic1.Image.Width, Pic1.Image.Height, CGdiPDraw_GradStretchMode.CGdiPDraw_GradsStretchMode_Smart_Fit, False, False, False)

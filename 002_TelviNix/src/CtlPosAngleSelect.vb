@@ -60,13 +60,16 @@ Public Class CtlPosAngleSelect
         Dim l_VObjBmp As Bitmap, l_VObjMaskBmp As Bitmap
         l_VobjBG.RenderObjectTobitmap(l_VObjBmp, l_VObjMaskBmp, VObj_RenderState.VObj_RenderNormal, True, Nothing, False)
         PicMain.Image = Nothing
-        PicMain.Image = New System.Drawing.Bitmap(PicMain.Width, PicMain.Height, Imaging.PixelFormat.Format24bppRgb)
+        PicMain.Image = New System.Drawing.Bitmap(PicMain.Width, PicMain.Height, Imaging.PixelFormat.Format32bppRgb)
         Dim mobjGraphics As Graphics = Graphics.FromImage(PicMain.Image)
-        ' The image is 24-bit with no alpha, so this fill is what shows outside the dial shape
-        ' after the masked blend.
+        ' The image is 32-bit with no alpha (libgdiplus shows a 24-bit one as nothing), so this
+        ' fill is what shows outside the dial shape after the masked blend.
         mobjGraphics.FillRectangle(New SolidBrush(System.Drawing.SystemColors.Control), 0, 0, PicMain.Image.Width, PicMain.Image.Height)
         Dim l_PosBitmapProc As New BelviVex.ClassBitmapFunctions1
-        l_PosBitmapProc.PosAlphaMaskBlt24(PicMain.Image, PicMain.Image, l_VObjBmp, l_VObjMaskBmp, 0, 0, l_VObjBmp.Width, l_VObjBmp.Height, 0, 0, 0, 0, 0, 0, 0)
+        ' The blend walks 24-bit rows, so it runs on a 24-bit copy of the image that is drawn back.
+        Dim l_Image24 As Bitmap = CloneBitmapAreaToFormat(PicMain.Image, New Rectangle(0, 0, PicMain.Image.Width, PicMain.Image.Height), Imaging.PixelFormat.Format24bppRgb)
+        l_PosBitmapProc.PosAlphaMaskBlt24(l_Image24, l_Image24, l_VObjBmp, l_VObjMaskBmp, 0, 0, l_VObjBmp.Width, l_VObjBmp.Height, 0, 0, 0, 0, 0, 0, 0)
+        mobjGraphics.DrawImageUnscaled(l_Image24, 0, 0)
         l_PosBitmapProc = Nothing
         l_VObjBmp = Nothing
         l_VObjMaskBmp = Nothing

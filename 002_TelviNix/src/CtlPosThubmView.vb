@@ -45,7 +45,7 @@ Public Class CtlPosThubmView
 
 
     Dim l_GDIdraw As New Cls2010GdiPlusDraw
-    Dim l_PrevBmp As New Bitmap(PicPreview.Width, PicPreview.Height, PixelFormat.Format24bppRgb)
+    Dim l_PrevBmp As New Bitmap(PicPreview.Width, PicPreview.Height, PixelFormat.Format32bppRgb)
     l_GDIdraw.SetImageBitmap(l_PrevBmp)
     If DrawTransBG Then
       l_GDIdraw.DrawTransparentBG_Bmp(0, 0, l_PrevBmp.Width, l_PrevBmp.Height, 1, 15, 15, Nothing, Nothing, 0, 0)

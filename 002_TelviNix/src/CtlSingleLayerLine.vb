@@ -288,7 +288,7 @@ Public Class CtlSingleLayerLine
             If Not l_VObjAlphaMAskBmp Is Nothing Then
                 ' The mask thumbnail has no alpha channel. A black border is drawn first and the
                 ' mask is fitted inside it the same way as the image.
-                Dim l_HighQualityRedimmedAlphaMAsk As Bitmap = New Bitmap(Me.PicLayerAlphaMaskPreview.Width, Me.PicLayerAlphaMaskPreview.Height, Imaging.PixelFormat.Format24bppRgb)
+                Dim l_HighQualityRedimmedAlphaMAsk As Bitmap = New Bitmap(Me.PicLayerAlphaMaskPreview.Width, Me.PicLayerAlphaMaskPreview.Height, Imaging.PixelFormat.Format32bppRgb)
                 Dim l_DrawFunc As Cls2010GdiPlusDraw
                 l_DrawFunc = New Cls2010GdiPlusDraw
                 l_DrawFunc.SetImageBitmap(l_HighQualityRedimmedAlphaMAsk)

@@ -312,9 +312,9 @@ Partial Public Class DlgRasterActions1
                 ' Anchored top-right so it keeps its place at the box's right edge if the box
                 ' resizes.
                 GammaGraphPic.Anchor = AnchorStyles.Top Or AnchorStyles.Right
-                ' A blank 24-bit surface, created only after Width and Height are settled so it
-                ' matches the box.
-                GammaGraphPic.Image = New Bitmap(GammaGraphPic.Width, GammaGraphPic.Height, System.Drawing.Imaging.PixelFormat.Format24bppRgb)
+                ' A blank 32-bit surface with no alpha (libgdiplus shows a 24-bit one as nothing),
+                ' created only after Width and Height are settled so it matches the box.
+                GammaGraphPic.Image = New Bitmap(GammaGraphPic.Width, GammaGraphPic.Height, System.Drawing.Imaging.PixelFormat.Format32bppRgb)
                 Call PreformRasterActionPreview()
 
             Case _

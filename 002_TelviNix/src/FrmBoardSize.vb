@@ -343,7 +343,7 @@ Public Class FrmBoardSize
         End Select
         Dim SrcWiInScrUnits As Double = l_SrcWiPx / ScrToDesRatio
         Dim SrcHeInScrUnits As Double = l_SrcHePx / ScrToDesRatio
-        PicPreview.Image = New Bitmap(CInt(DesWiInScrUnits), CInt(DesHeInScrUnits), PixelFormat.Format24bppRgb)
+        PicPreview.Image = New Bitmap(CInt(DesWiInScrUnits), CInt(DesHeInScrUnits), PixelFormat.Format32bppRgb)
         Dim l_GdiPlusDraw As New Cls2010GdiPlusDraw
         l_GdiPlusDraw.SetImageBitmap(PicPreview.Image)
         l_GdiPlusDraw.DrawTransparentBG_Bmp(0, 0, PicPreview.Image.Width, PicPreview.Image.Height, 1, 15, 15, Nothing, Nothing, 0, 0)

@@ -1,6 +1,6 @@
 ''' <summary>
-''' The canvas as it reaches the screen: the opened image shown in the view, and zooming out to the
-''' lowest zoom.
+''' The canvas as it reaches the screen: the opened image shown in the view, the Rotate dialog's
+''' angle dial, and zooming out to the lowest zoom.
 ''' </summary>
 Public Class CanvasDisplayTests
 
@@ -34,6 +34,34 @@ Public Class CanvasDisplayTests
                 Assert.True(OnScreen(Shot, View.Width * 3 \ 4, View.Height \ 2, Color.Blue), "no blue on the right of the view on screen")
             End Using
         End Using
+    End Sub
+
+    ''' <summary>
+    ''' The angle dial of Image > Rotate is blended on a 24-bit copy of its 32-bit image, which is
+    ''' drawn back: its shaded disc, darker than the dialog, is on the display.
+    ''' </summary>
+    <Fact>
+    Public Sub RotateAngleDial_IsOnTheDisplay()
+        Dim Imager As CtlPPPImager = Nothing
+        Dim Dark As Integer = -1
+        Using Main = ShowMain(Imager)
+            NewImage(Main, "60 x 40")
+            ClickAnswering(Main, "MnuRotate",
+                Sub(Dlg)
+                    Dim Dial As Control = Find(Of Control)(AllControls(Dlg).OfType(Of CtlPosAngleSelect)().First(), "PicMain")
+                    Dial.Refresh()
+                    Application.DoEvents()
+                    Dim Area As Rectangle = Dial.RectangleToScreen(Dial.ClientRectangle)
+                    Using Shot As New Bitmap(Area.Width, Area.Height)
+                        Using G As Graphics = Graphics.FromImage(Shot)
+                            G.CopyFromScreen(Area.Location, Point.Empty, Area.Size)
+                        End Using
+                        Dark = (From X In Enumerable.Range(0, Area.Width), Y In Enumerable.Range(0, Area.Height)
+                                Where Shot.GetPixel(X, Y).GetBrightness() < SystemColors.Control.GetBrightness() - 0.15).Count()
+                    End Using
+                End Sub)
+        End Using
+        Assert.True(Dark > 50, "the dial shows " & Dark & " dark pixels on screen")
     End Sub
 
     <Fact>
