@@ -82,10 +82,12 @@ Public Class Cls2010BitmapVectorialObj
         Dim l_Bmp As Bitmap = New Bitmap(CInt(Width), CInt(Height), PixelFormat.Format24bppRgb)
         Dim l_Graph As Graphics = Graphics.FromImage(l_Bmp)
         l_Graph.FillRectangle(Brushes.White, 0, 0, l_Bmp.Width, l_Bmp.Height)
+        l_Graph.Dispose()
 
         ' Only the picture is passed, so the mask style keeps its default until the lines below
         ' make it solid white.
         SetBitmapAndMask(l_Bmp)
+        l_Bmp.Dispose()
 
         BitmapMaskStyle.PosStyleType_SelectedStyle = MdlPosStyler.PosStyleType.PosStyleType_SolidColor
         BitmapMaskStyle.PosStyleType_m_SolidColor = Color.FromArgb(255, 255, 255, 255)
@@ -212,6 +214,7 @@ Public Class Cls2010BitmapVectorialObj
             l_RectSrc.Height = CInt(IntHe)
 
             l_grafx.DrawImage(Pic, l_RectDest, l_RectSrc, GraphicsUnit.Pixel)
+            l_grafx.Dispose()
 
             BitmapStyle.PosStyleType_SelectedStyle = MdlPosStyler.PosStyleType.PosStyleType_Custom_Image
 
@@ -258,6 +261,7 @@ Public Class Cls2010BitmapVectorialObj
             l_RectSrc.Height = CInt(IntHe)
 
             l_grafx.DrawImage(Mask, l_RectDest, l_RectSrc, GraphicsUnit.Pixel)
+            l_grafx.Dispose()
 
             BitmapMaskStyle.PosStyleType_SelectedStyle = MdlPosStyler.PosStyleType.PosStyleType_Custom_Image
 
@@ -330,6 +334,7 @@ Public Class Cls2010BitmapVectorialObj
             l_RectSrc.Height = CInt(IntHe)
 
             l_grafx.DrawImage(Pic, l_RectDest, l_RectSrc, GraphicsUnit.Pixel)
+            l_grafx.Dispose()
 
             BitmapStyle.PosStyleType_SelectedStyle = MdlPosStyler.PosStyleType.PosStyleType_Custom_Image
 
@@ -435,6 +440,7 @@ Public Class Cls2010BitmapVectorialObj
             Call MdlBitmapFunctions.SetSrcBitmap_As_DesBitmap_AlphaChannel(lPic, lMsk, 0, 0, CShort(lMsk.Width), CShort(lMsk.Height), 0, 0, 0)
             ' In 32bpp mode the mask now lives in lPic's alpha channel, so callers in this mode
             ' get lMsk back as Nothing.
+            lMsk.Dispose()
             lMsk = Nothing
         End If
 
@@ -475,7 +481,7 @@ Public Class Cls2010BitmapVectorialObj
         Dim VectBitmapMask As Bitmap = New Bitmap(CInt(DrawRectW), CInt(DrawRectH), PixelFormat.Format24bppRgb)
         If BitmapMaskStyle Is Nothing = True Then
             ' R:white without KeepRations But whit the Angle of the Bitmap
-            BitmapStyle.SetPosStyler_Mask_To_Bitmap(VectBitmapMask, CLng((VectBitmapMask.Width - Math.Abs(l_Width)) / 2), CLng((VectBitmapMask.Height - Math.Abs(l_Height)) / 2), Math.Abs(l_Width), Math.Abs(l_Height), False, -1, CInt(DesKeepRatio), CInt(DopKeepRatio), CGdiPDraw_GradStretchMode.CGdiPDraw_GradsStretchMode_Smart_Fit, False, False, False, 0, -1, -1, InterpolationMode.Default)
+            BitmapStyle.SetPosStyler_Mask_To_Bitmap(VectBitmapMask, CLng((VectBitmapMask.Width - Math.Abs(l_Width)) / 2), CLng((VectBitmapMask.Height - Math.Abs(l_Height)) / 2), Math.Abs(l_Width), Math.Abs(l_Height), False, ClsGdiDraw_Mask_Channel.ClsGdiDraw_Channel_Visible, ClsGdiDraw_Mask_Channel.ClsGdiDraw_Channel_Visible, ClsGdiDraw_Mask_Channel.ClsGdiDraw_Channel_Visible, CGdiPDraw_GradStretchMode.CGdiPDraw_GradsStretchMode_Smart_Fit, False, DesKeepRatio, DopKeepRatio, 0, -1, -1, InterpolationMode.Default)
         Else
             ' Set l_Bmp bitMap With Style as mask
             BitmapMaskStyle.SetPosStyler_Style_To_Bitmap(VectBitmapMask, CLng((VectBitmapMask.Width - Math.Abs(l_Width)) / 2), CLng((VectBitmapMask.Height - Math.Abs(l_Height)) / 2), Math.Abs(l_Width), Math.Abs(l_Height), CGdiPDraw_GradStretchMode.CGdiPDraw_GradsStretchMode_Smart_Fit, True, DesKeepRatio, DopKeepRatio, 0, -1, -1, InterpolationMode.Default)
@@ -525,6 +531,7 @@ Public Class Cls2010BitmapVectorialObj
 
         k7 = Nothing
 
+        VectBitmapMask.Dispose()
         VectBitmapMask = Nothing
 
 
@@ -684,6 +691,7 @@ Public Class Cls2010BitmapVectorialObj
 
         ' THIS PROPERTY IS THE POINTER/REFERENCE OF THE BITMAP, SO DO NOT DESTROY IT,
         ' if you want to change it do a clone, or change it using the graphical form function
+        If BitmapMaskStyle Is Nothing = True Then Return BitmapStyle.StyleCustomImage
         Return BitmapMaskStyle.StyleCustomImage
     End Function
 
