@@ -1216,12 +1216,17 @@ Optional ByVal InvertEbmoss As Boolean = False)
 
         fltDenomintor = 128
 
+        Dim hKernel As GCHandle = GCHandle.Alloc(krnlFilter, GCHandleType.Pinned)
         Dim lpKernel As IntPtr = Marshal.UnsafeAddrOfPinnedArrayElement(krnlFilter, 0)
         ' The filter gets a separate copy alongside TmpPic1, so its input and output are distinct
         ' bitmaps.
         Dim TmpPicD As Bitmap = TmpPic1.Clone
 
-        PUt.AppalyFilter(TmpPicD, TmpPic1, 3, 3, lpKernel, fltNumerator, fltDenomintor)
+        Try
+            PUt.AppalyFilter(TmpPicD, TmpPic1, 3, 3, lpKernel, fltNumerator, fltDenomintor)
+        Finally
+            hKernel.Free()
+        End Try
         TmpPicD = Nothing
 
         If EmbossLight <> 0 Then PUt.ApplyTmpAnuRlOpacityABS(TmpPic1, EmbossLight)
@@ -1506,16 +1511,22 @@ PASS_Style_Em1:
         ReDim TransformMatrix_xSrc(DesW - 1, DesH - 1)
         ReDim TransformMatrix_ySrc(DesW - 1, DesH - 1)
 
+        Dim hXSrc As GCHandle = GCHandle.Alloc(TransformMatrix_xSrc, GCHandleType.Pinned)
+        Dim hYSrc As GCHandle = GCHandle.Alloc(TransformMatrix_ySrc, GCHandleType.Pinned)
         Dim lpXSrc As IntPtr = Marshal.UnsafeAddrOfPinnedArrayElement(TransformMatrix_xSrc, 0)
         Dim lpYSrc As IntPtr = Marshal.UnsafeAddrOfPinnedArrayElement(TransformMatrix_ySrc, 0)
 
         PUt = New ClassBitmapFunctions1
         PUt.Matrix_FillDefualtTransform(lpXSrc, lpYSrc, DesW, DesH)
+        hXSrc.Free()
+        hYSrc.Free()
         PUt = Nothing
 
         Return True
 
 ErrH:
+        If hXSrc.IsAllocated Then hXSrc.Free()
+        If hYSrc.IsAllocated Then hYSrc.Free()
         Return False
     End Function
 
@@ -1536,12 +1547,16 @@ ErrH:
         ReDim Preserve TransformMatrix_ySrc(DesW - 1, DesH - 1)
 
         Dim PUt As ClassBitmapFunctions1
+        Dim hXSrc As GCHandle = GCHandle.Alloc(TransformMatrix_xSrc, GCHandleType.Pinned)
+        Dim hYSrc As GCHandle = GCHandle.Alloc(TransformMatrix_ySrc, GCHandleType.Pinned)
         Dim lpXSrc As IntPtr = Marshal.UnsafeAddrOfPinnedArrayElement(TransformMatrix_xSrc, 0)
         Dim lpYSrc As IntPtr = Marshal.UnsafeAddrOfPinnedArrayElement(TransformMatrix_ySrc, 0)
 
         PUt = New ClassBitmapFunctions1
         ' The perspective amounts are passed negated.
         PUt.Matrix_AddPerspectiveTransform(lpXSrc, lpYSrc, DesW, DesH, SrcW, SrcH, -PrespectiveX, -PrespectiveY)
+        hXSrc.Free()
+        hYSrc.Free()
         PUt = Nothing
     End Sub
 
@@ -1564,11 +1579,15 @@ ErrH:
         ReDim Preserve TransformMatrix_ySrc(DesW - 1, DesH - 1)
 
         Dim PUt As ClassBitmapFunctions1
+        Dim hXSrc As GCHandle = GCHandle.Alloc(TransformMatrix_xSrc, GCHandleType.Pinned)
+        Dim hYSrc As GCHandle = GCHandle.Alloc(TransformMatrix_ySrc, GCHandleType.Pinned)
         Dim lpXSrc As IntPtr = Marshal.UnsafeAddrOfPinnedArrayElement(TransformMatrix_xSrc, 0)
         Dim lpYSrc As IntPtr = Marshal.UnsafeAddrOfPinnedArrayElement(TransformMatrix_ySrc, 0)
 
         PUt = New ClassBitmapFunctions1
         PUt.Matrix_AddSwirlTransform(lpXSrc, lpYSrc, DesW, DesH, SrcW, SrcH, AngleEffect, OffX, OffY, ResizeFactor, RotateMode, HighQuality)
+        hXSrc.Free()
+        hYSrc.Free()
         PUt = Nothing
     End Sub
 
@@ -1594,11 +1613,15 @@ ErrH:
         ReDim Preserve TransformMatrix_ySrc(DesW - 1, DesH - 1)
 
         Dim PUt As ClassBitmapFunctions1
+        Dim hXSrc As GCHandle = GCHandle.Alloc(TransformMatrix_xSrc, GCHandleType.Pinned)
+        Dim hYSrc As GCHandle = GCHandle.Alloc(TransformMatrix_ySrc, GCHandleType.Pinned)
         Dim lpXSrc As IntPtr = Marshal.UnsafeAddrOfPinnedArrayElement(TransformMatrix_xSrc, 0)
         Dim lpYSrc As IntPtr = Marshal.UnsafeAddrOfPinnedArrayElement(TransformMatrix_ySrc, 0)
 
         PUt = New ClassBitmapFunctions1
         PUt.Matrix_AddSwirlWAVETransform(lpXSrc, lpYSrc, DesW, DesH, SrcW, SrcH, AngleEffect, OffX, OffY, ResizeFactor, RotateMode, TransformMode, CSng(WaveFreq), CSng(WaveAmplitude), HighQuality)
+        hXSrc.Free()
+        hYSrc.Free()
         PUt = Nothing
     End Sub
 
@@ -1622,6 +1645,8 @@ ErrH:
         ReDim Preserve TransformMatrix_ySrc(DesW - 1, DesH - 1)
 
         Dim PUt As ClassBitmapFunctions1
+        Dim hXSrc As GCHandle = GCHandle.Alloc(TransformMatrix_xSrc, GCHandleType.Pinned)
+        Dim hYSrc As GCHandle = GCHandle.Alloc(TransformMatrix_ySrc, GCHandleType.Pinned)
         Dim lpXSrc As IntPtr = Marshal.UnsafeAddrOfPinnedArrayElement(TransformMatrix_xSrc, 0)
         Dim lpYSrc As IntPtr = Marshal.UnsafeAddrOfPinnedArrayElement(TransformMatrix_ySrc, 0)
 
@@ -1629,6 +1654,8 @@ ErrH:
         ' The X and Y wave passes share one WaveFreq and one WaveAmplitude. Only the wave modes
         ' differ per axis.
         PUt.Matrix_ShearXYTransform(lpXSrc, lpYSrc, DesW, DesH, SrcW, SrcH, ResizeFactor, ShearXLevel, ShearYLevel, CInt(WaveModeX), CSng(WaveFreq), CSng(WaveAmplitude), CInt(WaveModeY), CSng(WaveFreq), CSng(WaveAmplitude))
+        hXSrc.Free()
+        hYSrc.Free()
         PUt = Nothing
     End Sub
 
@@ -1652,11 +1679,15 @@ ErrH:
         ReDim Preserve TransformMatrix_ySrc(DesW - 1, DesH - 1)
 
         Dim PUt As ClassBitmapFunctions1
+        Dim hXSrc As GCHandle = GCHandle.Alloc(TransformMatrix_xSrc, GCHandleType.Pinned)
+        Dim hYSrc As GCHandle = GCHandle.Alloc(TransformMatrix_ySrc, GCHandleType.Pinned)
         Dim lpXSrc As IntPtr = Marshal.UnsafeAddrOfPinnedArrayElement(TransformMatrix_xSrc, 0)
         Dim lpYSrc As IntPtr = Marshal.UnsafeAddrOfPinnedArrayElement(TransformMatrix_ySrc, 0)
 
         PUt = New ClassBitmapFunctions1
         PUt.Matrix_WaveFlagTransform(lpXSrc, lpYSrc, DesW, DesH, SrcW, SrcH, ResizeFactor, CInt(WaveModeX), CSng(WaveXFreq), CSng(WaveXAmplitude), CInt(WaveModeY), CSng(WaveYFreq), CSng(WaveYAmplitude))
+        hXSrc.Free()
+        hYSrc.Free()
         PUt = Nothing
     End Sub
 
