@@ -23,14 +23,14 @@ Public Class Cls2010GdiPlusDraw
         End Get
     End Property
     Public Sub SetHdc(ByVal lHdc As Integer)
-        Related_Graphics = Nothing
+        If Related_Graphics IsNot Nothing Then Related_Graphics.Dispose()
         Related_Graphics = Graphics.FromHdc(lHdc)
         ' This re-applies the stored smoothing mode, since a newly created Graphics starts with
         ' its own default.
         SmoothMode = SmoothMode
     End Sub
     Public Sub SetHBitmap(ByVal hBitmap As Integer)
-        Related_Graphics = Nothing
+        If Related_Graphics IsNot Nothing Then Related_Graphics.Dispose()
         Related_Graphics = Graphics.FromHwnd(hBitmap)
         SmoothMode = SmoothMode
     End Sub
@@ -38,7 +38,7 @@ Public Class Cls2010GdiPlusDraw
     ''' The bitmap is kept in pBitmap; ApplyGuassianBlurEffect works only on a bitmap set here.
     ''' </summary>
     Public Sub SetImageBitmap(ByRef l_Bitmap As Bitmap)
-        Related_Graphics = Nothing
+        If Related_Graphics IsNot Nothing Then Related_Graphics.Dispose()
         Related_Graphics = Graphics.FromImage(l_Bitmap)
         pBitmap = Nothing
         pBitmap = l_Bitmap
@@ -71,6 +71,8 @@ Public Class Cls2010GdiPlusDraw
             DrawPen.DashStyle = l_PenDashStyle
             Related_Graphics.DrawRectangle(DrawPen, X, Y, Wi, He)
         End If
+        If DrawPen IsNot Nothing Then DrawPen.Dispose()
+        If FillBrush IsNot Nothing Then FillBrush.Dispose()
         DrawPen = Nothing
         FillBrush = Nothing
     End Sub
@@ -89,6 +91,7 @@ Public Class Cls2010GdiPlusDraw
         DPen.DashStyle = LineDashStyle
         DPen.DashCap = LineDashCap
         Related_Graphics.DrawLine(DPen, x1, y1, x2, y2)
+        DPen.Dispose()
         DPen = Nothing
     End Sub
 
@@ -112,6 +115,7 @@ Public Class Cls2010GdiPlusDraw
         Catch ex As Exception
         End Try
         Related_Graphics.DrawPath(DPen, PathToDraw)
+        DPen.Dispose()
         DPen = Nothing
     End Sub
 
@@ -120,6 +124,7 @@ Public Class Cls2010GdiPlusDraw
         Dim DPen As System.Drawing.SolidBrush
         DPen = New System.Drawing.SolidBrush(FillColorARGB)
         Related_Graphics.FillPath(DPen, PathToDraw)
+        DPen.Dispose()
         DPen = Nothing
     End Sub
 
@@ -927,8 +932,8 @@ SpecialGradR1:
 
         End If
     End If
-    Nt = Nt * (GradScaleY / 100)
-    Mt = Mt * (GradScaleX / 100)
+    Nt = Nt * (GradScaleX / 100)
+    Mt = Mt * (GradScaleY / 100)
     If GradShape <> CGdiPDraw_GradMode.CGdiPDraw_GradMode_Linear Then
         If Nt < 0.01 Then Nt = 0.01
         If Mt < 0.01 Then Mt = 0.01
@@ -1014,6 +1019,11 @@ SpecialGradR1:
     If Not (lGrad Is Nothing) Then
         Related_Graphics.FillPath(lGrad, tPath)
     End If
+    kSolid.Dispose()
+    If RGrad IsNot Nothing Then RGrad.Dispose()
+    If lGrad IsNot Nothing Then lGrad.Dispose()
+    tPath.Dispose()
+    If GradPath IsNot Nothing Then GradPath.Dispose()
     kSolid = Nothing
     RGrad = Nothing
     tPath = Nothing
@@ -1068,6 +1078,11 @@ End Sub
         If OffsetX <> 0 Or OffsetY <> 0 Then BrT.TranslateTransform(OffsetX, OffsetY)
         Related_Graphics.FillRectangle(BrT, X, Y, Wi, He)
 
+        BrT.Dispose()
+        Grx.Dispose()
+        Tbmp.Dispose()
+        Rnd.Dispose()
+        Txd.Dispose()
         Tbmp = Nothing
         
     End Sub
@@ -1093,6 +1108,7 @@ End Sub
             grt.InterpolationMode = Related_Graphics.InterpolationMode
             grt.DrawImage(TextureBitmap, 0, 0, lBitmap.Width, lBitmap.Height)
             TBRush = New TextureBrush(lBitmap, WrapMode.Tile)
+            grt.Dispose()
             grt = Nothing
         Else
             ' This changes the transform of Related_Graphics itself, and it stays in effect after
@@ -1154,6 +1170,8 @@ End Sub
     TBRush.TranslateTransform(OffX, Offy, Drawing2D.MatrixOrder.Prepend)
 
     Related_Graphics.FillRectangle(TBRush, X, Y, Wi, He)
+    TBRush.Dispose()
+    If lBitmap IsNot Nothing Then lBitmap.Dispose()
     TBRush = Nothing
     lBitmap = Nothing
 
@@ -1177,6 +1195,9 @@ Public Sub DrawHatchStyleRectangle(ByVal X As Long, ByVal Y As Long, ByVal Wi As
     Me.Draw_Bitmap_AsPattern(hhb, X, Y, Wi, He, RotateAngle)
 
 
+    hug.Dispose()
+    hhb.Dispose()
+    hehe.Dispose()
     hhb = Nothing
     hehe = Nothing
     hug = Nothing
@@ -1266,6 +1287,8 @@ End Sub
         Else
             Related_Graphics.DrawImage(HHg, xDes, yDes, HBmp.Width, HBmp.Height)
         End If
+        If BPugrt IsNot Nothing Then BPugrt.Dispose()
+        If HHg IsNot Nothing Then HHg.Dispose()
         HHg = Nothing
     End Sub
 
@@ -1299,6 +1322,8 @@ End Sub
         Else
             Related_Graphics.DrawImage(HHg, DestRet, SorRet, GraphicsUnit.Pixel)
         End If
+        If BPugrt IsNot Nothing Then BPugrt.Dispose()
+        If HHg IsNot Nothing Then HHg.Dispose()
         HHg = Nothing
     End Sub
     Public Sub DrawImageSpecial1(ByRef TBmp As Bitmap, ByVal xDes As Long, ByVal yDes As Long, Optional ByVal Opacity As Long = 255)
@@ -1397,6 +1422,7 @@ End Sub
                     lBlend.Positions = TP
                     RGrad.InterpolationColors = lBlend
                     Related_Graphics.FillPolygon(RGrad, PontsArray, FillMode.Alternate)
+                    RGrad.Dispose()
                 Else
                     Related_Graphics.FillPolygon(FillBrush, PontsArray, FillMode.Alternate)
                 End If
@@ -1410,6 +1436,8 @@ End Sub
             DrawPen.DashStyle = l_PenDashStyle
             Related_Graphics.DrawPolygon(DrawPen, PontsArray)
         End If
+        If DrawPen IsNot Nothing Then DrawPen.Dispose()
+        If FillBrush IsNot Nothing Then FillBrush.Dispose()
 
     End Sub
     Public Sub DrawShapeFromAbsolutePath(ByVal AbsulotePathString As String, Optional ByVal DrawWidth As Long = 1, _
@@ -1467,6 +1495,7 @@ End Sub
                     RRGrad.InterpolationColors = lBlend
 
                     Related_Graphics.FillPath(RRGrad, ShapePath)
+                    RRGrad.Dispose()
                 Else
                     Related_Graphics.FillPath(FillBrush, ShapePath)
                 End If
@@ -1484,6 +1513,8 @@ End Sub
 LT:
             Related_Graphics.DrawPath(DrawPen, ShapePath)
         End If
+        If DrawPen IsNot Nothing Then DrawPen.Dispose()
+        If FillBrush IsNot Nothing Then FillBrush.Dispose()
     End Sub
 
     
@@ -1545,12 +1576,12 @@ LT:
         'The data is converted to Long data
         sData = Replace(sData, "-", vbNullString)
 
-        ' With the hyphens removed, 32 hex digits remain and are read as four 8-digit parts in
-        ' string order. GdipCreateEffect writes the handle into CreateEffect itself.
+        ' With the hyphens removed, 32 hex digits remain and are read as four 32-bit parts in
+        ' GUID memory order. GdipCreateEffect writes the handle into CreateEffect itself.
         lData1 = Val("&H" & Left(sData, 8))
-        lData2 = Val("&H" & Mid(sData, 9, 8))
-        lData3 = Val("&H" & Mid(sData, 17, 8))
-        lData4 = Val("&H" & Mid(sData, 25, 8))
+        lData2 = Val("&H" & Mid(sData, 13, 4) & Mid(sData, 9, 4))
+        lData3 = Val("&H" & Mid(sData, 23, 2) & Mid(sData, 21, 2) & Mid(sData, 19, 2) & Mid(sData, 17, 2))
+        lData4 = Val("&H" & Mid(sData, 31, 2) & Mid(sData, 29, 2) & Mid(sData, 27, 2) & Mid(sData, 25, 2))
 
         'Effect object created
 
