@@ -86,6 +86,7 @@ Public Class Cls2010Gradient
         ' Older layout: a count, then five values per stop in the order R, G, B, opacity percent,
         ' position percent.
         FileOpen(1, TmpFileName, OpenMode.Input)
+        Try
         Input(1, TmpLng)
         For cnt = 1 To TmpLng
             TmpGrc = New Cls2010AnuClr
@@ -97,7 +98,9 @@ Public Class Cls2010Gradient
             ClcGrd.Add(TmpGrc)
             TmpGrc = Nothing
         Next cnt
-        FileClose(1)
+        Finally
+            FileClose(1)
+        End Try
 
         GradFilePath = TmpFileName
 
@@ -824,10 +827,12 @@ Public Class Cls2010Gradient
         ' The caches are rebuilt only when missing or when forced, so after the stops change a
         ' caller must pass ForcePreviewImageRefresh to see the change.
         If l_InPrevGrad Is Nothing Or ForcePreviewImageRefresh Then
+            If Not l_InPrevGrad Is Nothing Then l_InPrevGrad.Dispose()
             l_InPrevGrad = New Bitmap(GradPrevImageWi, GradPrevImageHe, System.Drawing.Imaging.PixelFormat.Format24bppRgb)
             FRSH = True
         End If
         If l_GradPrevBMP_ALPHA Is Nothing Or ForcePreviewImageRefresh Then
+            If Not l_GradPrevBMP_ALPHA Is Nothing Then l_GradPrevBMP_ALPHA.Dispose()
             l_GradPrevBMP_ALPHA = New Bitmap(GradPrevImageWi, GradPrevImageHe, System.Drawing.Imaging.PixelFormat.Format24bppRgb)
             FRSH = True
         End If
@@ -863,6 +868,8 @@ Public Class Cls2010Gradient
 
                     Grph = System.Drawing.Graphics.FromImage(l_InPrevGrad)
                     Grph.FillRectangle(grbr, 0, 0, l_InPrevGrad.Width, l_InPrevGrad.Height)
+                    Grph.Dispose()
+                    grbr.Dispose()
 
 
                     agbr = New System.Drawing.Drawing2D.LinearGradientBrush(New System.Drawing.Point(0, 0), New System.Drawing.Point(GradPrevImageWi, 0), Color.Black, Color.White)
@@ -874,6 +881,8 @@ Public Class Cls2010Gradient
 
                     AGrph = System.Drawing.Graphics.FromImage(l_GradPrevBMP_ALPHA)
                     AGrph.FillRectangle(agbr, 0, 0, l_GradPrevBMP_ALPHA.Width, l_GradPrevBMP_ALPHA.Height)
+                    AGrph.Dispose()
+                    agbr.Dispose()
                 End If
             End If
         End If
@@ -890,7 +899,9 @@ Public Class Cls2010Gradient
             Dim OutGr As Graphics
             OutBmp = New Bitmap(GradPrevImageWi, GradPrevImageHe, mBmp.PixelFormat)
             OutGr = Graphics.FromImage(OutBmp)
-            OutGr.DrawImage(mBmp, New Rectangle(0, 0, OutBmp.Width, OutBmp.Height), New Rectangle(0, 0, mBmp.Width - 1, mBmp.Height - 1), GraphicsUnit.Pixel)
+            OutGr.DrawImage(mBmp, New Rectangle(0, 0, OutBmp.Width, OutBmp.Height), New Rectangle(0, 0, mBmp.Width, mBmp.Height), GraphicsUnit.Pixel)
+            OutGr.Dispose()
+            mBmp.Dispose()
             mBmp = OutBmp.Clone
             OutBmp.Dispose()
             OutBmp = Nothing
@@ -899,6 +910,7 @@ Public Class Cls2010Gradient
         If DrawBorder Then
             GR = System.Drawing.Graphics.FromImage(mBmp)
             GR.DrawRectangle(Pens.Gray, 0, 0, mBmp.Width - 1, mBmp.Height - 1)
+            GR.Dispose()
         End If
         Return mBmp
 
