@@ -185,12 +185,14 @@ Public Class Cls2010LineVectorialObj
         Else
             BitBltBlueChLowValueFast(lMsk, tmpBmp)
             SetSrcBitmap_As_DesBitmap_AlphaChannel(lPic, lMsk, 0, 0, CShort(lMsk.Width), CShort(lMsk.Height), 0, 0, 0)
+            lMsk.Dispose()
             lMsk = Nothing
         End If
 
        
 
         GPP = Nothing
+        tmpBmp.Dispose()
         tmpBmp = Nothing
         ' Every path returns 0.
         Return 0#
