@@ -100,6 +100,7 @@ Public Class Cls2010PathVectorial
                 myMatrix.Translate(-MyPathBounds.Left + VB.IIf(l_Wi < 0, Math.Abs(MyPathBounds.Width) * -1, 0), -MyPathBounds.Top + VB.IIf(l_He < 0, Math.Abs(MyPathBounds.Height) * -1, 0))
 
                 l_ClsPath.Transform(myMatrix)
+                myMatrix.Dispose()
                 l_ContourLen = FindPathContourLen(l_ClsPath, l_PathFlattenPoints)
 
                 PathBounds = l_ClsPath.GetBounds()
@@ -111,12 +112,13 @@ Public Class Cls2010PathVectorial
     Private Function FindPathContourLen(ByRef l_Path As Drawing2D.GraphicsPath, Optional ByRef outFlattenPathPoints() As System.Drawing.PointF = Nothing) As Double
         Dim i As Long, j As Long, sngFlatness As Integer = 15
         Dim FlattenPathPoints() As System.Drawing.PointF, n As Double
-        Dim FlattenPath As New Drawing2D.GraphicsPath, TotalPoints As Integer, Dist As Double, seg_poitnloc As Integer
+        Dim FlattenPath As Drawing2D.GraphicsPath, TotalPoints As Integer, Dist As Double, seg_poitnloc As Integer
 
         FlattenPath = l_Path.Clone()
         ' A tolerance of 0.05 turns curves into short straight segments before resampling.
         FlattenPath.Flatten(Nothing, 0.05)
         FlattenPathPoints = FlattenPath.PathPoints
+        FlattenPath.Dispose()
         If l_PathIsClosed = True Then
             ' For a closed path the first point is appended, so the closing segment counts toward
             ' the length.
