@@ -85,7 +85,7 @@ Public Class Cls2010PatternTexture : Implements IDisposable
 
         ' When the file is missing, the current image is kept.
         If IsFileExist(lImageFilePath) Then
-            lImage = Nothing
+            If lImage IsNot Nothing Then lImage.Dispose() : lImage = Nothing
             lImage = New Bitmap(lImageFilePath)
         End If
 
@@ -127,7 +127,9 @@ Public Class Cls2010PatternTexture : Implements IDisposable
         DesPatternTextureCls.l_ScaleRatioX = Me.l_ScaleRatioX
         DesPatternTextureCls.l_ScaleRatioY = Me.l_ScaleRatioY
         DesPatternTextureCls.lRotateAngle = Me.lRotateAngle
-        DesPatternTextureCls.lImage = CType(Me.lImage.Clone, Bitmap)
+        Dim newImage As Bitmap = CType(Me.lImage.Clone, Bitmap)
+        If DesPatternTextureCls.lImage IsNot Nothing Then DesPatternTextureCls.lImage.Dispose()
+        DesPatternTextureCls.lImage = newImage
         DesPatternTextureCls.l_StyleCustomTexturePattern_OffsetX_Prec = Me.l_StyleCustomTexturePattern_OffsetX_Prec
         DesPatternTextureCls.l_StyleCustomTexturePattern_OffsetY_Prec = Me.l_StyleCustomTexturePattern_OffsetY_Prec
         DesPatternTextureCls.lIntensity = Me.lIntensity
