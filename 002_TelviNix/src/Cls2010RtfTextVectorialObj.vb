@@ -29,17 +29,19 @@ Public Class Cls2010RtfTextVectorialObj
                 l_RichTextBox.Rtf = value
             Catch ex As Exception
                 l_RichTextBox.Text = value
+                value = l_RichTextBox.Rtf
             End Try
 
             A = l_RichTextBox.Text
+            l_RichTextBox.Dispose()
 
             ' Text that is empty or holds only spaces, line breaks or tabs counts as blank, and
             ' the placeholder RTF is stored in its place.
-            If A = "" Or Replace(Replace(Replace(A, " ", ""), vbNewLine, ""), vbTab, "") = "" Then
+            If A = "" Or Replace(Replace(Replace(Replace(A, " ", ""), vbNewLine, ""), vbLf, ""), vbTab, "") = "" Then
                 l_RTF_Text = Rtf_Text_Empty_Const
             Else
                 ' The value is stored as given, not the parsed form. Plain text that failed RTF
-                ' parsing is kept as plain text.
+                ' parsing is stored as the RTF of that plain text.
                 l_RTF_Text = value
             End If
 
@@ -241,7 +243,8 @@ Public Class Cls2010RtfTextVectorialObj
 
                 Dim l_Graphics As Graphics
                 l_Graphics = Graphics.FromImage(lTmp_Bmp_Msk)
-                l_Graphics.FillRectangle(New SolidBrush(SystemColors.Highlight), 0, 0, lTmp_Bmp_Msk.Width, lTmp_Bmp_Msk.Height)
+                l_Graphics.FillRectangle(SystemBrushes.Highlight, 0, 0, lTmp_Bmp_Msk.Width, lTmp_Bmp_Msk.Height)
+                l_Graphics.Dispose()
 
                 Dim l_ClsBmpApi As New ClassBitmapFunctions1
                 l_ClsBmpApi.PosAlphaMaskBlt24(lPic, lPic, lTmp_Bmp_Msk, lTmp_Bmp, EffectsSecurityBorder, _
@@ -259,9 +262,11 @@ Public Class Cls2010RtfTextVectorialObj
                     ' lTmp_Bmp_Msk.
                     H_Center_Abs = l_RichTextBoxPrintCtrl_.GetPositionFromCharIndex(l_RelatedRTFeditor.SelectionStart + l_RelatedRTFeditor.SelectionLength)
                     l_Graphics = Graphics.FromImage(l_Rtf_Text_Bmp_lPic)
-                    l_Graphics.FillRectangle(Brushes.Black, H_Center_Abs.X, H_Center_Abs.Y, 2, l_RichTextBoxPrintCtrl_.SelectionFont.Height)
+                    l_Graphics.FillRectangle(Brushes.Black, H_Center_Abs.X, H_Center_Abs.Y, 2, If(l_RichTextBoxPrintCtrl_.SelectionFont, l_RichTextBoxPrintCtrl_.Font).Height)
+                    l_Graphics.Dispose()
                     l_Graphics = Graphics.FromImage(lTmp_Bmp_Msk)
-                    l_Graphics.FillRectangle(Brushes.White, H_Center_Abs.X, H_Center_Abs.Y, 2, l_RichTextBoxPrintCtrl_.SelectionFont.Height)
+                    l_Graphics.FillRectangle(Brushes.White, H_Center_Abs.X, H_Center_Abs.Y, 2, If(l_RichTextBoxPrintCtrl_.SelectionFont, l_RichTextBoxPrintCtrl_.Font).Height)
+                    l_Graphics.Dispose()
                 End If
                 l_ClsBmpApi = Nothing
                 '###################################################
@@ -297,7 +302,8 @@ Public Class Cls2010RtfTextVectorialObj
                     ' inclusive, so the caret height also covers the position after the last
                     ' character.
                     l_Start = l_RichTextBoxPrintCtrl_.GetFirstCharIndexFromLine(l_LineOfTyping)
-                    l_End = l_Start + l_RichTextBoxPrintCtrl_.Lines(l_LineOfTyping).Length
+                    l_End = l_RichTextBoxPrintCtrl_.GetFirstCharIndexFromLine(l_LineOfTyping + 1) - 1
+                    If l_End < 0 Then l_End = Len(l_RichTextBoxPrintCtrl_.Text)
 
                     Dim H_rtfLastSelectionStart As Long
                     Dim H_rtfLastSelectionLength As Long
@@ -310,7 +316,7 @@ Public Class Cls2010RtfTextVectorialObj
                     ' afterwards.
                     For I = l_Start To l_End
                         l_RichTextBoxPrintCtrl_.SelectionStart = I
-                        l_TextCaret_Height = Math.Max(l_TextCaret_Height, l_RichTextBoxPrintCtrl_.SelectionFont.Height)
+                        l_TextCaret_Height = Math.Max(l_TextCaret_Height, If(l_RichTextBoxPrintCtrl_.SelectionFont, l_RichTextBoxPrintCtrl_.Font).Height)
                     Next
                     l_RichTextBoxPrintCtrl_.SelectionStart = H_rtfLastSelectionStart
                     l_RichTextBoxPrintCtrl_.SelectionLength = H_rtfLastSelectionLength
@@ -321,7 +327,8 @@ Public Class Cls2010RtfTextVectorialObj
                     l_Graphics = Graphics.FromImage(l_Rtf_Text_Bmp_lPic)
                     ' The preview caret is 4 pixels wide, centred on the caret X by the -2 shift,
                     ' and white because preview text is white on black.
-                    l_Graphics.FillRectangle(New SolidBrush(Color.FromArgb(255, 255, 255, 255)), H_Center_Abs.X - 2, H_Center_Abs.Y, 4, l_TextCaret_Height)
+                    l_Graphics.FillRectangle(Brushes.White, H_Center_Abs.X - 2, H_Center_Abs.Y, 4, l_TextCaret_Height)
+                    l_Graphics.Dispose()
                 End If
             End If
 
@@ -379,8 +386,10 @@ Public Class Cls2010RtfTextVectorialObj
 
             Dim l_APIBmpFunctions As New ClassBitmapFunctions1
             Dim Pointer_ApplayPresets As IntPtr
+            Dim h_ThresholdPin As GCHandle = GCHandle.Alloc(ThresholdTemp, GCHandleType.Pinned)
             Pointer_ApplayPresets = Marshal.UnsafeAddrOfPinnedArrayElement(ThresholdTemp, 0)
             l_APIBmpFunctions.ApplayRgb3Lut(l_Rtf_Text_Bmp_lPic, Pointer_ApplayPresets, Pointer_ApplayPresets, Pointer_ApplayPresets)
+            h_ThresholdPin.Free()
 
         End If
 
@@ -424,15 +433,20 @@ Public Class Cls2010RtfTextVectorialObj
         ' In 6-channel mode the mask stays a separate 24-bit bitmap. Otherwise it is written into
         ' lPic's alpha channel and lMsk is cleared, so the caller must read the shape from lPic's
         ' alpha.
-        If VB6_6ChannelMode Then
-            BitBltBlChLowValueFast_And_CopyBlCh_to_GrAndRdCh(lMsk, l_Rtf_Text_Bmp_lMsk)
-        Else
-            BitBltBlueChLowValueFast(lMsk, l_Rtf_Text_Bmp_lMsk)
+        If Not RenderForPreviewMode Then
+            If VB6_6ChannelMode Then
+                BitBltBlChLowValueFast_And_CopyBlCh_to_GrAndRdCh(lMsk, l_Rtf_Text_Bmp_lMsk)
+            Else
+                BitBltBlueChLowValueFast(lMsk, l_Rtf_Text_Bmp_lMsk)
 
-            SetSrcBitmap_As_DesBitmap_AlphaChannel(lPic, lMsk, 0, 0, lMsk.Width, lMsk.Height, 0, 0, 0)
-            lMsk = Nothing
+                SetSrcBitmap_As_DesBitmap_AlphaChannel(lPic, lMsk, 0, 0, lMsk.Width, lMsk.Height, 0, 0, 0)
+                lMsk = Nothing
+            End If
         End If
 
+        l_RichTextBoxPrintCtrl_.Dispose()
+        l_Rtf_Text_Bmp_lPic.Dispose()
+        If Not l_Rtf_Text_Bmp_lMsk Is Nothing Then l_Rtf_Text_Bmp_lMsk.Dispose()
         l_Rtf_Text_Bmp_lPic = Nothing
         l_Rtf_Text_Bmp_lMsk = Nothing
         Exit Sub
@@ -478,9 +492,12 @@ WhatHappen:
         ' The whole mask-sized image is stretched into lsrcRect, which is centred on xCtr and
         ' yCtr. NearestNeighbor keeps zoomed pixels blocky.
         lGraphics.DrawImage(l_Rtf_Text_Bmp_lPic, lsrcRect, ldestRect, GraphicsUnit.Pixel)
+        lGraphics.Dispose()
 
+        l_Rtf_Text_Bmp_lPic.Dispose()
         l_Rtf_Text_Bmp_lPic = Nothing
 
+        l_lMsk.Dispose()
         l_lMsk = Nothing
 
     End Sub
@@ -523,9 +540,12 @@ WhatHappen:
                            l_WM_W, l_WM_H)
 
         lGraphics.DrawImage(l_Rtf_Text_Bmp_lPic, lsrcRect, ldestRect, GraphicsUnit.Pixel)
+        lGraphics.Dispose()
 
+        l_Rtf_Text_Bmp_lPic.Dispose()
         l_Rtf_Text_Bmp_lPic = Nothing
 
+        l_lMsk.Dispose()
         l_lMsk = Nothing
 
     End Sub
