@@ -151,17 +151,20 @@ Partial Public Class Cls2010Styles
         InBxY = 0
         Select Case Me.PosStyleType_SelectedStyle
             Case PosStyleType.PosStyleType_Transparent    'Deve essere disegnato nulla o cmq lo sfondo prima di tutto il resto. L'unico modo è fare un foreach tra tutte le cornici, disegnare lo sfondo e poi chiamare il disengo degli stili
-                ' This fills the block with opaque black and returns. The texture, hatch,
-                ' scale-back and preview steps are not run.
+                ' This fills the block with opaque black, scales a reduced bitmap back and
+                ' returns. The texture, hatch and preview steps are not run.
                 GDipDraw.DrawRectangle(InBxX, InBxY, InW, InH, 1, Nothing, Color.FromArgb(255, 0, 0, 0), False, True, Drawing2D.PenAlignment.Inset, Drawing2D.DashStyle.Solid)
+                If GdiP_LimitStyleResolution_Active = True Then
+                    CopyReducedStyleToBitmap(l_Bitmap, l_ResizeBitmap, New Rectangle(GdiP_LimitStyleResolution_OrgX, GdiP_LimitStyleResolution_OrgY, GdiP_LimitStyleResolution_OrgW, GdiP_LimitStyleResolution_OrgH), New Rectangle(x1, y1, W1, H1))
+                End If
                 Exit Sub
 
             Case PosStyleType.PosStyleType_Custom_Gradient    'Gradienti
 
                 Dim l_m_Alpha As Long
                 ' In mask-only mode the gradient is drawn at full alpha, and the method returns
-                ' right after it. The texture, hatch, scale-back and preview steps are then not
-                ' run.
+                ' right after it, once a reduced bitmap is scaled back. The texture, hatch and
+                ' preview steps are then not run.
                 If DrawOnlyGradMask = True Then
                     l_m_Alpha = 255
                 Else
@@ -192,7 +195,12 @@ Partial Public Class Cls2010Styles
 
                 End Select
 
-                If DrawOnlyGradMask = True Then Exit Sub
+                If DrawOnlyGradMask = True Then
+                    If GdiP_LimitStyleResolution_Active = True Then
+                        CopyReducedStyleToBitmap(l_Bitmap, l_ResizeBitmap, New Rectangle(GdiP_LimitStyleResolution_OrgX, GdiP_LimitStyleResolution_OrgY, GdiP_LimitStyleResolution_OrgW, GdiP_LimitStyleResolution_OrgH), New Rectangle(x1, y1, W1, H1))
+                    End If
+                    Exit Sub
+                End If
             Case PosStyleType.PosStyleType_Custom_Image
 
                 GDipDraw.RotateFlipOnCustomAxis(x1, y1, x1 + W1, y1 + H1, AngDeg, FlipH, FlipV)
@@ -223,6 +231,7 @@ Partial Public Class Cls2010Styles
                            StyleCustomImageAngle, StyleCustomImageWrapMode, FlipH, FlipV,
                            StyleCustomImage_OffsetX_Prec * l_SupportBitmap.Width / 100,
                            StyleCustomImage_OffsetY_Prec * l_SupportBitmap.Height / 100, 100, 100)
+                                l_SupportBitmap.Dispose()
                                 l_SupportBitmap = Nothing
                                 '
                                 Dim l_ClassBitmapFunctions1 As New ClassBitmapFunctions1
@@ -263,6 +272,7 @@ Partial Public Class Cls2010Styles
                            StyleCustomImageAngle, StyleCustomImageWrapMode, FlipH, FlipV,
                            StyleCustomImage_OffsetX_Prec * l_SupportBitmap.Width / 100,
                            StyleCustomImage_OffsetY_Prec * l_SupportBitmap.Height / 100, 100, 100)
+                                l_SupportBitmap.Dispose()
                                 l_SupportBitmap = Nothing
                                 '
                                 Dim l_ClassBitmapFunctions1 As New ClassBitmapFunctions1
@@ -277,8 +287,8 @@ Partial Public Class Cls2010Styles
                     Else
                         GDipDraw.Draw_Bitmap_AsPattern(StyleCustomImageMaskScaled, InBxX, InBxY, InW, InH,
                            StyleCustomImageAngle, StyleCustomImageWrapMode, FlipH, FlipV,
-                           StyleCustomImage_OffsetX_Prec * StyleCustomImageMask.Width / 100,
-                           StyleCustomImage_OffsetY_Prec * StyleCustomImageMask.Height / 100, 100, 100)
+                           StyleCustomImage_OffsetX_Prec * StyleCustomImageMaskScaled.Width / 100,
+                           StyleCustomImage_OffsetY_Prec * StyleCustomImageMaskScaled.Height / 100, 100, 100)
                         '
                         Dim l_ClassBitmapFunctions1 As New ClassBitmapFunctions1
                         With l_ClassBitmapFunctions1
@@ -351,6 +361,7 @@ Partial Public Class Cls2010Styles
                     ' is combined after it, so the order of passes is style, then texture, then
                     ' hatch.
                     BitBltMultValue(GdiP_LimitStyleResolution_l_Bitmap, tmpImg, 0, 0, GdiP_LimitStyleResolution_l_Bitmap.Width, GdiP_LimitStyleResolution_l_Bitmap.Height, 0, 0, 0)
+                    tmpImg.Dispose()
                 End If
 
             Case PosStyleTexture.PosStyleTexture_DefaultTexture
@@ -372,6 +383,7 @@ Partial Public Class Cls2010Styles
                 GDipDraw.DrawHatchStyleRectangle(InBxX, InBxY, InW, InH, GridHatchStyle, Nothing, Nothing, GridHatchAngle)
             End If
             BitBltMultValue(GdiP_LimitStyleResolution_l_Bitmap, tmpImg, 0, 0, GdiP_LimitStyleResolution_l_Bitmap.Width, GdiP_LimitStyleResolution_l_Bitmap.Height, 0, 0, 0)
+            tmpImg.Dispose()
         End If
 
         ' The reduced result is stretched back over the caller's original rectangle. The source
@@ -389,8 +401,10 @@ Partial Public Class Cls2010Styles
             Des_RectF.Height = GdiP_LimitStyleResolution_OrgH
             l_Graph.InterpolationMode = Drawing2D.InterpolationMode.Bilinear    'Prevent square on scale edges, its more smooth like film grain style ingine
             l_Graph.DrawImage(l_ResizeBitmap, Des_RectF, Src_RectF, GraphicsUnit.Pixel)
+            l_Graph.Dispose()
         End If
 
+        If l_ResizeBitmap IsNot Nothing Then l_ResizeBitmap.Dispose()
         l_ResizeBitmap = Nothing
         GDipDraw = Nothing
         tmpImg = Nothing
@@ -400,10 +414,11 @@ Partial Public Class Cls2010Styles
         '
         l_StylePrevImageMask = Nothing
         ' The preview is rebuilt on every call at PrevImageW x PrevImageH, which is 200x200 by
-        ' default. The block is stretched to fit without keeping its aspect ratio.
+        ' default. The caller's drawn area is stretched to fit without keeping its aspect ratio.
         l_StylePrevImageMask = New Bitmap(PrevImageW, PrevImageH, Imaging.PixelFormat.Format24bppRgb)
         Dim l_Graph2 As Graphics = Graphics.FromImage(l_StylePrevImageMask)
-        l_Graph2.DrawImage(l_Bitmap, New Rectangle(0, 0, l_StylePrevImageMask.Width, l_StylePrevImageMask.Height), New Rectangle(x1, y1, InW, InH), GraphicsUnit.Pixel)
+        l_Graph2.DrawImage(l_Bitmap, New Rectangle(0, 0, l_StylePrevImageMask.Width, l_StylePrevImageMask.Height), If(GdiP_LimitStyleResolution_Active, New Rectangle(GdiP_LimitStyleResolution_OrgX, GdiP_LimitStyleResolution_OrgY, GdiP_LimitStyleResolution_OrgW, GdiP_LimitStyleResolution_OrgH), New Rectangle(x1, y1, W1, H1)), GraphicsUnit.Pixel)
+        l_Graph2.Dispose()
     End Sub
 
     ''' <summary>
@@ -417,6 +432,14 @@ Partial Public Class Cls2010Styles
 
         Me.PosStyle_RelatedEffectsBuffer_Enabled = l_PosStyle_EnableStyleSupport
         Me.PosStyle_EnableStyleSupport = l_PosStyle_EnableStyleSupport
+    End Sub
+
+    Private Shared Sub CopyReducedStyleToBitmap(ByVal l_Bitmap As Bitmap, ByVal l_ResizeBitmap As Bitmap, ByVal Des_Rect As Rectangle, ByVal Src_Rect As Rectangle)
+        Using l_Graph As Graphics = Graphics.FromImage(l_Bitmap)
+            l_Graph.InterpolationMode = Drawing2D.InterpolationMode.Bilinear
+            l_Graph.DrawImage(l_ResizeBitmap, Des_Rect, Src_Rect, GraphicsUnit.Pixel)
+        End Using
+        l_ResizeBitmap.Dispose()
     End Sub
 
 End Class
