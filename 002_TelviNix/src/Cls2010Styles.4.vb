@@ -11,9 +11,9 @@ Partial Public Class Cls2010Styles
     ''' Adding, removing or reordering any field breaks loading of saved records.
     ''' </summary>
     Public Function GetClassDataToString_OLDVB6(Optional ByVal CompressStyleBitmaps_to_JPEG As Boolean = False, Optional ByVal IncludeStylePreviewImage As Boolean = True) As String
-        ' Any runtime error jumps to herror, which returns the record built so far. A null
-        ' PosStyle_Gradient, PosStyle_Texture or PosStyle_Pattern therefore yields a truncated
-        ' record instead of an exception.
+        ' Any runtime error jumps to herror, which passes the error on to the caller. A null
+        ' PosStyle_Gradient, PosStyle_Texture or PosStyle_Pattern therefore raises an exception
+        ' instead of yielding a truncated record.
         On Error GoTo herror
         Dim t_ImageCompresstionFormat As PPP_InnerFileCompresstionFormat
         Dim RetStr As String
@@ -79,7 +79,7 @@ Partial Public Class Cls2010Styles
         RetStr = RetStr & ConvPath(HQGdiP_ShapePath_Str) & InfoSplitterTag(-1)
 
         RetStr = RetStr & ConvPath(HQGdiP_GradShapePath_Str) & InfoSplitterTag(-1)
-        RetStr = RetStr & ConvPath(HQGdiP_GradRadialPath_Str) & l_GradScaleRatioX & InfoSplitterTag(-1)
+        RetStr = RetStr & ConvPath(HQGdiP_GradRadialPath_Str) & InfoSplitterTag(-1)
         RetStr = RetStr & l_GradScaleRatioX & InfoSplitterTag(-1)
         RetStr = RetStr & l_GradScaleRatioY & InfoSplitterTag(-1)
         ' These two empty fields keep the field count. Dropping them shifts every later position
@@ -224,8 +224,8 @@ Partial Public Class Cls2010Styles
         ' Without bitmaps the record ends after the NeedSaveBitmaps flag, with no padding.
         Return RetStr
 herror:
-        ' Returns whatever was built before the error.
-        Return RetStr
+        ' Passes the error on so that no partial record is returned.
+        Throw Err.GetException()
     End Function
 
 End Class
