@@ -237,7 +237,7 @@ Partial Public Class Cls2010Styles
             PosStyle_Texture.ScaleY = 100
         End If
 
-        PosStyle_Texture.lRotateAngle = ecString(7)
+        PosStyle_Texture.lRotateAngle = ecString(If(StyleTypeVer > 1.08, 9, 7))
         
         ' V1.00 records have no load flag, so the texture file is loaded here.
         If aHeaderInfo(1) = "V1.00" Then
@@ -263,7 +263,7 @@ Partial Public Class Cls2010Styles
             PosStyle_Pattern.ScaleY = 100
         End If
         
-        PosStyle_Pattern.lRotateAngle = tString(7)
+        PosStyle_Pattern.lRotateAngle = tString(If(StyleTypeVer > 1.08, 9, 7))
         
         If aHeaderInfo(1) = "V1.00" Then
             PosStyle_Pattern.LoadClsImageFile()
