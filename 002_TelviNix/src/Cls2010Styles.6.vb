@@ -19,8 +19,11 @@ Partial Public Class Cls2010Styles
 
         ' File number 1 is fixed, so this fails if number 1 is already open elsewhere.
         FileOpen(1, StyleFileName, OpenMode.Binary)
-        FilePut(1, SaveStyleData)
-        FileClose(1)
+        Try
+            FilePut(1, SaveStyleData)
+        Finally
+            FileClose(1)
+        End Try
 
         ' This is set only after the write completes, so an exception leaves the previous name.
         l_CurrentStyleFileName = StyleFileName
@@ -37,9 +40,16 @@ Partial Public Class Cls2010Styles
         Dim SaveStyleData As String
         SaveStyleData = GetClassDataToString(False, True, False, False)
 
+        If FileIO.FileSystem.FileExists(StyleFileName) Then
+            FileIO.FileSystem.DeleteFile(StyleFileName)
+        End If
+
         FileOpen(1, StyleFileName, OpenMode.Binary)
-        FilePut(1, SaveStyleData)
-        FileClose(1)
+        Try
+            FilePut(1, SaveStyleData)
+        Finally
+            FileClose(1)
+        End Try
 
         l_CurrentStyleFileName = StyleFileName
 
@@ -65,9 +75,12 @@ Partial Public Class Cls2010Styles
             Dim LoadStyleData As String
             ' The buffer is sized to the file length so FileGet reads the whole file. CInt throws
             ' for lengths above the Integer range.
-            LoadStyleData = Space(CInt(LOF(1)))
-            FileGet(1, LoadStyleData)
-            FileClose(1)
+            Try
+                LoadStyleData = Space(CInt(LOF(1)))
+                FileGet(1, LoadStyleData)
+            Finally
+                FileClose(1)
+            End Try
 
             ' .grd files are parsed again from the path, and l_CurrentStyleFileName stays empty
             ' for them.
@@ -88,9 +101,12 @@ Partial Public Class Cls2010Styles
 
             FileOpen(1, StyleFileName, OpenMode.Binary)
             Dim LoadStyleData As String
-            LoadStyleData = Space(CInt(LOF(1)))
-            FileGet(1, LoadStyleData)
-            FileClose(1)
+            Try
+                LoadStyleData = Space(CInt(LOF(1)))
+                FileGet(1, LoadStyleData)
+            Finally
+                FileClose(1)
+            End Try
 
             If AutoSaveStylePrevImage = True Then 'Autosave Style Image
                 Dim StylePrevFileName As String
@@ -260,7 +276,7 @@ StdLoad:
     End Function
 
     Public Function SetClassDataFromBasicGradientFile(GradientFile As String, Optional SaveStylePrevImageFileName As String = "") As Boolean
-        ' Errors inside LoadGradient do not stop this method, and it still returns True after a
+        ' Errors inside LoadGradient do not stop this method, but it returns False after a
         ' failed parse.
         On Error Resume Next
         SetClassDataFromBasicGradientFile = False
@@ -272,6 +288,7 @@ StdLoad:
         ' raises NewStyleLoaded, so listeners get the event twice from this method.
         Me.ResetClass(False)
         PosStyle_Gradient.LoadGradient(GradientFile)
+        If Err.Number <> 0 Then Exit Function
         PosStyleType_SelectedStyle = PosStyleType.PosStyleType_Custom_Gradient
         ' CustomColors has no case in RefreshGrads, so later refreshes leave the loaded gradient
         ' stops untouched.
@@ -297,6 +314,7 @@ StdLoad:
 
         Me.ResetClass(False)
         PosStyle_Gradient.SetClassDataFromString(GradientString)
+        If Err.Number <> 0 Then Exit Function
         PosStyleType_SelectedStyle = PosStyleType.PosStyleType_Custom_Gradient
         PosStyleType_m_GradColors = PosStyleGradColorsType.PosStyleGradColorsType_CustomColors
         PosStyleType_m_GradShape = PosStyleGradShapeMode.PosStyleGradShapeMode_GradMode_Linear
@@ -314,6 +332,7 @@ StdLoad:
         Dim ImageRatioWH As Double
         Dim RatioWH As Double
 
+        If StyleCustomImageScaled IsNot Nothing Then StyleCustomImageScaled.Dispose()
         StyleCustomImageScaled = Nothing
 
         ' And binds tighter than Or, so this reads (both scales 100 and mode not 1000/1001) or
@@ -371,6 +390,7 @@ StdLoad:
             End If
 
             HTM.DrawImage(StyleCustomImage, tmpDR, tmpSR, GraphicsUnit.Pixel)
+            HTM.Dispose()
 
             StyleCustomImageScaled = Nothing
             StyleCustomImageScaled = New Bitmap(OutW, OutH, System.Drawing.Imaging.PixelFormat.Format24bppRgb)
@@ -378,7 +398,9 @@ StdLoad:
 
             ' The fill must come before drawing so that fit-mode margins and corners exposed by
             ' rotation show StyleCustomImageBackColor.
-            DEST.FillRectangle(New SolidBrush(StyleCustomImageBackColor), 0, 0, OutW, OutH)
+            Using BackBrush As New SolidBrush(StyleCustomImageBackColor)
+                DEST.FillRectangle(BackBrush, 0, 0, OutW, OutH)
+            End Using
 
             If StyleCustomImageAngle Mod 360 <> 0 Then
                 'SET CENTER
@@ -395,6 +417,7 @@ StdLoad:
             ' 100 and OffsetX 10 give x = 50 + 20 = 70.
             DEST.DrawImage(MyBMP, CInt((OutW - RealW) / 2) + StyleCustomImage_OffsetX_Prec * OutW / 100!, CInt(((OutH - RealH) / 2)) + StyleCustomImage_OffsetY_Prec * OutH / 100!, CInt(RealW), CInt(RealH))
 
+            DEST.Dispose()
             MyBMP.Dispose()
             MyBMP = Nothing
 
@@ -424,9 +447,11 @@ StdLoad:
                     DEST.InterpolationMode = System.Drawing.Drawing2D.InterpolationMode.Bilinear
                 End If
                 DEST.DrawImage(StyleCustomImage, tDR, tSR, GraphicsUnit.Pixel)
+                DEST.Dispose()
 
                 ' The mask is rescaled only in this branch. The fit-mode branch leaves
                 ' StyleCustomImageMaskScaled as it was.
+                If StyleCustomImageMaskScaled IsNot Nothing Then StyleCustomImageMaskScaled.Dispose()
                 StyleCustomImageMaskScaled = Nothing
                 If StyleCustomImageMask Is Nothing = False Then
                     StyleCustomImageMaskScaled = New Bitmap(CLng(FindMax(StyleCustomImageMask.Width * (StyleCustomImageScaleX / 100!), 2)), CLng(FindMax(StyleCustomImageMask.Height * (StyleCustomImageScaleY / 100!), 2)), StyleCustomImageMask.PixelFormat)
@@ -448,6 +473,7 @@ StdLoad:
                         DEST.InterpolationMode = System.Drawing.Drawing2D.InterpolationMode.Bilinear
                     End If
                     DEST.DrawImage(StyleCustomImageMask, tDR, tSR, GraphicsUnit.Pixel)
+                    DEST.Dispose()
                 End If
             End If
         End If
