@@ -28,19 +28,24 @@ Partial Public Class Cls2010Styles
         ' The style is drawn into the buffer while the old image and settings still apply; they
         ' are replaced only afterwards.
         Me.SetPosStyler_Style_To_Bitmap(BMPB, 0, 0, BMPB.Width, BMPB.Height, CGdiPDraw_GradStretchMode.CGdiPDraw_GradsStretchMode_Smart_Fit, False, False, False, 0, -1, -1, Drawing2D.InterpolationMode.Default)
+        Me.StyleCustomImage.Dispose()
         Me.StyleCustomImage = Nothing
         Me.StyleCustomImage = New Bitmap(Wi, He, BMPB.PixelFormat)
         GDr = Graphics.FromImage(Me.StyleCustomImage)
         GDr.DrawImage(BMPB, 0, 0)
+        GDr.Dispose()
         If Me.StyleCustomImageMask IsNot Nothing Then
+            BMPB.Dispose()
             BMPB = Nothing
             BMPB = New Bitmap(Wi, He, Me.StyleCustomImageMask.PixelFormat)
             Me.SetPosStyler_Mask_To_Bitmap(BMPB, 0, 0, BMPB.Width, BMPB.Height, False, ClsGdiDraw_Mask_Channel.ClsGdiDraw_Channel_Visible, ClsGdiDraw_Mask_Channel.ClsGdiDraw_Channel_Visible, ClsGdiDraw_Mask_Channel.ClsGdiDraw_Channel_Visible, CGdiPDraw_GradStretchMode.CGdiPDraw_GradsStretchMode_Smart_Fit, False, False, False, 0, -1, -1, Drawing2D.InterpolationMode.Default)
+            Me.StyleCustomImageMask.Dispose()
             Me.StyleCustomImageMask = Nothing
             Me.StyleCustomImageMask = New Bitmap(Wi, He, BMPB.PixelFormat)
             GDr = Nothing
             GDr = Graphics.FromImage(Me.StyleCustomImageMask)
             GDr.DrawImage(BMPB, 0, 0)
+            GDr.Dispose()
         End If
         ' These settings describe the flattened image: no file path, no tiling, scale 100, no
         ' rotation.
@@ -49,6 +54,7 @@ Partial Public Class Cls2010Styles
         Me.StyleCustomImageWrapMode = Drawing2D.WrapMode.Clamp
         Me.StyleCustomImageScale = 100
         Me.StyleCustomImageAngle = 0
+        BMPB.Dispose()
         BMPB = Nothing
     End Sub
 
@@ -71,6 +77,7 @@ Partial Public Class Cls2010Styles
             Dim BMP As Bitmap
             BMP = Me.StyleCustomImage.Clone(AreaRect, Me.StyleCustomImage.PixelFormat)
             HeaderStr = HeaderStr & "AreaRect_Bitmap" & DivFinish & MdlMain.Get_Bitmap_ImagePNGString(BMP, -1, -1, True) & DivStart
+            BMP.Dispose()
             BMP = Nothing
         Else
             ' An empty bitmap field makes the paste side skip drawing.
@@ -100,7 +107,9 @@ Partial Public Class Cls2010Styles
             If BMPA IsNot Nothing Then
                 ' The stored area is pasted at X, Y over the existing pixels.
                 GDr.DrawImage(BMPA, AreaRect.X, AreaRect.Y)
+                BMPA.Dispose()
             End If
+            GDr.Dispose()
         End If
 JumpOut:
     End Function
