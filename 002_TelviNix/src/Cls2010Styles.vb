@@ -252,9 +252,9 @@ Partial Public Class Cls2010Styles
                 W1 = tOrgW / tScaleRatio
             End If
 
-            ' This format has no alpha channel, so the reduced render carries no transparency into
-            ' the stretch-back.
-            r_Bitmap = New Bitmap(W1, H1, Drawing.Imaging.PixelFormat.Format24bppRgb)
+            ' This format keeps the alpha channel, so the reduced render carries its transparency
+            ' into the stretch-back.
+            r_Bitmap = New Bitmap(W1, H1, Drawing.Imaging.PixelFormat.Format32bppArgb)
             GdiPDraw1.SetImageBitmap(r_Bitmap)
 
             LimitStyleResizeRatio = True
@@ -607,10 +607,9 @@ SkipPattern:
                         Case CType(1000, Drawing2D.WrapMode), CType(1001, Drawing2D.WrapMode)
                             GdiPDraw1.Draw_Bitmap_AsPattern(Me.StyleCustomImageScaled, tInX, tInY, InW, InH, 0, Me.StyleCustomImageWrapMode, FlipH, FlipV, 0, 0, 100, 100)
                         Case Else
-                            ' These offsets use the unscaled StyleCustomImage size even though the
-                            ' scaled copy is drawn, so StyleCustomImage must be set whenever the
-                            ' scaled copy exists.
-                            GdiPDraw1.Draw_Bitmap_AsPattern(Me.StyleCustomImageScaled, tInX, tInY, InW, InH, Me.StyleCustomImageAngle, Me.StyleCustomImageWrapMode, FlipH, FlipV, Me.StyleCustomImage_OffsetX_Prec * Me.StyleCustomImage.Width / 100, Me.StyleCustomImage_OffsetY_Prec * Me.StyleCustomImage.Height / 100, 100, 100)
+                            ' These offsets use the size of the scaled copy that is drawn, as the
+                            ' mask does.
+                            GdiPDraw1.Draw_Bitmap_AsPattern(Me.StyleCustomImageScaled, tInX, tInY, InW, InH, Me.StyleCustomImageAngle, Me.StyleCustomImageWrapMode, FlipH, FlipV, Me.StyleCustomImage_OffsetX_Prec * Me.StyleCustomImageScaled.Width / 100, Me.StyleCustomImage_OffsetY_Prec * Me.StyleCustomImageScaled.Height / 100, 100, 100)
                     End Select
                 End If
 
@@ -638,9 +637,11 @@ SkipPattern:
 
             r_GraphicTemp.InterpolationMode = System.Drawing.Drawing2D.InterpolationMode.Bilinear
             r_GraphicTemp.DrawImage(r_Bitmap, tFinalRect, SourceRect, GraphicsUnit.Pixel)
+            r_GraphicTemp.Dispose()
         End If
 
         GdiPDraw1 = Nothing
+        If r_Bitmap IsNot Nothing Then r_Bitmap.Dispose()
         r_Bitmap = Nothing
 
         ' The preview is skipped when the target is the preview bitmap itself, so the preview is
@@ -654,7 +655,8 @@ SkipPattern:
             ' ArgumentException.
             l_StylePrevImage = New Bitmap(PrevImageW, PrevImageH, Drawing.Imaging.PixelFormat.Format24bppRgb)
             Dim tgraphicLib As System.Drawing.Graphics = Graphics.FromImage(l_StylePrevImage)
-            tgraphicLib.DrawImage(l_Bitmap, New Rectangle(0, 0, l_StylePrevImage.Width, l_StylePrevImage.Height), New Rectangle(x1, y1, InW, InH), GraphicsUnit.Pixel)
+            tgraphicLib.DrawImage(l_Bitmap, New Rectangle(0, 0, l_StylePrevImage.Width, l_StylePrevImage.Height), New Rectangle(If(LimitStyleResizeRatio, tOrgX1, x1), If(LimitStyleResizeRatio, tOrgY1, y1), If(LimitStyleResizeRatio, tOrgW, W1), If(LimitStyleResizeRatio, tOrgH, H1)), GraphicsUnit.Pixel)
+            tgraphicLib.Dispose()
 
         End If
 
