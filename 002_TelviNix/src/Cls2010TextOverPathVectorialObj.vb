@@ -445,6 +445,7 @@ Public Class Cls2010TextOverPathVectorialObj
         ' 250) / 2 = 8 on each side.
         lgr.Class_Related_Graphics.DrawImage(l_PreviewBmp, CInt((DrawRectW - Math.Abs(l_Width)) / 2), CInt((DrawRectH - Math.Abs(l_Height)) / 2), l_PreviewBmp.Width, l_PreviewBmp.Height)
 
+        lgr.Class_Related_Graphics.Dispose()
         lgr = Nothing
 
         If (Not RenderForPreviewMode) Then
@@ -462,11 +463,16 @@ Public Class Cls2010TextOverPathVectorialObj
             Else
                 BitBltBlueChLowValueFast(lMsk, l_BmpDr)
                 SetSrcBitmap_As_DesBitmap_AlphaChannel(lPic, lMsk, 0, 0, lMsk.Width, lMsk.Height, 0, 0, 0)
+                lMsk.Dispose()
                 lMsk = Nothing
             End If
 
         End If
+        l_PreviewBmp.Dispose()
         l_PreviewBmp = Nothing
+        If l_BmpDr IsNot Nothing Then
+            l_BmpDr.Dispose()
+        End If
         l_BmpDr = Nothing
 
     End Sub
@@ -501,6 +507,9 @@ Public Class Cls2010TextOverPathVectorialObj
         DstRect = New Rectangle(xCtr - Math.Abs(l_OutW) / 2, yCtr - Math.Abs(l_OutH) / 2, l_OutW, l_OutH)
         lGr.DrawImage(l_DrBmp, DstRect, SrcRect, GraphicsUnit.Pixel)
 
+        lGr.Dispose()
+        l_DrBmp.Dispose()
+        l_TmpBmp.Dispose()
         l_DrBmp = Nothing
         l_TmpBmp = Nothing
     End Sub
@@ -536,6 +545,9 @@ Public Class Cls2010TextOverPathVectorialObj
         DstRect = New Rectangle(xCtr - Math.Abs(l_OutW) / 2, yCtr - Math.Abs(l_OutH) / 2, l_OutW, l_OutH)
         lGr.DrawImage(l_DrBmp, DstRect, SrcRect, GraphicsUnit.Pixel)
 
+        lGr.Dispose()
+        l_DrBmp.Dispose()
+        l_TmpBmp.Dispose()
         l_DrBmp = Nothing
         l_TmpBmp = Nothing
     End Sub
@@ -675,6 +687,7 @@ Public Class Cls2010TextOverPathVectorialObj
                 CalculatedPoints.Add(GraphPathPoints)
 
             End If
+            ctmppath1.Dispose()
             ctmppath1 = Nothing
         Next MarkersCount
 
@@ -701,11 +714,11 @@ Public Class Cls2010TextOverPathVectorialObj
 
             iGr.TranslateTransform(-Bounds.Left, -Bounds.Top)
 
-            If Bounds.Width - Bounds.Left > l_OutputBitmap.Width Then
-                iGr.ScaleTransform(l_OutputBitmap.Width / (Bounds.Width - Bounds.Left), 1)
+            If Bounds.Width > l_OutputBitmap.Width Then
+                iGr.ScaleTransform(l_OutputBitmap.Width / Bounds.Width, 1, Drawing2D.MatrixOrder.Append)
             End If
-            If Bounds.Height - Bounds.Top > l_OutputBitmap.Height Then
-                iGr.ScaleTransform(1, l_OutputBitmap.Height / (Bounds.Height - Bounds.Top))
+            If Bounds.Height > l_OutputBitmap.Height Then
+                iGr.ScaleTransform(1, l_OutputBitmap.Height / Bounds.Height, Drawing2D.MatrixOrder.Append)
             End If
 
         End If
@@ -722,6 +735,12 @@ Public Class Cls2010TextOverPathVectorialObj
 
         ' White on the black-cleared bitmap: white marks text, black marks empty.
         iGr.FillPath(As2, pPath1)
+
+        gPI1.Dispose()
+        TextPath.Dispose()
+        pPath1.Dispose()
+        As2.Dispose()
+        iGr.Dispose()
 
 
     End Sub
@@ -1057,7 +1076,7 @@ Public Class Cls2010TextOverPathVectorialObj
     End Property
     ''' <summary>
     ''' Returns Nothing for a value with no case. Values of 2000 and up are named "3D " plus the
-    ''' name of the value 1000 lower.
+    ''' name of the matching flat shape.
     ''' </summary>
     Public Function GetPathFriendlyNameForView(ByVal PathID As TextOverPath_PathType) As String
         If PathID < 2000 Then
@@ -1089,7 +1108,7 @@ Public Class Cls2010TextOverPathVectorialObj
                 Case TextOverPath_PathType.Banner2
                     GetPathFriendlyNameForView = "Banner (2)"
                 Case TextOverPath_PathType.Spiral1
-                    GetPathFriendlyNameForView = "Banner (3)"
+                    GetPathFriendlyNameForView = "Spiral"
                 Case TextOverPath_PathType.CustomPath_Rectangle
                     GetPathFriendlyNameForView = "Rectangle"
                 Case TextOverPath_PathType.CustomPath_TriAngle
@@ -1140,8 +1159,39 @@ Public Class Cls2010TextOverPathVectorialObj
                     GetPathFriendlyNameForView = "Horse (2)"
             End Select
         Else
-            ' Recurses once, because PathID - 1000 always falls below 2000.
-            GetPathFriendlyNameForView = "3D " & GetPathFriendlyNameForView(PathID - 1000)
+            Select Case PathID
+                Case TextOverPath_PathType.CustomPath_Dog1_3D
+                    GetPathFriendlyNameForView = "3D Dog"
+                Case TextOverPath_PathType.CustomPath_Cat1_3D
+                    GetPathFriendlyNameForView = "3D " & GetPathFriendlyNameForView(TextOverPath_PathType.CustomPath_Cat1)
+                Case TextOverPath_PathType.CustomPath_Tarnegol1_3D
+                    GetPathFriendlyNameForView = "3D Rooster"
+                Case TextOverPath_PathType.CustomPath_Dog2_3D
+                    GetPathFriendlyNameForView = "3D " & GetPathFriendlyNameForView(TextOverPath_PathType.CustomPath_Dog2)
+                Case TextOverPath_PathType.CustomPath_Dog3_3D
+                    GetPathFriendlyNameForView = "3D " & GetPathFriendlyNameForView(TextOverPath_PathType.CustomPath_Dog3)
+                Case TextOverPath_PathType.CustomPath_Dog4_3D
+                    GetPathFriendlyNameForView = "3D " & GetPathFriendlyNameForView(TextOverPath_PathType.CustomPath_Dog4)
+                Case TextOverPath_PathType.CustomPath_Dog5_3D
+                    GetPathFriendlyNameForView = "3D " & GetPathFriendlyNameForView(TextOverPath_PathType.CustomPath_Dog5)
+                Case TextOverPath_PathType.CustomPath_Dog6_3D
+                    GetPathFriendlyNameForView = "3D Dog (5)"
+                Case TextOverPath_PathType.CustomPath_ButterFly1_3D
+                    GetPathFriendlyNameForView = "3D " & GetPathFriendlyNameForView(TextOverPath_PathType.CustomPath_ButterFly1)
+                Case TextOverPath_PathType.CustomPath_ButterFly2_3D
+                    GetPathFriendlyNameForView = "3D " & GetPathFriendlyNameForView(TextOverPath_PathType.CustomPath_ButterFly2)
+                Case TextOverPath_PathType.CustomPath_ButterFly3_3D
+                    GetPathFriendlyNameForView = "3D " & GetPathFriendlyNameForView(TextOverPath_PathType.CustomPath_ButterFly3)
+                Case TextOverPath_PathType.CustomPath_ButterFly4_3D
+                    GetPathFriendlyNameForView = "3D " & GetPathFriendlyNameForView(TextOverPath_PathType.CustomPath_ButterFly4)
+                Case TextOverPath_PathType.CustomPath_Horse1_3D
+                    GetPathFriendlyNameForView = "3D " & GetPathFriendlyNameForView(TextOverPath_PathType.CustomPath_Horse1)
+                Case TextOverPath_PathType.CustomPath_Horse2_3D
+                    GetPathFriendlyNameForView = "3D " & GetPathFriendlyNameForView(TextOverPath_PathType.CustomPath_Horse2)
+                Case Else
+                    ' Recurses once, because PathID - 1000 always falls below 2000.
+                    GetPathFriendlyNameForView = "3D " & GetPathFriendlyNameForView(PathID - 1000)
+            End Select
 
         End If
     End Function
