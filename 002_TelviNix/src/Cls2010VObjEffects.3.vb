@@ -247,7 +247,7 @@ Partial Public Class Cls2010VObjEffects
         Next
 
         ' Drops the trailing comma; e.g. values 3, 1 and 2 give "3,1,2".
-        TmpStr = Mid(TmpStr, 1, Len(TmpStr) - 1)
+        If Len(TmpStr) > 0 Then TmpStr = Mid(TmpStr, 1, Len(TmpStr) - 1)
 
         GetEffectsRenderSqeunceString = TmpStr
 
