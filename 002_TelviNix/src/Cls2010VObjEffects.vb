@@ -67,6 +67,7 @@ Partial Public Class Cls2010VObjEffects
             End If
 
             If Not DeepD3_Depth3DColorsGrd Is Nothing Then
+                DeepD3_Depth3DColorsGrd.Dispose()
                 DeepD3_Depth3DColorsGrd = Nothing
             End If
 
