@@ -234,8 +234,13 @@ Partial Public Class Cls2010VectorialObject
             ' The bitmaps are cropped to the mask bounds only when those bounds are non-empty.
             ' Otherwise they are used uncropped.
             If (l_BmRect.Width > 0 And l_BmRect.Height > 0) Then
+                Dim l_OldBmp As Bitmap
+                l_OldBmp = l_RealMaskBmp
                 l_RealMaskBmp = l_RealMaskBmp.Clone(l_BmRect, l_RealMaskBmp.PixelFormat)
-                l_RealImageBmp = l_RealImageBmp.Clone(l_BmRect, l_RealMaskBmp.PixelFormat)
+                l_OldBmp.Dispose()
+                l_OldBmp = l_RealImageBmp
+                l_RealImageBmp = l_RealImageBmp.Clone(l_BmRect, l_RealImageBmp.PixelFormat)
+                l_OldBmp.Dispose()
             End If
 
             Dim lScreenLeft As Double
@@ -343,7 +348,12 @@ Partial Public Class Cls2010VectorialObject
             Dim VectObjThumbGx As Graphics
             VectObjThumbGx = Graphics.FromImage(p_Image)
             VectObjThumbGx.DrawImage(l_ThumbImageBmp, (p_Image.Width - l_ThumbImageBmp.Width) \ 2, (p_Image.Height - l_ThumbImageBmp.Height) \ 2, l_ThumbImageBmp.Width, l_ThumbImageBmp.Height)
+            VectObjThumbGx.Dispose()
+            l_ThumbImageBmp_Gx.Dispose()
+            l_ThumbMaskBmp_Gx.Dispose()
         End If
+        l_ThumbImageBmp.Dispose()
+        l_ThumbMaskBmp.Dispose()
     End Sub
 
 #End Region
