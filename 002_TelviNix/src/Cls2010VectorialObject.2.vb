@@ -304,13 +304,15 @@ Partial Public Class Cls2010VectorialObject
                 PicBfr = New Bitmap(lPic.Width, lPic.Height, Imaging.PixelFormat.Format24bppRgb)
                 Dim lGrfG As Graphics = Graphics.FromImage(PicBfr)
                 lGrfG.DrawImage(lPic, 0, 0, PicBfr.Width, PicBfr.Height)
+                lGrfG.Dispose()
                 If BufferMemory = vObjBufferMemoryConsts.Memory_Disk Or BufferMemory = vObjBufferMemoryConsts.MemoryRam_CompressedBinaryArr Then
                     PushPicBfr()
                 End If
 
-                MskBfr = New Bitmap(lMsk.Width, lPic.Height, Imaging.PixelFormat.Format24bppRgb)
+                MskBfr = New Bitmap(lMsk.Width, lMsk.Height, Imaging.PixelFormat.Format24bppRgb)
                 Dim lGrfG1 As Graphics = Graphics.FromImage(MskBfr)
                 lGrfG1.DrawImage(lMsk, 0, 0, MskBfr.Width, MskBfr.Height)
+                lGrfG1.Dispose()
                 If BufferMemory = vObjBufferMemoryConsts.Memory_Disk Or BufferMemory = vObjBufferMemoryConsts.MemoryRam_CompressedBinaryArr Then
                     PushMskBfr()
                 End If
@@ -356,6 +358,8 @@ Partial Public Class Cls2010VectorialObject
             If BorderClipings.Cliping_BorderBottomABS_WithFlip > 0 Then
                 gMsk.FillRectangle(tlSB, 0, lMsk.Height - CInt(BorderClipings.Cliping_BorderBottomABS_WithFlip + ExtraMargins), lMsk.Width, lMsk.Height)
             End If
+            tlSB.Dispose()
+            gMsk.Dispose()
             gMsk = Nothing
         End If
     End Sub
@@ -366,6 +370,7 @@ Partial Public Class Cls2010VectorialObject
     ''' </summary>
     Private Sub RenderAlphaMask(ByRef lMsk As Bitmap)
         If (ObjectHaveAlphaMask And ObjectAlphaMaskEnabled) Then
+            l_ObjectNeedRasterizeBeforeRasterChange = True
             'we will always render in resolution of destination bitmap size (best quality) and jus we will fill our destionation bitmap at empty areas as nor synced dimensions between vobj,objects
             Dim tLPS As New Bitmap(lMsk.Width, lMsk.Height, Imaging.PixelFormat.Format24bppRgb)
             AlphaMaskStyle.SetPosStyler_Style_To_Bitmap(tLPS, TotalSurfaceSecurityBorder(), TotalSurfaceSecurityBorder(), tLPS.Width - 2 * TotalSurfaceSecurityBorder(), tLPS.Height - 2 * TotalSurfaceSecurityBorder(), CGdiPDraw_GradStretchMode.CGdiPDraw_GradsStretchMode_Smart_Fit, False, False, False, 0, -1, -1, Drawing2D.InterpolationMode.Default)
@@ -462,7 +467,10 @@ Partial Public Class Cls2010VectorialObject
                 Case vObjBufferMemoryConsts.Memory_Disk
                     If IsFileExist(ObjectMemory_Pic_BufferFileName) Then
                         Dim tg As New IO.FileStream(ObjectMemory_Pic_BufferFileName, IO.FileMode.Open)
-                        pOutBmp = New Bitmap(tg)
+                        Dim tm As New IO.MemoryStream()
+                        tg.CopyTo(tm)
+                        tm.Position = 0
+                        pOutBmp = New Bitmap(tm)
                         tg.Close()
                     End If
                 Case vObjBufferMemoryConsts.MemoryRam_CompressedBinaryArr
@@ -480,7 +488,10 @@ Partial Public Class Cls2010VectorialObject
                 Case vObjBufferMemoryConsts.Memory_Disk
                     If IsFileExist(ObjectMemory_Msk_BufferFileName) Then
                         Dim tg As New IO.FileStream(ObjectMemory_Msk_BufferFileName, IO.FileMode.Open)
-                        pOutBmp = New Bitmap(tg)
+                        Dim tm As New IO.MemoryStream()
+                        tg.CopyTo(tm)
+                        tm.Position = 0
+                        pOutBmp = New Bitmap(tm)
                         tg.Close()
                         Call DeleteDiskMemory_MskBuffer()
                     End If
