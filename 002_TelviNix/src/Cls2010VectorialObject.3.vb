@@ -379,11 +379,10 @@ Partial Public Class Cls2010VectorialObject
             xCenter = l_xCenter
         End Get
         Set(ByVal Value As Double)
-            Dim l_Dif As Long
-            ' Line endpoints move by the difference rounded to whole pixels, while the center
-            ' keeps its fraction. Moving from 10.0 to 10.4 shifts the center but leaves the
-            ' endpoints where they were.
-            l_Dif = CLng(Value - l_xCenter)
+            Dim l_Dif As Double
+            ' Line endpoints move by the same difference as the center, fraction included.
+            ' Moving from 10.0 to 10.4 moves both endpoints by 0.4.
+            l_Dif = Value - l_xCenter
             l_xCenter = Value
             If ObjectType = SelectionObjectType.type_Line Then
                 vLine.Xl1 = vLine.Xl1 + l_Dif
@@ -397,9 +396,9 @@ Partial Public Class Cls2010VectorialObject
             yCenter = l_yCenter
         End Get
         Set(ByVal Value As Double)
-            Dim l_Dif As Long
-            ' Same rule as xCenter: endpoints move by the rounded difference only.
-            l_Dif = CLng(Value - l_yCenter)
+            Dim l_Dif As Double
+            ' Same rule as xCenter: endpoints move by the same difference as the center.
+            l_Dif = Value - l_yCenter
             l_yCenter = Value
             If ObjectType = SelectionObjectType.type_Line Then
                 vLine.Yl1 = vLine.Yl1 + l_Dif
@@ -433,8 +432,10 @@ Partial Public Class Cls2010VectorialObject
             x2 = x1 + Width - 1
         End Get
         Set(ByVal Value As Double)
-            ' The width is recomputed from the current left edge. xCenter is not changed here.
-            Width = Value - x1 + 1
+            ' The width is recomputed from the current left edge, which then stays in place.
+            Dim l_Left As Double = x1
+            Width = Value - l_Left + 1
+            x1 = l_Left
         End Set
     End Property
 
@@ -443,8 +444,10 @@ Partial Public Class Cls2010VectorialObject
             y2 = y1 + Height - 1
         End Get
         Set(ByVal Value As Double)
-            ' The height is recomputed from the current top edge. yCenter is not changed here.
-            Height = Value - y1 + 1
+            ' The height is recomputed from the current top edge, which then stays in place.
+            Dim l_Top As Double = y1
+            Height = Value - l_Top + 1
+            y1 = l_Top
         End Set
     End Property
 
@@ -622,7 +625,7 @@ Partial Public Class Cls2010VectorialObject
         ' The destination keeps its own key unless CloneObjectKEY is set.
         If (CloneObjectKEY = True) Then DesVectObj.ObjectKEY = ObjectKEY
         If (CloneObjectGroupKEY = True) Then
-            l_RelatedGroupClassID = RelatedGroupClassID
+            DesVectObj.l_RelatedGroupClassID = RelatedGroupClassID
         End If
     End Sub
 
