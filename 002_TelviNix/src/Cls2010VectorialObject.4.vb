@@ -583,7 +583,6 @@ Partial Public Class Cls2010VectorialObject
         End Get
         Set(ByVal Value As Cls2010TextOverPathVectorialObj.TextOverPath_PathType)
             l_TextOverPath_Path = Value
-            l_AutoPathLenFixedSpace = Value
             If vTextOverPath Is Nothing = True Then Exit Property
             vTextOverPath.pathType = l_TextOverPath_Path
         End Set
