@@ -457,6 +457,8 @@ Skip_AllElseCheck_Label:
 
         ' Small 2x2 bitmaps stand in for the buffers, so readers still get a bitmap instead of
         ' Nothing.
+        If Not PicBfr Is Nothing Then PicBfr.Dispose()
+        If Not MskBfr Is Nothing Then MskBfr.Dispose()
         PicBfr = New Bitmap(2, 2, Imaging.PixelFormat.Format24bppRgb)
         MskBfr = New Bitmap(2, 2, Imaging.PixelFormat.Format24bppRgb)
 
@@ -465,6 +467,8 @@ Skip_AllElseCheck_Label:
     Public Sub SetEmptyBuffers(ByVal Wi As Long, ByVal He As Long)
         ' Wi and He must be at least 1, or the Bitmap constructor throws ArgumentException. Both
         ' buffers are 24 bpp with no alpha channel.
+        If Not PicBfr Is Nothing Then PicBfr.Dispose()
+        If Not MskBfr Is Nothing Then MskBfr.Dispose()
         PicBfr = New Bitmap(Wi, He, Imaging.PixelFormat.Format24bppRgb)
         MskBfr = New Bitmap(Wi, He, Imaging.PixelFormat.Format24bppRgb)
     End Sub
@@ -482,8 +486,11 @@ Skip_AllElseCheck_Label:
 
         ' Stores clones, so the caller keeps ownership of the bitmaps it passed in and may dispose
         ' them.
+        Dim l_OldPicBfr As Bitmap = PicBfr, l_OldMskBfr As Bitmap = MskBfr
         PicBfr = l_hPicHDc.Clone
         MskBfr = l_hMskHDc.Clone
+        If Not l_OldPicBfr Is Nothing Then l_OldPicBfr.Dispose()
+        If Not l_OldMskBfr Is Nothing Then l_OldMskBfr.Dispose()
         ' Marks the buffers readable through hDib_PicBfr and hDIB_PicMsk.
         l_BuffersAvailable = True
 
