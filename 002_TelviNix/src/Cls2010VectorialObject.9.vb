@@ -426,7 +426,7 @@ Partial Public Class Cls2010VectorialObject
         ' Images go under <page dir>\Images\<page name>. The Replace collapses the double
         ' backslash produced when the page directory already ends in one.
         ImageDirectory = In_HTMLPagesDirectory & "\Images"
-        ImageDirectory = Replace(ImageDirectory, "\\", "\")
+        ImageDirectory = Microsoft.VisualBasic.Left(ImageDirectory, 1) & Replace(Mid(ImageDirectory, 2), "\\", "\")
         If Dir(ImageDirectory, FileAttribute.Directory) = "" Then MkDir(ImageDirectory)
 
         ImageDirectory = ImageDirectory & "\" & In_HTMLPageName
@@ -526,7 +526,7 @@ Partial Public Class Cls2010VectorialObject
             If succ = True And HTML_Attr_LinkToURL = "" Then
 
                 OnMs_Script = OnMs_Script & _
-                            " onmouseup=""javascript:document['" & CleanKey & "'].src=Pic_MouseOver_" & CleanKey & ".src"" "
+                            " onmouseup=""javascript:document['" & CleanKey & "'].src=" & If(ExortAnimated, "Pic_MouseOver_", "Pic_") & CleanKey & ".src"" "
 
             End If
 
@@ -550,6 +550,7 @@ Partial Public Class Cls2010VectorialObject
             ' The preload lines are appended to the caller's head script, so several objects can
             ' add to one page script.
             If Preload_Images_Script <> "" Then StrHTMLMainHeadScript = StrHTMLMainHeadScript & "// Preload " & ObjectName & "(" & ObjectKEY & ") Images" & vbNewLine & Preload_Images_Script & vbNewLine
+            ExportVObjToHTML = True
 
         End If
 
