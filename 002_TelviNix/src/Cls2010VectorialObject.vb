@@ -235,6 +235,8 @@ Partial Public Class Cls2010VectorialObject
         l_AutoStyleRightColor = Color.FromArgb(255, 0, 0, 255) ''#0000FF
         Visible = True
         BlendMode = VObj_BlendMode.VObj_Blend_Normal
+        If PicBfr IsNot Nothing Then PicBfr.Dispose()
+        If MskBfr IsNot Nothing Then MskBfr.Dispose()
         PicBfr = Nothing
         MskBfr = Nothing
         ' Small 2x2 24bpp bitmaps stand in for the buffers, so PicBfr and MskBfr are never Nothing
