@@ -245,10 +245,9 @@ Return_0:
         End Get
         Set(ByVal Value As Double)
 
-            ' The shift is held in a Long, so it is rounded to a whole number while the centre
-            ' itself keeps the fraction. Moving from 10 to 10.4 stores 10.4 but leaves the line
-            ' endpoints where they were.
-            Dim Delta_XDraw As Long = Value - l_xCenter
+            ' The shift keeps its fraction, so the line endpoints move by the same amount as the
+            ' centre. Moving from 10 to 10.4 moves both endpoints by 0.4.
+            Dim Delta_XDraw As Double = Value - l_xCenter
 
             l_xCenter = Value
 
@@ -267,7 +266,7 @@ Return_0:
         End Get
         Set(ByVal Value As Double)
 
-            Dim Delta_yDraw As Long = Value - l_yCenter
+            Dim Delta_yDraw As Double = Value - l_yCenter
 
             l_yCenter = Value
 
