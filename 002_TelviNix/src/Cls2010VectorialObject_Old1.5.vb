@@ -22,6 +22,8 @@ Partial Public Class Cls2010VectorialObject_Old1
         StrSaveVObj = GetVObjDataToString(SaveBitmapBuffersDataForFastLoad, IncludePreviewSmallBitmapsBufferData, True, VObjBitmapBuffersCompresstionFormat)
 
 
+        FileOpen(1, VObjFileName, OpenMode.Output)
+        FileClose(1)
         FileOpen(1, VObjFileName, OpenMode.Binary)
         ' In Binary mode the string's characters are written without a length prefix.
         FilePut(1, StrSaveVObj)
