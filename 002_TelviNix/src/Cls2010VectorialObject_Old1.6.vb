@@ -66,7 +66,7 @@ Partial Public Class Cls2010VectorialObject_Old1
         l_LastLoadedFile_Had_VObjBimapsBuffersInfo = False
         ' Fast path: if the six preview entries sit at their usual slots (45, 46, 51, 52, 79, 80)
         ' with the expected names, they are taken directly and the full scan is skipped.
-        If UBound(HalvObj) >= 52 Then
+        If UBound(HalvObj) >= 80 Then
             El00ItemName = Split(HalvObj(45), VectObjectItemNameValueSplitter(-1))
             El01ItemName = Split(HalvObj(46), VectObjectItemNameValueSplitter(-1))
             El51ItemName = Split(HalvObj(51), VectObjectItemNameValueSplitter(-1))
@@ -126,15 +126,14 @@ JmpAfterListStarsLoadForVecBitm:
         'Access method.
         Get
             ' With disk buffering, every read reloads the bitmap from its file and replaces
-            ' PicBfr. If the file is missing, the last in-memory bitmap is returned. A Bitmap
-            ' built from a file keeps that file locked in GDI+ while it is alive, which affects
-            ' DeleteDiskMemoryBuffer.
+            ' PicBfr. If the file is missing, the last in-memory bitmap is returned. The file is
+            ' read into memory first, so the Bitmap does not keep it locked.
             If BuffersAvailable = True Then
                 'Temporarely getting Bitmaps from disk this way !
                 If BufferMemory = vObjBufferMemoryConsts.Memory_Disk Then
                     If IsFileExist(ObjectMemory_Pic_BufferFileName) Then
                         PicBfr = Nothing
-                        PicBfr = New Bitmap(ObjectMemory_Pic_BufferFileName)
+                        PicBfr = New Bitmap(New System.IO.MemoryStream(System.IO.File.ReadAllBytes(ObjectMemory_Pic_BufferFileName)))
                     End If
                 End If
             End If
@@ -165,7 +164,7 @@ JmpAfterListStarsLoadForVecBitm:
                 If BufferMemory = vObjBufferMemoryConsts.Memory_Disk Then
                     If IsFileExist(ObjectMemory_Msk_BufferFileName) Then
                         MskBfr = Nothing
-                        MskBfr = New Bitmap(ObjectMemory_Msk_BufferFileName)
+                        MskBfr = New Bitmap(New System.IO.MemoryStream(System.IO.File.ReadAllBytes(ObjectMemory_Msk_BufferFileName)))
                     End If
                 End If
             End If
