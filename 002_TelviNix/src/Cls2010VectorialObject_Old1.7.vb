@@ -341,7 +341,7 @@ Partial Public Class Cls2010VectorialObject_Old1
         VObjCtlPicFilePath = VObjCtlHTML_Path & "\Images"
         ' Collapses the doubled separator produced when the page directory already ends in a
         ' backslash.
-        VObjCtlPicFilePath = Replace(VObjCtlPicFilePath, "\\", "\")
+        VObjCtlPicFilePath = vb.Left(VObjCtlPicFilePath, 1) & Replace(vb.Mid(VObjCtlPicFilePath, 2), "\\", "\")
 
         If Dir(VObjCtlPicFilePath, vbDirectory) = "" Then
             MkDir(VObjCtlPicFilePath)
@@ -393,6 +393,7 @@ Partial Public Class Cls2010VectorialObject_Old1
             ' ObjectNameCln serves both as the IMG NAME and as part of JavaScript variable names,
             ' so hyphens in the key become underscores; "a-b" becomes "a_b".
             ObjectNameCln = Replace(ObjectKEY, "-", "_")
+            Retval = True
             'note: do not add space after img tag..>   <img id=..><a href=...>  >could add wrong and compicated space<..> 
             HTMLLoadCommands = HTMLLoadCommands & vbNewLine & "Pic_" & ObjectNameCln & "=new Image()" & vbNewLine & "Pic_" & ObjectNameCln & ".src=""" & GetRelativePath(PicFileName, VObjCtlHTML_Path, True) & """" & vbNewLine
 
@@ -436,7 +437,7 @@ Partial Public Class Cls2010VectorialObject_Old1
             ' With a link, the anchor navigates on click, so the mouse-up swap is only added when
             ' there is no link.
             If (LoadMouseDownImgInDisplayedPage And (HTML_Attr_LinkToURL = "")) Then
-                HTMLEventAttrs = HTMLEventAttrs & " onmouseup=""javascript:document['" & ObjectNameCln & "'].src=Pic_MouseOver_" & ObjectNameCln & ".src"" "
+                HTMLEventAttrs = HTMLEventAttrs & " onmouseup=""javascript:document['" & ObjectNameCln & "'].src=" & IIf(LoadMouseOverImgInDisplayedPage, "Pic_MouseOver_", "Pic_") & ObjectNameCln & ".src"" "
             End If
 
             If HTML_Attr_LinkToURL <> "" Then
