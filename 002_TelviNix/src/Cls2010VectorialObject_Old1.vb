@@ -401,6 +401,7 @@ Partial Public Class Cls2010VectorialObject_Old1
 
 
             BitBltHighValueFast(lMsk, lMsk2, 0, 0, lMsk2.Width, lMsk2.Height, 0, 0, 0)
+            lMsk2.Dispose()
             lMsk2 = Nothing
 
             If SharpFeather = 1 Then
@@ -417,6 +418,7 @@ Partial Public Class Cls2010VectorialObject_Old1
             ' Merging the unblurred copy back keeps the original mask values where the blur would
             ' have dimmed them, so feathering only softens outward from the shape.
             BitBltHighValueFast(lMsk, lMsk3, 0, 0, lMsk3.Width, lMsk3.Height, 0, 0, 0)
+            lMsk3.Dispose()
             lMsk3 = Nothing
 
         End If
@@ -519,18 +521,22 @@ Partial Public Class Cls2010VectorialObject_Old1
 
             ' The buffer is a fresh 24bpp copy drawn from the output, so later changes to the
             ' caller's bitmaps do not reach it.
+            If Not PicBfr Is Nothing AndAlso Not PicBfr Is lPic AndAlso Not PicBfr Is lMsk Then PicBfr.Dispose()
             PicBfr = New Bitmap(lPic.Width, lPic.Height, Imaging.PixelFormat.Format24bppRgb)
             Dim GrPicBfr As Graphics = Graphics.FromImage(PicBfr)
             GrPicBfr.DrawImage(lPic, 0, 0, PicBfr.Width, PicBfr.Height)
+            GrPicBfr.Dispose()
             If Me.BufferMemory = vObjBufferMemoryConsts.Memory_Disk Then
                 PushPicBfrToDisk()
             End If
 
             ' Pic and mask are pushed as they are built, so in disk mode at most one full-size
             ' buffer stays in memory.
-            MskBfr = New Bitmap(lMsk.Width, lPic.Height, Imaging.PixelFormat.Format24bppRgb)
+            If Not MskBfr Is Nothing AndAlso Not MskBfr Is lMsk AndAlso Not MskBfr Is lPic Then MskBfr.Dispose()
+            MskBfr = New Bitmap(lMsk.Width, lMsk.Height, Imaging.PixelFormat.Format24bppRgb)
             Dim GrMskBfr As Graphics = Graphics.FromImage(MskBfr)
             GrMskBfr.DrawImage(lMsk, 0, 0, MskBfr.Width, MskBfr.Height)
+            GrMskBfr.Dispose()
             If Me.BufferMemory = vObjBufferMemoryConsts.Memory_Disk Then
                 PushMskBfrToDisk()
             End If
