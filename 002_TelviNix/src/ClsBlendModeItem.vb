@@ -43,7 +43,7 @@ Public Class ClsBlendModeItem
             Case VObj_BlendMode.VObj_Blend_Overlay : l_BModeName = "Overlay"
             Case VObj_BlendMode.VObj_Blend_Dodge : l_BModeName = "Dodge"
             Case VObj_BlendMode.VObj_Blend_Burn : l_BModeName = "Burn"
-            Case VObj_BlendMode.VObj_Blend_HardLight : l_BModeName = "Harg Light"
+            Case VObj_BlendMode.VObj_Blend_HardLight : l_BModeName = "Hard Light"
             Case VObj_BlendMode.VObj_Blend_SoftLight : l_BModeName = "Soft Light"
             Case VObj_BlendMode.VObj_Blend_BGReplaceBrighter : l_BModeName = "Replace Brighter"
             Case VObj_BlendMode.VObj_Blend_BGReplaceDarker : l_BModeName = "Replace Darker"
