@@ -104,7 +104,7 @@ L0:
             l_FilterWasInitOK = True
 
         Catch ex As Exception
-
+            FileClose(1)
         End Try
     End Sub
 
@@ -218,8 +218,7 @@ L0:
         Exit Function
 L0:
 
-        ' Error -1002002 returns False. Any other error resumes at the next statement, so the call
-        ' can still end with True and the flag set.
+        ' Any error returns False and leaves the flag cleared.
         Select Case Err.Number
 
             Case -1002002
@@ -230,7 +229,7 @@ L0:
 
         End Select
 
-        Resume Next
+        SetClassDataFromString = False
 
     End Function
 
