@@ -17,12 +17,14 @@ Public Class ClsCropRatioField
     End Sub
 
     ''' <summary>
-    ''' The unit label comes from the argument, not from CropRatio_Units. The ratio part divides
-    ''' both sides by the GCF result and rounds them.
+    ''' The unit label comes from the argument, not from CropRatio_Units. The ratio part takes
+    ''' both sides to hundredths and divides them by their greatest common factor.
     ''' </summary>
     Public Function GetFieldName(Optional l_UnitsName As EnumUnitsName = EnumUnitsName.Inches) As String
 
-        Dim l_GCF As Integer = GCF(CropRatio_Wi, CropRatio_He)
+        Dim l_Wi As Long = CLng(Math.Round(CropRatio_Wi * 100))
+        Dim l_He As Long = CLng(Math.Round(CropRatio_He * 100))
+        Dim l_GCF As Long = RatioGCF(l_Wi, l_He)
         Dim l_RetFieldName As String
         Dim l_Units As New ClsGeometricUnits
 
@@ -30,8 +32,21 @@ Public Class ClsCropRatioField
 
         l_RetFieldName = "(" & Math.Round(CropRatio_Wi, 2) & " x " & Math.Round(CropRatio_He, 2) & _
                          IIf(AdditionalInfo = "", "", " | " & AdditionalInfo) & ") " & _
-            l_Units.UnitsName & ", " & Math.Round(CropRatio_Wi / l_GCF) & ":" & Math.Round(CropRatio_He / l_GCF) & " Ratio"
+            l_Units.UnitsName & ", " & (l_Wi \ l_GCF) & ":" & (l_He \ l_GCF) & " Ratio"
 
         GetFieldName = l_RetFieldName
+    End Function
+
+    Private Function RatioGCF(ByVal a As Long, ByVal b As Long) As Long
+        Dim t As Long
+        a = Math.Abs(a)
+        b = Math.Abs(b)
+        Do While b <> 0
+            t = a Mod b
+            a = b
+            b = t
+        Loop
+        If a = 0 Then a = 1
+        Return a
     End Function
 End Class
