@@ -9,8 +9,8 @@ Public Class ClsFloodFillActionCommand : Inherits ClsActionCommand
     ''' is kept as a resource only when not Nothing.
     ''' </summary>
     Sub SetActionCommand(ByVal MagicWand_SelectProperties As CtlPPPImager.MagicWandSelectionToolProperties, ByVal WandHit_RealX As Long, ByVal WandHit_RealY As Long, ByRef l_FillStyle As Cls2010Styles)
-        ActionName = "Magic Wand"
-        ActionDescription = "Magic Wand Select Area"
+        ActionName = "Flood Fill"
+        ActionDescription = "Flood Fill Area"
         MagicWand_Properties = MagicWand_SelectProperties
         WHit_RealX = WandHit_RealX
         WHit_RealY = WandHit_RealY
