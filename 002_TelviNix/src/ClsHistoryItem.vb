@@ -9,6 +9,7 @@ Public Class ClsHistoryItem
 
     '   IDisposable
     Protected Overridable Sub Dispose(ByVal disposing As Boolean)
+        SyncLock Me
         If Not Me.disposedValue Then
             Me.HistoryScriptData = ""
             ' Deletes the buffer file so the history folder does not keep files from discarded
@@ -16,6 +17,7 @@ Public Class ClsHistoryItem
             If FileIO.FileSystem.FileExists(l_FileBufferPath) Then FileIO.FileSystem.DeleteFile(l_FileBufferPath)
         End If
         Me.disposedValue = True
+        End SyncLock
     End Sub
 
 #Region " IDisposable Support "
@@ -117,6 +119,8 @@ Public Class ClsHistoryItem
     End Sub
 
     Private Sub l_Worker_DoWork(ByVal sender As System.Object, ByVal e As System.ComponentModel.DoWorkEventArgs) Handles l_Worker.DoWork
+        SyncLock Me
+        If Me.disposedValue Then Exit Sub
 RetyNext:
         ' The random part is 100000000..109999999. The loop retries until the name is not already
         ' taken.
@@ -128,5 +132,6 @@ RetyNext:
         FileClose(1)
         ' Set only after the file is closed, so readers never open a half-written buffer.
         HistoryScriptData = "Script_Bufferd"
+        End SyncLock
     End Sub
 End Class
