@@ -160,7 +160,7 @@ Public Partial Class ClsPPPCustomCurve
 
         PointsStr = ""
         For Myi = 0 To UBound(GraphPoints)
-            PointsStr = PointsStr & Me.GraphPoints(Myi).X & Chr(44) & Me.GraphPoints(Myi).Y & Chr(126)
+            PointsStr = PointsStr & Me.GraphPoints(Myi).X.ToString(System.Globalization.CultureInfo.InvariantCulture) & Chr(44) & Me.GraphPoints(Myi).Y.ToString(System.Globalization.CultureInfo.InvariantCulture) & Chr(126)
         Next
         ' Drops the trailing "~"; points (0,0) and (255,255) give "0,0~255,255".
         PointsStr = Mid(PointsStr, 1, Len(PointsStr) - 1)
@@ -220,8 +220,8 @@ Public Partial Class ClsPPPCustomCurve
         ReDim Me.GraphPoints(UBound(myLines))
         For Myi = 0 To UBound(GraphPoints)
             PntPositionStr = Strings.Split(myLines(Myi), ",")
-            GraphPoints(Myi).X = PntPositionStr(0)
-            GraphPoints(Myi).Y = PntPositionStr(1)
+            GraphPoints(Myi).X = Single.Parse(PntPositionStr(0), System.Globalization.CultureInfo.InvariantCulture)
+            GraphPoints(Myi).Y = Single.Parse(PntPositionStr(1), System.Globalization.CultureInfo.InvariantCulture)
         Next
 
         ' The path is rebuilt from the new points so that RenderCurve and drawing use them.
@@ -475,7 +475,7 @@ ExitFunc:
         Dim Im_Percent_Y As Double
 
         Dim LutArr(255) As Byte
-        Dim CurvePath As New GraphicsPath
+        Dim CurvePath As GraphicsPath
 
         Dim ptscnt As Integer = 0
         Dim Sp_x As Double
@@ -492,6 +492,7 @@ ExitFunc:
         Dim COrdinates() As PointF
 
         COrdinates = CurvePath.PathPoints
+        CurvePath.Dispose()
         'Getting the Curve Puts
         Dim CrvGrph_Height As Double = 256
         Dim CrvGrph_Width As Double = 256
@@ -514,10 +515,11 @@ ExitFunc:
                     ls_y = COrdinates(MyI).Y * Scl_Y
 
                     ' Linear interpolation: a segment from (100,50) to (110,70) gives Cy = 60 at
-                    ' input 105. A segment with zero width divides by zero; a NaN result makes
-                    ' CByte fail, and the empty Catch leaves that entry unchanged.
+                    ' input 105. A segment with zero width divides by zero; a NaN result takes
+                    ' the segment's end value instead.
                     Sp_Slp = (ls_y - Sp_x) / (Im_Percent_Y - Im_Percent_X)
                     Cy = Sp_x + Sp_Slp * (ptscnt - Im_Percent_X)
+                    If Double.IsNaN(Cy) Then Cy = ls_y
                     If Cy < 0 Then Cy = 0
                     If Cy > 255 Then Cy = 255
 
@@ -535,10 +537,15 @@ ExitFunc:
         Next ptscnt
         Dim NewMyBmpFx As New ClassBitmapFunctions1
         Dim LutPtr As IntPtr
-        LutPtr = System.Runtime.InteropServices.Marshal.UnsafeAddrOfPinnedArrayElement(LutArr, 0)
-        ' The LUT maps InputChannel values to OutputChannel values over the area given by the mask
-        ' bitmap.
-        NewMyBmpFx.ApplayCurvesLut(l_SrcBmp, l_SrcMsk, LutPtr, InputChannel, OutputChannel)
+        Dim LutHandle As System.Runtime.InteropServices.GCHandle = System.Runtime.InteropServices.GCHandle.Alloc(LutArr, System.Runtime.InteropServices.GCHandleType.Pinned)
+        Try
+            LutPtr = System.Runtime.InteropServices.Marshal.UnsafeAddrOfPinnedArrayElement(LutArr, 0)
+            ' The LUT maps InputChannel values to OutputChannel values over the area given by the mask
+            ' bitmap.
+            NewMyBmpFx.ApplayCurvesLut(l_SrcBmp, l_SrcMsk, LutPtr, InputChannel, OutputChannel)
+        Finally
+            LutHandle.Free()
+        End Try
         NewMyBmpFx = Nothing
 
     End Function
