@@ -172,6 +172,8 @@ Partial Public Class Cls2010VObjEffects
                             .PosAlphaMaskBlt24_WithZoom(lPic, lPic, ObjectContent, ObjectMask, 0, 0, lPic.Width, lPic.Height, 0, 0, 0, 0, GET_BlendModePOS24_API_VALUE(Paint_BlendMode), 0, 0, 255 - Paint_Opacity, 0)
 
                         End With
+                        ObjectContent.Dispose()
+                        ObjectMask.Dispose()
 
                         vRet = True
                     End If
@@ -201,11 +203,13 @@ Partial Public Class Cls2010VObjEffects
                             Call GenerateTransformationMatrix(lPic.Width, lPic.Height)
                         End If
 
-                        If (Me.TransformMatrix_Enable = True And lPic.Width = Me.TransformMatrix_He) Or (lPic.Height = Me.TransformMatrix_He) Then
+                        If Me.TransformMatrix_Enable = True AndAlso lPic.Width = Me.TransformMatrix_Wi AndAlso lPic.Height = Me.TransformMatrix_He Then
 
 
                             ' The content pass and the mask pass both use the same source
                             ' coordinate arrays, addressed from element 0.
+                            Dim hXs As GCHandle = GCHandle.Alloc(Me.TransformMatrix_xSrc, GCHandleType.Pinned)
+                            Dim hYs As GCHandle = GCHandle.Alloc(Me.TransformMatrix_ySrc, GCHandleType.Pinned)
                             Dim XsPtr As IntPtr = Marshal.UnsafeAddrOfPinnedArrayElement(Me.TransformMatrix_xSrc, 0)
                             Dim YsPtr As IntPtr = Marshal.UnsafeAddrOfPinnedArrayElement(Me.TransformMatrix_ySrc, 0)
                             With New BelviVex.ClassBitmapFunctions1
@@ -218,6 +222,7 @@ Partial Public Class Cls2010VObjEffects
 
                                     .Matrix_RenderToOutputBMP(CloneLayer, lPic, XsPtr, YsPtr, lPic.Width, lPic.Height, Me.TransformationHighQualityEnabled)
 
+                                    CloneLayer.Dispose()
                                     CloneLayer = Nothing
 
                                 End If
@@ -233,6 +238,7 @@ Partial Public Class Cls2010VObjEffects
 
                                     .Matrix_RenderToOutputBMP(CloneMask, lMsk, XsPtr, YsPtr, lPic.Width, lPic.Height, Me.TransformationHighQualityEnabled)
 
+                                    CloneMask.Dispose()
                                     CloneMask = Nothing
 
                                 ElseIf Me.TransforomObjectContent = True And Not Me.TransforomObjectBGStyle Is Nothing Then
@@ -252,12 +258,16 @@ Partial Public Class Cls2010VObjEffects
                                     J = New Bitmap(lPic.Width, lPic.Height, lPic.PixelFormat)
                                     Me.TransforomObjectBGStyle.SetPosStyler_Style_To_Bitmap(J, 0, 0, J.Width, J.Height, CGdiPDraw_GradStretchMode.CGdiPDraw_GradsStretchMode_Smart_Fit, False, False, False)
                                     .PosAlphaMaskBlt24(lPic, lPic, J, i, 0, 0, J.Width, J.Height, 0, 0, , , 0, 0, 0)
+                                    i.Dispose()
+                                    J.Dispose()
                                     i = Nothing
                                     J = Nothing
 
                                 End If
 
                             End With
+                            hXs.Free()
+                            hYs.Free()
                         End If
 
                     End If
@@ -353,7 +363,7 @@ Partial Public Class Cls2010VObjEffects
         If Me.Emboss_Enabled = True And Me.Emboss_RenderIncludeOutline = True Then
             ' Emboss effect
             EffectsSpace1.ApplyEmbossEffect(lPic, lMsk, Emboss_EffectType, Emboss_EmbossOverlayStyle, Emboss_SlopeLevel, Emboss_Angle, _
-                                                        Emboss_Light, Emboss_Intensity, Emboss_CountoursCount, Emboss_CountoursThicknessONLevel, Emboss_CountoursThicknessOFFLevel, Emboss_Opacity, _
+                                                        Emboss_Light, Emboss_Intensity - 128, Emboss_CountoursCount, Emboss_CountoursThicknessONLevel, Emboss_CountoursThicknessOFFLevel, Emboss_Opacity, _
                                                         Emboss_Margins, Emboss_BlendMode, Emboss_Density, Emboss_HighQuality, Emboss_MarginSmoothFactor, Emboss_CountourSmoothFactor, Ebmoss_Invert)
             vRet = True
         End If
@@ -393,9 +403,11 @@ Partial Public Class Cls2010VObjEffects
                 Call GenerateTransformationMatrix(lPic.Width, lPic.Height)
             End If
 
-            If (Me.TransformMatrix_Enable = True And lPic.Width = Me.TransformMatrix_He) Or (lPic.Height = Me.TransformMatrix_He) Then
+            If Me.TransformMatrix_Enable = True AndAlso lPic.Width = Me.TransformMatrix_Wi AndAlso lPic.Height = Me.TransformMatrix_He Then
 
 
+                Dim hXs As GCHandle = GCHandle.Alloc(Me.TransformMatrix_xSrc, GCHandleType.Pinned)
+                Dim hYs As GCHandle = GCHandle.Alloc(Me.TransformMatrix_ySrc, GCHandleType.Pinned)
                 Dim XsPtr As IntPtr = Marshal.UnsafeAddrOfPinnedArrayElement(Me.TransformMatrix_xSrc, 0)
                 Dim YsPtr As IntPtr = Marshal.UnsafeAddrOfPinnedArrayElement(Me.TransformMatrix_ySrc, 0)
                 With New BelviVex.ClassBitmapFunctions1
@@ -405,6 +417,7 @@ Partial Public Class Cls2010VObjEffects
 
                         .Matrix_RenderToOutputBMP(CloneLayer, lPic, XsPtr, YsPtr, lPic.Width, lPic.Height, Me.TransformationHighQualityEnabled)
 
+                        CloneLayer.Dispose()
                         CloneLayer = Nothing
 
                     End If
@@ -418,6 +431,7 @@ Partial Public Class Cls2010VObjEffects
 
                         .Matrix_RenderToOutputBMP(CloneMask, lMsk, XsPtr, YsPtr, lPic.Width, lPic.Height, Me.TransformationHighQualityEnabled)
 
+                        CloneMask.Dispose()
                         CloneMask = Nothing
 
                     ElseIf Me.TransforomObjectContent = True And Not Me.TransforomObjectBGStyle Is Nothing Then
@@ -433,12 +447,16 @@ Partial Public Class Cls2010VObjEffects
                         J = New Bitmap(lPic.Width, lPic.Height, lPic.PixelFormat)
                         Me.TransforomObjectBGStyle.SetPosStyler_Style_To_Bitmap(J, 0, 0, J.Width, J.Height, CGdiPDraw_GradStretchMode.CGdiPDraw_GradsStretchMode_Smart_Fit, False, False, False)
                         .PosAlphaMaskBlt24(lPic, lPic, J, i, 0, 0, J.Width, J.Height, 0, 0, , , 0, 0, 0)
+                        i.Dispose()
+                        J.Dispose()
                         i = Nothing
                         J = Nothing
 
                     End If
 
                 End With
+                hXs.Free()
+                hYs.Free()
             End If
 
         End If
