@@ -42,6 +42,8 @@ Public Class CtlColorLumPicker
 
         Dim Grfx As Graphics = Graphics.FromImage(PicLum1.Image)
         Grfx.FillRectangle(MyBrush, 0, 0, PicLum1.Image.Width, PicLum1.Image.Height)
+        Grfx.Dispose()
+        MyBrush.Dispose()
 
     End Sub
 
