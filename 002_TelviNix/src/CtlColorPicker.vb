@@ -159,13 +159,13 @@ Public Class CtlColorPicker
 
         Dim NewColor As Color
 
-        NewColor = GdiPlusAPI.VB6_to_VBNET_Color(MdlMain.HSLToRGB255(CtlHue.Value, CtlSat.Value, CtlLum.Value), 255)
+        NewColor = GdiPlusAPI.VB6_to_VBNET_Color(MdlMain.HSLToRGB255(CtlHue.Value, CtlSat.Value, CtlLum.Value), IIf(CtlOpacity.Visible = False, 255, CtlOpacity.Value))
         CtlColorHueSatPicker1.SelectedColor = NewColor
         CtlColorLumPicker1.BaseColor = NewColor
         Me.SelectedColor = NewColor
-        ' Scales the changed slider's value from 0–255 to 0–100. For example, 128 gives about
+        ' Scales the lightness slider's value from 0–255 to 0–100. For example, 128 gives about
         ' 50.2.
-        CtlColorLumPicker1.PickerLum = l_NewValue / 255 * 100
+        CtlColorLumPicker1.PickerLum = CtlLum.Value / 255 * 100
         RaiseEvent NewColorSelected(SelectedColor)
 
     End Sub
@@ -174,11 +174,11 @@ Public Class CtlColorPicker
 
         Dim NewColor As Color
 
-        NewColor = GdiPlusAPI.VB6_to_VBNET_Color(MdlMain.HSLToRGB255(CtlHue.Value, CtlSat.Value, CtlLum.Value), 255)
+        NewColor = GdiPlusAPI.VB6_to_VBNET_Color(MdlMain.HSLToRGB255(CtlHue.Value, CtlSat.Value, CtlLum.Value), IIf(CtlOpacity.Visible = False, 255, CtlOpacity.Value))
         CtlColorHueSatPicker1.SelectedColor = NewColor
         CtlColorLumPicker1.BaseColor = NewColor
         Me.SelectedColor = NewColor
-        CtlColorLumPicker1.PickerLum = l_NewValue / 255 * 100
+        CtlColorLumPicker1.PickerLum = CtlLum.Value / 255 * 100
 
     End Sub
 
@@ -239,7 +239,9 @@ Public Class CtlColorPicker
 
             Call ClsBmp(NewBmp, Value)
 
+            Dim OldImage As Image = Me.PicSelectedColor.Image
             Me.PicSelectedColor.Image = NewBmp
+            If OldImage IsNot Nothing Then OldImage.Dispose()
             ' BackColor must be set before the HSL and RGB reads below, because they take their
             ' components from it rather than from Value.
             Me.PicSelectedColor.BackColor = Value
