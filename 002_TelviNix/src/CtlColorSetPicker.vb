@@ -39,13 +39,17 @@ Public Class CtlColorSetPicker
             l_HookedGrad.GradPrevImageHe = Me.Pic1.Height
 
             ' The gradient goes in Image, which is drawn over this transparency background.
+            Dim l_OldBG As Image = Me.Pic1.BackgroundImage
             Me.Pic1.BackgroundImage = New Bitmap(Me.Pic1.Width, Me.Pic1.Height)
+            If l_OldBG IsNot Nothing Then l_OldBG.Dispose()
             With New Cls2010GdiPlusDraw
                 .SetImageBitmap(Me.Pic1.BackgroundImage)
                 .DrawTransparentBG_Bmp(0, 0, Me.Pic1.BackgroundImage.Width, Me.Pic1.BackgroundImage.Height, 1, 15, 15, Nothing, Nothing, 0, 0)
             End With
 
+            Dim l_OldImg As Image = Me.Pic1.Image
             Me.Pic1.Image = l_HookedGrad.GetGradPrevBMP(True, False)
+            If l_OldImg IsNot Nothing AndAlso l_OldImg IsNot Me.Pic1.Image Then l_OldImg.Dispose()
 
             If RaiseGradColorSetEventChange = True Then
                 'Raise Event with current gradient
