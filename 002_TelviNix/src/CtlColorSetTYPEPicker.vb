@@ -62,7 +62,9 @@ Public Class CtlColorSetTYPEPicker
 
         ' A new bitmap at the current size on every refresh keeps the checkered background
         ' matching Pic1 after a resize.
+        Dim l_OldBackImage As Image = Pic1.BackgroundImage
         Pic1.BackgroundImage = New Bitmap(Pic1.Width, Pic1.Height)
+        If l_OldBackImage IsNot Nothing Then l_OldBackImage.Dispose()
         l_TmpDraw2010.SetImageBitmap(Pic1.BackgroundImage)
         l_TmpDraw2010.DrawTransparentBG_Bmp(0, 0, Pic1.BackgroundImage.Width, Pic1.BackgroundImage.Height, 1, 15, 15)
 
@@ -82,7 +84,9 @@ Public Class CtlColorSetTYPEPicker
 
         l_TmpGrad.GradPrevImageWi = Pic1.Width
         l_TmpGrad.GradPrevImageHe = Pic1.Height
+        Dim l_OldPrevImage As Image = Pic1.Image
         Pic1.Image = l_TmpGrad.GetGradPrevBMP(True, True)
+        If l_OldPrevImage IsNot Nothing AndAlso l_OldPrevImage IsNot Pic1.Image Then l_OldPrevImage.Dispose()
         Pic1.Refresh()
     End Sub
 
