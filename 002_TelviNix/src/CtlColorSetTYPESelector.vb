@@ -176,13 +176,19 @@ Public Class CtlColorSetTYPESelector
         ' One generator is reused, so its preview size must be reset before each gradient is set.
         l_GradGenerator.GradPrevImageWi = PictureBox1.Width : l_GradGenerator.GradPrevImageHe = PictureBox1.Height
         l_GradGenerator.Set2ColorsLinearGradients(l_StyleHolder.c2ColorsGrad_Clr1, l_StyleHolder.c2ColorsGrad_Clr2)
+        Dim l_OldImage As Image = PictureBox1.Image
         PictureBox1.Image = l_GradGenerator.GetGradPrevBMP(True, True)
+        If l_OldImage IsNot Nothing Then l_OldImage.Dispose()
         l_GradGenerator.GradPrevImageWi = PictureBox2.Width : l_GradGenerator.GradPrevImageHe = PictureBox2.Height
         l_GradGenerator.Set3ColorsLinearGradients(l_StyleHolder.c3ColorsGrad_Clr1, l_StyleHolder.c3ColorsGrad_Clr2, l_StyleHolder.c3ColorsGrad_Clr3)
+        l_OldImage = PictureBox2.Image
         PictureBox2.Image = l_GradGenerator.GetGradPrevBMP(True, True)
+        If l_OldImage IsNot Nothing Then l_OldImage.Dispose()
         ' A fresh background bitmap is drawn behind the preview so its transparent parts show
         ' through.
+        l_OldImage = PictureBox3.BackgroundImage
         PictureBox3.BackgroundImage = New Bitmap(PictureBox3.Width, PictureBox3.Height)
+        If l_OldImage IsNot Nothing Then l_OldImage.Dispose()
         l_GraphHelper.SetImageBitmap(PictureBox3.BackgroundImage)
         ' Uses PictureBox3.Image for the size, so Image must already be set. On the first call
         ' that is the designer image, and later it is the previous preview.
@@ -191,8 +197,12 @@ Public Class CtlColorSetTYPESelector
         ' The fade runs from the chosen color to the same color at alpha 0, e.g. (255,200,0,0) to
         ' (0,200,0,0).
         l_GradGenerator.Set2ColorsLinearGradients(l_StyleHolder.cTransFadeGrad_Clr1, Color.FromArgb(0, l_StyleHolder.cTransFadeGrad_Clr1))
+        l_OldImage = PictureBox3.Image
         PictureBox3.Image = l_GradGenerator.GetGradPrevBMP(True, True)
+        If l_OldImage IsNot Nothing Then l_OldImage.Dispose()
+        l_OldImage = PictureBox4.BackgroundImage
         PictureBox4.BackgroundImage = New Bitmap(PictureBox4.Width, PictureBox4.Height)
+        If l_OldImage IsNot Nothing Then l_OldImage.Dispose()
         l_GraphHelper.SetImageBitmap(PictureBox4.BackgroundImage)
         ' Same precondition as above: PictureBox4.Image must not be Nothing here.
         l_GraphHelper.DrawTransparentBG_Bmp(0, 0, PictureBox4.Image.Width, PictureBox4.Image.Height, 1, 15, 15, Nothing, Nothing, 0, 0)
@@ -200,7 +210,9 @@ Public Class CtlColorSetTYPESelector
         l_StyleHolder.PosStyle_Gradient.CloneGradTo(l_GradGenerator)
         ' Assigned after the clone, so the preview always takes PictureBox4's size.
         l_GradGenerator.GradPrevImageWi = PictureBox4.Width : l_GradGenerator.GradPrevImageHe = PictureBox4.Height
+        l_OldImage = PictureBox4.Image
         PictureBox4.Image = l_GradGenerator.GetGradPrevBMP(True, True)
+        If l_OldImage IsNot Nothing Then l_OldImage.Dispose()
         'Refresh them
         PictureBox1.Refresh() : PictureBox2.Refresh() : PictureBox3.Refresh() : PictureBox4.Refresh()
     End Sub
