@@ -300,8 +300,8 @@ L0:
     ''' <summary>
     ''' Asks whether to save unsaved edits and reports the choice through the ByRef result. When
     ''' nothing was edited, the result keeps the caller's value. Callers pass an unset MsgBoxResult,
-    ''' which is 0 rather than Cancel (2), so they go ahead. Exceptions are swallowed and leave the
-    ''' result as it stood.
+    ''' which is 0 rather than Cancel (2), so they go ahead. Exceptions are reported, and one thrown
+    ''' while saving after Yes turns the result into Cancel.
     ''' </summary>
     Private Sub CheckIfCurrentColorSetNeedSave(Optional ByRef l_MsgBoxResult As MsgBoxResult = MsgBoxResult.Cancel)
         Dim l_Caption As String
@@ -332,7 +332,8 @@ L0:
                 End If
             End If
         Catch ex As Exception
-
+            MsgBox("CtlColorSetsBrowseEdit.CheckIfCurrentColorSetNeedSave Error: " & ex.Message)
+            If l_MsgBoxResult = MsgBoxResult.Yes Then l_MsgBoxResult = MsgBoxResult.Cancel
         End Try
 
         l_TempCancelAutoDropDownHide = False
@@ -436,9 +437,9 @@ L0:
                 End If
             End If
         Catch ex As Exception
-
+            MsgBox("CtlColorSetsBrowseEdit.TSBtnOpen_Click Error: " & ex.Message)
         End Try
-        ' Runs even after a swallowed error, so the flag is never left set.
+        ' Runs even after an error, so the flag is never left set.
         l_TempCancelAutoDropDownHide = False
     End Sub
 
