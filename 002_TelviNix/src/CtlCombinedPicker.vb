@@ -261,6 +261,7 @@ Public Class CtlCombinedPicker
     ''' False is returned.
     ''' </summary>
     Public Function SetObjectStyleBitmap_FromFile(ByRef l_Vobj As Cls2010VectorialObject, ByVal l_ImagePath As String, Optional ByVal ResizeMode As SetVobjBitmap_AspectRatioMode = SetVobjBitmap_AspectRatioMode.AskUser) As Boolean
+        Dim l_Bmp As Bitmap = Nothing
         Try
             SetObjectStyleBitmap_FromFile = False
 
@@ -268,7 +269,6 @@ Public Class CtlCombinedPicker
             myPPPIMG_holder.CreateNew(l_ImagePath, "", True)
 
 
-            Dim l_Bmp As Bitmap
             myPPPIMG_holder.RenderImageIntoBitmap(l_Bmp, 0, 0, myPPPIMG_holder.ImageRealWidth, myPPPIMG_holder.ImageRealHeight, 1, True, False, False)
             myPPPIMG_holder = Nothing
 
@@ -337,6 +337,7 @@ Public Class CtlCombinedPicker
 
             G.InterpolationMode = Drawing2D.InterpolationMode.Bilinear
             G.DrawImage(l_Bmp, DestRc, SrcRc, GraphicsUnit.Pixel)
+            G.Dispose()
 
 
             '/// ASSIGN THE BITMAP TO THE VOBJ BITMAP
@@ -347,6 +348,7 @@ Public Class CtlCombinedPicker
             Else
                 l_Vobj.FillStyle.StyleCustomImage = New Bitmap(l_ResizedBmp.Width, l_ResizedBmp.Height, Imaging.PixelFormat.Format24bppRgb)
                 CloneBitmapUsingGraphics(l_ResizedBmp, l_Vobj.FillStyle.StyleCustomImage, -1, -1, False)
+                l_ResizedBmp.Dispose()
 
 
                 l_Vobj.FillStyle.PosStyleType_SelectedStyle = PosStyleType.PosStyleType_Custom_Image
@@ -378,6 +380,7 @@ Public Class CtlCombinedPicker
 
             SetObjectStyleBitmap_FromFile = True
         Catch ex As Exception
+            If l_Bmp IsNot Nothing Then l_Bmp.Dispose()
             MsgBox(ex.Message)
         End Try
     End Function
