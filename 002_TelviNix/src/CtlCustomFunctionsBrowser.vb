@@ -33,6 +33,9 @@ Public Class CtlCustomFunctionsBrowser
             Exit Sub
         End If
 
+        If l_PrevImage IsNot Nothing Then l_PrevImage.Dispose()
+        If l_PrevMask IsNot Nothing Then l_PrevMask.Dispose()
+
         If PrevImage Is Nothing Then
             l_PrevImage = Nothing
         Else
@@ -239,6 +242,7 @@ Public Class CtlCustomFunctionsBrowser
                     SetSrcBitmap_As_DesBitmap_AlphaChannel(l_PreviewBmp32, l_PrevMask, 0, 0, CType(l_PrevMask.Width, Short), CType(l_PrevMask.Height, Short), 0, 0, 0)
                 End If
 
+                l_PreviewBmp.Dispose()
                 l_PreviewBmp = l_PreviewBmp32
         End Select
 
