@@ -128,6 +128,7 @@ Public Class CtlEditCurvesSet
 
         ' ItemCheck fires before the box changes, so NewValue is the state being applied.
         ControlCurveSet.GetCurveRef(ActiveCurveIDX).CurveEnabled = IIf(e.NewValue = CheckState.Checked, True, False)
+        CurveSetWasEdit = True
 
         TimerCurveSetChangedStable.Enabled = False
         TimerCurveSetChangedStable.Enabled = True
@@ -156,6 +157,7 @@ Public Class CtlEditCurvesSet
         ' If DeleteCurve returns False, the list is left unchanged.
         If ControlCurveSet.DeleteCurve(ActiveCurveIDX) = True Then
             CurvesCheckedListBox.Items.Remove(CurvesCheckedListBox.Items(ActiveCurveIDX - 1))
+            CurveSetWasEdit = True
             CurvesCheckedListBox.SelectedIndex = 0
 
             TimerCurveSetChangedStable.Enabled = False
@@ -208,9 +210,8 @@ Public Class CtlEditCurvesSet
     End Sub
     Private Sub TimerCurveSetChangedStable_Tick(ByVal sender As Object, ByVal e As System.EventArgs) Handles TimerCurveSetChangedStable.Tick
         TimerCurveSetChangedStable.Enabled = False
-        ' Any debounced change, including the one started by linking, counts as an edit, so Cancel
-        ' will then prompt.
-        CurveSetWasEdit = True
+        ' Edits are marked where they are made, so the change started by linking does not make
+        ' Cancel prompt.
         RaiseEvent CurveSetChanged(ControlCurveSet)
     End Sub
 
