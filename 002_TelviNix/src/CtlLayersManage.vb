@@ -99,7 +99,9 @@ Public Class CtlLayersManage
                 TotalLayersCount = (Me.PanleLayersList.Controls.Count - FCUIprj.GetLayersCount)
                 For i = 1 To TotalLayersCount
                     ' Surplus lines are removed from the end, which holds the lowest layers.
-                    Me.PanleLayersList.Controls.Remove(Me.PanleLayersList.Controls.Item(Me.PanleLayersList.Controls.Count - 1))
+                    Dim tmpRemovedCtl As Control = Me.PanleLayersList.Controls.Item(Me.PanleLayersList.Controls.Count - 1)
+                    Me.PanleLayersList.Controls.Remove(tmpRemovedCtl)
+                    tmpRemovedCtl.Dispose()
                 Next i
             End If
         End If
@@ -261,6 +263,7 @@ Public Class CtlLayersManage
     Private Sub Timer_RefreshAllLayersProperties_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Timer_RefreshAllLayersProperties.Tick
         ' Stopped first so that each batch of requests is handled once.
         Me.Timer_RefreshAllLayersProperties.Enabled = False
+        If l_ActiveLayersPPPImgCtl Is Nothing Then Exit Sub
         Dim i As Long
         Dim FCUIprj As ClsPPPImageHolder
         l_ActiveLayersPPPImgCtl.GetActiveFrame(FCUIprj)
@@ -323,7 +326,7 @@ Public Class CtlLayersManage
                 lyrLine = Me.PanleLayersList.Controls.Item("Ctl_" & l_VObj.VobjInnerCollection_KeyID)
                 Select Case ProperyToUpdate
                     Case SingleLayerPropertyType.LayerName
-                        lyrLine.Name = l_VObj.ObjectName
+                        lyrLine.LayerName = l_VObj.ObjectName
                     Case SingleLayerPropertyType.LayerOpacity
                         lyrLine.Opacity = l_VObj.FillOpacity
                     Case SingleLayerPropertyType.LayerVisiblility
