@@ -89,6 +89,8 @@ Public Class CtlPPPGradEdit
                 ' so the preview control stays.
                 If Mid(l_Control.Name, 1, 11) = "BtnGrdPoint" Then
                     Me.Controls.Remove(l_Control)
+                    If CType(l_Control, Button).Image IsNot Nothing Then CType(l_Control, Button).Image.Dispose()
+                    l_Control.Dispose()
                 End If
             End If
         Next
@@ -143,9 +145,13 @@ Public Class CtlPPPGradEdit
             Dim l_Pen As New System.Drawing.Pen(System.Drawing.SystemColors.Highlight, 2)
             l_Pen.Alignment = Drawing2D.PenAlignment.Inset
             mGraphics.DrawRectangle(l_Pen, 0, 0, Bmp2.Width, Bmp2.Height)
+            l_Pen.Dispose()
+            mGraphics.Dispose()
         End If
         l_PointBtn.ImageAlign = System.Drawing.ContentAlignment.MiddleCenter
+        Dim l_OldImage As System.Drawing.Image = l_PointBtn.Image
         l_PointBtn.Image = Bmp2
+        If l_OldImage IsNot Nothing Then l_OldImage.Dispose()
         '============================================================================================
         Bmp2 = Nothing
     End Sub
