@@ -993,7 +993,7 @@ Partial Public Class CtlPPPImager
             RaiseEvent FloodOrMagicFillObjectdNeeded(ShType)
 
 
-            FloodFillPaintArea(MouseRealX, MouseRealY, Tool_MagicFill_Propetries.WandMatchMode, Tool_MagicFill_Propetries.WandTolerance, Tool_MagicFill_Propetries.WandAntiAlias, CInt(ShType.Feather), ShType.SharpFeather, Tool_MagicFill_Propetries.WandSelectAreaBy, Tool_MagicFill_Propetries.WandSelectMethod, Tool_MagicFill_Propetries.WandCloseHolesTreshHold, Tool_MagicFill_Propetries.WandSelectContourOnly, FillStylee11, CInt((ShType.FillOpacity)), CInt((ShType.Density)), (ShType.BlendMode), Tool_FloodFill_Propetries.FillAsContinuesPattren, True)
+            FloodFillPaintArea(MouseRealX, MouseRealY, Tool_MagicFill_Propetries.WandMatchMode, Tool_MagicFill_Propetries.WandTolerance, Tool_MagicFill_Propetries.WandAntiAlias, CInt(ShType.Feather), ShType.SharpFeather, Tool_MagicFill_Propetries.WandSelectAreaBy, Tool_MagicFill_Propetries.WandSelectMethod, Tool_MagicFill_Propetries.WandCloseHolesTreshHold, Tool_MagicFill_Propetries.WandSelectContourOnly, FillStylee11, CInt((ShType.FillOpacity)), CInt((ShType.Density)), (ShType.BlendMode), Tool_MagicFill_Propetries.FillAsContinuesPattren, True)
 
         End If
 
