@@ -100,7 +100,9 @@ Partial Public Class CtlPPPImager
 
                         ' The picture box gets a fresh copy of the buffer before only the affected
                         ' rectangle, limited to the view, is redrawn.
+                        Dim l_OldImage As Image = PicImgV.Image
                         PicImgV.Image = Nothing
+                        If l_OldImage IsNot Nothing AndAlso l_OldImage IsNot PicImgV_Image_Buffer Then l_OldImage.Dispose()
                         PicImgV.Image = PicImgV_Image_Buffer.Clone
                         RefresfPartOfViewRect_ViaRealCoards(LimitAnyRealRectToViewRect(l_SelectionCombinedRect), False)
                     End If
@@ -147,7 +149,9 @@ Partial Public Class CtlPPPImager
                 RefresfALLViewRect(False, True, False)
             Else
 
+                Dim l_OldImage As Image = PicImgV.Image
                 PicImgV.Image = Nothing
+                If l_OldImage IsNot Nothing AndAlso l_OldImage IsNot PicImgV_Image_Buffer Then l_OldImage.Dispose()
                 PicImgV.Image = PicImgV_Image_Buffer.Clone
                 RefresfPartOfViewRect_ViaRealCoards(LimitAnyRealRectToViewRect(l_SelectionCombinedRect), False)
             End If
@@ -348,13 +352,17 @@ FireEventHandler:
         End If
 
 
-        If l_CommonActionsFullViewRefreshMode = True Then
-            RefresfALLViewRect(False, True, False)
-        Else
+        If RefreshView = True Then
+            If l_CommonActionsFullViewRefreshMode = True Then
+                RefresfALLViewRect(False, True, False)
+            Else
 
-            PicImgV.Image = Nothing
-            PicImgV.Image = PicImgV_Image_Buffer.Clone
-            RefresfPartOfViewRect_ViaRealCoards(LimitAnyRealRectToViewRect(CombinedRect), False)
+                Dim l_OldImage As Image = PicImgV.Image
+                PicImgV.Image = Nothing
+                If l_OldImage IsNot Nothing AndAlso l_OldImage IsNot PicImgV_Image_Buffer Then l_OldImage.Dispose()
+                PicImgV.Image = PicImgV_Image_Buffer.Clone
+                RefresfPartOfViewRect_ViaRealCoards(LimitAnyRealRectToViewRect(CombinedRect), False)
+            End If
         End If
 
         If AddSelectActionToHistory = True Then
@@ -493,7 +501,7 @@ FireEventHandler:
         End If
 
         If TypeOf UtilizedObj Is InteractedObjectProperties Then
-            Call GetSizeAndLocationText(l_OBJ, strAssembly, ObjectSizeAndLocationInViewValues, p_OutXY, p_OutSize)
+            VobjCollectionLEvelText = GetSizeAndLocationText(CType(UtilizedObj, InteractedObjectProperties), strAssembly, ObjectSizeAndLocationInViewValues, p_OutXY, p_OutSize)
         End If
         If TypeOf UtilizedObj Is Cls2010VectorialObject Then
             VobjCollectionLEvelText = GetObjectSizeAndLocationText(strAssembly, UtilizedObj, , ObjectSizeAndLocationInViewValues, p_OutXY, p_OutSize)
