@@ -231,7 +231,7 @@ Partial Public Class CtlPPPImager
                 ' to a "~"-terminated list, unless InStr already finds it there, and the whole
                 ' group is moved after the loop.
                 t_GrpIDText = l_GroupID & "~"
-                l_GroupID = InStr(t_IdxText, t_GrpIDText)
+                l_GroupID = InStr("~" & t_IdxText, "~" & t_GrpIDText)
                 If l_GroupID = 0 Then
                     t_IdxText = t_IdxText & t_GrpIDText
                 End If
@@ -309,7 +309,7 @@ NextObj:
 
         Dim l_ActionCommand As New ClsChangeObjectPropertiesActionCommand
         l_ActionCommand.SetActionCommand(ClsChangeObjectPropertiesActionCommand.ObjectChangeMode.RelativeChange, New System.Drawing.PointF(ObjRealXDiff, ObjRealYDiff), ClsChangeObjectPropertiesActionCommand.ObjectPropertyType.ObjectLocation)
-        MoveObjectCenterByXY(l_ActionCommand, AddSelectActionToHistory, True)
+        MoveObjectCenterByXY(l_ActionCommand, AddSelectActionToHistory, RefreshView)
 
         l_ActionCommand = Nothing
     End Sub
@@ -347,7 +347,7 @@ NextObj:
                     End If
                 End If
                 t_GrpIDText = l_GroupID & "~"
-                l_GroupID = InStr(t_IdxText, t_GrpIDText)
+                l_GroupID = InStr("~" & t_IdxText, "~" & t_GrpIDText)
                 If l_GroupID = 0 Then
                     t_IdxText = t_IdxText & t_GrpIDText
                 End If
@@ -421,8 +421,10 @@ NextObj:
         Dim l_PreviewViewAdapter As New ClsViewAdapter
 
         ViewAdapter.ClonViewAdapterTo(l_PreviewViewAdapter)
+        Dim l_OldPreviewImage As Image = PicImgV.Image
         PicImgV.Image = Nothing
         PicImgV.Image = PicImgV_Image_Buffer.Clone
+        If l_OldPreviewImage IsNot Nothing AndAlso l_OldPreviewImage IsNot PicImgV_Image_Buffer Then l_OldPreviewImage.Dispose()
 
         old_X1 = l_Vobj.Xl1
         old_Y1 = l_Vobj.Yl1
@@ -507,7 +509,7 @@ NextObj:
                     End If
                 End If
                 t_GrpIDText = l_GroupID & "~"
-                l_GroupID = InStr(t_IdxText, t_GrpIDText)
+                l_GroupID = InStr("~" & t_IdxText, "~" & t_GrpIDText)
                 If l_GroupID = 0 Then
                     t_IdxText = t_IdxText & t_GrpIDText
                 End If
@@ -520,7 +522,7 @@ NextObj:
                 RefresfALLViewRect(False, True, False)
             End If
         Else
-            RotateObjectByAngle(PPPImgActiveFrame_ActiveObject, NewObjAngale, True)
+            RotateObjectToAngle(PPPImgActiveFrame_ActiveObject, NewObjAngale, True)
         End If
 
 
