@@ -69,6 +69,8 @@ Partial Public Class CtlPPPImager
         ' dimension.
         If (TransformAction = ObjectResizeAndMoveModeEnum.ResizeObjectNE) Or (TransformAction = ObjectResizeAndMoveModeEnum.ResizeObjectNW) Or (TransformAction = ObjectResizeAndMoveModeEnum.ResizeObjectSE) Or (TransformAction = ObjectResizeAndMoveModeEnum.ResizeObjectSW) Then
             If KeepAspectRatio_WhenResizeFromCorners = False Then
+                Dim ObjWiOld As Double = l_Group.Width
+                Dim ObjHeOld As Double = l_Group.Height
                 Select Case TransformAction
                     Case ObjectResizeAndMoveModeEnum.ResizeObjectNE
                         l_Group.Width = (l_Group.Width + ObjDelta_Wi)
@@ -83,6 +85,8 @@ Partial Public Class CtlPPPImager
                         l_Group.Width = (l_Group.Width - ObjDelta_Wi)
                         l_Group.Height = (l_Group.Height + ObjDelta_He)
                 End Select
+                ObjDelta_Wi = CLng(l_Group.Width - ObjWiOld)
+                ObjDelta_He = CLng(ObjHeOld - l_Group.Height)
             Else 'for corners only, preserve group aspect ratio
                 Dim ObjDeltaEnvelope As Long = Math.Sqrt((ObjDelta_Wi) ^ 2 + (ObjDelta_He) ^ 2)
                 Dim aspRatio As Double
@@ -350,7 +354,7 @@ Partial Public Class CtlPPPImager
                     If clsGroup.Selected = True Then
                         'we treat the object as member of a selected group...
                         Dim StrID_H As String = CStr(clsObj.RelatedGroupClassID) & "~"
-                        Dim lFound As Long = InStr(tmpStr, StrID_H)
+                        Dim lFound As Long = InStr("~" & tmpStr, "~" & StrID_H)
                         If lFound = 0 Then
                             'only add related groups ID's the First time
                             tmpStr = tmpStr & StrID_H
@@ -448,8 +452,10 @@ Partial Public Class CtlPPPImager
 
         ' Each move starts from a fresh copy of the buffered image, so earlier previews do not
         ' pile up on the display.
+        Dim oldPreviewImg As System.Drawing.Image = PicImgV.Image
         PicImgV.Image = Nothing
         PicImgV.Image = PicImgV_Image_Buffer.Clone()
+        If oldPreviewImg IsNot Nothing AndAlso oldPreviewImg IsNot PicImgV_Image_Buffer Then oldPreviewImg.Dispose()
 
         ' SrcObj_NegativeWi / SrcObj_NegativeHe: Preserva ésto para que el pdf generado Tenga el mismo View 
 
@@ -462,7 +468,7 @@ Partial Public Class CtlPPPImager
                     If clsGroup.Selected = True Then
                         'we treat the object as member of a selected group...
                         Dim StrID_H As String = CStr(clsObj.RelatedGroupClassID) & "~"
-                        Dim lFound As Long = InStr(tmpStr, StrID_H)
+                        Dim lFound As Long = InStr("~" & tmpStr, "~" & StrID_H)
                         If lFound = 0 Then
                             'only add related groups ID's the First time
                             tmpStr = tmpStr & StrID_H
