@@ -207,7 +207,7 @@ Partial Public Class CtlPPPImager
                         ' InStr keeps an ID from being appended twice when several members of the
                         ' same group are visited.
                         l_EntrySrc = l_Vobj.RelatedGroupClassID & "~"
-                        l_EntrySrchRes = InStr(l_GroupEntryText, l_EntrySrc)
+                        l_EntrySrchRes = InStr("~" & l_GroupEntryText, "~" & l_EntrySrc)
 
                         ' A RelatedGroupClassID of 0 means the layer belongs to no group and is
                         ' flipped on its own.
@@ -267,7 +267,7 @@ SkipThisOne:
                         l_GrpObject = PPPImgActiveFrame.GetGroupRef(l_Vobj.RelatedGroupClassID)
 
                         l_EntrySrc = l_Vobj.RelatedGroupClassID & "~"
-                        l_EntrySrchRes = InStr(l_GroupEntryText, l_EntrySrc)
+                        l_EntrySrchRes = InStr("~" & l_GroupEntryText, "~" & l_EntrySrc)
 
                         If l_EntrySrchRes = 0 Then
                             l_GroupEntryText = l_GroupEntryText & l_Vobj.RelatedGroupClassID & "~"
@@ -686,7 +686,7 @@ SkipThisOne:
                                       Optional ByVal RefreshView As Boolean = True, _
                                       Optional ByVal AddChangeToHistory As Boolean = True) As Boolean
 
-        SetObjectLineProperties(PropertyToChange, NewPropertyValue, RefreshView, AddChangeToHistory)
+        SetObjectCurveProperties = SetObjectLineProperties(PropertyToChange, NewPropertyValue, RefreshView, AddChangeToHistory)
 
     End Function
 
