@@ -120,14 +120,16 @@ Partial Public Class CtlPPPImager
             ' Each object is changed with RefreshView False, so the view is repainted once for the
             ' whole selection instead of once per object.
             Do While GetNextSelectedObject(ObjId, l_Vobj)
+                Dim oRect As Rectangle = l_Vobj.Get_bmScreenRect
                 EnableVectorialEffect(l_Vobj, EffectNameToRemove, EnableEffect, ClearEffectSyle, False)
-                ' The first rectangle is taken as it is. Later ones are merged through
-                ' GetTotalRect, which adds the frame border margin.
+                ' The first object's old bounds are taken as they are. Its new bounds and every
+                ' later rectangle are merged through GetTotalRect, which adds the frame border margin.
                 If isTotatRectSet = False Then
                     isTotatRectSet = True
-                    TotatRect = l_Vobj.Get_bmScreenRect
-                Else : TotatRect = GetTotalRect(TotatRect, l_Vobj.Get_bmScreenRect, AdditionalFrameBorderToRefresh)
+                    TotatRect = oRect
+                Else : TotatRect = GetTotalRect(TotatRect, oRect, AdditionalFrameBorderToRefresh)
                 End If
+                TotatRect = GetTotalRect(TotatRect, l_Vobj.Get_bmScreenRect, AdditionalFrameBorderToRefresh)
 
             Loop
             ' Full-view mode repaints everything. Otherwise only the merged rectangle, clipped to
@@ -137,8 +139,10 @@ Partial Public Class CtlPPPImager
             Else
                 ' The picture box is cleared and then given a clone of the buffer, so it shows a
                 ' separate bitmap and not the buffer object itself.
+                Dim oldImg As Image = PicImgV.Image
                 PicImgV.Image = Nothing
                 PicImgV.Image = PicImgV_Image_Buffer.Clone
+                If oldImg IsNot Nothing AndAlso oldImg IsNot PicImgV_Image_Buffer Then oldImg.Dispose()
                 RefresfPartOfViewRect_ViaRealCoards(LimitAnyRealRectToViewRect(TotatRect), False)
             End If
         Else : EnableVectorialEffect(PPPImgActiveFrame_ActiveObject, EffectNameToRemove, EnableEffect, ClearEffectSyle)
