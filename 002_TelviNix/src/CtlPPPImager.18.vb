@@ -46,6 +46,7 @@ Partial Public Class CtlPPPImager
                 Call RefresfALLViewRect(False, True, False)
             Else
                 ' PicImgV shows a clone of the buffer, never the buffer object itself.
+                If PicImgV.Image IsNot Nothing AndAlso PicImgV.Image IsNot PicImgV_Image_Buffer Then PicImgV.Image.Dispose()
                 PicImgV.Image = Nothing : PicImgV.Image = CType(PicImgV_Image_Buffer.Clone, Image)
                 Call RefresfPartOfViewRect_ViaRealCoards(LimitAnyRealRectToViewRect(UpdatedTotalRect), False)
             End If
@@ -169,6 +170,7 @@ Partial Public Class CtlPPPImager
                 Call RefresfALLViewRect(False, True, False)
             Else
                 ' PicImgV is given a clone of PicImgV_Image_Buffer, not the buffer object itself.
+                If PicImgV.Image IsNot Nothing AndAlso PicImgV.Image IsNot PicImgV_Image_Buffer Then PicImgV.Image.Dispose()
                 PicImgV.Image = Nothing : PicImgV.Image = CType(PicImgV_Image_Buffer.Clone, Image)
                 Call RefresfPartOfViewRect_ViaRealCoards(LimitAnyRealRectToViewRect(UpdatedTotalRect), False)
             End If
@@ -264,6 +266,7 @@ Partial Public Class CtlPPPImager
             If l_CommonActionsFullViewRefreshMode Then
                 Call RefresfALLViewRect(False, True, False)
             Else
+                If PicImgV.Image IsNot Nothing AndAlso PicImgV.Image IsNot PicImgV_Image_Buffer Then PicImgV.Image.Dispose()
                 PicImgV.Image = Nothing : PicImgV.Image = CType(PicImgV_Image_Buffer.Clone, Image)
                 Call RefresfPartOfViewRect_ViaRealCoards(LimitAnyRealRectToViewRect(UpdatedTotalRect), False)
             End If
@@ -342,11 +345,13 @@ Partial Public Class CtlPPPImager
             If l_CommonActionsFullViewRefreshMode Then
                 Call RefresfALLViewRect(False, True, False)
             Else
+                Dim OldViewImage As Image = PicImgV.Image
                 PicImgV.Image = Nothing : PicImgV.Image = CType(PicImgV_Image_Buffer.Clone, Image)
+                If OldViewImage IsNot Nothing AndAlso OldViewImage IsNot PicImgV_Image_Buffer Then OldViewImage.Dispose()
                 Call RefresfPartOfViewRect_ViaRealCoards(LimitAnyRealRectToViewRect(UpdatedTotalRect), False)
             End If
         Else
-            Call SetPaint(PPPImgActiveFrame_ActiveObject, PaintStyle, PaintOpacity, False, Effect_BlendMode, EffectDensity)
+            Call SetPaint(PPPImgActiveFrame_ActiveObject, PaintStyle, PaintOpacity, True, Effect_BlendMode, EffectDensity)
         End If
         If AddEffectActionToHistory Then
             AddActionToHistory(HistoryAddActionType.Object_SelectedObjectsVectorialEffectsProperties_Changed_A, Replace("~ Effect", "~", "Paint Object"), Nothing, False)
