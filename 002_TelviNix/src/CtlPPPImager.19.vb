@@ -58,6 +58,7 @@ Partial Public Class CtlPPPImager
             Else
                 ' The displayed image is reset to a clone of PicImgV_Image_Buffer before the
                 ' partial redraw. The picture box is given a copy, never the buffer object itself.
+                If PicImgV.Image IsNot Nothing AndAlso PicImgV.Image IsNot PicImgV_Image_Buffer Then PicImgV.Image.Dispose()
                 PicImgV.Image = Nothing
                 ' Clone returns Object, and assigning it to the Image property relies on Option
                 ' Strict Off.
@@ -162,6 +163,7 @@ Optional ByVal BevelAngle As Integer = 45, Optional ByVal BevelType As d3DBevelT
             If l_CommonActionsFullViewRefreshMode Then
                 RefresfALLViewRect(False, True, False)
             Else
+                If PicImgV.Image IsNot Nothing AndAlso PicImgV.Image IsNot PicImgV_Image_Buffer Then PicImgV.Image.Dispose()
                 PicImgV.Image = Nothing
                 PicImgV.Image = PicImgV_Image_Buffer.Clone
                 RefresfPartOfViewRect_ViaRealCoards(LimitAnyRealRectToViewRect(l_rc), False)
@@ -263,6 +265,7 @@ Optional ByVal BevelAngle As Integer = 45, Optional ByVal BevelType As d3DBevelT
             If l_CommonActionsFullViewRefreshMode Then
                 RefresfALLViewRect(False, True, False)
             Else
+                If PicImgV.Image IsNot Nothing AndAlso PicImgV.Image IsNot PicImgV_Image_Buffer Then PicImgV.Image.Dispose()
                 PicImgV.Image = Nothing
                 PicImgV.Image = PicImgV_Image_Buffer.Clone
                 RefresfPartOfViewRect_ViaRealCoards(LimitAnyRealRectToViewRect(l_rc), False)
@@ -345,6 +348,7 @@ Optional ByVal BevelAngle As Integer = 45, Optional ByVal BevelType As d3DBevelT
             If l_CommonActionsFullViewRefreshMode Then
                 RefresfALLViewRect(False, True, False)
             Else
+                If PicImgV.Image IsNot Nothing AndAlso PicImgV.Image IsNot PicImgV_Image_Buffer Then PicImgV.Image.Dispose()
                 PicImgV.Image = Nothing
                 PicImgV.Image = PicImgV_Image_Buffer.Clone
                 RefresfPartOfViewRect_ViaRealCoards(LimitAnyRealRectToViewRect(l_rc), False)
@@ -449,6 +453,7 @@ Optional ByVal BevelAngle As Integer = 45, Optional ByVal BevelType As d3DBevelT
             If l_CommonActionsFullViewRefreshMode Then
                 RefresfALLViewRect(False, True, False)
             Else
+                If PicImgV.Image IsNot Nothing AndAlso PicImgV.Image IsNot PicImgV_Image_Buffer Then PicImgV.Image.Dispose()
                 PicImgV.Image = Nothing
                 PicImgV.Image = PicImgV_Image_Buffer.Clone
                 RefresfPartOfViewRect_ViaRealCoards(LimitAnyRealRectToViewRect(l_rc), False)
@@ -535,6 +540,7 @@ Optional ByVal BevelAngle As Integer = 45, Optional ByVal BevelType As d3DBevelT
             If l_CommonActionsFullViewRefreshMode Then
                 RefresfALLViewRect(False, True, False)
             Else
+                If PicImgV.Image IsNot Nothing AndAlso PicImgV.Image IsNot PicImgV_Image_Buffer Then PicImgV.Image.Dispose()
                 PicImgV.Image = Nothing
                 PicImgV.Image = PicImgV_Image_Buffer.Clone
                 RefresfPartOfViewRect_ViaRealCoards(LimitAnyRealRectToViewRect(l_rc), False)
