@@ -61,6 +61,7 @@ Partial Public Class CtlPPPImager
             Else
                 ' The picture box gets a fresh copy of the buffer, so the partial redraw starts
                 ' from clean pixels and never draws into PicImgV_Image_Buffer.
+                If PicImgV.Image IsNot Nothing AndAlso PicImgV.Image IsNot PicImgV_Image_Buffer Then PicImgV.Image.Dispose()
                 PicImgV.Image = Nothing
                 PicImgV.Image = PicImgV_Image_Buffer.Clone
                 RefresfPartOfViewRect_ViaRealCoards(LimitAnyRealRectToViewRect(AllObjsRect), False)
@@ -134,6 +135,7 @@ Partial Public Class CtlPPPImager
             If l_CommonActionsFullViewRefreshMode = True Then
                 RefresfALLViewRect(False)
             Else
+                If PicImgV.Image IsNot Nothing AndAlso PicImgV.Image IsNot PicImgV_Image_Buffer Then PicImgV.Image.Dispose()
                 PicImgV.Image = Nothing
                 PicImgV.Image = PicImgV_Image_Buffer.Clone
                 RefresfPartOfViewRect_ViaRealCoards(LimitAnyRealRectToViewRect(AllObjsRect), False)
@@ -194,6 +196,7 @@ Partial Public Class CtlPPPImager
             If l_CommonActionsFullViewRefreshMode = True Then
                 RefresfALLViewRect(False)
             Else
+                If PicImgV.Image IsNot Nothing AndAlso PicImgV.Image IsNot PicImgV_Image_Buffer Then PicImgV.Image.Dispose()
                 PicImgV.Image = Nothing
                 PicImgV.Image = PicImgV_Image_Buffer.Clone
                 RefresfPartOfViewRect_ViaRealCoards(LimitAnyRealRectToViewRect(AllObjsRect), False)
@@ -226,6 +229,7 @@ Partial Public Class CtlPPPImager
 
         SetRTFtext(SclsChangeObjectPropertiesActionCommand, RefreshView, AddChangeToHistory)
         SclsChangeObjectPropertiesActionCommand = Nothing
+        Return True
     End Function
     Public Sub SetRTFtext(ByRef l_ActionCommand As ClsChangeObjectPropertiesActionCommand, Optional ByVal RefreshView As Boolean = True, Optional ByVal AddChangeToHistory As Boolean = True)
         If ActiveVObjRef Is Nothing = True Then Exit Sub
@@ -251,10 +255,10 @@ Partial Public Class CtlPPPImager
                 TotalRect = GetTotalRect(OldRect, NewRect, AdditionalFrameBorderToRefresh)
                 RefresfPartOfViewRect_ViaRealCoards(LimitAnyRealRectToViewRect(TotalRect), False)
             End If
-        End If
 
-        If AddChangeToHistory = True Then
-            AddActionToHistory(HistoryAddActionType.ObjectChangedByActionCommand_Change_A, "Text(s) Changed", l_ActionCommand)
+            If AddChangeToHistory = True Then
+                AddActionToHistory(HistoryAddActionType.ObjectChangedByActionCommand_Change_A, "Text(s) Changed", l_ActionCommand)
+            End If
         End If
     End Sub
     ''' <summary>
@@ -562,14 +566,17 @@ Partial Public Class CtlPPPImager
             F_Graphics.InterpolationMode = InterpolationMode.Bilinear
 
             F_Graphics.DrawImage(SBitmap, VrDesRect, VrSrcRect, Drawing.GraphicsUnit.Pixel)
+            F_Graphics.Dispose()
 
             If l_Vobj.ObjectType = SelectionObjectType.type_VectorialBitmap Then
                 l_Vobj.VObjBitmap_SetBitmap(F_Bitmap, 0, 0, F_Bitmap.Width, F_Bitmap.Height)
             Else
                 ' The fill gets its own copy of F_Bitmap. The VectorialBitmap branch hands
                 ' F_Bitmap itself to the object.
+                If l_Vobj.FillStyle.StyleCustomImage IsNot Nothing Then l_Vobj.FillStyle.StyleCustomImage.Dispose()
                 l_Vobj.FillStyle.StyleCustomImage = New Drawing.Bitmap(F_Bitmap.Width, F_Bitmap.Height, Drawing.Imaging.PixelFormat.Format24bppRgb)
                 CloneBitmapUsingGraphics(F_Bitmap, l_Vobj.FillStyle.StyleCustomImage)
+                F_Bitmap.Dispose()
 
                 l_Vobj.FillStyle.PosStyleType_SelectedStyle = PosStyleType.PosStyleType_Custom_Image
                 ' Path cleared and scale, angle and offsets reset to 100/0, so no settings from a
@@ -608,6 +615,8 @@ Partial Public Class CtlPPPImager
             End If
         Catch ex As Exception
 
+        Finally
+            If SBitmap IsNot Nothing Then SBitmap.Dispose()
         End Try
     End Sub
 
