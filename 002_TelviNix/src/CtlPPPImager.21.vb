@@ -56,6 +56,7 @@ Partial Public Class CtlPPPImager
                 ' The displayed image is replaced by a clone of the buffer before the changed area
                 ' is redrawn. Drawing onto the displayed image therefore never touches
                 ' PicImgV_Image_Buffer.
+                If Me.PicImgV.Image IsNot Nothing AndAlso Me.PicImgV.Image IsNot Me.PicImgV_Image_Buffer Then Me.PicImgV.Image.Dispose()
                 Me.PicImgV.Image = Nothing
                 Me.PicImgV.Image = Me.PicImgV_Image_Buffer.Clone
                 Me.RefresfPartOfViewRect_ViaRealCoards(Me.LimitAnyRealRectToViewRect(TotalChangedRectS), False)
@@ -112,6 +113,7 @@ Partial Public Class CtlPPPImager
             If l_CommonActionsFullViewRefreshMode Then
                 Me.RefresfALLViewRect(False, True, False)
             Else
+                If Me.PicImgV.Image IsNot Nothing AndAlso Me.PicImgV.Image IsNot Me.PicImgV_Image_Buffer Then Me.PicImgV.Image.Dispose()
                 Me.PicImgV.Image = Nothing
                 Me.PicImgV.Image = Me.PicImgV_Image_Buffer.Clone
                 Me.RefresfPartOfViewRect_ViaRealCoards(Me.LimitAnyRealRectToViewRect(TotalChangedRectS), False)
@@ -331,8 +333,8 @@ Partial Public Class CtlPPPImager
                     ' When the base snapshot has no pattern, the style is left unchanged here, but
                     ' it is still re-rendered below.
                     If BaseStyleParameters.PosStyle_Pattern IsNot Nothing Then
-                        l_Style.AutoOffsetPrec_X = CSng(BaseStyleParameters.StyleCustomImage_OffsetX_Prec + (CDbl(xDelta * 100) / CDbl(l_Style.PosStyle_Pattern.lImage.Width)) / (l_Style.PosStyle_Pattern.lResizeRetio / 100))
-                        l_Style.AutoOffsetPrec_Y = CSng(BaseStyleParameters.StyleCustomImage_OffsetY_Prec + (CDbl(yDelta * 100) / CDbl(l_Style.PosStyle_Pattern.lImage.Height)) / (l_Style.PosStyle_Pattern.lResizeRetio / 100))
+                        l_Style.AutoOffsetPrec_X = CSng(BaseStyleParameters.AutoOffsetPrec_X + (CDbl(xDelta * 100) / CDbl(l_Style.PosStyle_Pattern.lImage.Width)) * (l_Style.PosStyle_Pattern.lResizeRetio / 100))
+                        l_Style.AutoOffsetPrec_Y = CSng(BaseStyleParameters.AutoOffsetPrec_Y + (CDbl(yDelta * 100) / CDbl(l_Style.PosStyle_Pattern.lImage.Height)) * (l_Style.PosStyle_Pattern.lResizeRetio / 100))
                         l_Style.PosStyle_Pattern.lRotateAngle = CLng(BaseStyleParameters.PosStyle_Pattern.lRotateAngle + AngleDelta)
                         If ScaleXYdelta <> 0 Then l_Style.PosStyle_Pattern.Scale = CSng(BaseStyleParameters.PosStyle_Pattern.Scale - ScaleXYdelta)
                         If ScaleXdelta <> 0 Then l_Style.PosStyle_Pattern.ScaleX = CSng(BaseStyleParameters.PosStyle_Pattern.ScaleX - ScaleXdelta)
@@ -444,6 +446,7 @@ Partial Public Class CtlPPPImager
             ' records the A history entry and raises the event.
             If l_TmpGroup.CreateGroup(PPPSelectedObjectsClc, 2, 0) = True Then
                 Me.PPPImgActiveFrame.AddGroupToCollection(l_TmpGroup, True)
+                l_GroupCreated = True
             End If
 
             l_TmpGroup = Nothing
