@@ -366,12 +366,14 @@ Partial Public Class CtlPPPImager
                                 MGraph.DrawRectangle(l_SouroundRectPen, l_RectX, l_RectY, l_RectWidth * l_DirX, l_RectHeight * l_DirY)
                             End If
                         End If
+                        Using l_PointBrush As New SolidBrush(l_ObjectInterfaceColorSet.MoveResizePoint_Interface_Color1), l_PointPen As New Pen(l_ObjectInterfaceColorSet.MoveResizePoint_Interface_Color2)
                         For j = 1 To 3
                             For i = 1 To 3
-                                MGraph.FillRectangle(New SolidBrush(l_ObjectInterfaceColorSet.MoveResizePoint_Interface_Color1), l_Vobj.VObjVisualInterface.InterfaceSquarePointsX(i, j) - InterfaceSqrSize, l_Vobj.VObjVisualInterface.InterfaceSquarePointsY(i, j) - InterfaceSqrSize, InterfaceSqrSize * 2, InterfaceSqrSize * 2)
-                                MGraph.DrawRectangle(New Pen(l_ObjectInterfaceColorSet.MoveResizePoint_Interface_Color2), l_Vobj.VObjVisualInterface.InterfaceSquarePointsX(i, j) - InterfaceSqrSize, l_Vobj.VObjVisualInterface.InterfaceSquarePointsY(i, j) - InterfaceSqrSize, InterfaceSqrSize * 2, InterfaceSqrSize * 2)
+                                MGraph.FillRectangle(l_PointBrush, l_Vobj.VObjVisualInterface.InterfaceSquarePointsX(i, j) - InterfaceSqrSize, l_Vobj.VObjVisualInterface.InterfaceSquarePointsY(i, j) - InterfaceSqrSize, InterfaceSqrSize * 2, InterfaceSqrSize * 2)
+                                MGraph.DrawRectangle(l_PointPen, l_Vobj.VObjVisualInterface.InterfaceSquarePointsX(i, j) - InterfaceSqrSize, l_Vobj.VObjVisualInterface.InterfaceSquarePointsY(i, j) - InterfaceSqrSize, InterfaceSqrSize * 2, InterfaceSqrSize * 2)
                             Next
                         Next
+                        End Using
                     End If
 
                     If l_Vobj.VObjVisualInterface.InterfaceShapeOutlineWPointX <> -1 And l_Vobj.VObjVisualInterface.InterfaceShapeOutlineWPointY <> -1 Then
@@ -418,8 +420,10 @@ Partial Public Class CtlPPPImager
             End Select
             ' The rotate handle is drawn after the other handles, so it stays on top, in the clip
             ' editor as well.
-            MGraph.FillEllipse(New SolidBrush(l_ObjectInterfaceColorSet.MoveResizePoint_Interface_Color1), l_Vobj.VObjVisualInterface.InterfaceRotatePointX - InterfaceSqrSize, l_Vobj.VObjVisualInterface.InterfaceRotatePointY - InterfaceSqrSize, InterfaceSqrSize * 2, InterfaceSqrSize * 2)
-            MGraph.DrawEllipse(New Pen(l_ObjectInterfaceColorSet.MoveResizePoint_Interface_Color2), l_Vobj.VObjVisualInterface.InterfaceRotatePointX - InterfaceSqrSize, l_Vobj.VObjVisualInterface.InterfaceRotatePointY - InterfaceSqrSize, InterfaceSqrSize * 2, InterfaceSqrSize * 2)
+            Using l_RotateBrush As New SolidBrush(l_ObjectInterfaceColorSet.MoveResizePoint_Interface_Color1), l_RotatePen As New Pen(l_ObjectInterfaceColorSet.MoveResizePoint_Interface_Color2)
+            MGraph.FillEllipse(l_RotateBrush, l_Vobj.VObjVisualInterface.InterfaceRotatePointX - InterfaceSqrSize, l_Vobj.VObjVisualInterface.InterfaceRotatePointY - InterfaceSqrSize, InterfaceSqrSize * 2, InterfaceSqrSize * 2)
+            MGraph.DrawEllipse(l_RotatePen, l_Vobj.VObjVisualInterface.InterfaceRotatePointX - InterfaceSqrSize, l_Vobj.VObjVisualInterface.InterfaceRotatePointY - InterfaceSqrSize, InterfaceSqrSize * 2, InterfaceSqrSize * 2)
+            End Using
 
 
             If Switch_EnableVOBjContextMenu = True Then
@@ -546,5 +550,6 @@ Partial Public Class CtlPPPImager
                 MGraph.DrawRectangle(Pens.White, l_Vobj.VObjVisualInterface.InterfaceSquarePointsX(i, j) - InterfaceSqrSize * 2, l_Vobj.VObjVisualInterface.InterfaceSquarePointsY(i, j) - InterfaceSqrSize, InterfaceSqrSize * 4, InterfaceSqrSize * 2)
 
         End Select
+        MGraph.Dispose()
     End Sub
 End Class
