@@ -172,6 +172,8 @@ Next_Draw_Interface_Group_Case:
                 ' other colour.
                 PicG.DrawRectangle(SourndRectPoint2, x1, y1, Width * W_Dir, Height * H_Dir)
                 PicG.DrawRectangle(SourndRectPoint, x1, y1, Width * W_Dir, Height * H_Dir)
+                SourndRectPoint.Dispose()
+                SourndRectPoint2.Dispose()
 
             End If
         End If
@@ -181,24 +183,30 @@ Next_Draw_Interface_Group_Case:
         Dim RotLine As New Pen(Color.White)
         RotLine.DashStyle = Drawing2D.DashStyle.Dash
         PicG.DrawLine(RotLine, l_Group.GroupVisualInterface.InterfaceSquarePointsX(3, 2), l_Group.GroupVisualInterface.InterfaceSquarePointsY(3, 2), l_Group.GroupVisualInterface.InterfaceRotatePointX, l_Group.GroupVisualInterface.InterfaceRotatePointY)
+        RotLine.Dispose()
+        Dim HandleBrush As New SolidBrush(ColorSet.MoveResizePoint_Interface_Color1)
+        Dim HandlePen As New Pen(ColorSet.MoveResizePoint_Interface_Color2)
 
         If l_ToolMoveRotateResizeTool_ExtraInterface <> ExtraVObjectInterfaceType.EditClipInteface Then
             For j = 1 To 3
                 For i = 1 To 3
                     ' Each square is centred on its point, with sides of 2 * InterfaceSqrSize.
-                    PicG.FillRectangle(New SolidBrush(ColorSet.MoveResizePoint_Interface_Color1), l_Group.GroupVisualInterface.InterfaceSquarePointsX(i, j) - InterfaceSqrSize, l_Group.GroupVisualInterface.InterfaceSquarePointsY(i, j) - InterfaceSqrSize, InterfaceSqrSize * 2, InterfaceSqrSize * 2)
-                    PicG.DrawRectangle(New Pen(ColorSet.MoveResizePoint_Interface_Color2), l_Group.GroupVisualInterface.InterfaceSquarePointsX(i, j) - InterfaceSqrSize, l_Group.GroupVisualInterface.InterfaceSquarePointsY(i, j) - InterfaceSqrSize, InterfaceSqrSize * 2, InterfaceSqrSize * 2)
+                    PicG.FillRectangle(HandleBrush, l_Group.GroupVisualInterface.InterfaceSquarePointsX(i, j) - InterfaceSqrSize, l_Group.GroupVisualInterface.InterfaceSquarePointsY(i, j) - InterfaceSqrSize, InterfaceSqrSize * 2, InterfaceSqrSize * 2)
+                    PicG.DrawRectangle(HandlePen, l_Group.GroupVisualInterface.InterfaceSquarePointsX(i, j) - InterfaceSqrSize, l_Group.GroupVisualInterface.InterfaceSquarePointsY(i, j) - InterfaceSqrSize, InterfaceSqrSize * 2, InterfaceSqrSize * 2)
                 Next i
             Next j
         End If
-        PicG.FillEllipse(New SolidBrush(ColorSet.MoveResizePoint_Interface_Color1), l_Group.GroupVisualInterface.InterfaceRotatePointX - InterfaceSqrSize, l_Group.GroupVisualInterface.InterfaceRotatePointY - InterfaceSqrSize, InterfaceSqrSize * 2, InterfaceSqrSize * 2)
-        PicG.DrawEllipse(New Pen(ColorSet.MoveResizePoint_Interface_Color2), l_Group.GroupVisualInterface.InterfaceRotatePointX - InterfaceSqrSize, l_Group.GroupVisualInterface.InterfaceRotatePointY - InterfaceSqrSize, InterfaceSqrSize * 2, InterfaceSqrSize * 2)
+        PicG.FillEllipse(HandleBrush, l_Group.GroupVisualInterface.InterfaceRotatePointX - InterfaceSqrSize, l_Group.GroupVisualInterface.InterfaceRotatePointY - InterfaceSqrSize, InterfaceSqrSize * 2, InterfaceSqrSize * 2)
+        PicG.DrawEllipse(HandlePen, l_Group.GroupVisualInterface.InterfaceRotatePointX - InterfaceSqrSize, l_Group.GroupVisualInterface.InterfaceRotatePointY - InterfaceSqrSize, InterfaceSqrSize * 2, InterfaceSqrSize * 2)
+        HandleBrush.Dispose()
+        HandlePen.Dispose()
 
         If Switch_EnableVOBjContextMenu Then
             PicG.InterpolationMode = Drawing2D.InterpolationMode.Bilinear
             ' The bitmap is scaled to 16x16. Its top-left corner is 4 units before the menu point.
             PicG.DrawImage(InterfaceMenuBmp, l_Group.GroupVisualInterface.InterfaceMenuButtonPointX - 4, l_Group.GroupVisualInterface.InterfaceMenuButtonPointY - 4, 16, 16)
         End If
+        PicG.Dispose()
 
 
     End Sub
