@@ -77,7 +77,7 @@ Partial Public Class CtlPPPImager
                     ' object, so a lone object's handle wins over a group's handles. The InStr
                     ' lookup keeps a group from being queued twice when several of its members are
                     ' selected.
-                    RelatedGroupIdx = InStr(LowResultText, vgText)
+                    RelatedGroupIdx = InStr("~" & LowResultText, "~" & vgText)
                     If RelatedGroupIdx = 0 Then
                         LowResultText = LowResultText & vgText
                     End If
@@ -118,6 +118,7 @@ CheckForSingleObject:
                 vg = Me.PPPImgActiveFrame.GetGroupRef(vList(vgIdx))
                 vText = Me.VGroupInterface_HotPoints_Test(vg, View_Px, View_Py)
                 If vText <> "" Then
+                    v = Nothing
                     Me.MouseInteractedInterfaceWi = vg.Width
                     Me.MouseInteractedInterfaceHe = vg.Height
                     Me.MouseInteractedInterfaceAngle = vg.Angle
@@ -154,6 +155,7 @@ CheckForSingleObject:
 
                 vText = Me.VGroupInterface_HotPoints_Test(Me.PPPSelectedAreas_Group, View_Px, View_Py)
                 If vText <> "" Then
+                    v = Nothing
                     Me.MouseInteractedInterfaceWi = Me.PPPSelectedAreas_Group.Width
                     Me.MouseInteractedInterfaceHe = Me.PPPSelectedAreas_Group.Height
                     Me.MouseInteractedInterfaceAngle = Me.PPPSelectedAreas_Group.Angle
@@ -349,8 +351,8 @@ FoundSelectedObjectOrGroupHandle:
             ' AngleNumber is a Long, so a fractional object angle is rounded when added. Example:
             ' the NE handle (45) on an object turned 30 gives 75, which falls in the SizeNS band.
             AngleNumber = AngleNumber + Me.MouseInteractedInterfaceAngle
-            If AngleNumber >= 360 - 22.5 Then AngleNumber = AngleNumber - (360 - 22.5)
-            If AngleNumber <= -22.5 Then AngleNumber = AngleNumber + (360 - 22.5)
+            If AngleNumber >= 360 - 22.5 Then AngleNumber = AngleNumber - 360
+            If AngleNumber <= -22.5 Then AngleNumber = AngleNumber + 360
             ' Each cursor covers roughly a 45-degree band around 0, 45, 90 ... 315. A boundary
             ' value matches the first Case that lists it, so 22 gives SizeWE. A value outside
             ' every band leaves DefaultCursor as already set.
@@ -418,8 +420,8 @@ FoundSelectedObjectOrGroupHandle:
                 End If
             End If
         End If
-        ' v holds the last object tested and stays Nothing when the crop frame was hit, so crop
-        ' handles skip this lock check.
+        ' v holds the object whose handle was hit and is Nothing for crop, group and selection-area
+        ' hits, so those handles skip this lock check.
         If Not v Is Nothing Then
             If v.ObjectLock = Cls2010VectorialObject.VObj_Lock_Type.LockObject_MoveRotateResize Then
                 ' Mid(vText, 1, 2) = "P-" already covers every "P-" handle, including rotate, move
@@ -431,8 +433,9 @@ FoundSelectedObjectOrGroupHandle:
                     Or InStr(vText, "CurveLineThickness") > 0) Then
                     vText = ""
                     Me.OptionalMouseMoveOrTransformAction = ObjectResizeAndMoveModeEnum.NoResizeOrMoveAction
-                    ' This exit skips setting the cursor and adding the priority offset, and
-                    ' leaves the function result unassigned.
+                    ' This exit skips adding the priority offset and leaves the function result
+                    ' unassigned.
+                    Me.PicImgV.Cursor = l_ActiveToolDefaultCursor
                     GoTo ObjReturn
                 End If
             End If
