@@ -620,8 +620,8 @@ Partial Class CtlPPPImager
 
             DiagonalSize = CLng(0.707 * Math.Sqrt(SelWi ^ 2 + SelHe ^ 2))
 
-            SelWi = CInt(DiagonalSize * Math.Abs(SelWi) / SelWi)
-            SelHe = CInt(DiagonalSize * Math.Abs(SelHe) / SelHe)
+            SelWi = CInt(DiagonalSize * Math.Sign(SelWi))
+            SelHe = CInt(DiagonalSize * Math.Sign(SelHe))
 
         End If
 
