@@ -327,6 +327,8 @@ Partial Public Class CtlPPPImager
 
                                 End Select
 
+                                If l_WandCloseHolesTreshHold > 0 Then l_RawSourceBitmapImage.Dispose()
+
                                 '****************************************************************
                                 'CONTOUR ONLY IF NEEDED
                                 '****************************************************************
@@ -342,6 +344,7 @@ Partial Public Class CtlPPPImager
                                     ' makes every border pixel black, including (0,0), which is
                                     ' the seed of the zero-tolerance pass below.
                                     tGr.DrawRectangle(Pens.Black, 0, 0, AuxBitmapMask.Width - 1, AuxBitmapMask.Height - 1)
+                                    tGr.Dispose()
                                     LocalMagicWand.ClearBitmap(OUT_MagicWandSelectRGBLumMask)
                                     ' Every level is 0 and the seed is (0,0), on the black frame
                                     ' drawn above. The output was cleared just before this call.
@@ -365,7 +368,9 @@ Partial Public Class CtlPPPImager
                                 If (l_SelectionRect.Width > 0 And l_SelectionRect.Height > 0) Then
                                     ' The mask is cropped to its bounds with its pixel format
                                     ' kept, so the new area only spans the marked pixels.
-                                    OUT_MagicWandSelectRGBLumMask = OUT_MagicWandSelectRGBLumMask.Clone(l_SelectionRect, OUT_MagicWandSelectRGBLumMask.PixelFormat)
+                                    Dim l_FullMask As Bitmap = OUT_MagicWandSelectRGBLumMask
+                                    OUT_MagicWandSelectRGBLumMask = l_FullMask.Clone(l_SelectionRect, l_FullMask.PixelFormat)
+                                    l_FullMask.Dispose()
 
                                     Dim Aux_PosStyle1 As Cls2010Styles
                                     Aux_PosStyle1 = New Cls2010Styles(True)
@@ -596,8 +601,8 @@ Partial Public Class CtlPPPImager
 
             End Select
 
+            SrcRawBitmap.Dispose()
             SrcRawBitmap = Nothing
-            SrcMaskBitmap = Nothing
 
             '****************************************************************
             'CONTOUR ONLY IF NEEDED
@@ -613,6 +618,7 @@ Partial Public Class CtlPPPImager
                 ' The -1 keeps the one-pixel black outline inside the bitmap, so (0,0) is black
                 ' for the zero-tolerance pass seeded there.
                 tGr.DrawRectangle(Pens.Black, 0, 0, AuxBitmapMask.Width - 1, AuxBitmapMask.Height - 1)
+                tGr.Dispose()
                 LocalMagicWand.ClearBitmap(OUT_RealMagicWand_SelectBrightnessRGBMask_Bitmap)
                 LocalMagicWand.MagicWandSelectBrightnessLMask(OUT_RealMagicWand_SelectBrightnessRGBMask_Bitmap, _
                                                               AuxBitmapMask, SrcMaskBitmap, _
@@ -625,13 +631,18 @@ Partial Public Class CtlPPPImager
                 LocalMagicWand.NegativeBitmap(OUT_RealMagicWand_SelectBrightnessRGBMask_Bitmap)
             End If
 
+            If SrcMaskBitmap IsNot Nothing Then SrcMaskBitmap.Dispose()
+            SrcMaskBitmap = Nothing
+
             Dim l_SelectionRect1 As Rectangle
             l_SelectionRect1 = LocalMagicWand.SelectionRectBoundDetect(OUT_RealMagicWand_SelectBrightnessRGBMask_Bitmap)
 
             If (l_SelectionRect1.Width > 0 And l_SelectionRect1.Height > 0) Then
                 ' The mask is cropped to the marked pixels before it becomes the style image. An
                 ' empty rectangle skips this step and adds nothing.
-                OUT_RealMagicWand_SelectBrightnessRGBMask_Bitmap = OUT_RealMagicWand_SelectBrightnessRGBMask_Bitmap.Clone(l_SelectionRect1, OUT_RealMagicWand_SelectBrightnessRGBMask_Bitmap.PixelFormat)
+                Dim l_FullMask1 As Bitmap = OUT_RealMagicWand_SelectBrightnessRGBMask_Bitmap
+                OUT_RealMagicWand_SelectBrightnessRGBMask_Bitmap = l_FullMask1.Clone(l_SelectionRect1, l_FullMask1.PixelFormat)
+                l_FullMask1.Dispose()
 
                 Dim l_StylepnlCopyFromActiveAlayerd1 As Cls2010Styles
                 l_StylepnlCopyFromActiveAlayerd1 = New Cls2010Styles(True)
@@ -656,6 +667,8 @@ Partial Public Class CtlPPPImager
                 l_StylepnlCopyFromActiveAlayerd1 = Nothing
 
 
+            Else
+                OUT_RealMagicWand_SelectBrightnessRGBMask_Bitmap.Dispose()
             End If
 
             LocalMagicWand = Nothing
