@@ -120,6 +120,7 @@ Partial Public Class CtlPPPImager
         Dim RealSelAreaBuffer As Bitmap = New Bitmap(CInt(ViewAdapter.MapBufferWidth), CInt(ViewAdapter.MapBufferHeight), Imaging.PixelFormat.Format24bppRgb)
         Call RenderViewSelectedArea(RealSelAreaBuffer, ViewAdapter.RealX, ViewAdapter.RealY, ViewAdapter.RealWidth, ViewAdapter.RealHeight, ViewAdapter.Abs_Zoom)
 
+        If SelAreaMsk_ViewBuffer IsNot Nothing Then SelAreaMsk_ViewBuffer.Dispose()
         SelAreaMsk_ViewBuffer = New Bitmap(PicImgV.Image.Width, PicImgV.Image.Height, Imaging.PixelFormat.Format24bppRgb)
 
         Dim g As Graphics = Graphics.FromImage(SelAreaMsk_ViewBuffer)
@@ -155,6 +156,8 @@ Partial Public Class CtlPPPImager
         End If
 
         g.DrawImage(RealSelAreaBuffer, DestDrawRct, MapBufferViewRct, GraphicsUnit.Pixel)
+        g.Dispose()
+        RealSelAreaBuffer.Dispose()
 
         ' This snapshot is what RefreshSelAreaMarchingAnts compares against to decide when to
         ' rebuild.
@@ -358,6 +361,7 @@ skiprender:
         ' be Nothing.
         If PPPSelectedAreasClc.Count > 0 Then
             TimerAnimateSelectionArea.Enabled = False
+            If PicImgV_Image_Buffer IsNot Nothing Then PicImgV_Image_Buffer.Dispose()
             PicImgV_Image_Buffer = Nothing
             PicImgV_Image_Buffer = DirectCast(PicImgV.Image.Clone(), Bitmap)
             Me.PPPSelectedAreas_Group_InterfaceWasDrawOnLastCycle = False
@@ -416,8 +420,10 @@ skiprender:
         Dim CurVwRect As ClsViewAdapter = New ClsViewAdapter
         Me.ViewAdapter.ClonViewAdapterTo(CurVwRect)
         ' Restores the clean snapshot so earlier preview frames do not build up.
+        Dim PrevViewImage As Image = PicImgV.Image
         PicImgV.Image = Nothing
         PicImgV.Image = DirectCast(PicImgV_Image_Buffer.Clone(), Bitmap)
+        If PrevViewImage IsNot Nothing Then PrevViewImage.Dispose()
         Dim PPPBuffer As Bitmap
         PPPBuffer = New Bitmap(PicImgV.Image.Width, PicImgV.Image.Height, Imaging.PixelFormat.Format24bppRgb)
         Dim vObj As ClsGroupVObj = Me.PPPSelectedAreas_Group
@@ -513,8 +519,10 @@ skiprender:
     Public Sub RotateSelectedAreaGroupByAngle_PreviewForMouseMoveEvent(ByVal ObjAngaleDiff As Double)
         Dim CurVwRect As ClsViewAdapter = New ClsViewAdapter
         Me.ViewAdapter.ClonViewAdapterTo(CurVwRect)
+        Dim PrevViewImage As Image = PicImgV.Image
         PicImgV.Image = Nothing
         PicImgV.Image = DirectCast(PicImgV_Image_Buffer.Clone(), Bitmap)
+        If PrevViewImage IsNot Nothing Then PrevViewImage.Dispose()
         Dim PPPBuffer As Bitmap
         PPPBuffer = New Bitmap(PicImgV.Image.Width, PicImgV.Image.Height, Imaging.PixelFormat.Format24bppRgb)
         Dim vObj As ClsGroupVObj = Me.PPPSelectedAreas_Group
