@@ -157,8 +157,10 @@ Partial Public Class CtlPPPImager
     
         ' The display image is rebuilt from the buffer on every mouse move, so earlier preview
         ' frames never accumulate on screen.
+        Dim l_OldDisplayImage As Image = Me.PicImgV.Image
         Me.PicImgV.Image = Nothing
         Me.PicImgV.Image = DirectCast(Me.PicImgV_Image_Buffer.Clone, Bitmap)
+        If l_OldDisplayImage IsNot Nothing AndAlso l_OldDisplayImage IsNot Me.PicImgV_Image_Buffer Then l_OldDisplayImage.Dispose()
 
         Dim l_Bitmap As Bitmap
 
@@ -417,8 +419,12 @@ Partial Public Class CtlPPPImager
         ' them at full mask size, and the offset added below is then zero.
         l_ResultRect = l_BMPR.SelectionRectBoundDetect(l_PicLeftMask)
         If l_ResultRect.Width > 0 And l_ResultRect.Height > 0 Then
+            Dim l_OldRightMask As Bitmap = l_PicRightMask
+            Dim l_OldLeftMask As Bitmap = l_PicLeftMask
             l_PicRightMask = l_PicRightMask.Clone(l_ResultRect, l_PicRightMask.PixelFormat)
             l_PicLeftMask = l_PicLeftMask.Clone(l_ResultRect, l_PicLeftMask.PixelFormat)
+            l_OldRightMask.Dispose()
+            l_OldLeftMask.Dispose()
         End If
 
 
