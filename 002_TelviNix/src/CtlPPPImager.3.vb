@@ -212,6 +212,7 @@ Partial Public Class CtlPPPImager
             BtnRect.Height = 16
             InterfaceMenuBtnRenderer.DrawBackground(Gr, BtnRect)
         End If
+        Gr.Dispose()
         Gr = Nothing
 
         LoadCtlCursors()
@@ -304,11 +305,13 @@ Partial Public Class CtlPPPImager
         Dim CursorBm As New Bitmap(ImgLstToosIcons.Images("RotateCursor.png"))
         l_RotateCursor = Nothing
         l_RotateCursor = New Cursor(CursorBm.GetHicon)
+        CursorBm.Dispose()
         CursorBm = Nothing
 
         CursorBm = New Bitmap(ImgLstToosIcons2.Images("MoveStyle2.png"))
         l_StyleTransform_MoveCursor = Nothing
         l_StyleTransform_MoveCursor = New Cursor(CursorBm.GetHicon)
+        CursorBm.Dispose()
         CursorBm = Nothing
 
         CursorBm = New Bitmap(ImgLstToosIcons.Images("RotateCursor.png"))
@@ -412,7 +415,7 @@ Partial Public Class CtlPPPImager
                     End If
                 ElseIf SelectedArea Then
                     If Shift_Pressed Then
-                        ChangeSelectedAreaGrouByWiHe_ByDelta(DeltaX, DeltaY, False, ObjectResizeAndMoveModeEnum.ResizeObjectSE, DeltaX <> 0, DeltaY <> 0, True)
+                        ChangeSelectedAreaGrouByWiHe_ByDelta(-DeltaX, -DeltaY, False, ObjectResizeAndMoveModeEnum.ResizeObjectSE, DeltaX <> 0, DeltaY <> 0, True)
                     Else
                         MoveSelectedAreaGroupCenterByXY(DeltaX, DeltaY, False)
                     End If
@@ -573,8 +576,12 @@ Partial Public Class CtlPPPImager
                 Next
             End If
             If PicImgV_Image_DragEnterBuffer IsNot Nothing Then
+                Dim OldDragImage As Image = PicImgV.Image
                 PicImgV.Image = Nothing
                 PicImgV.Image = CType(PicImgV_Image_DragEnterBuffer.Clone, Image)
+                If OldDragImage IsNot Nothing AndAlso OldDragImage IsNot PicImgV_Image_Buffer AndAlso OldDragImage IsNot PicImgV_Image_DragEnterBuffer Then
+                    OldDragImage.Dispose()
+                End If
             End If
             HighlightObject(ActiveVObjRef, 1, True)
         End If
@@ -658,6 +665,7 @@ Partial Public Class CtlPPPImager
                                 Dragged_VObj = Nothing
                             End If
                             RaiseEvent NewDraggedBitmapFileAddedIntoCurrentImage()
+                            DraggedBitmapAdded = False
                         End If
                 End Select
             Next
