@@ -347,6 +347,7 @@ Partial Public Class CtlPPPImager
                     ' acts as both the colour source and the coverage.
                     l_012Msk = CType(l_011Msk.Clone, System.Drawing.Bitmap)
                     Call MdlBitmapFunctions.ApplyImageOverlay(l_Pic, l_012Msk, l_011Msk, Param1, Param2, l_Msk, xDes, yDes, OutputBlendMode, OutputOpacity, LQPreview)
+                    l_012Msk.Dispose()
 
                 End If
             Case Else
