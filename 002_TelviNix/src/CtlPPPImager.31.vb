@@ -172,6 +172,8 @@ CONTINUEHERE:
             If RefreshView = True Then RefresfPartOfViewRect_RefreshObjectRect(l_VObj)
         End If
 
+        If SelAreaMsk_RealMaskBuffer IsNot Nothing AndAlso SelAreaMsk_RealMaskBuffer IsNot Me.SelAreaMsk_RealMaskBuffer Then SelAreaMsk_RealMaskBuffer.Dispose()
+
         ' This is Nothing when no step above ran.
         Return rst
 
@@ -341,7 +343,7 @@ CONTINUEHERE:
             ' pixels.
             If ShowRaterizeMessageAlert = True Then
                 If l_RunCommandMode = RasterActionMode.RunActionOnObjectBitmap Then
-                    If ((ShowRaterizeAlert = True) Or ((RatsreAction = CtlPPPImager.RasterActionType.ObjectOverlay) Or 1101) And (SelectedObjectsContainsVectorialObjects = True)) Then
+                    If ((ShowRaterizeAlert = True) Or ((RatsreAction = CtlPPPImager.RasterActionType.ObjectOverlay) Or (RatsreAction = CtlPPPImager.RasterActionType.ObjectMASKOverlay)) And (SelectedObjectsContainsVectorialObjects = True)) Then
                         If MsgBox("The item(s) you are trying to edit is a vector object(s). In order to perform this edit operation the item(s) has to be converted to a raster bitmap. Do you wish to continue?", MsgBoxStyle.YesNo) = MsgBoxResult.No Then RefresfALLViewRect(False, True) : Exit Function
 
                     End If
