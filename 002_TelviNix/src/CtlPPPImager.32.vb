@@ -175,7 +175,7 @@ Partial Public Class CtlPPPImager
                                     ' gets filtered.
                                     CurrentVObj.RenderObjectTobitmap(VO_b_PicANDMask, VO_b_Pic, VObj_RenderState.VObj_RenderNormal, True, Nothing, False)
                             End Select
-                            VO_b_PicANDMask = Nothing
+                            If l_PreviewCommandMode <> RasterActionMode.RunActionOnObjectBitmapANDMask Then VO_b_PicANDMask = Nothing
                         End If
                         SmallBuffer = Nothing
                         ' Only the visible part of the layer is cropped out and filtered, so
@@ -257,11 +257,15 @@ Partial Public Class CtlPPPImager
                             End Select
                             I_G.InterpolationMode = InterpolationMode.Low
                             I_G.DrawImage(SmallBuffer, PreviewInvObjectMaskRectVisible.X, PreviewInvObjectMaskRectVisible.Y, PreviewInvObjectMaskRectVisible.Width, PreviewInvObjectMaskRectVisible.Height)
+                            I_G.Dispose()
+                            I_G = Nothing
                             ' NewG is set only in BitmapANDMask mode, where the filtered mask crop
                             ' also goes into VObjBufferMsk.
                             If Not NewG Is Nothing Then
                                 NewG.InterpolationMode = InterpolationMode.Low
                                 NewG.DrawImage(RedoToolDeltesMask, PreviewInvObjectMaskRectVisible.X, PreviewInvObjectMaskRectVisible.Y, PreviewInvObjectMaskRectVisible.Width, PreviewInvObjectMaskRectVisible.Height)
+                                NewG.Dispose()
+                                NewG = Nothing
                             End If
                         End If
                         SmallBuffer = Nothing
@@ -380,7 +384,7 @@ Partial Public Class CtlPPPImager
                             Case RasterActionMode.RunActionOnObjectMask
                                 PPPImgActiveFrame_ActiveObject.RenderObjectTobitmap(VO_b_PicANDMask, VO_b_Pic, VObj_RenderState.VObj_RenderNormal, True, Nothing, False)
                         End Select
-                        VO_b_PicANDMask = Nothing
+                        If l_PreviewCommandMode <> RasterActionMode.RunActionOnObjectBitmapANDMask Then VO_b_PicANDMask = Nothing
                     End If
                     SmallBuffer = Nothing
                     SmallBuffer = VO_b_Pic.Clone(PreviewInvObjectMaskRectVisible, VO_b_Pic.PixelFormat)
@@ -441,9 +445,13 @@ Partial Public Class CtlPPPImager
                         End Select
                         I_G.InterpolationMode = InterpolationMode.Low
                         I_G.DrawImage(SmallBuffer, PreviewInvObjectMaskRectVisible.X, PreviewInvObjectMaskRectVisible.Y, PreviewInvObjectMaskRectVisible.Width, PreviewInvObjectMaskRectVisible.Height)
+                        I_G.Dispose()
+                        I_G = Nothing
                         If Not NewG Is Nothing Then
                             NewG.InterpolationMode = InterpolationMode.Low
                             NewG.DrawImage(RedoToolDeltesMask, PreviewInvObjectMaskRectVisible.X, PreviewInvObjectMaskRectVisible.Y, PreviewInvObjectMaskRectVisible.Width, PreviewInvObjectMaskRectVisible.Height)
+                            NewG.Dispose()
+                            NewG = Nothing
                         End If
 
 
@@ -483,11 +491,13 @@ Partial Public Class CtlPPPImager
                             NewG = Graphics.FromImage(CurrentVObj.VObjBufferMsk)
                     End Select
                     NewG.DrawImage(VO_b_Pic, 0, 0, VO_b_Pic.Width, VO_b_Pic.Height)
+                    NewG.Dispose()
                     NewG = Nothing
 
                     If l_PreviewCommandMode = RasterActionMode.RunActionOnObjectBitmapANDMask Then
                         I_G = Graphics.FromImage(CurrentVObj.VObjBufferMsk)
                         I_G.DrawImage(VO_b_PicANDMask, 0, 0, VO_b_PicANDMask.Width, VO_b_PicANDMask.Height)
+                        I_G.Dispose()
                         I_G = Nothing
                     End If
 
@@ -524,11 +534,13 @@ Partial Public Class CtlPPPImager
                         NewG = Graphics.FromImage(PPPImgActiveFrame_ActiveObject.VObjBufferMsk)
                 End Select
                 NewG.DrawImage(VO_b_Pic, 0, 0, VO_b_Pic.Width, VO_b_Pic.Height)
+                NewG.Dispose()
                 NewG = Nothing
 
                 If l_PreviewCommandMode = RasterActionMode.RunActionOnObjectBitmapANDMask Then
                     I_G = Graphics.FromImage(PPPImgActiveFrame_ActiveObject.VObjBufferMsk)
                     I_G.DrawImage(VO_b_PicANDMask, 0, 0, VO_b_PicANDMask.Width, VO_b_PicANDMask.Height)
+                    I_G.Dispose()
                     I_G = Nothing
                 End If
 
