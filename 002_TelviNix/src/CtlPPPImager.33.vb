@@ -334,9 +334,13 @@ Partial Public Class CtlPPPImager
             l_MarginsStyle.SetPosStyler_Mask_To_Bitmap(BGMaskBitMap, 0, 0, BGMaskBitMap.Width, BGMaskBitMap.Height)
             Dim g As Graphics = Graphics.FromImage(BgImgBitMap)
             g.DrawImage(VImg, OffsetX, OffsetY)
+            g.Dispose()
 
             Dim g2 As Graphics = Graphics.FromImage(BGMaskBitMap)
             g2.DrawImage(VMask, OffsetX, OffsetY)
+            g2.Dispose()
+            VImg.Dispose() : VImg = Nothing
+            VMask.Dispose() : VMask = Nothing
 
             l_VObj.FillStyle.StyleCustomImage = BgImgBitMap
             l_VObj.VectBitmapMaskStyle.StyleCustomImage = BGMaskBitMap
@@ -486,7 +490,9 @@ Partial Public Class CtlPPPImager
             l_Tool_ColorSampler_Properties = value
             ' Each assignment allocates a new 24-bit buffer of the sampler size. Width and height
             ' must be positive, or Bitmap throws.
+            Dim l_OldSamplerBuffer As Bitmap = ColorSamplerBmpBuffer
             ColorSamplerBmpBuffer = New Bitmap(l_Tool_ColorSampler_Properties.ToolSamplerSize.Width, l_Tool_ColorSampler_Properties.ToolSamplerSize.Height, Imaging.PixelFormat.Format24bppRgb)
+            If l_OldSamplerBuffer IsNot Nothing Then l_OldSamplerBuffer.Dispose()
         End Set
     End Property
 
