@@ -503,8 +503,12 @@ Partial Public Class CtlPPPImager
             ' Both bitmaps are cropped with the same rectangle so they stay aligned. If no visible
             ' bound is found, both keep the full mask rectangle size.
             If l_VisibleBoundSizeLoc.Width > 0 And l_VisibleBoundSizeLoc.Height > 0 Then
-                l_PPPImgBMP = l_PPPImgBMP.Clone(l_VisibleBoundSizeLoc, l_PPPImgBMP.PixelFormat)
-                l_PPPImgBMPFG = l_PPPImgBMPFG.Clone(l_VisibleBoundSizeLoc, l_PPPImgBMPFG.PixelFormat)
+                Dim l_CroppedBMP As Bitmap = CType(l_PPPImgBMP.Clone(l_VisibleBoundSizeLoc, l_PPPImgBMP.PixelFormat), Bitmap)
+                Dim l_CroppedBMPFG As Bitmap = CType(l_PPPImgBMPFG.Clone(l_VisibleBoundSizeLoc, l_PPPImgBMPFG.PixelFormat), Bitmap)
+                l_PPPImgBMP.Dispose()
+                l_PPPImgBMPFG.Dispose()
+                l_PPPImgBMP = l_CroppedBMP
+                l_PPPImgBMPFG = l_CroppedBMPFG
             End If
 
 
@@ -560,8 +564,12 @@ Partial Public Class CtlPPPImager
                 Dim l_ClsBitmapFunctions As New ClassBitmapFunctions1
                 Dim l_VisibleBoundSizeLoc As Rectangle = l_ClsBitmapFunctions.SelectionRectBoundDetect(l_PPPImgBMPFG)
                 If l_VisibleBoundSizeLoc.Width > 0 And l_VisibleBoundSizeLoc.Height > 0 Then
-                    l_PPPImgBMP = l_PPPImgBMP.Clone(l_VisibleBoundSizeLoc, l_PPPImgBMP.PixelFormat)
-                    l_PPPImgBMPFG = l_PPPImgBMPFG.Clone(l_VisibleBoundSizeLoc, l_PPPImgBMPFG.PixelFormat)
+                    Dim l_CroppedBMP As Bitmap = CType(l_PPPImgBMP.Clone(l_VisibleBoundSizeLoc, l_PPPImgBMP.PixelFormat), Bitmap)
+                    Dim l_CroppedBMPFG As Bitmap = CType(l_PPPImgBMPFG.Clone(l_VisibleBoundSizeLoc, l_PPPImgBMPFG.PixelFormat), Bitmap)
+                    l_PPPImgBMP.Dispose()
+                    l_PPPImgBMPFG.Dispose()
+                    l_PPPImgBMP = l_CroppedBMP
+                    l_PPPImgBMPFG = l_CroppedBMPFG
                 End If
             End If
 
@@ -584,8 +592,12 @@ Partial Public Class CtlPPPImager
             Dim l_ClsBitmapFunctions As New ClassBitmapFunctions1
             Dim l_VisibleBoundSizeLoc As Rectangle = l_ClsBitmapFunctions.SelectionRectBoundDetect(l_PPPImgBMPFG)
             If l_VisibleBoundSizeLoc.Width > 0 And l_VisibleBoundSizeLoc.Height > 0 Then
-                l_PPPImgBMP = l_PPPImgBMP.Clone(l_VisibleBoundSizeLoc, l_PPPImgBMP.PixelFormat)
-                l_PPPImgBMPFG = l_PPPImgBMPFG.Clone(l_VisibleBoundSizeLoc, l_PPPImgBMPFG.PixelFormat)
+                Dim l_CroppedBMP As Bitmap = CType(l_PPPImgBMP.Clone(l_VisibleBoundSizeLoc, l_PPPImgBMP.PixelFormat), Bitmap)
+                Dim l_CroppedBMPFG As Bitmap = CType(l_PPPImgBMPFG.Clone(l_VisibleBoundSizeLoc, l_PPPImgBMPFG.PixelFormat), Bitmap)
+                l_PPPImgBMP.Dispose()
+                l_PPPImgBMPFG.Dispose()
+                l_PPPImgBMP = l_CroppedBMP
+                l_PPPImgBMPFG = l_CroppedBMPFG
 
             End If
             MdlMain.Glbl_CopyHelpBuffer = Nothing
