@@ -147,9 +147,9 @@ Partial Public Class CtlPPPImager
         Dim tmpldataN As ClsHistoryItem
         ' Items must be removed by key, not by index: every Remove shifts the later items of the
         ' Collection down by one, so index-based removal would skip every other item. The keys are
-        ' collected first, in a slot numbered by history index, so the array covers indexes 0 to
-        ' 1000.
-        Dim IndexArray(1000) As Object ' used to do raceive index to items befire removing them , out item removing the collection order will change with no much help so here i need to get their index so i will get their index and get the item object identity throughout a pointer save in Keys
+        ' collected first, in a slot numbered by history index, so the array covers every index of
+        ' the history.
+        Dim IndexArray(CInt(HistoryClc.Count)) As Object ' used to do raceive index to items befire removing them , out item removing the collection order will change with no much help so here i need to get their index so i will get their index and get the item object identity throughout a pointer save in Keys
         Dim rMLStep As Integer    'reSTORE MIN/max loop step variable
 
         Select Case RemoveToIndex
@@ -428,8 +428,10 @@ ExitErr:
                 ' The picture box gets its own copy of the buffer, so the buffer is not the bitmap
                 ' shown on screen. Only ViewRect is then repainted. If no key matched, ViewRect
                 ' stays an empty Rectangle.
+                Dim OldPicImgVImage As System.Drawing.Image = Me.PicImgV.Image
                 Me.PicImgV.Image = Nothing
                 Me.PicImgV.Image = CType(PicImgV_Image_Buffer.Clone, System.Drawing.Bitmap)
+                If OldPicImgVImage IsNot Nothing AndAlso OldPicImgVImage IsNot PicImgV_Image_Buffer Then OldPicImgVImage.Dispose()
                 RefresfPartOfViewRect_ViaRealCoards(LimitAnyRealRectToViewRect(ViewRect), False)
             End If
         End If
