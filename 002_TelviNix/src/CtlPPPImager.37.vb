@@ -171,6 +171,12 @@ Partial Public Class CtlPPPImager
             SelectedObjects_HistoryScript = SelectedObjects_HistoryScript & "PPPSelectedObjectsClc.Count" & HistoryInfoStringValueSplitter & "0" & HistoryInfoStringItemSplitter
         End If
         
+        If PPPSelectedObjectsClc Is Nothing Then
+            SelectedObjects_HistoryScript = SelectedObjects_HistoryScript & "Groups.Count" & HistoryInfoStringValueSplitter & "0" & HistoryInfoStringItemSplitter
+            GetSelectedObjectsRenderNEEDPropertiesScript = SelectedObjects_HistoryScript
+            Exit Function
+        End If
+
         ' Selected items are grouped by GroupInnerCollection_KeyID, so a group listed by several
         ' selected items is written only once. With Option Strict Off the key is read late-bound
         ' from each ClsGroupVObj item.
