@@ -150,7 +150,7 @@ Partial Public Class CtlPPPImager
 
                 l_CurrVOBJ.FillStyle.SetClassDataFromString(l_SelectedObjectsCollection("PPPSelectedObjectsClc.(" & l_CNTR_LayerIDX & ").FillStyle").FieldValue, True)
 
-                l_CurrVOBJ.VectBitmapMaskStyle.SetClassDataFromString(l_SelectedObjectsCollection("PPPSelectedObjectsClc.(" & l_CNTR_LayerIDX & ").VectBitmapMaskStyle").FieldValue, True)
+                If Not l_CurrVOBJ.VectBitmapMaskStyle Is Nothing Then l_CurrVOBJ.VectBitmapMaskStyle.SetClassDataFromString(l_SelectedObjectsCollection("PPPSelectedObjectsClc.(" & l_CNTR_LayerIDX & ").VectBitmapMaskStyle").FieldValue, True)
 
                 ' Each object is re-rendered to its own buffers before the screen refresh below,
                 ' which shows the result.
@@ -187,7 +187,7 @@ Partial Public Class CtlPPPImager
                 If l_SelectedObjectsCollection("PPPImgActiveFrame_ActiveObject.RestoreProperties").FieldValue <> "Yes" Then Exit For
 
                 l_CurrRstrObj.FillStyle.SetClassDataFromString(l_SelectedObjectsCollection("PPPImgActiveFrame_ActiveObject.FillStyle").FieldValue, True)
-                l_CurrRstrObj.VectBitmapMaskStyle.SetClassDataFromString(l_SelectedObjectsCollection("PPPImgActiveFrame_ActiveObject.VectBitmapMaskStyle").FieldValue, True)
+                If Not l_CurrRstrObj.VectBitmapMaskStyle Is Nothing Then l_CurrRstrObj.VectBitmapMaskStyle.SetClassDataFromString(l_SelectedObjectsCollection("PPPImgActiveFrame_ActiveObject.VectBitmapMaskStyle").FieldValue, True)
 
 
                 l_CurrRstrObj.RenderObjectToInnerBuffers(VObj_RenderState.VObj_RenderNormal, True, Nothing, False)
@@ -214,7 +214,9 @@ Partial Public Class CtlPPPImager
 
                 ' The picture box is given a clone of the buffer, so later drawing into
                 ' PicImgV_Image_Buffer does not change the shown image directly.
+                Dim l_OldImage As System.Drawing.Image = PicImgV.Image
                 PicImgV.Image = Nothing
+                If (l_OldImage IsNot Nothing AndAlso l_OldImage IsNot PicImgV_Image_Buffer) Then l_OldImage.Dispose()
                 PicImgV.Image = PicImgV_Image_Buffer.Clone
 
                 ' Only the merged area of the changed layers, limited to the view, is redrawn.
@@ -252,9 +254,13 @@ Partial Public Class CtlPPPImager
             l_STR = l_STR & "PPPImgActiveFrame_ActiveObject.RestoreProperties" & HistoryInfoStringValueSplitter & "Yes" & HistoryInfoStringItemSplitter
 
 
-            ' Unlike the selected objects below, the active object's ShapeOutlineStyle is read
-            ' without a Nothing check.
-            l_STR = l_STR & "PPPImgActiveFrame_ActiveObject.ShapeOutlineStyle" & HistoryInfoStringValueSplitter & PPPImgActiveFrame_ActiveObject.ShapeOutlineStyle.GetClassDataToString(False, True, False, False) & HistoryInfoStringItemSplitter
+            ' As for the selected objects below, an empty value stands for an active object that
+            ' had no outline style.
+            If Not PPPImgActiveFrame_ActiveObject.ShapeOutlineStyle Is Nothing Then
+                l_STR = l_STR & "PPPImgActiveFrame_ActiveObject.ShapeOutlineStyle" & HistoryInfoStringValueSplitter & PPPImgActiveFrame_ActiveObject.ShapeOutlineStyle.GetClassDataToString(False, True, False, False) & HistoryInfoStringItemSplitter
+            Else
+                l_STR = l_STR & "PPPImgActiveFrame_ActiveObject.ShapeOutlineStyle" & HistoryInfoStringValueSplitter & HistoryInfoStringItemSplitter
+            End If
 
         Else
 
@@ -372,6 +378,7 @@ Partial Public Class CtlPPPImager
                 If l_SelectedObjectsCollection("PPPImgActiveFrame_ActiveObject.RestoreProperties").FieldValue <> "Yes" Then Exit For
 
 
+                If l_CurrRstrObj.ShapeOutlineStyle Is Nothing Then l_CurrRstrObj.ShapeOutlineStyle = New Cls2010Styles(True)
                 l_CurrRstrObj.ShapeOutlineStyle.SetClassDataFromString(l_SelectedObjectsCollection("PPPImgActiveFrame_ActiveObject.ShapeOutlineStyle").FieldValue, True)
 
                 l_CurrRstrObj.RenderObjectToInnerBuffers(VObj_RenderState.VObj_RenderNormal, True, Nothing, False)
@@ -394,7 +401,9 @@ Partial Public Class CtlPPPImager
 
             Else
 
+                Dim l_OldImage As System.Drawing.Image = PicImgV.Image
                 PicImgV.Image = Nothing
+                If (l_OldImage IsNot Nothing AndAlso l_OldImage IsNot PicImgV_Image_Buffer) Then l_OldImage.Dispose()
                 PicImgV.Image = PicImgV_Image_Buffer.Clone
 
                 RefresfPartOfViewRect_ViaRealCoards(LimitAnyRealRectToViewRect(l_ALLLayesTotalRect_RConst), False)
