@@ -128,7 +128,9 @@ Partial Public Class CtlPPPImager
                 ' The picture box gets a Clone of the buffer rather than the buffer itself. Later
                 ' drawing into PicImgV_Image_Buffer therefore does not touch the image on screen
                 ' until the next copy.
+                Dim l_OldImage As System.Drawing.Image = Me.PicImgV.Image
                 Me.PicImgV.Image = Nothing
+                If (l_OldImage IsNot Nothing AndAlso l_OldImage IsNot Me.PicImgV_Image_Buffer) Then l_OldImage.Dispose()
                 Me.PicImgV.Image = Me.PicImgV_Image_Buffer.Clone
                 ' The union rectangle is clipped to the view before the partial redraw.
                 Me.RefresfPartOfViewRect_ViaRealCoards(LimitAnyRealRectToViewRect(RectNeedsRefreshing), False)
@@ -264,7 +266,9 @@ Partial Public Class CtlPPPImager
             If (l_HistoryFullViewRefreshMode) Then
                 RefresfALLViewRect(False, True, False)
             Else
+                Dim l_OldImage As System.Drawing.Image = Me.PicImgV.Image
                 Me.PicImgV.Image = Nothing
+                If (l_OldImage IsNot Nothing AndAlso l_OldImage IsNot Me.PicImgV_Image_Buffer) Then l_OldImage.Dispose()
                 Me.PicImgV.Image = Me.PicImgV_Image_Buffer.Clone
                 Me.RefresfPartOfViewRect_ViaRealCoards(LimitAnyRealRectToViewRect(RectNeedsRefreshing), False)
             End If
@@ -425,7 +429,9 @@ Partial Public Class CtlPPPImager
             If (l_HistoryFullViewRefreshMode) Then
                 RefresfALLViewRect(False, True, False)
             Else
+                Dim l_OldImage As System.Drawing.Image = Me.PicImgV.Image
                 Me.PicImgV.Image = Nothing
+                If (l_OldImage IsNot Nothing AndAlso l_OldImage IsNot Me.PicImgV_Image_Buffer) Then l_OldImage.Dispose()
                 Me.PicImgV.Image = Me.PicImgV_Image_Buffer.Clone
                 Me.RefresfPartOfViewRect_ViaRealCoards(LimitAnyRealRectToViewRect(RectNeedsRefreshing), False)
             End If
