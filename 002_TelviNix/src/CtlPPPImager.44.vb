@@ -326,6 +326,7 @@ Partial Public Class CtlPPPImager
     End Function
     Private Sub RestoreLayersOrderScript(ByVal l_SelectedObjectsRenderNeedPropertiesScript As String, Optional ByVal RefreshScreen As Boolean = True)
         Dim l_PharseResults As Collection
+        Dim i As Integer
 
         Dim b_TotalRefreshRectDefined As Boolean
         Dim TotalRefreshRect As Rectangle
@@ -342,9 +343,20 @@ Partial Public Class CtlPPPImager
             If l_HistoryFullViewRefreshMode Then
                 Call RefresfALLViewRect(False, True, False)
             Else
+                For i = 1 To PPPImgActiveFrame.GetLayersCount
+                    If b_TotalRefreshRectDefined = False Then
+                        b_TotalRefreshRectDefined = True
+                        TotalRefreshRect = PPPImgActiveFrame.GetLayerRef(CLng(i)).Get_bmScreenRect
+                    Else
+                        TotalRefreshRect = GetTotalRect(TotalRefreshRect, PPPImgActiveFrame.GetLayerRef(CLng(i)).Get_bmScreenRect, AdditionalFrameBorderToRefresh)
+                    End If
+                Next i
+
                 ' The picture box gets its own clone of the buffer, so drawing on the shown image
                 ' does not alter PicImgV_Image_Buffer.
+                Dim l_OldImage As System.Drawing.Image = PicImgV.Image
                 PicImgV.Image = Nothing
+                If (l_OldImage IsNot Nothing AndAlso l_OldImage IsNot PicImgV_Image_Buffer) Then l_OldImage.Dispose()
                 PicImgV.Image = CType(PicImgV_Image_Buffer.Clone, Image)
 
                 Call RefresfPartOfViewRect_ViaRealCoards(LimitAnyRealRectToViewRect(TotalRefreshRect), False)
