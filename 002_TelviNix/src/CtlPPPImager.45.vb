@@ -810,7 +810,9 @@ Partial Public Class CtlPPPImager
                 Else
 
                     '   this is quick fix:
+                    Dim l_OldViewImage As Image = PicImgV.Image
                     PicImgV.Image = Nothing
+                    If Not l_OldViewImage Is Nothing AndAlso Not l_OldViewImage Is PicImgV_Image_Buffer Then l_OldViewImage.Dispose()
                     ' The view image is reset from a clone of the buffer, so the partial redraw
                     ' below draws on a copy and the buffer stays untouched.
                     PicImgV.Image = PicImgV_Image_Buffer.Clone
