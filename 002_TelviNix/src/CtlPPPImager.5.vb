@@ -59,7 +59,10 @@ Partial Public Class CtlPPPImager
             l_Graphics.InterpolationMode = Drawing2D.InterpolationMode.NearestNeighbor
         End If
         l_Graphics.DrawImage(l_CropBmp, l_TargetViewRect, l_MapViewRect, GraphicsUnit.Pixel)
+        l_Graphics.Dispose()
+        l_CropBmp.Dispose()
 
+        If PicImgV_Image_Buffer IsNot Nothing Then PicImgV_Image_Buffer.Dispose()
         PicImgV_Image_Buffer = Nothing
         ' The snapshot is taken after the image render and before the marching ants, object
         ' handles, watermark and grid are drawn. Restoring from it removes those overlays, so
@@ -198,10 +201,12 @@ Partial Public Class CtlPPPImager
             Exit Sub
         End If
 
+        Dim l_OldImage As Image = PicImgV.Image
         PicImgV.Image = Nothing
         ' Restoring the clean snapshot discards previously drawn handles before they are drawn at
         ' their new place.
         PicImgV.Image = PicImgV_Image_Buffer.Clone
+        If l_OldImage IsNot Nothing Then l_OldImage.Dispose()
         If Not Draw_SelectedVObjs_MoveResizeRotateInterface() And RefreshPicImgV Then
             PicImgV.Refresh()
         End If
@@ -301,6 +306,8 @@ Partial Public Class CtlPPPImager
 
                 RefresfPartOfViewRect(l_Crop)
             End If
+            l_Graphics.Dispose()
+            l_Bitmap.Dispose()
         End If
 
         RefreshGridDirectSlow()
@@ -352,6 +359,8 @@ Partial Public Class CtlPPPImager
 
                 RefresfPartOfViewRect(l_Crop)
             End If
+            l_Graphics.Dispose()
+            l_Bitmap.Dispose()
         End If
         RefreshGridDirectSlow()
     End Sub
@@ -531,8 +540,10 @@ Partial Public Class CtlPPPImager
             ' showing, because restoring would erase them.
             If CurrentMouseAction = MouseActionType.Action_Idle Then
                 If Not SelectedObjectsCount > 0 And (VirtualCropRealRect Is Nothing Or (ActiveEditingTool <> EditingToolType.ToolCrop And ActiveEditingTool <> EditingToolType.ToolLevelerCrop)) Then
+                    Dim l_OldImage As Image = PicImgV.Image
                     PicImgV.Image = Nothing
                     PicImgV.Image = PicImgV_Image_Buffer.Clone
+                    If l_OldImage IsNot Nothing Then l_OldImage.Dispose()
                 End If
             End If
 
@@ -561,12 +572,14 @@ Partial Public Class CtlPPPImager
             If Switch_AxisLines Then
 
 
+                l_Pen1.Dispose()
                 l_Pen1 = New Pen(AxisLinesColor1, 1)
 
 
                 l_MainImgGraphics.DrawLine(l_Pen1, 0, Last_MouseMove_ViewY, PicImgV.Image.Width, Last_MouseMove_ViewY)
                 l_MainImgGraphics.DrawLine(l_Pen1, Last_MouseMove_ViewX, 0, Last_MouseMove_ViewX, PicImgV.Image.Height)
 
+                l_Pen2.Dispose()
                 l_Pen2 = New Pen(AxisLinesColor2, 1)
 
 
@@ -576,6 +589,10 @@ Partial Public Class CtlPPPImager
                 l_MainImgGraphics.DrawLine(l_Pen2, Last_MouseMove_ViewX, 0, Last_MouseMove_ViewX, PicImgV.Image.Height)
 
             End If
+
+            l_MainImgGraphics.Dispose()
+            l_Pen1.Dispose()
+            l_Pen2.Dispose()
 
             If l_RefreshGrid_RefreshPicImgV Then
                 PicImgV.Visible = True
@@ -613,13 +630,17 @@ Partial Public Class CtlPPPImager
             PicRulersX.Left = 0
             PicRulersX.Width = Math.Max(Me.Width, 1)
             PicRulersX.Height = RulersWiHe - 1
+            Dim l_OldRulerXImage As Image = PicRulersX.Image
             PicRulersX.Image = New Bitmap(PicRulersX.Width, PicRulersX.Height, Drawing.Imaging.PixelFormat.Format32bppArgb)
+            If l_OldRulerXImage IsNot Nothing Then l_OldRulerXImage.Dispose()
 
             PicRulersY.Top = 0
             PicRulersY.Left = 0
             PicRulersY.Width = RulersWiHe - 1
             PicRulersY.Height = Math.Max(Me.Height, 1)
+            Dim l_OldRulerYImage As Image = PicRulersY.Image
             PicRulersY.Image = New Bitmap(PicRulersY.Width, PicRulersY.Height, Drawing.Imaging.PixelFormat.Format32bppArgb)
+            If l_OldRulerYImage IsNot Nothing Then l_OldRulerYImage.Dispose()
 
             Dim l_RulerXGraphics As Graphics = Graphics.FromImage(PicRulersX.Image)
             Dim l_RulerYGraphics As Graphics = Graphics.FromImage(PicRulersY.Image)
@@ -701,6 +722,15 @@ Partial Public Class CtlPPPImager
                     l_RulerYGraphics.DrawLine(l_RulerXPen, CInt(0.8 * RulersWiHe), yi + PicImgV.Top, RulersWiHe, yi + PicImgV.Top)
                 End If
             Next
+
+            l_RulerXGraphics.Dispose()
+            l_RulerYGraphics.Dispose()
+            l_RulerXBackBrush.Dispose()
+            l_RulerYBackBrush.Dispose()
+            l_RulerXPen.Dispose()
+            rulerFont.Dispose()
+            rulerBrush.Dispose()
+            rulerSF.Dispose()
 
             PicRulersX.Visible = True
             PicRulersY.Visible = True
