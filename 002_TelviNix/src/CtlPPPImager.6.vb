@@ -95,6 +95,8 @@ Partial Public Class CtlPPPImager
             SetSrcBitmap_As_DesBitmap_AlphaChannel_AnyBitmapSlow(FinalOutImageBm, _
                                        TransAlphaMaskBitmapBm, 0, 0, _
                                        FinalOutImageBm.Width, FinalOutImageBm.Height, 0, 0, 0)
+            TransAlphaMaskBitmapBm.Dispose()
+            TransAlphaMaskBitmapBm = Nothing
 
             ' The caller receives a new bitmap and is responsible for disposing it.
             Return FinalOutImageBm
@@ -719,6 +721,11 @@ Partial Public Class CtlPPPImager
             BmpDraw.PosAlphaMaskBlt24_WithZoom(ViewBitmap24, ViewBitmap24, TransAlphaMaskBitmapBm, ViewPortBitmap, 0, 0, PicImgV.Image.Width, PicImgV.Image.Height, 0, 0, 0, 0, 5, 1, 0, 220, 0)
             Graphics.FromImage(PicImgV.Image).DrawImageUnscaled(ViewBitmap24, 0, 0)
             BmpDraw = Nothing
+            Hb1.Dispose()
+            ViewQuickMaskGraphics.Dispose()
+            ViewGraphics.Dispose()
+            TransAlphaMaskBitmapBm.Dispose()
+            ViewPortBitmap.Dispose()
         End If
 
         If VirtualCropRealRect Is Nothing = True Then Exit Sub
@@ -755,7 +762,7 @@ Partial Public Class CtlPPPImager
         cropActionCommand.SetActionCommand(l_CropObjProperties)
 
         ' Set Crop ActionCommand
-        ApplyCrop(cropActionCommand, RefreshView, AddActionToHistory)
+        ApplyCrop(cropActionCommand, AddActionToHistory, RefreshView)
         cropActionCommand = Nothing
 
     End Sub
