@@ -165,7 +165,7 @@ Partial Public Class CtlPPPImager
                         ' The interface angle starts from the snapshot's rotation. ScaleXY and
                         ' MoveGradCenterPoint keep the zero set above.
                         If OptionalMouseMoveOrTransformAction = ObjectResizeAndMoveModeEnum.EditStyle_Move Or OptionalMouseMoveOrTransformAction = ObjectResizeAndMoveModeEnum.EditStyle_Rotate Or OptionalMouseMoveOrTransformAction = ObjectResizeAndMoveModeEnum.EditStyle_ScaleX Or OptionalMouseMoveOrTransformAction = ObjectResizeAndMoveModeEnum.EditStyle_ScaleY Then
-                            Select Case SelObj.FillStyle.PosStyleType_SelectedStyle
+                            Select Case MouseDown_InteractFillStyle.PosStyleType_SelectedStyle
                                 Case MdlPosStyler.PosStyleType.PosStyleType_Custom_Gradient
                                     ' For gradients only the single-axis scale handles follow the
                                     ' gradient angle. Move and rotate start at zero.
