@@ -812,9 +812,15 @@ Partial Public Class CtlPPPImager
 
             ' The label is drawn twice, offset by 1 pixel in each direction, giving white text
             ' with a black shadow.
-            RefGraph.DrawString(Format(ObjectInfo_Angle, "0.0") & "°", New Font("Arial", 8), Brushes.Black, New Point(MouseDown_ViewX - 8, MouseDown_ViewY + 6))
+            Using LevelerFont As New Font("Arial", 8)
+                RefGraph.DrawString(Format(ObjectInfo_Angle, "0.0") & "°", LevelerFont, Brushes.Black, New Point(MouseDown_ViewX - 8, MouseDown_ViewY + 6))
 
-            RefGraph.DrawString(Format(ObjectInfo_Angle, "0.0") & "°", New Font("Arial", 8), Brushes.White, New Point(MouseDown_ViewX - 7, MouseDown_ViewY + 7))
+                RefGraph.DrawString(Format(ObjectInfo_Angle, "0.0") & "°", LevelerFont, Brushes.White, New Point(MouseDown_ViewX - 7, MouseDown_ViewY + 7))
+            End Using
+
+            RefGraph.Dispose()
+            Black_Leveler_Pen.Dispose()
+            InvertedBack_Leveler_Pen.Dispose()
 
 
             RefreshCropRectView(True)
@@ -1220,7 +1226,10 @@ Partial Public Class CtlPPPImager
                 InvertedBack_Pen.DashStyle = Drawing2D.DashStyle.Dash
                 RefGraph.DrawLine(InvertedBack_Pen, 0, e.Y, PicImgV.Image.Width, e.Y)
                 RefGraph.DrawLine(InvertedBack_Pen, e.X, 0, e.X, PicImgV.Image.Height)
+                Black_Pen.Dispose()
+                InvertedBack_Pen.Dispose()
             End If
+            RefGraph.Dispose()
 
             If Me.SelectedArea = True Then
                 AnimanteSelArea(True, False)
@@ -1266,8 +1275,10 @@ Partial Public Class CtlPPPImager
             points_(2).X = e.X + PicImgV.Left + 4
             points_(2).Y = 0.5 * RulersWiHe
 
-            RefGraph.FillPolygon(New System.Drawing.SolidBrush(RulersMarkercolor), points_)
-            RefGraph.DrawPolygon(New System.Drawing.Pen(RulersForecolor), points_)
+            Dim MarkerBrush As New System.Drawing.SolidBrush(RulersMarkercolor)
+            Dim MarkerPen As New System.Drawing.Pen(RulersForecolor)
+            RefGraph.FillPolygon(MarkerBrush, points_)
+            RefGraph.DrawPolygon(MarkerPen, points_)
 
             pointsY(0).X = RulersWiHe
             pointsY(0).Y = e.Y + PicImgV.Top
@@ -1278,8 +1289,12 @@ Partial Public Class CtlPPPImager
             pointsY(2).X = 0.5 * RulersWiHe
             pointsY(2).Y = e.Y + PicImgV.Top + 4
 
-            RefGraphY.FillPolygon(New System.Drawing.SolidBrush(RulersMarkercolor), pointsY)
-            RefGraphY.DrawPolygon(New System.Drawing.Pen(RulersForecolor), pointsY)
+            RefGraphY.FillPolygon(MarkerBrush, pointsY)
+            RefGraphY.DrawPolygon(MarkerPen, pointsY)
+            MarkerBrush.Dispose()
+            MarkerPen.Dispose()
+            RefGraph.Dispose()
+            RefGraphY.Dispose()
 
 
         End If
