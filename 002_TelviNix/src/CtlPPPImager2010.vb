@@ -73,6 +73,7 @@ Partial Public Class CtlPPPImager
         ' Selected objects are grouped by their last group key, so each parent group is written
         ' once. Two selected layers in group 5 and one in group 8 give Groups.Count = 2. The query
         ' is deferred, so Count and the loop below each run it again.
+        If Not PPPSelectedObjectsClc Is Nothing Then
         Dim Groups = From Group In PPPSelectedObjectsClc Where IsGroupKey(Group.VobjInnerCollection_KeyID) = True Group By SupG = GetLastGroupKeyIDASNumber(Group.VobjInnerCollection_KeyID) Into Objcts = Group Select SupG
 
         GetSelectedObjectsNoRenderNeedPropertiesScript &= "Groups.Count" & HistoryInfoStringValueSplitter & Groups.Count & HistoryInfoStringItemSplitter
@@ -93,6 +94,9 @@ Partial Public Class CtlPPPImager
                 o_Clc2Group = Nothing
             Next
 
+        End If
+        Else
+            GetSelectedObjectsNoRenderNeedPropertiesScript &= "Groups.Count" & HistoryInfoStringValueSplitter & 0 & HistoryInfoStringItemSplitter
         End If
 
     End Function
@@ -140,6 +144,7 @@ Partial Public Class CtlPPPImager
                 aLayer.Visible = l_FieldsValuesClc.Item("PPPSelectedObjectsClc.(" & c & ").Visible").FieldValue
                 aLayer.MaskLockMode = l_FieldsValuesClc.Item("PPPSelectedObjectsClc.(" & c & ").MaskLockMode").FieldValue
                 aLayer.BlendMode = l_FieldsValuesClc.Item("PPPSelectedObjectsClc.(" & c & ").BlendMode").FieldValue
+                o_ObjectsBound = GetTotalRect(o_ObjectsBound, aLayer.Get_bmScreenRect, AdditionalFrameBorderToRefresh)
 
                 aLayer = Nothing
             Next
@@ -171,6 +176,7 @@ Partial Public Class CtlPPPImager
                 aLayer.Visible = l_FieldsValuesClc.Item("PPPImgActiveFrame_ActiveObject.Visible").FieldValue
                 aLayer.MaskLockMode = l_FieldsValuesClc.Item("PPPImgActiveFrame_ActiveObject.MaskLockMode").FieldValue
                 aLayer.BlendMode = l_FieldsValuesClc.Item("PPPImgActiveFrame_ActiveObject.BlendMode").FieldValue
+                o_ObjectsBound = GetTotalRect(o_ObjectsBound, aLayer.Get_bmScreenRect, AdditionalFrameBorderToRefresh)
 
                 aLayer = Nothing
 
@@ -206,7 +212,9 @@ Partial Public Class CtlPPPImager
 
         If RefreshScreen Then
             If Not l_HistoryFullViewRefreshMode Then
+                Dim l_OldImage As System.Drawing.Image = PicImgV.Image
                 PicImgV.Image = Nothing
+                If (l_OldImage IsNot Nothing AndAlso l_OldImage IsNot PicImgV_Image_Buffer) Then l_OldImage.Dispose()
                 ' A clone of the buffer is shown so the partial redraw paints on its own bitmap
                 ' and leaves the buffer unchanged.
                 PicImgV.Image = PicImgV_Image_Buffer.Clone
