@@ -56,6 +56,21 @@ Public Class DataStringsAndFillTests
     End Sub
 
     <Fact>
+    Public Sub CircularGradient_ScaledOnX_NarrowsAcross_NotDown()
+        ' Half the X scale: the rings come twice as close together across as down.
+        Dim Style As New Cls2010Styles(True)
+        Style.PosStyleType_SelectedStyle = PosStyleType.PosStyleType_Custom_Gradient
+        Style.PosStyleType_m_GradShape = PosStyleGradShapeMode.PosStyleGradShapeMode_GradMode_Circular
+        Style.GradScaleX = 50
+        Dim Bmp As New Bitmap(100, 100, Imaging.PixelFormat.Format24bppRgb)
+        Style.SetPosStyler_Style_To_Bitmap(Bmp, 0, 0, 100, 100)
+        Dim Centre As Color = Bmp.GetPixel(50, 50)
+        Dim Across As Color = Bmp.GetPixel(80, 50)
+        Dim Down As Color = Bmp.GetPixel(50, 80)
+        Assert.True(Math.Abs(CInt(Across.R) - CInt(Centre.R)) > Math.Abs(CInt(Down.R) - CInt(Centre.R)) + 20, "Centre " & Centre.ToString() & ", across " & Across.ToString() & ", down " & Down.ToString())
+    End Sub
+
+    <Fact>
     Public Sub EffectsChain_WrittenAndRead_IsTheSameChain()
         Dim Fx As New Cls2010VObjEffects
         Fx.Glow_Enabled = True
