@@ -167,6 +167,28 @@ Public Class DataStringsAndFillTests
     End Sub
 
     <Fact>
+    Public Sub TransparentStyle_WiderThanTheResolutionLimit_LeavesThePicture_AndHidesTheMask()
+        Dim Style As New Cls2010Styles(True)
+        Style.PosStyleType_SelectedStyle = PosStyleType.PosStyleType_Transparent
+        Dim Pic As New Bitmap(1200, 60, Imaging.PixelFormat.Format24bppRgb)
+        Dim Msk As New Bitmap(1200, 60, Imaging.PixelFormat.Format24bppRgb)
+        Using G As Graphics = Graphics.FromImage(Pic)
+            G.Clear(Color.Red)
+        End Using
+        Using G As Graphics = Graphics.FromImage(Msk)
+            G.Clear(Color.White)
+        End Using
+
+        Style.SetPosStyler_Style_To_Bitmap(Pic, 0, 0, Pic.Width, Pic.Height)
+        Style.SetPosStyler_Mask_To_Bitmap(Msk, 0, 0, Msk.Width, Msk.Height)
+
+        AssertColor(Color.Red, Pic.GetPixel(600, 30))
+        AssertColor(Color.Black, Msk.GetPixel(600, 30))
+        Pic.Dispose()
+        Msk.Dispose()
+    End Sub
+
+    <Fact>
     Public Sub Curve_FromItsConstructor_InvertsTheRedChannel()
         Dim Curve As New ClsPPPCustomCurve("Invert", PPPCommonCurveTypes.InvertOutputCurve, PPPCustomCurveChannel.Red, PPPCustomCurveChannel.Red, 0.5, True)
         Assert.Equal("Red Channel", Curve.X_AxisName)
