@@ -41,6 +41,37 @@ Public Class EditingJobsTests
     End Sub
 
     <Fact>
+    Public Sub FlipH_OfTwoGroups_WhoseIdsEndAlike_FlipsEveryLayer()
+        Dim Imager As CtlPPPImager = Nothing
+        Using Main = ShowMain(Imager)
+            NewImage(Main, "60 x 40")
+            Click(Main, "MnuCloneLayer")
+            Click(Main, "MnuCloneLayer")
+            Click(Main, "MnuCloneLayer")
+            Imager.SelectObjectsByIndex(3, True)
+            Imager.SelectObjectsByIndex(4, True)
+            Click(Main, "MnuGroup")
+            Dim ShortId As Long = Frame(Imager).GetLayerRef(3).RelatedGroupClassID
+            ' The next group's ID is the first one with a 1 written before it, e.g. 7 and 17.
+            Dim Probe As New ClsGroupVObj
+            While Probe.GroupClassID < CLng("1" & ShortId) - 1
+                Probe = New ClsGroupVObj
+            End While
+            Click(Main, "MnuSelectNone")
+            Imager.DeselectAllObjectsAndGroups(True, False, True)
+            Imager.SelectObjectsByIndex(1, True)
+            Imager.SelectObjectsByIndex(2, True)
+            Click(Main, "MnuGroup")
+            Assert.Equal(CLng("1" & ShortId), Frame(Imager).GetLayerRef(1).RelatedGroupClassID)
+            Imager.SelectObjectsByIndex(3, True, False, True)
+            Click(Main, "MnuFilpH")
+            For Idx As Long = 1 To 4
+                Assert.True(Frame(Imager).GetLayerRef(Idx).Width < 0, "layer " & Idx & " is not flipped")
+            Next
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub RegularText_TypedIntoADraggedBox_IsTheLayersText()
         Dim Imager As CtlPPPImager = Nothing
         Dim Errors As New List(Of Exception)
