@@ -184,6 +184,17 @@ Public Class MainFormTests
     End Sub
 
     <Fact>
+    Public Sub SquareSelection_DrawnAsAStraightLine_IsSelected()
+        Dim Imager As CtlPPPImager = Nothing
+        Using Main = ShowMain(Imager)
+            NewImage(Main, "60 x 40")
+            ' Geometric shape 1 keeps equal sides; a drag straight down has no width.
+            Imager.SelectShapedArea(5, 5, 0, 8, MdlPaths.pathType.Geometric, 1)
+            Assert.True(Imager.SelectedArea)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub SelectAllInvertAndNone_SetTheSelectedArea()
         Dim Imager As CtlPPPImager = Nothing
         Using Main = ShowMain(Imager)
