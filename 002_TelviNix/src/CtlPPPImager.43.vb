@@ -147,7 +147,9 @@ Partial Public Class CtlPPPImager
                 ' The view is first reset to a copy of the buffer, and then only the combined
                 ' layer rect, clipped to the view, is redrawn on it. If nothing matched, that rect
                 ' is the empty default Rectangle.
+                Dim l_OldImage As System.Drawing.Image = PicImgV.Image
                 PicImgV.Image = Nothing
+                If (l_OldImage IsNot Nothing AndAlso l_OldImage IsNot PicImgV_Image_Buffer) Then l_OldImage.Dispose()
                 PicImgV.Image = PicImgV_Image_Buffer.Clone
 
                 Call RefresfPartOfViewRect_ViaRealCoards(LimitAnyRealRectToViewRect(Adve_Get_LayerRECT), False)
@@ -514,7 +516,9 @@ Partial Public Class CtlPPPImager
             If l_HistoryFullViewRefreshMode = True Then
                 Call RefresfALLViewRect(False, True, False)
             Else
+                Dim l_OldImage As System.Drawing.Image = PicImgV.Image
                 PicImgV.Image = Nothing
+                If (l_OldImage IsNot Nothing AndAlso l_OldImage IsNot PicImgV_Image_Buffer) Then l_OldImage.Dispose()
                 PicImgV.Image = PicImgV_Image_Buffer.Clone
 
                 Call RefresfPartOfViewRect_ViaRealCoards(LimitAnyRealRectToViewRect(Adve_Get_LayerRECT), False)
