@@ -126,6 +126,7 @@ Partial Public Module MdlBitmapFunctions
     Public Function ApplyRGBLutToBitmap_15102014(ByRef l_Bmp As Bitmap, ByRef Rlut() As Byte, ByRef Glut() As Byte, ByRef Blut() As Byte, Optional ByRef l_Msk As Bitmap = Nothing, Optional ByVal Msk_X As Long = 0, Optional ByVal Msk_Y As Long = 0, Optional ByVal BlendMode As VObj_BlendMode = VObj_BlendMode.VObj_Blend_Normal, Optional ByVal Opacity As Long = 255, Optional ByVal AsbZoom As Integer = 1, Optional ByVal ApplyGrayScaleBeforeLUT As Boolean = False, Optional ByVal ApplyBasicBlurBeforeLUT As Integer = 0, Optional ByVal ApplyGaussianBlurBeforeLUT As Integer = 0, Optional ByVal ApplyHueBeforeLUT As Integer = 0, Optional ByVal ApplySatBeforeLUT As Integer = 0, Optional ByVal ApplyLumBeforeLUT As Integer = 0, Optional ByVal ApplyHueAfterLUT As Integer = 0, Optional ByVal ApplySatAfterLUT As Integer = 0, Optional ByVal ApplyLumAfterLUT As Integer = 0) As RGBLut
         Dim WiaPPP2 As New BelviVex.ClassBitmapFunctions1
         ' The native LUT call receives the tables as raw addresses of their first elements.
+        Dim hR As GCHandle = GCHandle.Alloc(Rlut, GCHandleType.Pinned), hG As GCHandle = GCHandle.Alloc(Glut, GCHandleType.Pinned), hB As GCHandle = GCHandle.Alloc(Blut, GCHandleType.Pinned)
         Dim R_Ptr As IntPtr = Marshal.UnsafeAddrOfPinnedArrayElement(Rlut, 0)
         Dim G_Ptr As IntPtr = Marshal.UnsafeAddrOfPinnedArrayElement(Glut, 0)
         Dim B_Ptr As IntPtr = Marshal.UnsafeAddrOfPinnedArrayElement(Blut, 0)
@@ -166,6 +167,7 @@ Partial Public Module MdlBitmapFunctions
             WiaPPP2.PosAlphaMaskBlt24_WithZoom(l_Bmp, l_Bmp, TMPBMP1, l_Msk, tmp_ModafX, tmp_ModafY, TMPBMP1.Width, TMPBMP1.Height, tmp_ModafX, tmp_ModafY, Msk_X, Msk_Y, GET_BlendModePOS24_API_VALUE(BlendMode), 0, 0, Opacity, 0)
             TMPBMP1.Dispose() : TMPBMP1 = Nothing
         End If
+        hR.Free() : hG.Free() : hB.Free()
         WiaPPP2 = Nothing
         With ApplyRGBLutToBitmap_15102014
             .RLUT_tbl = Rlut
@@ -233,6 +235,7 @@ Partial Public Module MdlBitmapFunctions
     Public Function ApplyFilterToBitmap_15102014(ByRef l_Bmp As Bitmap, ByVal fw As Integer, ByVal fh As Integer, ByRef fmatrix() As Single, ByVal k As Single, ByVal bias As Single, Optional ByRef l_Msk As Bitmap = Nothing, Optional ByVal Msk_X As Long = 0, Optional ByVal Msk_Y As Long = 0, Optional ByVal BlendMode As VObj_BlendMode = VObj_BlendMode.VObj_Blend_Normal, Optional ByVal Opacity As Long = 255, Optional ByVal AsbZoom As Integer = 1) As RGBLut
         Dim WiaPPP2 As New BelviVex.ClassBitmapFunctions1
         Dim TmpBMP1 As Bitmap
+        Dim hMatrix As GCHandle = GCHandle.Alloc(fmatrix, GCHandleType.Pinned)
         Dim Ptr1 As IntPtr = Marshal.UnsafeAddrOfPinnedArrayElement(fmatrix, 0)
         Dim tmp_ModafX As Long, tmp_ModafY As Long
 
@@ -255,6 +258,7 @@ Partial Public Module MdlBitmapFunctions
             WiaPPP2.PosAlphaMaskBlt24_WithZoom(l_Bmp, l_Bmp, TmpBMP1, l_Msk, tmp_ModafX, tmp_ModafY, TmpBMP1.Width, TmpBMP1.Height, tmp_ModafX, tmp_ModafY, Msk_X, Msk_Y, GET_BlendModePOS24_API_VALUE(BlendMode), 0, 0, Opacity, 0)
             TmpBMP1.Dispose() : TmpBMP1 = Nothing
         End If
+        hMatrix.Free()
         WiaPPP2 = Nothing
     End Function
 

@@ -144,6 +144,7 @@ Partial Public Module MdlBitmapFunctions
         ' The native renderer receives only the address of element (0,0) of each grid. A
         ' two-dimensional .NET array is stored row by row in one block, so the renderer reads each
         ' grid as a flat run of Singles.
+        Dim hXSrc As GCHandle = GCHandle.Alloc(TransformMatrix_xSrc, GCHandleType.Pinned), hYSrc As GCHandle = GCHandle.Alloc(TransformMatrix_ySrc, GCHandleType.Pinned)
         Dim TransformMatrix_xSrcPTR As IntPtr = Marshal.UnsafeAddrOfPinnedArrayElement(TransformMatrix_xSrc, 0)
         Dim TransformMatrix_ySrcPTR As IntPtr = Marshal.UnsafeAddrOfPinnedArrayElement(TransformMatrix_ySrc, 0)
         If l_Msk Is Nothing And BlendMode = VObj_BlendMode.VObj_Blend_Normal And _
@@ -210,6 +211,7 @@ Partial Public Module MdlBitmapFunctions
             L_TmpCanvas.Dispose()
             L_TmpCanvas = Nothing
         End If
+        hXSrc.Free() : hYSrc.Free()
         Ka = Nothing
     End Function
 #End Region

@@ -217,6 +217,7 @@ Partial Public Module MdlBitmapFunctions
         Dim PTmpRender As New BelviVex.ClassBitmapFunctions1
         ' The tables reach ApplayRgb3Lut as element addresses, so the arrays must not be replaced
         ' until the LUT pass has run.
+        Dim hR As GCHandle = GCHandle.Alloc(Rlut, GCHandleType.Pinned), hG As GCHandle = GCHandle.Alloc(Glut, GCHandleType.Pinned), hB As GCHandle = GCHandle.Alloc(Blut, GCHandleType.Pinned)
         TmpRednLUT = Marshal.UnsafeAddrOfPinnedArrayElement(Rlut, 0)
         TmpGrnLUT = Marshal.UnsafeAddrOfPinnedArrayElement(Glut, 0)
         TmpBluLUT = Marshal.UnsafeAddrOfPinnedArrayElement(Blut, 0)
@@ -252,6 +253,7 @@ Partial Public Module MdlBitmapFunctions
             TmpBmp.Dispose()
             TmpBmp = Nothing
         End If
+        hR.Free() : hG.Free() : hB.Free()
         PTmpRender = Nothing
         ' The returned RGBLut refers to the same arrays the caller passed in.
         lUT_RGB.RLUT_tbl = Rlut : lUT_RGB.GLUT_tbl = Glut : lUT_RGB.BLUT_tbl = Blut

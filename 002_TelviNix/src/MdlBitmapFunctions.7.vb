@@ -461,6 +461,7 @@ ByRef fmatrix() As Single, ByVal k As Single, ByVal bias As Single, Optional ByR
     Dim l_fMatrix_32Ptr As IntPtr
     ' Only the address of the first element is handed on, so the array's length is not checked
     ' here against fw × fh.
+    Dim hMatrix As GCHandle = GCHandle.Alloc(fmatrix, GCHandleType.Pinned)
     l_fMatrix_32Ptr = Marshal.UnsafeAddrOfPinnedArrayElement(fmatrix, 0)
     
     If l_Msk Is Nothing And BlendMode = VObj_BlendMode.VObj_Blend_Normal And Opacity = 255 Then
@@ -504,6 +505,7 @@ ByRef fmatrix() As Single, ByVal k As Single, ByVal bias As Single, Optional ByR
     
     End If
 
+    hMatrix.Free()
     pos_function = Nothing
     
 End Function

@@ -396,6 +396,7 @@ Partial Public Module MdlBitmapFunctions
         ' stores contiguously in row-major order. dst_Ptr addresses the y-source matrix, not an
         ' output buffer. The pointers are taken before either branch, so neither array may be
         ' reallocated until rendering has finished.
+        Dim hXSrc As GCHandle = GCHandle.Alloc(TransformMatrix_xSrc, GCHandleType.Pinned), hYSrc As GCHandle = GCHandle.Alloc(TransformMatrix_ySrc, GCHandleType.Pinned)
         Dim src_Ptr As IntPtr = Marshal.UnsafeAddrOfPinnedArrayElement(TransformMatrix_xSrc, 0)
         Dim dst_Ptr As IntPtr = Marshal.UnsafeAddrOfPinnedArrayElement(TransformMatrix_ySrc, 0)
 
@@ -506,6 +507,7 @@ Partial Public Module MdlBitmapFunctions
         '-----
         'Release / destroy buffer
         '-----
+        hXSrc.Free() : hYSrc.Free()
         ClsBlt = Nothing
 
         '-----
