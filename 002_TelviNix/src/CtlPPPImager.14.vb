@@ -51,7 +51,7 @@ Partial Public Class CtlPPPImager
                         ' Mask collects each group ID once, each followed by "~". For example,
                         ' groups 3 and 7 give "3~7~".
                         Dim PatternComposition As String = V_Obj.RelatedGroupClassID & "~"
-                        Dim Frst As Long = InStr(Mask, PatternComposition)
+                        Dim Frst As Long = InStr("~" & Mask, "~" & PatternComposition)
                         If Frst = 0 Then Mask &= PatternComposition
                         Continue While
                     End If
@@ -123,7 +123,7 @@ Partial Public Class CtlPPPImager
                 Dim G_Ref As ClsGroupVObj = PPPImgActiveFrame.GetGroupRef(RefObj.RelatedGroupClassID)
 
                 Dim PatternComposition As String = RefObj.RelatedGroupClassID & "~"
-                Dim Frst As Long = InStr(Mask, PatternComposition)
+                Dim Frst As Long = InStr("~" & Mask, "~" & PatternComposition)
                 If Frst = 0 Then Mask &= PatternComposition
             End If
 
@@ -281,7 +281,7 @@ Partial Public Class CtlPPPImager
                     Dim G_Ref As ClsGroupVObj = PPPImgActiveFrame.GetGroupRef(V_Obj.RelatedGroupClassID)
                     If G_Ref.Selected Then
                         Dim PatternComposition As String = V_Obj.RelatedGroupClassID & "~"
-                        Dim Frst As Long = InStr(Mask, PatternComposition)
+                        Dim Frst As Long = InStr("~" & Mask, "~" & PatternComposition)
                         If Frst = 0 Then Mask &= PatternComposition
                         Continue While
                     End If
@@ -384,7 +384,7 @@ Partial Public Class CtlPPPImager
                     Dim G_Ref As ClsGroupVObj = PPPImgActiveFrame.GetGroupRef(V_Obj.RelatedGroupClassID)
                     If G_Ref.Selected Then
                         Dim PatternComposition As String = V_Obj.RelatedGroupClassID & "~"
-                        Dim Frst As Long = InStr(mask, PatternComposition)
+                        Dim Frst As Long = InStr("~" & mask, "~" & PatternComposition)
                         If Frst = 0 Then mask &= PatternComposition
                         Continue While
                     End If
