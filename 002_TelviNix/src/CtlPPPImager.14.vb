@@ -534,6 +534,8 @@ Partial Public Class CtlPPPImager
         If TransformAction = ObjectResizeAndMoveModeEnum.ResizeObjectNE Or TransformAction = ObjectResizeAndMoveModeEnum.ResizeObjectNW Or TransformAction = ObjectResizeAndMoveModeEnum.ResizeObjectSE Or TransformAction = ObjectResizeAndMoveModeEnum.ResizeObjectSW Then
 
             If KeepAspectRatio_WhenResizeFromCorners = False Then
+                Dim ObjWiOld As Double = l_Vobj.Width
+                Dim ObjHeOld As Double = l_Vobj.Height
                 Select Case TransformAction
                     Case ObjectResizeAndMoveModeEnum.ResizeObjectNE
                         l_Vobj.Width += ObjDelta_Wi
@@ -549,6 +551,8 @@ Partial Public Class CtlPPPImager
                         l_Vobj.Width -= ObjDelta_Wi : l_Vobj.Height += ObjDelta_He
 
                 End Select
+                ObjDelta_Wi = l_Vobj.Width - ObjWiOld
+                ObjDelta_He = ObjHeOld - l_Vobj.Height
 
             Else
                 Dim RAng As Long = Sqrt((ObjDelta_Wi) ^ 2 + (ObjDelta_He) ^ 2)
