@@ -57,6 +57,7 @@ Partial Public Class CtlPPPImager
                 Else
                     ' The view image is reset from a clone of the buffer, so drawing on the view
                     ' leaves the buffer unchanged. The changed region is then repainted.
+                    If PicImgV.Image IsNot Nothing AndAlso PicImgV.Image IsNot PicImgV_Image_Buffer Then PicImgV.Image.Dispose()
                     PicImgV.Image = Nothing
                     PicImgV.Image = PicImgV_Image_Buffer.Clone
                     RefresfPartOfViewRect_ViaRealCoards(LimitAnyRealRectToViewRect(l_SelectedObjectRefreshRect), False)
@@ -504,6 +505,7 @@ SkipThisOne:
                 If l_CommonActionsFullViewRefreshMode = True Then
                     Call RefresfALLViewRect(False, True, False)
                 Else
+                    If PicImgV.Image IsNot Nothing AndAlso PicImgV.Image IsNot PicImgV_Image_Buffer Then PicImgV.Image.Dispose()
                     PicImgV.Image = Nothing
                     PicImgV.Image = PicImgV_Image_Buffer.Clone
                     RefresfPartOfViewRect_ViaRealCoards(LimitAnyRealRectToViewRect(l_SelectedObjectRefreshRect), False)
@@ -662,6 +664,7 @@ SkipThisOne:
                 If l_CommonActionsFullViewRefreshMode = True Then
                     Call RefresfALLViewRect(False, True, False)
                 Else
+                    If PicImgV.Image IsNot Nothing AndAlso PicImgV.Image IsNot PicImgV_Image_Buffer Then PicImgV.Image.Dispose()
                     PicImgV.Image = Nothing
                     PicImgV.Image = PicImgV_Image_Buffer.Clone
                     RefresfPartOfViewRect_ViaRealCoards(LimitAnyRealRectToViewRect(l_SelectedObjectRefreshRect), False)
@@ -812,6 +815,7 @@ SkipThisOne:
                 If l_CommonActionsFullViewRefreshMode = True Then
                     Call RefresfALLViewRect(False, True, False)
                 Else
+                    If PicImgV.Image IsNot Nothing AndAlso PicImgV.Image IsNot PicImgV_Image_Buffer Then PicImgV.Image.Dispose()
                     PicImgV.Image = Nothing
                     PicImgV.Image = PicImgV_Image_Buffer.Clone
                     RefresfPartOfViewRect_ViaRealCoards(LimitAnyRealRectToViewRect(l_SelectedObjectRefreshRect), False)

@@ -304,6 +304,7 @@ Partial Public Class CtlPPPImager
             If l_CommonActionsFullViewRefreshMode Then
                 RefresfALLViewRect(False, True, False)
             Else
+                If PicImgV.Image IsNot Nothing AndAlso PicImgV.Image IsNot PicImgV_Image_Buffer Then PicImgV.Image.Dispose()
                 PicImgV.Image = Nothing
                 PicImgV.Image = PicImgV_Image_Buffer.Clone
                 RefresfPartOfViewRect_ViaRealCoards(LimitAnyRealRectToViewRect(TotatRect), False)
@@ -457,6 +458,7 @@ Partial Public Class CtlPPPImager
             If l_CommonActionsFullViewRefreshMode Then
                 RefresfALLViewRect(False, True, False)
             Else
+                If PicImgV.Image IsNot Nothing AndAlso PicImgV.Image IsNot PicImgV_Image_Buffer Then PicImgV.Image.Dispose()
                 PicImgV.Image = Nothing
                 PicImgV.Image = PicImgV_Image_Buffer.Clone
                 RefresfPartOfViewRect_ViaRealCoards(LimitAnyRealRectToViewRect(TotatRect), False)
@@ -628,6 +630,7 @@ Partial Public Class CtlPPPImager
             If l_CommonActionsFullViewRefreshMode Then
                 RefresfALLViewRect(False, True, False)
             Else
+                If PicImgV.Image IsNot Nothing AndAlso PicImgV.Image IsNot PicImgV_Image_Buffer Then PicImgV.Image.Dispose()
                 PicImgV.Image = Nothing
                 PicImgV.Image = PicImgV_Image_Buffer.Clone
                 RefresfPartOfViewRect_ViaRealCoards(LimitAnyRealRectToViewRect(TotatRect), False)

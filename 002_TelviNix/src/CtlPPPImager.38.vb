@@ -196,6 +196,7 @@ Partial Public Class CtlPPPImager
             If l_HistoryFullViewRefreshMode Then
                 RefresfALLViewRect((False), (True), (False))
             Else
+                If PicImgV.Image IsNot Nothing AndAlso PicImgV.Image IsNot PicImgV_Image_Buffer Then PicImgV.Image.Dispose()
                 PicImgV.Image = Nothing
 
                 ' The control gets a clone, so later drawing on PicImgV_Image_Buffer does not

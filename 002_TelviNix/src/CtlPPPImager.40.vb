@@ -134,6 +134,7 @@ Partial Public Class CtlPPPImager
 
             Else
 
+                If PicImgV.Image IsNot Nothing AndAlso PicImgV.Image IsNot PicImgV_Image_Buffer Then PicImgV.Image.Dispose()
                 PicImgV.Image = Nothing
 
                 ' Image.Clone gives the picture box its own copy, so later drawing on it does not
@@ -483,6 +484,7 @@ Partial Public Class CtlPPPImager
 
             Else
 
+                If PicImgV.Image IsNot Nothing AndAlso PicImgV.Image IsNot PicImgV_Image_Buffer Then PicImgV.Image.Dispose()
                 PicImgV.Image = Nothing
 
                 PicImgV.Image = PicImgV_Image_Buffer.Clone
@@ -675,6 +677,7 @@ Partial Public Class CtlPPPImager
 
             Else
 
+                If PicImgV.Image IsNot Nothing AndAlso PicImgV.Image IsNot PicImgV_Image_Buffer Then PicImgV.Image.Dispose()
                 PicImgV.Image = Nothing
 
                 PicImgV.Image = PicImgV_Image_Buffer.Clone

@@ -554,6 +554,7 @@ Partial Public Class CtlPPPImager
                 If l_CommonActionsFullViewRefreshMode Then
                     Call RefresfALLViewRect(False, True, False)
                 Else
+                    If PicImgV.Image IsNot Nothing AndAlso PicImgV.Image IsNot PicImgV_Image_Buffer Then PicImgV.Image.Dispose()
                     PicImgV.Image = Nothing
                     PicImgV.Image = CType(PicImgV_Image_Buffer.Clone, Image)
 
