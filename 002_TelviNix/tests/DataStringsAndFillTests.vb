@@ -201,4 +201,26 @@ Public Class DataStringsAndFillTests
         Assert.Equal(200, CInt(Px.B))
     End Sub
 
+    <Fact>
+    Public Sub ConvolutionFilter_ShortFileOrKernel_IsRefused_AndTheNextFilterStillSavesAndLoads()
+        Dim Good As New ClsConvolutionFilter("Good", 3, 3, 1, 9, 0, 1)
+        ' A filter file in the older layout that ends inside its kernel.
+        Dim ShortFile As String = IO.Path.Combine(IO.Path.GetTempPath(), "tnx-short-" & Guid.NewGuid().ToString("N") & ".flt")
+        Dim GoodFile As String = IO.Path.Combine(IO.Path.GetTempPath(), "tnx-good-" & Guid.NewGuid().ToString("N") & ".flt")
+        IO.File.WriteAllText(ShortFile, """Short"",3,3,1,1,1" & vbCrLf)
+        Try
+            Dim Damaged As New ClsConvolutionFilter(ShortFile, True)
+            Good.SaveFilter(GoodFile)
+            Assert.Equal("Good", New ClsConvolutionFilter(GoodFile, False).ClassFileFilterName)
+        Finally
+            IO.File.Delete(ShortFile)
+            IO.File.Delete(GoodFile)
+        End Try
+
+        ' A saved filter whose kernel list holds 3 values instead of 3 x 3.
+        Dim Data As String = Good.GetClassDataToString()
+        Assert.Contains("1~1~1~1~1~1~1~1~1", Data)
+        Assert.False(New ClsConvolutionFilter().SetClassDataFromString(Data.Replace("1~1~1~1~1~1~1~1~1", "1~1~1")))
+    End Sub
+
 End Class
