@@ -72,6 +72,19 @@ Public Class EditingJobsTests
     End Sub
 
     <Fact>
+    Public Sub ResizeFromTheNWCorner_WithoutKeepingTheRatio_KeepsTheRightEdge()
+        Dim Imager As CtlPPPImager = Nothing
+        Using Main = ShowMain(Imager)
+            NewImage(Main, "60 x 40")
+            Dim Layer As Cls2010VectorialObject = Imager.ActiveVObjRef
+            Dim RightEdge As Double = Layer.x1 + Layer.Width
+            Imager.ChangeObjectByWiHe_ByDelta(Layer, 10, 4, ObjectResizeAndMoveModeEnum.ResizeObjectNW, False)
+            Assert.Equal(50.0, Layer.Width)
+            Assert.Equal(RightEdge, Layer.x1 + Layer.Width)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub RegularText_TypedIntoADraggedBox_IsTheLayersText()
         Dim Imager As CtlPPPImager = Nothing
         Dim Errors As New List(Of Exception)
