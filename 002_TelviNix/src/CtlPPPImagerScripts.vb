@@ -55,7 +55,13 @@ Partial Public Class CtlPPPImager
         ' The sampled position is nonzero only on the 5 by 5 path, so the blur never runs on the
         ' single-pixel bitmap.
         If l_sampledX > 0 Or l_sampledY > 0 Then
+            Dim l_UnblurredBmp As Bitmap = l_SampledBmp
             BlurNormalFast(l_SampledBmp, 7, tempColor, MdlBitmapFunctions.ChannelMask.All_Channels)
+            ' The blur returns a new bitmap, so the graphics is moved onto it for the alpha pass.
+            l_SampledGraphic.Dispose()
+            l_UnblurredBmp.Dispose()
+            l_SampledGraphic = Graphics.FromImage(l_SampledBmp)
+            l_SampledGraphic.InterpolationMode = Drawing2D.InterpolationMode.Bilinear
         End If
 
         ' The 24bpp bitmap holds no alpha, so the colour is forced fully opaque here. Alpha is
@@ -73,10 +79,13 @@ Partial Public Class CtlPPPImager
             End If
 
             l_SampledGraphic.DrawImage(ColorSamplerBmpBuffer, l_rectDestImg2, l_rectDestImg, GraphicsUnit.Pixel)
-            ' Only the blue byte of pixel (0, 0) becomes the alpha. Red, green and blue stay as
+            ' Only the blue byte of the sampled pixel becomes the alpha. Red, green and blue stay as
             ' sampled in the first pass.
-            l_SampledColor = Color.FromArgb(l_SampledBmp.GetPixel(0, 0).B, l_SampledColor)
+            l_SampledColor = Color.FromArgb(l_SampledBmp.GetPixel(l_sampledX, l_sampledY).B, l_SampledColor)
         End If
+
+        l_SampledGraphic.Dispose()
+        l_SampledBmp.Dispose()
 
         Return l_SampledColor
 
@@ -94,7 +103,7 @@ Partial Public Class CtlPPPImager
         If l_RecordActions Then
 
             CommandActionClass.CloneTo(l_Action)
-            ActionsCommandClc.Add(CommandActionClass)
+            ActionsCommandClc.Add(l_Action)
             CommandActionClass = Nothing
 
         End If
