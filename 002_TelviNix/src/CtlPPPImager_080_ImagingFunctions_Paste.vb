@@ -97,8 +97,8 @@ Partial Public Class CtlPPPImager
 
         Dim l_ActionCommand As New ClsActionCommand
         l_ActionCommand.SetActionCommand("Paste Into Current Image", "Paste Into Current Image", GeneralActionTypes.PasteIntoCurrentImage, ExecuteActionMode.DefAutoExecute, 0)
-        ' This wrapper always asks for a view refresh, whatever RefreshView is passed to it.
-        PasteIntoCurrentImage_ViaAction(l_ActionCommand, l_DefFillStyle, SavePasteActionToHistory, True)
+        ' This wrapper passes RefreshView on to decide whether the view is refreshed.
+        PasteIntoCurrentImage_ViaAction(l_ActionCommand, l_DefFillStyle, SavePasteActionToHistory, RefreshView)
         l_ActionCommand = Nothing
 
     End Sub
@@ -368,8 +368,7 @@ Partial Public Class CtlPPPImager
 
         Dim l_ActionCommand As New ClsActionCommand
         l_ActionCommand.SetActionCommand("Paste Object Properties", "Paste Object Properties", GeneralActionTypes.PasteObjectProperties, ExecuteActionMode.DefAutoExecute, 0)
-        ' RefreshView is not passed on, so the callee's default of True applies.
-        PasteObjectPropertiesStyle_ViaAction(l_ActionCommand, SavePasteActionToHistory)
+        PasteObjectPropertiesStyle_ViaAction(l_ActionCommand, SavePasteActionToHistory, RefreshView)
         l_ActionCommand = Nothing
 
     End Sub
