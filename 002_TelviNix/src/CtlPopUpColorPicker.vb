@@ -17,6 +17,7 @@ Public Class CtlPopUpColorPicker
 
     Dim l_SelectedColor As System.Drawing.Color
     Dim l_InSamleColorMode As Boolean = False
+    Private ColorSamplerCursor As System.Windows.Forms.Cursor
 
     Public Sub New()
         ' This call is required by the Windows Form Designer.
@@ -83,8 +84,12 @@ Public Class CtlPopUpColorPicker
     End Sub
 
     Private Sub l_CtlColorPicker_ColorSamplerBurronClick() Handles l_CtlColorPicker.ColorSamplerBurronClick
-        Dim bmp As New Bitmap(ImageList1.Images("Color Picker.png"))
-        Me.Cursor = New Cursor(bmp.GetHicon)
+        If ColorSamplerCursor Is Nothing Then
+            Dim bmp As New Bitmap(ImageList1.Images("Color Picker.png"))
+            ColorSamplerCursor = New Cursor(bmp.GetHicon)
+            bmp.Dispose()
+        End If
+        Me.Cursor = ColorSamplerCursor
 
         l_InSamleColorMode = True
         Glbl_BlobalColorSamplerActive = True
@@ -97,9 +102,9 @@ Public Class CtlPopUpColorPicker
     Private Sub TimerColorSample_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TimerColorSample.Tick
 
         Dim l_point As System.Drawing.Point = System.Windows.Forms.Control.MousePosition
-        ' No sample is taken while the pointer lies in the rectangle given by Left, Top, Width and
-        ' Height.
-        If (l_point.X >= Me.Left And System.Windows.Forms.Control.MousePosition.X <= Me.Left + Me.Width And System.Windows.Forms.Control.MousePosition.Y >= Me.Top And System.Windows.Forms.Control.MousePosition.Y <= Me.Top + Me.Height) Then
+        Dim l_Bounds As System.Drawing.Rectangle = If(Me.Parent Is Nothing, Me.Bounds, Me.Parent.RectangleToScreen(Me.Bounds))
+        ' No sample is taken while the pointer lies over the control itself.
+        If (l_point.X >= l_Bounds.Left And System.Windows.Forms.Control.MousePosition.X <= l_Bounds.Left + l_Bounds.Width And System.Windows.Forms.Control.MousePosition.Y >= l_Bounds.Top And System.Windows.Forms.Control.MousePosition.Y <= l_Bounds.Top + l_Bounds.Height) Then
             Exit Sub
         End If
 
@@ -111,6 +116,7 @@ Public Class CtlPopUpColorPicker
             If l_InSamleColorMode Then
                 Me.Cursor = System.Windows.Forms.Cursors.Default
                 TimerColorSample.Enabled = False
+                l_InSamleColorMode = False
                 Dim bmp As New System.Drawing.Bitmap(1, 1)
                 Dim g As System.Drawing.Graphics = System.Drawing.Graphics.FromImage(bmp)
                 g.CopyFromScreen(System.Windows.Forms.Control.MousePosition.X, System.Windows.Forms.Control.MousePosition.Y, 0, 0, New System.Drawing.Size(1, 1))
@@ -120,6 +126,7 @@ Public Class CtlPopUpColorPicker
                 ' colour.
                 SelectedColor = bmp.GetPixel(0, 0)
                 RaiseEvent UserSelectedNewColor_DoubleClick(bmp.GetPixel(0, 0))
+                bmp.Dispose()
             End If
         End If
 
