@@ -5,12 +5,14 @@
 Public Class CtlPosAlignSelect
 
     Public Event AlignmentChanged(ByVal NewAlignment As PPPContentAlignment)
+    Private HandlersAttached As Boolean = False
     ''' <summary>
     ''' Handlers are attached here rather than in the constructor, so designer setup raises no
     ''' AlignmentChanged events.
     ''' </summary>
     Private Sub CtlPosAlignSelect_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
         AddCheckBoxsHandlers()
+        HandlersAttached = True
     End Sub
 
     Private Sub AddCheckBoxsHandlers()
@@ -79,7 +81,7 @@ Public Class CtlPosAlignSelect
         End Get
         Set(ByVal value As PPPContentAlignment)
             ' Detached so the clears and the single check below raise no AlignmentChanged events.
-            ' Every Remove here must be matched by the Add at the end.
+            ' The Add at the end restores them only once Load has attached them.
             RemoveCheckBoxsHandlers()
             ' All buttons are cleared first so that a value outside the nine cases leaves none
             ' checked, and the getter then returns Custom.
@@ -112,7 +114,9 @@ Public Class CtlPosAlignSelect
                 Case PPPContentAlignment.BottomRight
                     ChkBottomRight.Checked = True
             End Select
-            AddCheckBoxsHandlers()
+            If HandlersAttached Then
+                AddCheckBoxsHandlers()
+            End If
         End Set
     End Property
 
