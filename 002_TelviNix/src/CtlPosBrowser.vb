@@ -106,7 +106,7 @@ Public Class CtlPosBrowser
     End Sub
 
     Private Sub TabControl1_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TabControl1.SelectedIndexChanged
-        If TabControl1.SelectedTab.Tag = "DownloadTab" Then
+        If TabControl1.SelectedTab IsNot Nothing AndAlso TabControl1.SelectedTab.Tag = "DownloadTab" Then
             LblNavigate.Visible = True
             WebBrowser1.Navigate(DonwlodTabURL)
         Else
@@ -189,7 +189,7 @@ Public Class CtlPosBrowser
     Public Sub ResetDialogSavedSettings()
         If SaveSettingsKey <> "" Then
             Try
-                DeleteSetting(Application.ProductName, "FileOpenDialogWP." & SaveSettingsKey)
+                DeleteSetting(Application.ProductName, "CtlPosTemplatesBrowser." & SaveSettingsKey)
             Catch ex As Exception
             End Try
         End If
