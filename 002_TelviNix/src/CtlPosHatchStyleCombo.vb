@@ -40,13 +40,15 @@ Public Class CtlPosHatchStyleCombo
         If e.Index > 0 Then
             ' If the brush or fill fails, the item is left as background only.
             Try
-                e.Graphics.FillRectangle(New HatchBrush(e.Index - 1, SystemColors.ControlText, Color.Transparent), e.Bounds.Left, e.Bounds.Top, ImageWi, ImageHe)
+                Using hb As New HatchBrush(e.Index - 1, SystemColors.ControlText, Color.Transparent)
+                    e.Graphics.FillRectangle(hb, e.Bounds.Left, e.Bounds.Top, ImageWi, ImageHe)
+                End Using
             Catch ex As Exception
                 ' Do Nothing
             End Try
 
         Else
-            e.Graphics.DrawString("No Grid", Me.Font, New SolidBrush(SystemColors.ControlText), New PointF(e.Bounds.Left, e.Bounds.Top))
+            e.Graphics.DrawString("No Grid", Me.Font, SystemBrushes.ControlText, New PointF(e.Bounds.Left, e.Bounds.Top))
         End If
     End Sub
 
