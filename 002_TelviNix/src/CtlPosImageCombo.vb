@@ -32,9 +32,11 @@ Public Class CtlPosImageCombo
 
         ' Items beyond the image count are drawn as text only.
         If e.Index < ItemsImages.Images.Count And ItemsImages.Images.Count > 0 Then
-            e.Graphics.DrawImage(ItemsImages.Images(e.Index), e.Bounds.Left, e.Bounds.Top)
+            Using l_ItemImage As Image = ItemsImages.Images(e.Index)
+                e.Graphics.DrawImage(l_ItemImage, e.Bounds.Left, e.Bounds.Top)
+            End Using
         End If
-        e.Graphics.DrawString(CStr(Me.Items(e.Index)), Me.Font, New SolidBrush(Color.Black), New PointF(e.Bounds.Left + ItemsImages.ImageSize.Width, e.Bounds.Top))
+        e.Graphics.DrawString(CStr(Me.Items(e.Index)), Me.Font, Brushes.Black, New PointF(e.Bounds.Left + ItemsImages.ImageSize.Width, e.Bounds.Top))
     End Sub
 
     Private Sub CtlPosImageCombo_MeasureItem(ByVal sender As Object, ByVal e As System.Windows.Forms.MeasureItemEventArgs) Handles Me.MeasureItem
