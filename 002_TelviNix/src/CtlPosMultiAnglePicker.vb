@@ -15,7 +15,7 @@ Public Class CtlPosMultiAnglePicker
     Private Sub CtlCombSilder1_UserSelectedNewValue(ByVal l_NewSelectedValue As Single) Handles CtlCombSilder1.UserSelectedNewValue, CtlCombSilder1.ScrollEnded
         l_AngleValue = Math.Round(l_NewSelectedValue)
         Me.CtlPosAngleSelect1.AngleValue = l_AngleValue
-        RaiseEvent UserSelectedNewAngle(Me.CtlCombSilder1.Value)
+        RaiseEvent UserSelectedNewAngle(l_AngleValue)
     End Sub
 
     Private Sub CtlPosAngleSelect1_UserScrollsAngle(ByVal CurAngleDegValue As Single) Handles CtlPosAngleSelect1.UserScrollsAngle
