@@ -86,7 +86,7 @@ Public Class CtlPosPathSelect
                 If Not OpenResult Is Nothing Then
                     ' An empty first entry is treated as nothing chosen.
                     If Not OpenResult(0) = "" Then
-                        PathWithRaiseEvent() = OpenResult(0)
+                        Path = OpenResult(0)
                         RaiseEvent PathChanged(Path)
                     End If
                     lc_DialogWindow = Nothing
