@@ -146,6 +146,7 @@ Public Class CtlPosPopupVectorPathSelect
         If BtnSelect.Visible Then
             g = Graphics.FromImage(ResizedBitmap)
             g.DrawRectangle(Pens.Gray, 0, 0, ResizedBitmap.Width - 1, ResizedBitmap.Height - 1)
+            g.Dispose()
         End If
 
 
@@ -174,6 +175,7 @@ Public Class CtlPosPopupVectorPathSelect
             Dim g As Graphics
             g = Graphics.FromImage(ResizedBitmap)
             g.DrawRectangle(Pens.Gray, 0, 0, ResizedBitmap.Width - 1, ResizedBitmap.Height - 1)
+            g.Dispose()
         End If
 
         ' Only one of the two buttons is visible at a time, and the refreshed image goes to that
