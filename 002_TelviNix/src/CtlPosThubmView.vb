@@ -27,7 +27,9 @@ Public Class CtlPosThubmView
     l_PrivewedImageInfo.ImageSizeKB = ""
     l_PrivewedImageInfo.ImageDpiX = ""
     l_PrivewedImageInfo.ImageDpiY = ""
+    Dim l_OldImage As Image = PicPreview.Image
     PicPreview.Image() = Nothing
+    If l_OldImage IsNot Nothing Then l_OldImage.Dispose()
 
 
     LblLoadInfo.Text = ""
@@ -52,8 +54,11 @@ Public Class CtlPosThubmView
     Else
       l_GDIdraw.DrawRectangle(0, 0, l_PrevBmp.Width, l_PrevBmp.Height, 1, Nothing, BGcolor, False, True, System.Drawing.Drawing2D.PenAlignment.Inset, System.Drawing.Drawing2D.DashStyle.Solid)
     End If
+    l_GDIdraw.Class_Related_Graphics.Dispose()
     l_GDIdraw = Nothing
+    Dim l_OldBgImage As Image = PicPreview.BackgroundImage
     PicPreview.BackgroundImage = l_PrevBmp
+    If l_OldBgImage IsNot Nothing Then l_OldBgImage.Dispose()
     ' Cleared so the Dispose at the end never frees the bitmap now held as BackgroundImage.
     l_PrevBmp = Nothing
 
@@ -98,6 +103,8 @@ Public Class CtlPosThubmView
         PicPreview.Image = l_BrushStyle.GetStylePreview(False, False)
         l_BrushStyle = Nothing
       Catch ex As Exception
+        LblLoadInfo.Text = "Ivalid Image File"
+        LblLoadInfo.Visible = True
       End Try
     ElseIf LCase(GetFileExt(l_FilePath)) = LCase("grd") Then
       Try
@@ -108,6 +115,8 @@ Public Class CtlPosThubmView
         PicPreview.Image = l_GradStyle.GetGradPrevBMP(False, False)
         l_GradStyle = Nothing
       Catch ex As Exception
+        LblLoadInfo.Text = "Ivalid Image File"
+        LblLoadInfo.Visible = True
       End Try
     Else
       Try
@@ -302,6 +311,7 @@ ExitSt:
         OutBmp = New Bitmap(CInt(ImgTotalByte), CInt(ThumbHeight), PixelFormat.Format24bppRgb)
         Dim g As Graphics = Graphics.FromImage(OutBmp)
         g.FillRectangle(Brushes.White, 0, 0, OutBmp.Width, OutBmp.Height)
+        g.Dispose()
 
         Dim l_ClassBitmapFunctions As New BelviVex.ClassBitmapFunctions1
         ' The array is pinned so the pointer stays valid during the write. Free sits in Finally so
