@@ -72,6 +72,9 @@ Public Class CtlPosThumbMultiView
         Catch ex As Exception
 
         End Try
+        For lOldThumb As Integer = Me.FlowLayoutPanel1.Controls.Count - 1 To 0 Step -1
+            Me.FlowLayoutPanel1.Controls(lOldThumb).Dispose()
+        Next
         Me.FlowLayoutPanel1.Controls.Clear()
         If FileListBox1.Items.Count > 0 Then
             ' The panel is hidden while the placeholders are added and shown again once all are in
@@ -117,6 +120,7 @@ Public Class CtlPosThumbMultiView
     ''' </summary>
     Private Sub Timer1_Tick(sender As System.Object, e As System.EventArgs) Handles Timer1.Tick
         Dim CurCtlPosThubmViewExt As CtlPosThubmViewExtended
+        Dim FirstIndexThisTick As Integer = CurFileLoadIndex
         Dim ThumbLoadedThisTick As Integer = Me.ThumbToLoadPerTick
 
         If FileListBox1.Items.Count = 0 Then
@@ -144,14 +148,14 @@ ThumThisFile:
             GoTo ThumThisFile
         End If
 
-        ' Checked only against the last thumbnail loaded in this tick.
-        If l_SelectedIndex >= 0 AndAlso l_SelectedIndex = CurFileLoadIndex Then
+        ' Checked against every thumbnail loaded in this tick.
+        If l_SelectedIndex >= FirstIndexThisTick AndAlso l_SelectedIndex <= CurFileLoadIndex Then
 
             If CurCtlPosThubmViewExtended IsNot Nothing Then
                 CurCtlPosThubmViewExtended.Selected = False
             End If
 
-            CurCtlPosThubmViewExtended = CurCtlPosThubmViewExt
+            CurCtlPosThubmViewExtended = DirectCast(FlowLayoutPanel1.Controls(l_SelectedIndex), CtlPosThubmViewExtended)
             CurCtlPosThubmViewExtended.Selected = True
 
             ' Only filter views report the restored selection; other views just mark it.
@@ -242,6 +246,7 @@ ThumThisFile:
         End If
 
         CurCtlPosThubmViewExtended = DirectCast(sender, CtlPosThubmViewExtended)
+        l_SelectedIndex = FlowLayoutPanel1.Controls.IndexOf(CurCtlPosThubmViewExtended)
         CurCtlPosThubmViewExtended.Selected = True
         RaiseEvent SelectedIndexChanged(Me.SelectedIndex)
     End Sub
@@ -334,6 +339,7 @@ ThumThisFile:
         Set(value As Integer)
             If CurCtlPosThubmViewExtended IsNot Nothing Then
                 CurCtlPosThubmViewExtended.Selected = False
+                CurCtlPosThubmViewExtended = Nothing
             End If
 
             l_SelectedIndex = value
@@ -341,7 +347,7 @@ ThumThisFile:
 
             If Me.FlowLayoutPanel1.Controls.Count > 0 Then
 
-                If l_SelectedIndex < 0 Then value = 0
+                If l_SelectedIndex < 0 Then l_SelectedIndex = 0
                 If l_SelectedIndex > Me.FlowLayoutPanel1.Controls.Count - 1 Then l_SelectedIndex = Me.FlowLayoutPanel1.Controls.Count - 1
                 CurCtlPosThubmViewExtended = DirectCast(Me.FlowLayoutPanel1.Controls(l_SelectedIndex), CtlPosThubmViewExtended)
                 CurCtlPosThubmViewExtended.Selected = True
