@@ -103,6 +103,8 @@ Public Class CtlPreviewDialog
                             names(i) = Items(i).FileSystemPath
                         Next
                         RaiseEvent OpenFiles(names)
+                    ElseIf FileIO.FileSystem.FileExists(CurrentFolder & Path.DirectorySeparatorChar & Me.fileNameCombo.Text) Then
+                        OnFileSelected(CurrentFolder & Path.DirectorySeparatorChar & Me.fileNameCombo.Text)
                     ElseIf FileIO.FileSystem.FileExists(Me.fileNameCombo.Text) Then
                         OnFileSelected(Me.fileNameCombo.Text)
                     End If
@@ -117,7 +119,7 @@ Public Class CtlPreviewDialog
 
                 ' Unlike the timer, this appends rather than replaces, so "photo.bmp" becomes
                 ' "photo.bmp.jpg". The comparison ignores case.
-                If LCase(l_ext) <> LCase(l_DefExt) Then
+                If LCase(l_ext) <> LCase(l_DefExt) AndAlso InStr(l_DefExt, "*") = 0 Then
                     fname = fname & "." & l_DefExt
 
                 End If
@@ -173,7 +175,7 @@ Public Class CtlPreviewDialog
                         l_Ext = MdlMain.GetFileExt(l_Filename) 'get file extension
                         l_DefSaveFileExt = GetDefSaveFileExt()    'get selected filter ext
 
-                        If LCase(l_Ext) <> LCase(l_DefSaveFileExt) Then
+                        If LCase(l_Ext) <> LCase(l_DefSaveFileExt) AndAlso InStr(l_DefSaveFileExt, "*") = 0 Then
                             If l_Ext = "" Then 'filename is without extension
                                 l_Filename = l_Filename & "." & l_DefSaveFileExt
                             Else
