@@ -205,6 +205,7 @@ Public Class CtlSingleLayerLine
             Me.SelectedLayer = True
             Me.ActiveLayer = True
         ElseIf l_VObj.Selected = True Then
+            Me.ActiveLayer = False
             Me.SelectedLayer = True
         Else
             Me.ActiveLayer = False
@@ -261,6 +262,7 @@ Public Class CtlSingleLayerLine
                 l_DrawFunc = New Cls2010GdiPlusDraw
                 l_DrawFunc.SetImageBitmap(l_HighQualityRedimmedImage)
                 l_DrawFunc.DrawTransparentBG_Bmp(0, 0, l_HighQualityRedimmedImage.Width, l_HighQualityRedimmedImage.Height, 1, 10, 10, Nothing, Nothing, 0, 0)
+                l_DrawFunc.Class_Related_Graphics.Dispose()
                 l_DrawFunc = Nothing
 
                 Dim l_RedimmedImageHeight, l_RedimmedImageWidth As Long
@@ -280,8 +282,11 @@ Public Class CtlSingleLayerLine
                 big = Graphics.FromImage(l_HighQualityRedimmedImage)
                 big.InterpolationMode = Drawing2D.InterpolationMode.HighQualityBilinear
                 big.DrawImage(l_VObjImageBMP, CInt((l_HighQualityRedimmedImage.Width - l_RedimmedImageWidth) / 2), CInt((l_HighQualityRedimmedImage.Height - l_RedimmedImageHeight) / 2), l_RedimmedImageWidth, l_RedimmedImageHeight)
+                big.Dispose()
 
+                Dim l_OldPreviewImage As System.Drawing.Image = Me.PicLayerImagePreview.Image
                 Me.PicLayerImagePreview.Image = l_HighQualityRedimmedImage
+                If Not l_OldPreviewImage Is Nothing Then l_OldPreviewImage.Dispose()
                 l_HighQualityRedimmedImage = Nothing
             End If
 
@@ -293,6 +298,7 @@ Public Class CtlSingleLayerLine
                 l_DrawFunc = New Cls2010GdiPlusDraw
                 l_DrawFunc.SetImageBitmap(l_HighQualityRedimmedAlphaMAsk)
                 l_DrawFunc.DrawRectangle(0, 0, l_HighQualityRedimmedAlphaMAsk.Width, l_HighQualityRedimmedAlphaMAsk.Height, 1, Nothing, Color.Black, False, True, Drawing2D.PenAlignment.Inset, Drawing2D.DashStyle.Solid)
+                l_DrawFunc.Class_Related_Graphics.Dispose()
                 l_DrawFunc = Nothing
 
                 Dim l_RedimmedImageHeight, l_RedimmedImageWidth As Long
@@ -308,8 +314,11 @@ Public Class CtlSingleLayerLine
                 big = Graphics.FromImage(l_HighQualityRedimmedAlphaMAsk)
                 big.InterpolationMode = Drawing2D.InterpolationMode.HighQualityBilinear
                 big.DrawImage(l_VObjAlphaMAskBmp, CInt((l_HighQualityRedimmedAlphaMAsk.Width - l_RedimmedImageWidth) / 2), CInt((l_HighQualityRedimmedAlphaMAsk.Height - l_RedimmedImageHeight) / 2), l_RedimmedImageWidth, l_RedimmedImageHeight)
+                big.Dispose()
 
+                Dim l_OldAlphaMaskPreview As System.Drawing.Image = Me.PicLayerAlphaMaskPreview.Image
                 Me.PicLayerAlphaMaskPreview.Image = l_HighQualityRedimmedAlphaMAsk
+                If Not l_OldAlphaMaskPreview Is Nothing Then l_OldAlphaMaskPreview.Dispose()
                 l_HighQualityRedimmedAlphaMAsk = Nothing
                 ' This places the mask in the bottom-right corner of the thumbnail area, 2 px
                 ' inside. For example, left = 23 + 38 - 28 - 2 = 31 and top = 2 + 36 - 27 - 2 = 9.
@@ -428,6 +437,11 @@ Public Class CtlSingleLayerLine
     ''' made from code.
     ''' </summary>
     Private Sub ChkLayerVisibility_CheckedChanged(sender As Object, e As System.EventArgs)
+        If Me.ChkLayerVisibility.Checked = False Then
+            Me.ChkLayerVisibility.ImageKey = "VisibleOn"
+        Else
+            Me.ChkLayerVisibility.ImageKey = "VisibleOff"
+        End If
         RaiseEvent LayerVisiblityChanged(Me.LayerIsVisible)
     End Sub
 
@@ -436,6 +450,11 @@ Public Class CtlSingleLayerLine
     End Sub
 
     Private Sub ChkDisableAlphaMask_CheckedChanged(sender As Object, e As System.EventArgs)
+        If Me.ChkDisableAlphaMask.Checked = False Then
+            Me.ChkDisableAlphaMask.ImageKey = "AlphaMaskEnabled"
+        Else
+            Me.ChkDisableAlphaMask.ImageKey = "AlphaMaskDisabled"
+        End If
         RaiseEvent LayerAlphaMaskEnabledChanged(Me.AlphaMaskEnabled)
     End Sub
 
