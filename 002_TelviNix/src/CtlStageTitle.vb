@@ -97,9 +97,8 @@ Public Class CtlStageTitle
         l_SolShpes = l_Stages - 1
 
         ' With Width 396 and Stages 5, the slot is CInt(79.2) = 79 and the circle width below is
-        ' CLng(396 / 9) = 44. A Stages of 0 makes Width / 0 infinite, and CInt then throws
-        ' OverflowException.
-        l_Diameter = CInt(Me.Width / (lSTages))
+        ' CLng(396 / 9) = 44. A Stages of 0 leaves the slot at 0, as no circle is drawn.
+        If lSTages <> 0 Then l_Diameter = CInt(Me.Width / (lSTages))
 
         l_PtOnControl = CLng(Me.Width / (lSTages + l_SolShpes))
 
@@ -128,7 +127,9 @@ Public Class CtlStageTitle
         l_HeightSmall = CInt(Me.Height / 2)
 
         'ClearThisControl + Me.BackColor
-        ObjGraph.FillRectangle(New SolidBrush(Me.BackColor), 0, 0, Me.Width, Me.Height)
+        Using l_BackBrush As New SolidBrush(Me.BackColor)
+            ObjGraph.FillRectangle(l_BackBrush, 0, 0, Me.Width, Me.Height)
+        End Using
 
         For i = 1 To lSTages
             ' The active circle takes the full height minus the pen width on both sides; the
@@ -174,7 +175,12 @@ Public Class CtlStageTitle
             ' The stage number is centred in the circle in the outline colour, shifted 1 pixel
             ' right and down.
             ObjGraph.DrawString(CStr(i), l_Font, ObjCircle, CInt(l_XControl - l_StringSize.Width / 2) + 1, CInt(Me.Height / 2 - l_StringSize.Height / 2) + 1)
+            l_Font.Dispose()
         Next
+
+        ObjCircle.Dispose()
+        myPen.Dispose()
+        ObjGraph.Dispose()
 
     End Sub
 
