@@ -594,7 +594,7 @@ Public Class CtlStyleEditor
                 l_h = CtlPPPImager1.ActiveVObjRef.FillStyle.StyleMaxResolution : l_Scale = l_NewImage.Height / l_h
                 l_w = l_NewImage.Width / l_Scale
             End If
-            ResizeBitmap_ForThumb(l_NewImage, CtlPPPImager1.ActiveVObjRef.FillStyle.StyleCustomImage, l_w, Me.Height, Drawing2D.InterpolationMode.HighQualityBicubic)
+            ResizeBitmap_ForThumb(l_NewImage, CtlPPPImager1.ActiveVObjRef.FillStyle.StyleCustomImage, l_w, l_h, Drawing2D.InterpolationMode.HighQualityBicubic)
             If CtlPPPImager1.ActiveVObjRef.FillStyle.StyleCustomImage.PixelFormat <> Imaging.PixelFormat.Format24bppRgb Then
                 CtlPPPImager1.ActiveVObjRef.FillStyle.StyleCustomImage = CloneBitmapAreaToFormat(CtlPPPImager1.ActiveVObjRef.FillStyle.StyleCustomImage, New Rectangle(0, 0, CtlPPPImager1.ActiveVObjRef.FillStyle.StyleCustomImage.Width, CtlPPPImager1.ActiveVObjRef.FillStyle.StyleCustomImage.Height), Imaging.PixelFormat.Format24bppRgb)
             End If
