@@ -17,6 +17,10 @@ Public Class CtlStyleHolder
             l_ControlStyleBuffer.LoadStyleFromFile(l_StyleFilePath, True)
 
             Me.RefreshStylePreview()
+            If l_Selected Then
+                l_Selected = False
+                Me.Selected = True
+            End If
         End If
 
     End Sub
@@ -28,6 +32,10 @@ Public Class CtlStyleHolder
 
 
         Me.RefreshStylePreview(ReRenderStyle)
+        If l_Selected Then
+            l_Selected = False
+            Me.Selected = True
+        End If
 
     End Sub
     Public Sub RefreshStylePreview(Optional ByVal ReRenderStyle As Boolean = False)
@@ -40,7 +48,9 @@ Public Class CtlStyleHolder
         GdiPlusDraw.SetImageBitmap(v_BgBmp)
         GdiPlusDraw.DrawTransparentBG_Bmp(0, 0, v_BgBmp.Width, v_BgBmp.Height, 1, 10, 10, Nothing, Nothing, 0, 0)
         GdiPlusDraw = Nothing
+        Dim v_OldBg As Image = Me.PicStylePreview.BackgroundImage
         Me.PicStylePreview.BackgroundImage = CType(v_BgBmp, Image)
+        If v_OldBg IsNot Nothing Then v_OldBg.Dispose()
         v_BgBmp = Nothing
 
         'Get Style Image
@@ -48,11 +58,14 @@ Public Class CtlStyleHolder
         l_CtrlImage = l_ControlStyleBuffer.GetStylePreview(ReRenderStyle, False)
 
         'Paint Background Graphics
+        Dim v_OldImage As Image = Me.PicStylePreview.Image
         Me.PicStylePreview.Image = New Bitmap(Me.PicStylePreview.Width, Me.PicStylePreview.Height, PixelFormat.Format32bppArgb)
+        If v_OldImage IsNot Nothing Then v_OldImage.Dispose()
         Dim v_g As Graphics = Graphics.FromImage(Me.PicStylePreview.Image)
 
         'Paint Image
         v_g.DrawImage(l_CtrlImage, 0, 0, Me.PicStylePreview.Width, Me.PicStylePreview.Height)
+        v_g.Dispose()
         Me.PicStylePreview.Refresh()
 
         l_CtrlImage = Nothing
@@ -67,10 +80,11 @@ Public Class CtlStyleHolder
             ' redraws the whole preview, which is the only way the frame is removed. Setting the
             ' same value again does nothing.
             If l_Selected = False And value = True Then
-                Dim g As Graphics = Graphics.FromImage(Me.PicStylePreview.Image)
-                ' For the 92x86 default size, this is a 90x84 frame starting at (1,1), which keeps
-                ' the 2-pixel pen inside the picture.
-                g.DrawRectangle(New System.Drawing.Pen(HighlightRectangleColor, 2), 1, 1, Me.PicStylePreview.Width - 2, Me.PicStylePreview.Height - 2)
+                Using g As Graphics = Graphics.FromImage(Me.PicStylePreview.Image), framePen As New System.Drawing.Pen(HighlightRectangleColor, 2)
+                    ' For the 92x86 default size, this is a 90x84 frame starting at (1,1), which keeps
+                    ' the 2-pixel pen inside the picture.
+                    g.DrawRectangle(framePen, 1, 1, Me.PicStylePreview.Width - 2, Me.PicStylePreview.Height - 2)
+                End Using
                 Me.PicStylePreview.Refresh()
             ElseIf l_Selected = True And value = False Then
                 Me.RefreshStylePreview()
