@@ -67,7 +67,9 @@ Public Class CtlStylePicker
         l_GdiPlusDraw.SetImageBitmap(l_Bitmap)
         l_GdiPlusDraw.DrawTransparentBG_Bmp(0, 0, l_Bitmap.Width, l_Bitmap.Height, 1, 20, 20, Nothing, Nothing, 0, 0)
         l_GdiPlusDraw = Nothing
+        Dim l_OldBackground As Image = PicStylePrev.BackgroundImage
         PicStylePrev.BackgroundImage = l_Bitmap
+        If l_OldBackground IsNot Nothing Then l_OldBackground.Dispose()
         l_Bitmap = Nothing
 
         ' The preview is sized to the box before it is requested. The style preview goes in Image,
