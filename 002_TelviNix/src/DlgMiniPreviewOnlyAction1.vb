@@ -62,9 +62,13 @@ Public Class DlgMiniPreviewOnlyAction1
             Case 2
                 l_ExecuteMode = RenderPreviewImageMode.ModeSelectedArea
         End Select
+        If PrevBfr IsNot Nothing Then PrevBfr.Dispose()
         PrevBfr = l_RelatedPPPImage.GetPreviewBitmap(l_ExecuteMode)
         If PrevBfr IsNot Nothing Then
+            Dim l_OldPrev As Image = PicPrev1.Image
             ResizeBitmap_ForThumb(PrevBfr, PicPrev1.Image, PicPrev1.Width, PicPrev1.Height, Drawing2D.InterpolationMode.HighQualityBicubic)
+            If l_OldPrev IsNot Nothing Then l_OldPrev.Dispose()
+            PrevBfr.Dispose()
             PrevBfr = Nothing
             ' PrevBfr becomes its own copy of the thumbnail, so every later preview rotates the
             ' small image and is unaffected when PicPrev1.Image is replaced.
@@ -133,7 +137,11 @@ Public Class DlgMiniPreviewOnlyAction1
             g.TranslateTransform(TagretRecxWdth / 2, TagretRecxWdthY / 2, Drawing2D.MatrixOrder.Append)
 
             g.DrawImage(PrevBfr, 0, 0)
+            g.Dispose()
+            Dim l_OldPrev As Image = PicPrev1.Image
             ResizeBitmap_ForThumb(nBfr, PicPrev1.Image, PicPrev1.Width, PicPrev1.Height, Drawing2D.InterpolationMode.HighQualityBicubic)
+            If l_OldPrev IsNot Nothing Then l_OldPrev.Dispose()
+            nBfr.Dispose()
         End If
 
     End Sub
