@@ -380,10 +380,14 @@ Partial Public Class DlgRasterActions1
                 newPicbox1.BorderStyle = BorderStyle.FixedSingle
 
                 'set the cursor of it 
-                Dim ColorDropperIcon As New Bitmap(ImageList2.Images("ColorSampler1.png"))
-
-                ' The cursor is built from the Windows icon handle that GetHicon returns.
-                newPicbox1.Cursor = New Cursor(ColorDropperIcon.GetHicon())
+                ' The cursor is built from the Windows icon handle that GetHicon returns, once for
+                ' all openings, so no handle is left behind by each one.
+                If ColorDropperCursor Is Nothing Then
+                    Using ColorDropperIcon As New Bitmap(ImageList2.Images("ColorSampler1.png"))
+                        ColorDropperCursor = New Cursor(ColorDropperIcon.GetHicon())
+                    End Using
+                End If
+                newPicbox1.Cursor = ColorDropperCursor
 
                 GBoxProperties.Controls.Add(newPicbox1)
                 newPicbox1.Visible = True
@@ -1691,5 +1695,7 @@ Partial Public Class DlgRasterActions1
 
 
     End Function
+
+    Private Shared ColorDropperCursor As Cursor
 
 End Class
