@@ -526,6 +526,10 @@ Partial Public Class DlgRasterActions1
             l_FuncModeHQ = 1
         End If
 
+        If ChkInvert.Visible = True AndAlso ChkInvert.Checked Then
+            l_FuncModeInvert = 1
+        End If
+
         l_ActivePPPImageControlPoiner.ApplyRasterAction(l_UserInterfaceRasterAction, _
                                                        True, _
                                                      Me.Text, _
@@ -580,6 +584,9 @@ Partial Public Class DlgRasterActions1
 
 
         baseoffset = 5
+        Dim l_PenR As New Pen(System.Drawing.Color.FromArgb(192, 255, 0, 0), 2)
+        Dim l_PenG As New Pen(System.Drawing.Color.FromArgb(192, 0, 255, 0), 2)
+        Dim l_PenB As New Pen(System.Drawing.Color.FromArgb(192, 0, 0, 255), 2)
         ' Samples every fifth entry and joins entry lnX - 5 to entry lnX, so segments run from 0-5
         ' to 250-255. Each channel table needs at least 256 entries.
         For lnX = baseoffset To 255 Step baseoffset
@@ -589,20 +596,24 @@ Partial Public Class DlgRasterActions1
             lnY_p1 = CInt(Color_LUT_p1 / 255 * GammaGraphPic.Image.Height)
             Color_LUT_p2 = GammaLUTtbl.RLUT_tbl(lnX)
             lnY_p2 = CInt(Color_LUT_p2 / 255 * GammaGraphPic.Image.Height)
-            l_Graphix.DrawLine(New Pen(System.Drawing.Color.FromArgb(192, 255, 0, 0), 2), lnY_p1, lnX_p1, lnY_p2, lnX_p2)
+            l_Graphix.DrawLine(l_PenR, lnY_p1, lnX_p1, lnY_p2, lnX_p2)
 
             Color_LUT_p1 = GammaLUTtbl.GLUT_tbl(lnX - baseoffset)
             lnY_p1 = CInt(Color_LUT_p1 / 255 * GammaGraphPic.Image.Height)
             Color_LUT_p2 = GammaLUTtbl.GLUT_tbl(lnX)
             lnY_p2 = CInt(Color_LUT_p2 / 255 * GammaGraphPic.Image.Height)
-            l_Graphix.DrawLine(New Pen(System.Drawing.Color.FromArgb(192, 0, 255, 0), 2), lnY_p1, lnX_p1, lnY_p2, lnX_p2)
+            l_Graphix.DrawLine(l_PenG, lnY_p1, lnX_p1, lnY_p2, lnX_p2)
 
             Color_LUT_p1 = GammaLUTtbl.BLUT_tbl(lnX - baseoffset)
             lnY_p1 = CInt(Color_LUT_p1 / 255 * GammaGraphPic.Image.Height)
             Color_LUT_p2 = GammaLUTtbl.BLUT_tbl(lnX)
             lnY_p2 = CInt(Color_LUT_p2 / 255 * GammaGraphPic.Image.Height)
-            l_Graphix.DrawLine(New Pen(System.Drawing.Color.FromArgb(192, 0, 0, 255), 2), lnY_p1, lnX_p1, lnY_p2, lnX_p2)
+            l_Graphix.DrawLine(l_PenB, lnY_p1, lnX_p1, lnY_p2, lnX_p2)
         Next
+        l_PenR.Dispose()
+        l_PenG.Dispose()
+        l_PenB.Dispose()
+        l_Graphix.Dispose()
 
         ' Drawing into the Image does not repaint the PictureBox, so this refresh is what shows
         ' the new curves.
