@@ -19,8 +19,11 @@ Partial Public Class DlgRasterActions1
                 ' the browser refresh.
                 FileIO.FileSystem.DeleteFile(FunctionFilePath, FileIO.UIOption.AllDialogs, FileIO.RecycleOption.SendToRecycleBin)
                 CtlFunctionsBrowser.RefreshAll()
-            Catch ex As Exception
+            Catch ex As OperationCanceledException
 
+            Catch ex As Exception
+                MsgBox(ex.Message)
+                CtlFunctionsBrowser.RefreshAll()
             End Try
 
         End If
