@@ -12,7 +12,7 @@ Public Class DlgTextOverPath
             ' Placed at the canvas only on the first hook, so later hooks keep where the user
             ' moved the window.
             If Not FormLoaded Then
-                Location = l_ActivePPPImgCtlPtr.PointToScreen(l_ActivePPPImgCtlPtr.Location)
+                Location = l_ActivePPPImgCtlPtr.PointToScreen(System.Drawing.Point.Empty)
             End If
 
             EditPathText()
