@@ -65,6 +65,7 @@ Public Class FrmAddNewLayer
         CtlCombinedPicker1.InitForeBackStyles(l_ForeStyle, l_BackStyle, EnableCreateNewStyleFromFile)
         CtlCombinedPicker1.InitContentsFolders(AppDataRoot & "\Creative Contents\Styles\Misc", AppDataRoot & "\Creative Contents\Gradients\Linear", AppDataRoot & "\Creative Contents\Patterns\Image Based")
 
+        RemoveHandler CtlUnitsCombo1.UpdateRelatedControls, AddressOf CtlUnitsCombo1_UpdateRelatedControls
         AddHandler CtlUnitsCombo1.UpdateRelatedControls, AddressOf CtlUnitsCombo1_UpdateRelatedControls
 
         CtlCombinedPicker1.SetControlInfoFromDataStr(MdlMain.GetSetting(RegKeyBrandUser, Me.Name, "CtlCombinedPicker1", ""))
