@@ -30,7 +30,7 @@ Public Class FrmNewConvolutionFilter
         If IsNumeric(TxtIterations.Text) = True Then
             ' IsNumeric accepts decimals, and CInt rounds half to even, so "2.5" becomes 2 before
             ' it is limited to 1..30.
-            TxtIterations.Text = LimitValue(CInt(TxtIterations.Text), 1, 30)
+            TxtIterations.Text = LimitValue(CInt(Math.Max(Math.Min(CDbl(TxtIterations.Text), 30), 1)), 1, 30)
         Else
             TxtIterations.Text = 1
         End If
@@ -52,7 +52,7 @@ Public Class FrmNewConvolutionFilter
         ' Width and height share this handler; sender.Text is late-bound, so only TextBox senders
         ' belong here.
         If IsNumeric(sender.Text) Then
-            sender.Text = LimitValue(CInt(sender.Text), 1, 15)
+            sender.Text = LimitValue(CInt(Math.Max(Math.Min(CDbl(sender.Text), 15), 1)), 1, 15)
         Else
             sender.Text = 3
         End If
