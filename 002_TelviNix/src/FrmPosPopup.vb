@@ -59,15 +59,17 @@ Public Class FrmPosPopup
         Me.Location = l_CallerCtl.PointToScreen(New Point(0, l_CallerCtl.Height))
 
         If ForceInScreenPopUp = True Then
-            ' Only right and bottom overflow is corrected, and it is measured against the width
-            ' and height of the primary screen's working area.
-            If Me.Left + Me.Width > My.Computer.Screen.WorkingArea.Width Then
-                Me.Left = CInt((My.Computer.Screen.WorkingArea.Width) - Me.Width)
+            ' Only right and bottom overflow is corrected, and it is measured against the working
+            ' area of the screen that shows the caller control.
+            Dim l_WorkArea As Rectangle = Screen.FromControl(l_CallerCtl).WorkingArea
+
+            If Me.Left + Me.Width > l_WorkArea.Right Then
+                Me.Left = CInt((l_WorkArea.Right) - Me.Width)
 
             End If
 
-            If Me.Top + Me.Height > My.Computer.Screen.WorkingArea.Height Then
-                Me.Top = CInt((My.Computer.Screen.WorkingArea.Height) - Me.Height)
+            If Me.Top + Me.Height > l_WorkArea.Bottom Then
+                Me.Top = CInt((l_WorkArea.Bottom) - Me.Height)
 
             End If
 
@@ -121,7 +123,9 @@ Public Class FrmPosPopup
 
     Protected Overrides Sub OnPaintBackground(ByVal e As System.Windows.Forms.PaintEventArgs)
         ' Paints only a 1-pixel border inside the dock padding; the hosted control fills the rest.
-        e.Graphics.DrawRectangle(New Pen(mBorderColor), 0, 0, Me.Width - 1, Me.Height - 1)
+        Using l_Pen As New Pen(mBorderColor)
+            e.Graphics.DrawRectangle(l_Pen, 0, 0, Me.Width - 1, Me.Height - 1)
+        End Using
     End Sub
 
 
@@ -166,6 +170,18 @@ Public Class FrmPosPopup
         ' timer.
         If (Timer1.Enabled And Not Me.Visible) Then
             Timer1.Enabled = False
+
+            If TypeOf l_MainCtl Is TelviNix.CtlColorPicker Then
+                RemoveHandler CType(l_MainCtl, CtlColorPicker).UserInteractPickerPopupStarted, AddressOf UserInteractStarted
+                RemoveHandler CType(l_MainCtl, CtlColorPicker).UserInteractPickerPopupEnded, AddressOf UserInteractEnded
+
+            End If
+
+            If TypeOf l_MainCtl Is TelviNix.CtlTexturePatternBrowser Then
+                RemoveHandler CType(l_MainCtl, CtlTexturePatternBrowser).UserInteractTexturePatternStarted, AddressOf UserInteractStarted
+                RemoveHandler CType(l_MainCtl, CtlTexturePatternBrowser).UserInteractTexturePatternEnded, AddressOf UserInteractEnded
+
+            End If
 
             ' Removing the control first keeps it from being disposed along with the form.
             Me.Controls.Remove(l_MainCtl)
