@@ -75,10 +75,12 @@ Public Class FrmResizeImage
                 CtlWiVal.MinValue = 0
                 CtlHeVal.MinValue = 0.001!
 
-                l_DesWiPx = CInt(outNewBoardSize.DesWi)
-                l_DesHePx = CInt(outNewBoardSize.DesHe)
-                CtlUnitsCombo1.WiInPixels = 0
-                CtlUnitsCombo1.HeInPixels = 0
+                ' DesWi and DesHe hold the change here, added in Expand and taken off in Contract.
+                Dim ContratExpFactor As Integer = If(l_CurSizeMode = MdlDeclare1.ImageSizingMode.Contract, -1, 1)
+                l_DesWiPx = CInt(l_SrcWiPx + ContratExpFactor * outNewBoardSize.DesWi)
+                l_DesHePx = CInt(l_SrcHePx + ContratExpFactor * outNewBoardSize.DesHe)
+                CtlUnitsCombo1.WiInPixels = CDbl(l_DesWiPx)
+                CtlUnitsCombo1.HeInPixels = CDbl(l_DesHePx)
                 CtlDPIVal.Text = CtlUnitsCombo1.DPI
                 CtlWiVal.Text = CtlUnitsCombo1.WiInDefUnits
                 CtlHeVal.Text = CtlUnitsCombo1.HeInDefUnits
@@ -107,6 +109,7 @@ Public Class FrmResizeImage
         ' the units and fills the fields for the starting mode.
         RefreshSizeMode()
 
+        CmbResizeType.Items.Clear()
         Select Case outNewBoardSize.ResizeType
             ' When the incoming type is Selected Area, the third item is always added, so index 2
             ' below is valid even without a current selection.
