@@ -39,6 +39,8 @@ Public Class FrmStylePickerDropDown
     Private l_CallerSrcStyle As Cls2010Styles
     Private l_RelatedStylePPPImageCtl As CtlPPPImager
     Private BrowseLibraryType As DialogBrowseStylesLibType = DialogBrowseStylesLibType.BrowseNone
+    Private LoadedDropDownItems As New List(Of Control)
+    Private ColorSamplerCursor As System.Windows.Forms.Cursor
 
     Public Sub New()
 
@@ -134,7 +136,7 @@ Public Class FrmStylePickerDropDown
             End If
             l_InEditStylePointer = Nothing
 
-            Me.DialogDefGradientsDir = Me.CtlStyleBrowser1.CurrentPath
+            If Me.BrowseLibraryType = DialogBrowseStylesLibType.BrowseGradients Then Me.DialogDefGradientsDir = Me.CtlStyleBrowser1.CurrentPath
 
             EditStyle = EditRetResule
         End If
@@ -153,7 +155,8 @@ Public Class FrmStylePickerDropDown
     End Sub
     Private Sub LoadDrowdownItems()
         ' The flag is set first, so neither timer path loads the grids a second time.
-        ' RefreshDropDownItems still adds a fresh set of controls each time it is called.
+        ' RefreshDropDownItems replaces the previous set with a fresh one each time it is called.
+        ClearDropDownItems()
         FromDefualtsLoaded = True
         Dim l_ArrayPt As Point
         Dim tmpBmp As Bitmap
@@ -192,16 +195,18 @@ Public Class FrmStylePickerDropDown
                 AddHandler tmpPicColSpace.DoubleClick, AddressOf PicColorSpace_DblClick
 
                 Me.TblSolidColors.Controls.Add(tmpPicColSpace, icolor - 1, irow - 1)
+                LoadedDropDownItems.Add(tmpPicColSpace)
                 tmpPicColSpace = Nothing
             Next
         Next
 
+        FileIndex = 0
         Try
             FileListBox1.Path = Me.DialogDefGradientsDir
             FileListBox1.Pattern = "*.pstl"
         Catch ex As Exception
+            FileIndex = FileListBox1.Items.Count
         End Try
-        FileIndex = 0
         ' In these loops icolor walks rows and irow walks columns. Controls.Add takes column
         ' first, then row.
         For icolor = 1 To Me.TblGradients.RowCount
@@ -228,6 +233,7 @@ Public Class FrmStylePickerDropDown
                 AddHandler tmpStylePrev.DoubleClick, AddressOf StylePrevHolder_DblClick
 
                 Me.TblGradients.Controls.Add(tmpStylePrev, irow - 1, icolor - 1)
+                LoadedDropDownItems.Add(tmpStylePrev)
 
                 ' Load errors are swallowed, so one unreadable file leaves a blank slot instead of
                 ' stopping the grid.
@@ -246,12 +252,13 @@ Public Class FrmStylePickerDropDown
             Next
         Next
 
+        FileIndex = 0
         Try
             FileListBox1.Path = Me.DialogDefPatternsDir
             FileListBox1.Pattern = "*.pstl"
         Catch ex As Exception
+            FileIndex = FileListBox1.Items.Count
         End Try
-        FileIndex = 0
         For icolor = 1 To Me.TblPatterns.RowCount
             For irow = 1 To Me.TblPatterns.ColumnCount
                 If icolor = Me.TblPatterns.RowCount And irow > Me.TblPatterns.ColumnCount - 1 Then Continue For
@@ -268,6 +275,7 @@ Public Class FrmStylePickerDropDown
                 AddHandler tmpStylePrev.DoubleClick, AddressOf StylePrevHolder_DblClick
 
                 Me.TblPatterns.Controls.Add(tmpStylePrev, irow - 1, icolor - 1)
+                LoadedDropDownItems.Add(tmpStylePrev)
 
                 Try
                     If FileIO.FileSystem.FileExists(CompleteStylePath) Then tmpStylePrev.SetControlStyle(CompleteStylePath)
@@ -282,12 +290,13 @@ Public Class FrmStylePickerDropDown
             Next
         Next
 
+        FileIndex = 0
         Try
             FileListBox1.Path = Me.DialogDefStylesDir
             FileListBox1.Pattern = "*.pstl"
         Catch ex As Exception
+            FileIndex = FileListBox1.Items.Count
         End Try
-        FileIndex = 0
         For icolor = 1 To Me.TblStyles.RowCount
             For irow = 1 To Me.TblStyles.ColumnCount
                 If icolor = Me.TblStyles.RowCount And irow > Me.TblStyles.ColumnCount - 1 Then Continue For
@@ -304,6 +313,7 @@ Public Class FrmStylePickerDropDown
                 AddHandler tmpStylePrev.DoubleClick, AddressOf StylePrevHolder_DblClick
 
                 Me.TblStyles.Controls.Add(tmpStylePrev, irow - 1, icolor - 1)
+                LoadedDropDownItems.Add(tmpStylePrev)
 
                 Try
                     If FileIO.FileSystem.FileExists(CompleteStylePath) Then tmpStylePrev.SetControlStyle(CompleteStylePath)
@@ -318,6 +328,12 @@ Public Class FrmStylePickerDropDown
             Next
         Next
 
+    End Sub
+    Private Sub ClearDropDownItems()
+        For Each tmpItem As Control In LoadedDropDownItems
+            tmpItem.Dispose()
+        Next
+        LoadedDropDownItems.Clear()
     End Sub
     Public Property GradientColorSetBrowsePath As String
         Get
@@ -554,6 +570,7 @@ Public Class FrmStylePickerDropDown
         l_InEditStylePointer = New Cls2010Styles(True)
         l_InEditStylePointer.PosStyleType_SelectedStyle = MdlPosStyler.PosStyleType.PosStyleType_SolidColor
         l_InEditStylePointer.PosStyleType_m_SolidColor = tmpBmp.GetPixel(0, 0)
+        tmpBmp.Dispose()
         Me.Hide()
         Me.ApproveStandradStyleEdit(True)
 
@@ -612,9 +629,13 @@ Public Class FrmStylePickerDropDown
     Private Sub Toggle_Screen_ColorSampler()
         If ChkColorPicker.Checked Then
             Dim tmpBmp As Bitmap
-            tmpBmp = New Bitmap(Me.ImageList1.Images("Color Picker.png"))
+            If ColorSamplerCursor Is Nothing Then
+                tmpBmp = New Bitmap(Me.ImageList1.Images("Color Picker.png"))
+                ColorSamplerCursor = New System.Windows.Forms.Cursor(tmpBmp.GetHicon)
+                tmpBmp.Dispose()
+            End If
 
-            Me.Cursor = New System.Windows.Forms.Cursor(tmpBmp.GetHicon)
+            Me.Cursor = ColorSamplerCursor
             ' An interval of 1 makes the sampler react to the first press. The normal 50 ms is
             ' restored when the sampler is switched off.
             Me.Timer1.Interval = 1
