@@ -56,14 +56,14 @@ Public Module GdiPlusAPI
 
     '********************************
 
-    Public Declare Function GdipCreateEffect Lib "gdiplus.dll" (ByVal cid1 As Long, _
-                     ByVal cid2 As Long, _
-                     ByVal cid3 As Long, _
-                     ByVal cid4 As Long, _
+    Public Declare Function GdipCreateEffect Lib "gdiplus.dll" (ByVal cid1 As Integer, _
+                     ByVal cid2 As Integer, _
+                     ByVal cid3 As Integer, _
+                     ByVal cid4 As Integer, _
                       Effect As Long) As GpStatus
 
 
-    Public Declare Function GdipSetEffectParameters Lib "gdiplus.dll" (ByVal Effect As Long, ByVal params As Object, ByVal Size As Long) As GpStatus
+    Public Declare Function GdipSetEffectParameters Lib "gdiplus.dll" (ByVal Effect As Long, <MarshalAs(UnmanagedType.AsAny)> ByVal params As Object, ByVal Size As Long) As GpStatus
 
     Public Declare Function GdipBitmapApplyEffect Lib "gdiplus.dll" (ByVal image As HandleRef, _
                      ByVal Effect As Long, _
@@ -113,28 +113,28 @@ Public Module GdiPlusAPI
 
     'brightnessContrast
     Public Structure BrightnessContrastParameters
-        Public brightnessLevel As Long
-        Public contrastLevel As Long
+        Public brightnessLevel As Integer
+        Public contrastLevel As Integer
     End Structure
 
     'Tint
     Public Structure TintParams
-        Public hue As Long
-        Public amount As Long
+        Public hue As Integer
+        Public amount As Integer
     End Structure
 
     'Level
     Public Structure LevelsParameters
-        Public highlight As Long
-        Public midtone As Long
-        Public shadow As Long
+        Public highlight As Integer
+        Public midtone As Integer
+        Public shadow As Integer
     End Structure
 
     'HueSaturationLightness
     Public Structure HueSaturationLightnessParameters
-        Public hueLevel As Long
-        Public saturationLevel As Long
-        Public lightnessLevel As Long
+        Public hueLevel As Integer
+        Public saturationLevel As Integer
+        Public lightnessLevel As Integer
     End Structure
 
     'ColorLut
@@ -142,10 +142,10 @@ Public Module GdiPlusAPI
         ''' <summary>
         ''' Each table maps a channel value from 0 to 255 to a new one, so each needs 256 entries.
         ''' </summary>
-        Public lutB() As Byte
-        Public lutG() As Byte
-        Public lutR() As Byte
-        Public lutA() As Byte
+        <MarshalAs(UnmanagedType.ByValArray, SizeConst:=256)> Public lutB() As Byte
+        <MarshalAs(UnmanagedType.ByValArray, SizeConst:=256)> Public lutG() As Byte
+        <MarshalAs(UnmanagedType.ByValArray, SizeConst:=256)> Public lutR() As Byte
+        <MarshalAs(UnmanagedType.ByValArray, SizeConst:=256)> Public lutA() As Byte
     End Structure
 
     'Gam
@@ -163,7 +163,7 @@ Public Module GdiPlusAPI
     'Blur
     Public Structure BlurParameters
         Public Radius As Single
-        Public ExpandEdges As Long
+        Public ExpandEdges As Integer
     End Structure
 
     'RedEyeCorrection
@@ -174,9 +174,9 @@ Public Module GdiPlusAPI
 
     'ColorBalance effect parameters
     Public Structure ColorBalanceParameters
-        Public cyanRed As Long
-        Public magentaGreen As Long
-        Public yellowBlue As Long
+        Public cyanRed As Integer
+        Public magentaGreen As Integer
+        Public yellowBlue As Integer
     End Structure
 
     'Curve
@@ -209,7 +209,7 @@ Public Module GdiPlusAPI
     Public Structure ColorCurveParameters
         Dim adjustment As CurveAdjustments
         Dim Channel As CurveChannel
-        Dim adjustValue As Long
+        Dim adjustValue As Integer
     End Structure
 
 
