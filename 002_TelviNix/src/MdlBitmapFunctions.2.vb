@@ -59,7 +59,11 @@ Partial Public Module MdlBitmapFunctions
 EndF:
         ' Shrinks by the inverse percentage so the result returns to about the caller's size. For
         ' example, 100 / 1.5 gives 66.67%.
-        If SmallImg Then ResizeBitmap(l_Pic, 100 / s_Ratio, l_FQuality)
+        If SmallImg Then
+            Dim l_BigPic As Bitmap = l_Pic
+            ResizeBitmap(l_Pic, 100 / s_Ratio, l_FQuality)
+            l_BigPic.Dispose()
+        End If
 
     End Sub
 
@@ -82,8 +86,10 @@ EndF:
         ' caller's bitmap through ByRef.
         If Not InlineCountor Then
             [myclass].SubBitmaps(l_Pic, l_Pic_blur)
+            l_Pic_blur.Dispose()
         Else
             [myclass].SubBitmaps(l_Pic_blur, l_Pic)
+            l_Pic.Dispose()
             l_Pic = l_Pic_blur
         End If
 
@@ -112,8 +118,10 @@ EndF:
 
         If Not InlineCountor Then
             [myclass].SubBitmaps(l_Pic, l_Pic_blur)
+            l_Pic_blur.Dispose()
         Else
             [myclass].SubBitmaps(l_Pic_blur, l_Pic)
+            l_Pic.Dispose()
             l_Pic = l_Pic_blur
         End If
 
@@ -160,6 +168,7 @@ Rep1:
         Else
             Dim myBrush As New SolidBrush(BorderColor)
             myGr.FillRectangle(myBrush, 0, 0, TmpBmp.Width, TmpBmp.Height)
+            myBrush.Dispose()
 
         End If
 
@@ -191,10 +200,13 @@ Rep1:
         ' The output keeps the original size and pixel format. Drawing the work bitmap at
         ' -FilterSize crops the margin away.
         l_Pic = New Bitmap(L_OutWi, L_OutHe, L_OutPF)
+        myGr.Dispose()
         myGr = Graphics.FromImage(l_Pic)
 
 
         myGr.DrawImage(TmpBmp, 0 - FilterSize, 0 - FilterSize, TmpBmp.Width, TmpBmp.Height)
+        myGr.Dispose()
+        TmpBmp.Dispose()
 
     End Sub
 
@@ -222,6 +234,7 @@ Rep1:
         Else
             Dim myBrush As New SolidBrush(BorderColor)
             myGr.FillRectangle(myBrush, 0, 0, TmpBmp.Width, TmpBmp.Height)
+            myBrush.Dispose()
 
         End If
 
@@ -236,10 +249,13 @@ Rep1:
 
 
         l_Pic = New Bitmap(L_OutWi, L_OutHe, L_OutPF)
+        myGr.Dispose()
         myGr = Graphics.FromImage(l_Pic)
 
 
         myGr.DrawImage(TmpBmp, 0 - FilterSize, 0 - FilterSize, TmpBmp.Width, TmpBmp.Height)
+        myGr.Dispose()
+        TmpBmp.Dispose()
 
     End Sub
 
@@ -269,6 +285,7 @@ Rep1:
         Else
             Dim myBrush As New SolidBrush(BorderColor)
             myGr.FillRectangle(myBrush, 0, 0, TmpBmp.Width, TmpBmp.Height)
+            myBrush.Dispose()
 
         End If
 
@@ -279,10 +296,13 @@ Rep1:
 
 
         l_Pic = New Bitmap(L_OutWi, L_OutHe, L_OutPF)
+        myGr.Dispose()
         myGr = Graphics.FromImage(l_Pic)
 
 
         myGr.DrawImage(TmpBmp, 0 - FilterSize, 0 - FilterSize, TmpBmp.Width, TmpBmp.Height)
+        myGr.Dispose()
+        TmpBmp.Dispose()
 
 
     End Sub
@@ -302,6 +322,7 @@ Rep1:
 
         ' l_BlurPic is reused for the sharpened copy. The sharpen size is FilterRadius / 10 + 3,
         ' so the default 15 gives 4, which SharpNormalFast raises to 5.
+        l_BlurPic.Dispose()
         l_BlurPic = l_Pic.Clone
         SharpNormalFast(l_BlurPic, AmountLevel, Int(FilterRadius / 10) + 3, Nothing)
 
@@ -362,6 +383,7 @@ Rep1:
 
         [myclass].PosAlphaMaskBlt24_WithZoom(l_Pic, l_Pic, l_Pic, l_DiffPic, 0, 0, l_Pic.Width, l_Pic.Height, 0, 0, 0, 0, _
          GET_BlendModePOS24_API_VALUE(VObj_BlendMode.VObj_Blend_Add), 1, 0, AmountLevel, 0)
+        l_DiffPic.Dispose()
 
         [myclass] = Nothing
 
@@ -386,6 +408,7 @@ Rep1:
 
         [myclass].PosAlphaMaskBlt24_WithZoom(l_Pic, l_Pic, l_Pic, l_DiffPic, 0, 0, l_Pic.Width, l_Pic.Height, 0, 0, 0, 0, _
      GET_BlendModePOS24_API_VALUE(VObj_BlendMode.VObj_Blend_Lighter), 1, 0, AmountLevel, 0)
+        l_DiffPic.Dispose()
 
         [myclass] = Nothing
 
@@ -417,6 +440,7 @@ Rep1:
         myGr = Graphics.FromImage(DesBmp)
         myGr.InterpolationMode = ResizeInterpolationMode
         myGr.DrawImage(SrcBitmap, 0, 0, DesBmp.Width, DesBmp.Height)
+        myGr.Dispose()
 
     End Sub
 
@@ -439,7 +463,7 @@ Rep1:
     ''' <summary>
     ''' Fits inside OutWi x OutHe, keeps the aspect ratio and never enlarges; 1600x1200 into 160x160
     ''' gives 160x120. A very thin picture can round a side to 0, for example 2000x5 into 100x100,
-    ''' and the Bitmap constructor rejects that.
+    ''' so each side is kept at least 1 px.
     ''' </summary>
     Public Sub ResizeBitmap_ForThumb(ByRef SrcBitmap As Bitmap, ByRef DesBmp As Bitmap, ByVal OutWi As Integer, ByVal OutHe As Integer, Optional ByVal ResizeInterpolationMode As Drawing2D.InterpolationMode = Drawing2D.InterpolationMode.HighQualityBilinear)
         Dim NewHe As Integer
@@ -459,10 +483,14 @@ Rep1:
             NewWi = NewWi / HeRatio
         End If
 
+        NewWi = Math.Max(NewWi, 1)
+        NewHe = Math.Max(NewHe, 1)
+
         DesBmp = New Bitmap(NewWi, NewHe, SrcBitmap.PixelFormat)
         myGr = Graphics.FromImage(DesBmp)
         myGr.InterpolationMode = ResizeInterpolationMode
         myGr.DrawImage(SrcBitmap, 0, 0, DesBmp.Width, DesBmp.Height)
+        myGr.Dispose()
 
     End Sub
 
@@ -489,12 +517,15 @@ Rep1:
                 DesHe = MaxHe
                 DesWi = DesHe * SrcRatio
             End If
+            DesWi = Math.Max(DesWi, 1)
+            DesHe = Math.Max(DesHe, 1)
         End If
 
         DesBmp = Nothing
         DesBmp = New Bitmap(DesWi, DesHe, SrcBmp.PixelFormat)
         myGr = Graphics.FromImage(DesBmp)
         myGr.DrawImage(SrcBmp, 0, 0, DesBmp.Width, DesBmp.Height)
+        myGr.Dispose()
 
     End Sub
 
