@@ -160,6 +160,7 @@ Partial Public Module MdlBitmapFunctions
                                         l_Bmp.Width, _
                                         l_Bmp.Height, _
                                         TransformationHighQualityEnabled)
+            L_TmpCanvas.Dispose()
             L_TmpCanvas = Nothing
         Else
             ' Here the direction is reversed: l_Bmp is the source and the cleared copy receives
@@ -406,6 +407,9 @@ Partial Public Module MdlBitmapFunctions
                 0, 0, l_Bmp.Width, l_Bmp.Height, _
                 0, 0, 0, 0, _
                 0, 0, 0)
+                Med_Bmp.Dispose()
+                L_BlurrCanvas.Dispose()
+                L_ContourBmp.Dispose()
 
             Case PPPNoiseReduceAlgorithm.DirectReduce_AutoSuper1
                 Dim L_BckCanvas As Bitmap = l_Bmp.Clone
@@ -413,6 +417,7 @@ Partial Public Module MdlBitmapFunctions
                 ' that copy into l_Bmp. The result therefore includes the opening.
                 MdlIEvolutionRelateds1.IEvMorhpingFilter(L_BckCanvas, IEMorhpingFilterType.Filter_Opening, 1)
                 Kb.AppalyMedianFilter(L_BckCanvas, l_Bmp, 3, 3)
+                L_BckCanvas.Dispose()
 
             Case PPPNoiseReduceAlgorithm.DirectReduce_PPPMedian
                 Dim L_BckCanvas As Bitmap = l_Bmp.Clone
@@ -424,6 +429,7 @@ Partial Public Module MdlBitmapFunctions
                     Kb.AppalyMedianFilterWithTH(L_BckCanvas, l_Bmp, _
                                                 WindowsSize, WindowsSize, MinTH, HighTH)
                 End If
+                L_BckCanvas.Dispose()
 
 
             ' Two edge maps are built from grayscale copies, one with the inline contour flag set
@@ -452,6 +458,9 @@ Partial Public Module MdlBitmapFunctions
                 0, 0, l_Bmp.Width, l_Bmp.Height, _
                 0, 0, 0, 0, _
                 0, 0, 0)
+                L_BckCanvas.Dispose()
+                L_ContourBmp2.Dispose()
+                L_ContourBmp.Dispose()
 
         End Select
 
