@@ -54,6 +54,7 @@ Partial Public Module MdlBitmapFunctions
         ' The gray copy is laid over the picture with EffectLevel (0..255) as its opacity, so 0
         ' leaves the picture unchanged.
         ApplyImageOverlay(l_Bmp, l_Tmp_bmp, Nothing, 0, 0, Nothing, 0, 0, VObj_BlendMode.VObj_Blend_Normal, EffectLevel, 1)
+        l_Tmp_bmp.Dispose()
         
     Else
     
@@ -81,6 +82,7 @@ Partial Public Module MdlBitmapFunctions
         
         gr1.DrawImage(l_Bmp, New Rectangle(0, 0, l_tmp_bmp.Width, l_tmp_bmp.Height), New Rectangle(Msk_X1, Msk_Y1, _
                     l_tmp_bmp.Width, l_tmp_bmp.Height), GraphicsUnit.Pixel)
+        gr1.Dispose()
     
     'EFFECT AND APPLY
         Dim l_tmp_bmp2 As Bitmap
@@ -94,6 +96,7 @@ Partial Public Module MdlBitmapFunctions
         
         
         ApplyImageOverlay(l_tmp_bmp, l_tmp_bmp2, Nothing, 0, 0, Nothing, 0, 0, VObj_BlendMode.VObj_Blend_Normal, EffectLevel, 1)
+        l_tmp_bmp2.Dispose()
         ' The effect result is blended back into l_Bmp through the mask, using the same offset as
         ' the crop so mask, crop and picture line up.
         pos_function.PosAlphaMaskBlt24_WithZoom(l_Bmp, l_Bmp, l_tmp_bmp, l_Msk, Msk_X1, Msk_Y1, l_tmp_bmp.Width, l_tmp_bmp.Height, _
@@ -435,6 +438,7 @@ Function Apply_ClsPPPCurvesSetFilter_ToImage(ByRef l_Bmp As Bitmap, ByRef l_Curv
         gr1.DrawImage(l_Bmp, New Rectangle(0, 0, l_tmp_bmp.Width, l_tmp_bmp.Height), New Rectangle(Msk_X1, Msk_Y1, _
         l_tmp_bmp.Width, l_tmp_bmp.Height), GraphicsUnit.Pixel)
         
+        gr1.Dispose()
         l_CurvesSetClass.RenderSet(l_tmp_bmp, Nothing, CurveRenderMode.RenderAlways)
         
         pos_function.PosAlphaMaskBlt24_WithZoom(l_Bmp, l_Bmp, l_tmp_bmp, l_Msk, Msk_X1, Msk_Y1, l_tmp_bmp.Width, l_tmp_bmp.Height, _
@@ -496,7 +500,10 @@ ByRef fmatrix() As Single, ByVal k As Single, ByVal bias As Single, Optional ByR
         
         'EFFECT
         
-        pos_function.AppalyFilter(l_Bmp, l_tmp_bmp, fw, fh, l_fMatrix_32Ptr, k, bias)
+        gr1.Dispose()
+        Dim l_src_bmp As Bitmap = l_tmp_bmp.Clone
+        pos_function.AppalyFilter(l_src_bmp, l_tmp_bmp, fw, fh, l_fMatrix_32Ptr, k, bias)
+        l_src_bmp.Dispose()
         pos_function.PosAlphaMaskBlt24_WithZoom(l_Bmp, l_Bmp, l_tmp_bmp, l_Msk, Msk_X1, Msk_Y1, l_tmp_bmp.Width, l_tmp_bmp.Height, _
                                             0, 0, 0, 0, GET_BlendModePOS24_API_VALUE(BlendMode), 0, 0, Opacity, 0)
     
@@ -547,6 +554,7 @@ Public Function ApplyRasterBlur(ByRef l_Bmp As Bitmap, ByVal BlurLevel As Intege
         gr1.DrawImage(l_Bmp, New Rectangle(0, 0, l_tmp_bmp.Width, l_tmp_bmp.Height), New Rectangle(Msk_X1, Msk_Y1, _
         l_tmp_bmp.Width, l_tmp_bmp.Height), GraphicsUnit.Pixel)
 
+        gr1.Dispose()
         Call BlurNormalFast(l_tmp_bmp, BlurLevel + 2, Nothing, MdlBitmapFunctions.ChannelMask.All_Channels)
 
         pos_function.PosAlphaMaskBlt24_WithZoom(l_Bmp, l_Bmp, l_tmp_bmp, l_Msk, Msk_X1, Msk_Y1, l_tmp_bmp.Width, _
@@ -594,6 +602,7 @@ Public Function ApplyRasterGaussian(ByRef l_Bmp As Bitmap, ByVal BlurLevel As In
         gr1.DrawImage(l_Bmp, New Rectangle(0, 0, l_tmp_bmp.Width, l_tmp_bmp.Height), New Rectangle(Msk_X1, Msk_Y1, _
         l_tmp_bmp.Width, l_tmp_bmp.Height), GraphicsUnit.Pixel)
 
+        gr1.Dispose()
         Call BlurGaussianFast(BlurLevel + 2, l_tmp_bmp, Nothing, MdlBitmapFunctions.ChannelMask.All_Channels)
 
         pos_function.PosAlphaMaskBlt24_WithZoom(l_Bmp, l_Bmp, l_tmp_bmp, l_Msk, Msk_X1, Msk_Y1, l_tmp_bmp.Width, _
@@ -630,7 +639,7 @@ If Level > 100 Then Level = 100
     Dim sStr As String
     sStr = "0,-1,-1,-1,0,"
     sStr = sStr & "-1,-1,-1,-1,-1,"
-    sStr = sStr & "-1,-1," & k1 & ",-1,-1,"
+    sStr = sStr & "-1,-1," & k1.ToString(System.Globalization.CultureInfo.InvariantCulture) & ",-1,-1,"
     sStr = sStr & "-1,-1,-1,-1,-1,"
     sStr = sStr & "0,-1,-1,-1,0"
 
@@ -638,7 +647,7 @@ If Level > 100 Then Level = 100
     tmpArr = Split(sStr, ",")
     For sm = 0 To UBound(tmpArr)
         ReDim Preserve fmatrix(sm)
-        fmatrix(sm) = CSng(tmpArr(sm))
+        fmatrix(sm) = Single.Parse(tmpArr(sm), System.Globalization.CultureInfo.InvariantCulture)
 
     Next
 
