@@ -88,32 +88,36 @@ Partial Public Module MdlBitmapFunctions
                                             TmpLay.Width, _
                                             TmpLay.Height), _
                                             GraphicsUnit.Pixel)
+            Tmp_G.Dispose()
+            Tmp_G = Nothing
 
-            '-----
-            'PROCESS
-            '-----
-            'Apply to main image
-            SharpNormalFast(TmpLay, SharpLevel, matrixElements, Alpha_Fusion)
+            Try
+                '-----
+                'PROCESS
+                '-----
+                'Apply to main image
+                SharpNormalFast(TmpLay, SharpLevel, matrixElements, Alpha_Fusion)
 
-            '-----
-            'BLEND / put image
-            '-----
-            ClsBlt.PosAlphaMaskBlt24_WithZoom(l_Bmp, l_Bmp, TmpLay, l_Msk, _
-                                              Msk_TmpX, Msk_TmpY, _
-                                              TmpLay.Width, TmpLay.Height, _
-                                              0, 0, _
-                                              0, 0, _
-                                              GET_BlendModePOS24_API_VALUE(BlendMode), _
-                                              0, _
-                                              0, _
-                                              Opacity, _
-                                              0)
-
-            '-----
-            'Release / destroy buffer
-            '-----
-            TmpLay.Dispose()
-            TmpLay = Nothing
+                '-----
+                'BLEND / put image
+                '-----
+                ClsBlt.PosAlphaMaskBlt24_WithZoom(l_Bmp, l_Bmp, TmpLay, l_Msk, _
+                                                  Msk_TmpX, Msk_TmpY, _
+                                                  TmpLay.Width, TmpLay.Height, _
+                                                  0, 0, _
+                                                  0, 0, _
+                                                  GET_BlendModePOS24_API_VALUE(BlendMode), _
+                                                  0, _
+                                                  0, _
+                                                  Opacity, _
+                                                  0)
+            Finally
+                '-----
+                'Release / destroy buffer
+                '-----
+                TmpLay.Dispose()
+                TmpLay = Nothing
+            End Try
 
         End If
 
@@ -209,6 +213,8 @@ Partial Public Module MdlBitmapFunctions
                                             TmpLay.Width, _
                                             TmpLay.Height), _
                                             GraphicsUnit.Pixel)
+            Tmp_G.Dispose()
+            Tmp_G = Nothing
 
             '-----
             'PROCESS
@@ -328,6 +334,8 @@ Partial Public Module MdlBitmapFunctions
                                             TmpLay.Width, _
                                             TmpLay.Height), _
                                             GraphicsUnit.Pixel)
+            Tmp_G.Dispose()
+            Tmp_G = Nothing
 
             '-----
             'PROCESS
@@ -430,6 +438,7 @@ Partial Public Module MdlBitmapFunctions
             '-----
             'Release / destroy buffer
             '-----
+            lBuf.Dispose()
             lBuf = Nothing
 
         Else
@@ -502,7 +511,6 @@ Partial Public Module MdlBitmapFunctions
             lBuf = Nothing
 
         End If
-
 
         '-----
         'Release / destroy buffer
@@ -873,10 +881,10 @@ Partial Public Module MdlBitmapFunctions
                                               TmpLay.Width, TmpLay.Height, _
                                               Msk_TmpX, Msk_TmpY, _
                                               Msk_X, Msk_Y, _
-                                              GET_BlendModePOS24_API_VALUE(BlendMode), _
+                                              GET_BlendModePOS24_API_VALUE(VObj_BlendMode.VObj_Blend_Normal), _
                                               0, _
                                               0, _
-                                              Opacity, _
+                                              255, _
                                               0)
 
             '-----
