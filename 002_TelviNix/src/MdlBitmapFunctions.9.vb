@@ -31,6 +31,7 @@ Partial Public Module MdlBitmapFunctions
         Dim ClassBitmapFunctions1 As BelviVex.ClassBitmapFunctions1 = New BelviVex.ClassBitmapFunctions1
         Dim lTmpMaskBmp As Bitmap
         Dim gSrcMask As System.Drawing.Graphics
+        Dim lMskCreated As Boolean = False
         ' These offsets are Long but go into Rectangle, which takes Integer. Under Option Strict
         ' Off the conversion is implicit, and a value outside the Integer range raises an
         ' OverflowException.
@@ -114,11 +115,12 @@ Partial Public Module MdlBitmapFunctions
         Else
             lMaskOfsX = 0 : lMaskOfsY = 0
             ' A missing mask is replaced by an all-white one the size of the picture, so the blend
-            ' covers every pixel. Because l_Msk is ByRef, the caller's variable holds this new
-            ' bitmap afterwards, and it is not disposed here.
+            ' covers every pixel. This mask is disposed at the end and l_Msk is set back to
+            ' Nothing.
             If l_Msk Is Nothing = True Then
                 'Se non è stata specificata la maschera, crea un bitmap contenente una maschera bianca
                 l_Msk = New Bitmap(l_Bmp.Width, l_Bmp.Height, PixelFormat.Format24bppRgb)
+                lMskCreated = True
                 ClsBmp(l_Msk, Color.White)
             End If
             'Se le maschere e/o l'opacity sono abilitati crea una copia del bmp dove applicare gli effetti e qui applica poi il bitmap
@@ -129,6 +131,7 @@ Partial Public Module MdlBitmapFunctions
             'Disegna la maschera direttamente dove poi dovrà applicare la tinta
             lMaskOfsX = -Msk_X : lMaskOfsY = -Msk_Y
             gSrcMask.DrawImage(l_Bmp, New Rectangle(0, 0, lTmpMaskBmp.Width, lTmpMaskBmp.Height), New Rectangle(lMaskOfsX, lMaskOfsY, lTmpMaskBmp.Width, lTmpMaskBmp.Height), GraphicsUnit.Pixel)
+            gSrcMask.Dispose() : gSrcMask = Nothing
 
             'Applica l'effetto IE
             Select Case RasterAction
@@ -200,9 +203,12 @@ Partial Public Module MdlBitmapFunctions
             'Applica il bmp con la tinta al bitmap di partenza
             ClassBitmapFunctions1.PosAlphaMaskBlt24_WithZoom(l_Bmp, l_Bmp, lTmpMaskBmp, l_Msk, lMaskOfsX, lMaskOfsY, lTmpMaskBmp.Width, lTmpMaskBmp.Height, 0, 0, 0, 0, GET_BlendModePOS24_API_VALUE(BlendMode), 0, 0, Opacity, 0)
 
-            ' Only the working copy is disposed. The mask, including one created above, is left to
+            ' The working copy and any mask created above are disposed. A mask passed in is left to
             ' the caller.
             lTmpMaskBmp.Dispose() : lTmpMaskBmp = Nothing
+            If lMskCreated Then
+                l_Msk.Dispose() : l_Msk = Nothing
+            End If
 
         End If
 
