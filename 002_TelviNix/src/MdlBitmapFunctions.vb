@@ -41,7 +41,8 @@ Partial Public Module MdlBitmapFunctions
             Case CommonBitmapFunctionName.GrayScale
                 ' Index i is the red byte, so i - 2 is blue and i - 1 is green. Starting at 2
                 ' keeps i - 2 at or above 0.
-                For i = 2 To tmpBytes.Length - 1 Step BytesPixelBlock
+                For RowStart As Long = 0 To tmpBytes.Length - 1 Step Lock_BitmapData.Stride
+                For i = CInt(RowStart + 2) To CInt(RowStart + Math.Min(l_Bmp.Width * BytesPixelBlock, Lock_BitmapData.Stride) - 1) Step BytesPixelBlock
                     ' The weights sum to 1.0, so the result stays within 0 to 255 and CByte cannot
                     ' overflow. CByte rounds. Example: B 100, G 200, R 50 gives 17.6 + 162.6 +
                     ' 0.55 = 180.75, stored as 181.
@@ -50,6 +51,7 @@ Partial Public Module MdlBitmapFunctions
                     tmpBytes(i - 1) = c
                     tmpBytes(i) = c
                 Next i
+                Next RowStart
             Case CommonBitmapFunctionName.Negative
                 For i = 2 To tmpBytes.Length - 1 Step BytesPixelBlock
                     tmpBytes(i - 2) = CByte(255 - tmpBytes(i - 2))
@@ -99,11 +101,13 @@ Partial Public Module MdlBitmapFunctions
                 If ByteVal1 <> 255 Then
                     ' Uses the same scaling as the alpha action, but on the first byte of each
                     ' pixel block (blue), starting at index 0.
-                    For i = 0 To tmpBytes.Length - 1 Step BytesPixelBlock
+                    For RowStart As Long = 0 To tmpBytes.Length - 1 Step Lock_BitmapData.Stride
+                    For i = CInt(RowStart) To CInt(RowStart + Math.Min(l_Bmp.Width * BytesPixelBlock, Lock_BitmapData.Stride) - 1) Step BytesPixelBlock
                         NotTmpSaveData = tmpBytes(i)
                         tmpBytes(i) = CByte((CULng(tmpBytes(i)) * CULng(ByteVal1)) / 255)
                         If (tmpBytes(i) < 1 And NotTmpSaveData > 0) Then tmpBytes(i) = 1
                     Next i
+                    Next RowStart
                 End If
         End Select
         System.Runtime.InteropServices.Marshal.Copy(tmpBytes, 0, Scan0, BitmapByteCount)
@@ -134,6 +138,8 @@ Partial Public Module MdlBitmapFunctions
             Br = New SolidBrush(ClsColor)
             ObjDes.FillRectangle(Br, 0, 0, l_Bmp.Width, l_Bmp.Height)
 
+            Br.Dispose()
+            ObjDes.Dispose()
             Br = Nothing
             ObjDes = Nothing
         End If
@@ -185,6 +191,7 @@ Partial Public Module MdlBitmapFunctions
             Case Imaging.PixelFormat.Format32bppArgb
                 SrcXAdd = 4
         End Select
+        If RGBChannel > SrcXAdd - 1 Then RGBChannel = CShort(SrcXAdd - 1)
 
         'Lock image and find out some details
         Dim Srcrect As New Rectangle(0, 0, bmpSrc.Width, bmpSrc.Height)
@@ -413,6 +420,7 @@ Partial Public Module MdlBitmapFunctions
             Case Imaging.PixelFormat.Format32bppArgb
                 DesXAdd = 4
         End Select
+        If RGBChannel > DesXAdd - 1 Then RGBChannel = CShort(DesXAdd - 1)
 
         'Lock image and find out some details
         Dim Srcrect As New Rectangle(0, 0, bmpSrc.Width, bmpSrc.Height)
@@ -510,6 +518,7 @@ Partial Public Module MdlBitmapFunctions
             Dim tB As SolidBrush
             tB = New SolidBrush(BorderColor)
             tG.FillRectangle(tB, 0, 0, TmpImage.Width, TmpImage.Height)
+            tB.Dispose()
         End If
         tG.DrawImage(l_Pic, FilterSize, FilterSize, l_Pic.Width, l_Pic.Height)
         l_Pic = Nothing
@@ -522,6 +531,9 @@ Partial Public Module MdlBitmapFunctions
         GG = Graphics.FromImage(l_Pic)
         ' Drawing at -FilterSize crops the margin back off.
         GG.DrawImage(TmpImage, 0 - FilterSize, 0 - FilterSize, TmpImage.Width, TmpImage.Height)
+        GG.Dispose()
+        tG.Dispose()
+        TmpImage.Dispose()
     End Sub
 
     ''' <summary>
@@ -554,11 +566,13 @@ Partial Public Module MdlBitmapFunctions
         End If
         For F = 1 To FilterTimes
             If BorderColor = Nothing Then
+                tG.Clear(Color.Transparent)
                 tG.DrawImage(l_Pic, 0, 0, TmpImage.Width, TmpImage.Height)
             Else
                 tG.FillRectangle(tB, 0, 0, TmpImage.Width, TmpImage.Height)
             End If
             tG.DrawImage(l_Pic, FilterSize, FilterSize, l_Pic.Width, l_Pic.Height)
+            If F > 1 Then l_Pic.Dispose()
             l_Pic = Nothing
             If BlurChannelMask = ChannelMask.All_Channels Then
                 l_ClassBitmapFunctions.FastRegularBlurImage(TmpImage, 0, 0, TmpImage.Width, TmpImage.Height, FilterSize)
@@ -568,7 +582,10 @@ Partial Public Module MdlBitmapFunctions
             l_Pic = New Bitmap(TmpPW, TmpPH, TmpPF)
             GG = Graphics.FromImage(l_Pic)
             GG.DrawImage(TmpImage, 0 - FilterSize, 0 - FilterSize, TmpImage.Width, TmpImage.Height)
+            GG.Dispose()
         Next
+        tG.Dispose() : TmpImage.Dispose()
+        If tB IsNot Nothing Then tB.Dispose()
     End Sub
 
 
@@ -636,7 +653,7 @@ Partial Public Module MdlBitmapFunctions
         ' Find out filter size that much to gausian filter size
         m = Math.Round((12 * Sigma * Sigma - (NumberOfPasses * wl * wl) - (4 * NumberOfPasses * wl) - (3 * NumberOfPasses)) / (-4 * wl - 4))
 
-        ReDim pOutSizes(NumberOfPasses)
+        ReDim pOutSizes(NumberOfPasses - 1)
         For countFilter = 0 To NumberOfPasses - 1
             If countFilter < m Then
                 pOutSizes(countFilter) = wl
