@@ -33,10 +33,10 @@ Module MdlBitmapMemoryBltFunctions
         Dim rcsr As System.Drawing.Rectangle
         Dim SrcIniX As Short
         Dim SrcIniY As Short
-        ' Every format other than Format32bppArgb is handled as 3 bytes per pixel.
+        ' Every format other than the 32bpp ARGB, RGB and PARGB formats is handled as 3 bytes per pixel.
         Dim PixelFormatSrc As Imaging.PixelFormat = bmpSrc.PixelFormat
         Select Case PixelFormatSrc
-            Case Is = Imaging.PixelFormat.Format32bppArgb
+            Case Imaging.PixelFormat.Format32bppArgb, Imaging.PixelFormat.Format32bppRgb, Imaging.PixelFormat.Format32bppPArgb
                 PixelLength = 4
         End Select
         rcsr = New System.Drawing.Rectangle(0, 0, bmpSrc.Width, bmpSrc.Height)
@@ -116,10 +116,9 @@ Module MdlBitmapMemoryBltFunctions
         ' If clipping leaves hgt at or below SrcIniY, or wid at zero or below, the loops run zero
         ' times and the destination is written back unchanged.
         Dim MaxHeight As Short = hgt - 1
-        ' MaxWidth is the byte where the last pixel of the span begins, plus one. With wid = 10
-        ' and 3-byte pixels it is 28, so a channel 0 scan visits offsets 0, 3, ..., 27, which is
-        ' ten pixels.
-        Dim MaxWidth As Short = wid * PixelLength - (PixelLength - 1)
+        ' MaxWidth is the last byte of the span. With wid = 10 and 3-byte pixels it is 29, so a
+        ' channel 0 scan visits offsets 0, 3, ..., 27, which is ten pixels.
+        Dim MaxWidth As Short = wid * PixelLength - 1
         d = bmpDes.Height
         e = bmdDes.Stride
         For SrcY = SrcIniY To MaxHeight
@@ -188,7 +187,7 @@ Module MdlBitmapMemoryBltFunctions
         Dim SrcIniY As Short
         Dim PixelFormatSrc As Imaging.PixelFormat = bmpSrc.PixelFormat
         Select Case PixelFormatSrc
-            Case Is = Imaging.PixelFormat.Format32bppArgb
+            Case Imaging.PixelFormat.Format32bppArgb, Imaging.PixelFormat.Format32bppRgb, Imaging.PixelFormat.Format32bppPArgb
                 PixelLength = 4
         End Select
         rcsr = New System.Drawing.Rectangle(0, 0, bmpSrc.Width, bmpSrc.Height)
@@ -249,7 +248,7 @@ Module MdlBitmapMemoryBltFunctions
             RGBChannel = 3
         End If
         Dim MaxHeight As Short = hgt - 1
-        Dim MaxWidth As Short = wid * PixelLength - (PixelLength - 1)
+        Dim MaxWidth As Short = wid * PixelLength - 1
         Dim DesMaxX As Long
         d = bmpDes.Height
         e = bmdDes.Stride
