@@ -233,7 +233,7 @@ l0:
                                           Optional ByVal MaxOutW As Long = -1, _
                                          Optional ByVal MaxOutH As Long = -1, _
                                           Optional ByVal JpegQuality As Long = 85) As String
-        ' Resume Next skips any failing line and carries on with the next one.
+        ' Any failing line ends the call, which then returns Nothing.
         On Error GoTo l0
         If SrcBitmap Is Nothing = True Then Exit Function
 
@@ -268,6 +268,7 @@ l0:
             Dim g As Graphics = Graphics.FromImage(l_Bitmap)
             g.InterpolationMode = Drawing2D.InterpolationMode.Bilinear
             g.DrawImage(SrcBitmap, 0, 0, OutW, OutH)
+            g.Dispose()
         Else
             ' Without resizing this is the caller's own bitmap, not a copy.
             l_Bitmap = SrcBitmap
@@ -314,12 +315,14 @@ l0:
         Dim AllFileString As String = Space(LOF(1))
         FileGet(1, AllFileString)
         FileClose(1)
+        If l_Bitmap IsNot SrcBitmap Then l_Bitmap.Dispose()
 
 
         Get_Bitmap_ImageJpegString = AllFileString
 
         Exit Function
-l0:     Resume Next
+l0:     FileClose(1)
+        Get_Bitmap_ImageJpegString = Nothing
     End Function
 
     Public Function Get_Bitmap_ImagePNGString(ByRef SrcBitmap As Bitmap, _
@@ -364,6 +367,7 @@ l0:     Resume Next
             Dim g As Graphics = Graphics.FromImage(l_Bitmap)
             g.InterpolationMode = Drawing2D.InterpolationMode.Bilinear
             g.DrawImage(SrcBitmap, 0, 0, OutW, OutH)
+            g.Dispose()
         Else
             l_Bitmap = SrcBitmap
         End If
@@ -389,10 +393,12 @@ l0:     Resume Next
 
         Get_Bitmap_ImagePNGString = AllFileString
 
+        If l_Bitmap IsNot SrcBitmap Then l_Bitmap.Dispose()
         l_Bitmap = Nothing
 
         Exit Function
-l0:     Resume Next
+l0:     FileClose(1)
+        Get_Bitmap_ImagePNGString = Nothing
     End Function
 
     Public Function SetImageFromString(ByRef DesBitmap As Bitmap, ByVal StringImage_BinaryData As String, _
@@ -454,17 +460,20 @@ l0:     Resume Next
         End If
 
         DesBitmap = Nothing
-        DesBitmap = New Bitmap(OutW, OutH, l_Bitmap.PixelFormat)
+        DesBitmap = New Bitmap(OutW, OutH, If((l_Bitmap.PixelFormat And PixelFormat.Indexed) <> PixelFormat.Undefined, PixelFormat.Format32bppArgb, l_Bitmap.PixelFormat))
         Dim g As Graphics = Graphics.FromImage(DesBitmap)
         g.InterpolationMode = Drawing2D.InterpolationMode.Bilinear
         g.DrawImage(l_Bitmap, 0, 0, OutW, OutH)
+        g.Dispose()
 
         l_Bitmap.Dispose()
 
         SetImageFromString = True
 
         Exit Function
-l0:     Resume Next
+l0:     FileClose(1)
+        If l_Bitmap IsNot Nothing Then l_Bitmap.Dispose()
+        SetImageFromString = False
     End Function
 
     Private Function GetEncoder(ByVal format As ImageFormat) As Imaging.ImageCodecInfo
@@ -2284,6 +2293,7 @@ l0:
             'File is larger than 10Kb ... save it to an temp file if possible and not plice it on registry...
             TmpFilePath1 = AppDataRoot & "\" & appName & "-" & Section & "-" & Key & ".Set.Data.POSData"
             VB.SaveSetting(appName, Section, Key, "DataSavedToFile")
+            If FileIO.FileSystem.FileExists(TmpFilePath1) Then Kill(TmpFilePath1)
             FileOpen(1, TmpFilePath1, OpenMode.Binary)
             FilePut(1, Setting)
             FileClose(1)
@@ -2356,8 +2366,8 @@ l0:
 
     End Sub
     ''' <summary>
-    ''' Uses the keys "Width", "Height", "Left" and "Top" under ProductName. It reads only what
-    ''' SaveFormSizeAndLocation1 wrote, not the "Window..." keys.
+    ''' Uses the keys "WindowState", "Width", "Height", "Left" and "Top" under ProductName. It reads
+    ''' only what SaveFormSizeAndLocation1 wrote, not the keys of SaveFormSizeAndLocation.
     ''' </summary>
     Public Sub LoadFormSizeAndLocation1(ByRef l_Frm As System.Windows.Forms.Form)
         'land Sub : LoadFormSizeAndLocation
@@ -2366,7 +2376,7 @@ l0:
         'First created : 2009_19_Jun
         'Last modifed : 2009_19_Jun
         On Error Resume Next
-        If IsNumeric(GetSetting(System.Windows.Forms.Application.ProductName, l_Frm.Name, "Width", "WindowState")) Then l_Frm.WindowState = CInt(GetSetting(System.Windows.Forms.Application.ProductName, l_Frm.Name, "Width", "WindowState"))
+        If IsNumeric(GetSetting(System.Windows.Forms.Application.ProductName, l_Frm.Name, "WindowState", "Empty")) Then l_Frm.WindowState = CInt(GetSetting(System.Windows.Forms.Application.ProductName, l_Frm.Name, "WindowState", "Empty"))
         If IsNumeric(GetSetting(System.Windows.Forms.Application.ProductName, l_Frm.Name, "Width", "Empty")) Then l_Frm.Width = CInt(GetSetting(System.Windows.Forms.Application.ProductName, l_Frm.Name, "Width", "Empty"))
         If IsNumeric(GetSetting(System.Windows.Forms.Application.ProductName, l_Frm.Name, "Height", "Empty")) Then l_Frm.Height = CInt(GetSetting(System.Windows.Forms.Application.ProductName, l_Frm.Name, "Height", "Empty"))
         If IsNumeric(GetSetting(System.Windows.Forms.Application.ProductName, l_Frm.Name, "Left", "Empty")) Then l_Frm.Left = CInt(GetSetting(System.Windows.Forms.Application.ProductName, l_Frm.Name, "Left", "Empty"))
@@ -2374,7 +2384,7 @@ l0:
         LoadSplitterInfo(l_Frm, l_Frm.Name)
     End Sub
     Public Sub SaveFormSizeAndLocation1(ByRef l_Frm As System.Windows.Forms.Form)
-        SaveSetting(System.Windows.Forms.Application.ProductName, CStr(l_Frm.WindowState), "Width", CStr(l_Frm.WindowState))
+        SaveSetting(System.Windows.Forms.Application.ProductName, l_Frm.Name, "WindowState", CStr(l_Frm.WindowState))
         SaveSetting(System.Windows.Forms.Application.ProductName, l_Frm.Name, "Width", CStr(l_Frm.Width))
         SaveSetting(System.Windows.Forms.Application.ProductName, l_Frm.Name, "Height", CStr(l_Frm.Height))
         SaveSetting(System.Windows.Forms.Application.ProductName, l_Frm.Name, "Left", CStr(l_Frm.Left))
