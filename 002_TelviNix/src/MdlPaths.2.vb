@@ -1516,6 +1516,7 @@ Partial Public Module MdlPaths
             ' only reaches the caller when the flag is False.
             Call LoadPath(PathArr, wmpath$, 1, 1, False, True, 0)
             myTGdip = Nothing
+            newGdipPath.Dispose()
             newGdipPath = Nothing
         End If
         ' This step handles every case that fills only points: literal wmpath,
