@@ -355,11 +355,11 @@ Partial Public Module MdlPaths
                 X1 = PathArr(i).x ^ 2
                 Y1 = PathArr(i).Y ^ 2
                 R = Math.Sqrt(X1 + Y1)
-                ' R = 0 would divide by zero, so the angle is taken as 0 instead.
-                If R = 0 Or PathArr(i).Y = 0 Then
+                ' R = 0 has no direction, so the angle is taken as 0 instead.
+                If R = 0 Then
                     SinTh = 0
                 Else
-                    SinTh = Math.Asin(PathArr(i).Y / R)
+                    SinTh = Math.Atan2(PathArr(i).Y, PathArr(i).x)
                 End If
                 PathArr(i).x = R * Math.Cos(SinTh + Th)
                 PathArr(i).Y = R * Math.Sin(SinTh + Th)
@@ -375,8 +375,11 @@ Partial Public Module MdlPaths
         If Not MdlMain.IsFileExist(FilePath) Then LoadPathStringFromFile = "1,1,0,0,0,1,1,1,1,0" : Exit Function
         ' File number 1 is fixed, and only the first line of the file is read.
         FileOpen(1, FilePath, OpenMode.Input)
-        LoadPathStringFromFile = LineInput(1)
-        FileClose(1)
+        Try
+            LoadPathStringFromFile = LineInput(1)
+        Finally
+            FileClose(1)
+        End Try
     End Function
 
     Public Function ConvPathToString(ByRef SelPath() As MdlDeclare1.POINTAPI, Optional ByVal StartPoint As Long = 0) As String
