@@ -77,6 +77,9 @@ Module PPPVObjPropertiesHandler
             GetObjectPropertiesDataString = GetObjectPropertiesDataString & _
                     "PreviewImage" & PPPMiscValueItemSplitter & _
                     Get_Bitmap_ImagePNGString(l_TemPic, -1, -1, True) & PPPMiscInfoItemSplitter
+            l_TemPic.Dispose()
+            l_Valurea.Dispose()
+            l_Valuree.Dispose()
             l_PreviewVobj = Nothing
         Else
             ' The PreviewImage key is always written, empty when there is no preview, so readers
@@ -151,7 +154,8 @@ Exit_Sub:
             ObjectDataFileName = ObjectDataFileName & "." & PPPVObjPropertiesFileExt
         End If
 
-        ObjectDataStr = GetObjectPropertiesDataString(l_Vobj, PropertiesOption, True)
+        ObjectDataStr = GetObjectPropertiesDataString(l_Vobj, PropertiesOption, IncludeImagePreivew)
+        If IsFileExist(ObjectDataFileName) Then Kill(ObjectDataFileName)
         FileOpen(1, ObjectDataFileName, OpenMode.Binary)
         FilePut(1, ObjectDataStr)
         FileClose(1)
