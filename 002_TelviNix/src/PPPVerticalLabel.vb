@@ -11,9 +11,13 @@ Public Class PPPVerticalLabel
         Dim sf As New StringFormat
         Dim fgbrush As New SolidBrush(Me.ForeColor)
         sf.FormatFlags = StringFormatFlags.DirectionVertical
-        e.Graphics.FillRectangle(New SolidBrush(Me.BackColor), 0, 0, Me.Width, Me.Height)
+        Using bgbrush As New SolidBrush(Me.BackColor)
+            e.Graphics.FillRectangle(bgbrush, 0, 0, Me.Width, Me.Height)
+        End Using
         e.Graphics.SmoothingMode = SmoothingMode.AntiAlias
         e.Graphics.DrawString(l_Text, Me.Font, fgbrush, pt, sf)
+        fgbrush.Dispose()
+        sf.Dispose()
     End Sub
     ''' <summary>
     ''' Shadows hides Control.Text, so code holding a Control reference reads the base value, which
