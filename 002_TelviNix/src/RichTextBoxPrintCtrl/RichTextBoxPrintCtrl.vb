@@ -113,9 +113,11 @@ Public Class RichTextBoxPrintCtrl
         Marshal.StructureToPtr(FoRi, lp, False)
         nres = SendMessage(Me.Handle, EM_FORMATRANGE, wp, lp)
         Marshal.FreeCoTaskMem(lp)
+        SendMessage(Me.Handle, EM_FORMATRANGE, IntPtr.Zero, IntPtr.Zero)
         ' The DC must be released before Gfx is used again; Graphics calls fail while the DC is
         ' held.
         Gfx.ReleaseHdc(rHdc)
+        Gfx.Dispose()
 
         ' The result is a character index. On 64-bit the conversion to Integer throws only if it
         ' exceeds the Int32 range.
