@@ -342,6 +342,8 @@ GotoDrawRect:
             ' because x1 and y1 were reset. For example, a 4000x2000 area at (10,20) is drawn from
             ' a 1000x500 temp bitmap stretched back to (10,20,4000,2000).
             g.DrawImage(p_Bitmap, TmpBmpSrcRect, TmpBmpDestRect, GraphicsUnit.Pixel)
+            g.Dispose()
+            p_Bitmap.Dispose()
         End If
 
         GDIPS = Nothing
@@ -452,10 +454,10 @@ GotoDrawRect:
 
         Select Case PosStyleType_SelectedStyle
             Case PosStyleType.PosStyleType_Transparent
-                ' A transparent style has a fully black mask and returns immediately, so texture
-                ' and hatch are never applied to it.
+                ' A transparent style has a fully black mask and skips straight to the final copy,
+                ' so texture and hatch are never applied to it.
                 GDIPS.DrawRectangle(RotationOrgX, RotationOrgY, InW, InH, 1, mColor, System.Drawing.Color.FromArgb(255, 0, 0, 0), False, True, System.Drawing.Drawing2D.PenAlignment.Inset, System.Drawing.Drawing2D.DashStyle.Solid)
-                Exit Sub
+                GoTo GotoCopyTmpRez
 
             Case PosStyleType.PosStyleType_Custom_Gradient
                 Dim lAlpha As Long
@@ -512,9 +514,9 @@ GotoDrawRect:
 
 
                 End Select
-                ' For gradient-only masks the method returns here, so texture and grid hatch are
-                ' skipped.
-                If DrawOnlyGradMask Then Exit Sub
+                ' For gradient-only masks the method skips to the final copy here, so texture and
+                ' grid hatch are skipped.
+                If DrawOnlyGradMask Then GoTo GotoCopyTmpRez
             Case PosStyleType.PosStyleType_Custom_Image
                 GDIPS.RotateFlipOnCustomAxis(x1, y1, x1 + W1, y1 + H1, AngDeg, FlipH, FlipV)
 
@@ -566,6 +568,7 @@ GotoDrawRect:
 
                 CommonBitmapFunctions(tmpSSBmp, CommonBitmapFunctionName.Negative, 0)
                 BitBltMultValue(mTmpBitmap, tmpSSBmp, 0, 0, mTmpBitmap.Width, mTmpBitmap.Height, 0, 0, 0)
+                tmpSSBmp.Dispose()
             Case PosStyleTexture.PosStyleTexture_DefaultTexture
 
         End Select
@@ -585,7 +588,9 @@ GotoDrawRect:
                 GDIPS.DrawHatchStyleRectangle(RotationOrgX, RotationOrgY, InW, InH, GridHatchStyle, mColor, mColor, GridHatchAngle)
             End If
             BitBltMultValue(mTmpBitmap, tmpSSBmp, 0, 0, mTmpBitmap.Width, mTmpBitmap.Height, 0, 0, 0)
+            tmpSSBmp.Dispose()
         End If
+GotoCopyTmpRez:
         If UseTmpRez Then
 
             Dim g As Graphics = Graphics.FromImage(l_Bitmap)
@@ -605,6 +610,8 @@ GotoDrawRect:
             End With
             g.InterpolationMode = InterpolationMode.Bilinear
             g.DrawImage(p_Bitmap, TmpBmpSrcRect, TmpBmpDestRect, GraphicsUnit.Pixel)
+            g.Dispose()
+            p_Bitmap.Dispose()
         End If
 
         p_Bitmap = Nothing
@@ -780,7 +787,7 @@ GotoDrawRect:
                         Select Case PosStyleType_SelectedStyle
                             Case PosStyleType.PosStyleType_Custom_Pattern
                                 If PosStyle_Pattern.lImage Is Nothing Then
-
+                                    tmpstr = tmpstr & InfoSplitterTag()
                                 Else
                                     tmpstr = tmpstr & Get_Bitmap_ImagePNGString(PosStyle_Pattern.lImage, -1, -1, True) & InfoSplitterTag()
                                 End If
@@ -799,7 +806,7 @@ GotoDrawRect:
                         Select Case PosStyleType_SelectedStyle
                             Case PosStyleType.PosStyleType_Custom_Pattern
                                 If PosStyle_Pattern.lImage Is Nothing Then
-
+                                    tmpstr = tmpstr & InfoSplitterTag()
                                 Else
                                     tmpstr = tmpstr & Get_Bitmap_ImageJpegString(PosStyle_Pattern.lImage, -1, -1, 85) & InfoSplitterTag()
                                 End If
@@ -834,12 +841,12 @@ GetClassData_Err:
     ''' <summary>
     ''' Restores a style from GetClassDataToString output. It returns False for empty or
     ''' single-space input and for an unknown header. Once the header is accepted the style is reset
-    ''' and the load returns True. It raises NewStyleLoaded twice: once from ResetClass and once at
-    ''' the end.
+    ''' and the load returns True unless reading a field fails. On success it raises NewStyleLoaded
+    ''' twice: once from ResetClass and once at the end.
     ''' </summary>
     Public Function SetClassDataFromString(ClsStylesStringData As String, Optional SaveStylePrevImageFileName As String = "") As Boolean
-        ' From here on, any error resumes at the next statement. A missing or malformed field
-        ' leaves its previous value in place, reading continues, and the load still reports True.
+        ' From here on, any error stops reading and the load reports False. Fields read before the
+        ' error keep their loaded values.
         On Error GoTo SetClassData_Err
         Dim XX As Long
 
@@ -1017,9 +1024,9 @@ GetClassData_Err:
                         StyleCustomImage = New System.Drawing.Bitmap(StyleCustomImagePath)
                     End If
                     If StyleDataVersion >= 1.04 Then
-                        If IsFileExist(StyleCustomImageMaskPath) Then
+                        If IsFileExist("~Mask" & StyleCustomImagePath) Then
                             StyleCustomImageMask = Nothing
-                            StyleCustomImageMask = New System.Drawing.Bitmap(StyleCustomImageMaskPath)
+                            StyleCustomImageMask = New System.Drawing.Bitmap("~Mask" & StyleCustomImagePath)
                         End If
                     End If
                 End If
@@ -1041,7 +1048,7 @@ GetClassData_Err:
                             Select Case PosStyleType_SelectedStyle
                                 Case PosStyleType.PosStyleType_Custom_Pattern
                                     XX += 1
-                                    SetImageFromString(PosStyle_Pattern.lImage, DataHeader(XX), -1, -1)
+                                    If DataHeader(XX) <> "" Then SetImageFromString(PosStyle_Pattern.lImage, DataHeader(XX), -1, -1)
                                 Case PosStyleType.PosStyleType_Custom_Image
                                     XX += 1
                                     SetImageFromString(StyleCustomImage, DataHeader(XX), -1, -1)
@@ -1057,7 +1064,7 @@ GetClassData_Err:
                             Select Case PosStyleType_SelectedStyle
                                 Case PosStyleType.PosStyleType_Custom_Pattern
                                     XX += 1
-                                    SetImageFromString(PosStyle_Pattern.lImage, DataHeader(XX), -1, -1)
+                                    If DataHeader(XX) <> "" Then SetImageFromString(PosStyle_Pattern.lImage, DataHeader(XX), -1, -1)
                                 Case PosStyleType.PosStyleType_Custom_Image
                                     XX += 1
                                     SetImageFromString(StyleCustomImage, DataHeader(XX), -1, -1)
@@ -1073,7 +1080,7 @@ GetClassData_Err:
                             Select Case PosStyleType_SelectedStyle
                                 Case PosStyleType.PosStyleType_Custom_Pattern
                                     XX += 1
-                                    SetImageFromString(PosStyle_Pattern.lImage, DataHeader(XX), -1, -1)
+                                    If DataHeader(XX) <> "" Then SetImageFromString(PosStyle_Pattern.lImage, DataHeader(XX), -1, -1)
                                 Case PosStyleType.PosStyleType_Custom_Image
                                     XX += 1
                                     SetImageFromString(StyleCustomImage, DataHeader(XX), -1, -1)
@@ -1098,7 +1105,7 @@ GetClassData_Err:
         RaiseEvent NewStyleLoaded()
         Exit Function
 SetClassData_Err:
-        Resume Next
+        SetClassDataFromString = False
 
     End Function
 
@@ -1118,6 +1125,7 @@ SetClassData_Err:
         Dim StrForSave As String
         Dim StylePrevImageFile As String
         StrForSave = GetClassDataToString(False)
+        If StrForSave = "" Then Exit Function
         ' Uses file number 1, which must not be open elsewhere while this runs. In binary mode the
         ' string is written as raw characters with no length prefix.
         FileOpen(1, StyleFileName, OpenMode.Binary)
@@ -1325,9 +1333,13 @@ SetClassData_Err:
 
 
         PbImg.Save(PrevStyleImageFileName, GetImageFormatFromFileExtension(PrevStyleImageFileName))
+        GraphicsBuffer.Dispose()
         GDIPS = Nothing
+        PbImg.Dispose()
         PbImg = Nothing
+        MaskImage.Dispose()
         MaskImage = Nothing
+        PrevImageBU.Dispose()
         PrevImageBU = Nothing
     End Sub
     ''' <summary>
@@ -1378,7 +1390,10 @@ SetClassData_Err:
         Dim SrcRect As System.Drawing.Rectangle
         Dim GraphicsBuffer As Graphics
 
+        If StyleCustomImageScaled IsNot Nothing Then StyleCustomImageScaled.Dispose()
+        If StyleCustomImageMaskScaled IsNot Nothing Then StyleCustomImageMaskScaled.Dispose()
         StyleCustomImageScaled = Nothing
+        StyleCustomImageMaskScaled = Nothing
         If StyleCustomImageScale = 100 Or StyleCustomImageWrapMode = WrapMode.Clamp Then
             StyleCustomImageScaled = Nothing
 
@@ -1401,6 +1416,19 @@ SetClassData_Err:
             End With
             GraphicsBuffer.InterpolationMode = InterpolationMode.Bilinear
             GraphicsBuffer.DrawImage(StyleCustomImage, DestRect, SrcRect, GraphicsUnit.Pixel)
+            GraphicsBuffer.Dispose()
+            If StyleCustomImageMask IsNot Nothing Then
+                StyleCustomImageMaskScaled = New Bitmap(FindMax(StyleCustomImageMask.Width * (StyleCustomImageScale / 100), 2), FindMax(StyleCustomImageMask.Height * (StyleCustomImageScale / 100), 2),
+                                                    System.Drawing.Imaging.PixelFormat.Format32bppArgb)
+                GraphicsBuffer = Graphics.FromImage(StyleCustomImageMaskScaled)
+                DestRect.Width = StyleCustomImageMaskScaled.Width
+                DestRect.Height = StyleCustomImageMaskScaled.Height
+                SrcRect.Width = StyleCustomImageMask.Width
+                SrcRect.Height = StyleCustomImageMask.Height
+                GraphicsBuffer.InterpolationMode = InterpolationMode.Bilinear
+                GraphicsBuffer.DrawImage(StyleCustomImageMask, DestRect, SrcRect, GraphicsUnit.Pixel)
+                GraphicsBuffer.Dispose()
+            End If
 
 
         End If
@@ -1445,6 +1473,7 @@ SetClassData_Err:
         StyleCustomImage = New System.Drawing.Bitmap(Wi, He, System.Drawing.Imaging.PixelFormat.Format24bppRgb)
         GraphicsBuffer = Graphics.FromImage(StyleCustomImage)
         GraphicsBuffer.DrawImage(mBmp, 0, 0)
+        GraphicsBuffer.Dispose()
 
 
         ' The mask is rendered into the same bitmap that held the style and then copied into
@@ -1455,12 +1484,14 @@ SetClassData_Err:
         GraphicsBuffer = Nothing
         GraphicsBuffer = Graphics.FromImage(StyleCustomImageMask)
         GraphicsBuffer.DrawImage(mBmp, 0, 0)
+        GraphicsBuffer.Dispose()
 
         PosStyleType_SelectedStyle = PosStyleType.PosStyleType_Custom_Image
         StyleCustomImagePath = ""
         StyleCustomImageWrapMode = WrapMode.Clamp
         StyleCustomImageScale = 100
         StyleCustomImageAngle = 0
+        mBmp.Dispose()
         mBmp = Nothing
 
     End Sub
