@@ -115,10 +115,15 @@ Partial Public Class Cls2010Styles
     Sub TestClass(ByVal OutputFilePath As String)
         Dim bmpstyle As New Bitmap(300, 300, Imaging.PixelFormat.Format32bppArgb)
         Dim bmpmask As New Bitmap(300, 300, Imaging.PixelFormat.Format24bppRgb)
-        Me.SetPosStyler_Style_To_Bitmap(bmpstyle, 0, 0, bmpstyle.Width, bmpstyle.Height, CGdiPDraw_GradStretchMode.CGdiPDraw_GradsStretchMode_Smart_Fit, False, False, False, 0, -1, -1, Drawing2D.InterpolationMode.Default)
-        Me.SetPosStyler_Mask_To_Bitmap(bmpmask, 0, 0, bmpmask.Width, bmpmask.Height, False, ClsGdiDraw_Mask_Channel.ClsGdiDraw_Channel_Visible, ClsGdiDraw_Mask_Channel.ClsGdiDraw_Channel_Visible, ClsGdiDraw_Mask_Channel.ClsGdiDraw_Channel_Visible, CGdiPDraw_GradStretchMode.CGdiPDraw_GradsStretchMode_Smart_Fit, False, False, False, 0, -1, -1, Drawing2D.InterpolationMode.Default)
-        SetSrcBitmap_As_DesBitmap_AlphaChannel_AnyBitmapSlow(bmpstyle, bmpmask, 0, 0, bmpmask.Width, bmpmask.Height, 0, 0, 0)
-        bmpstyle.Save(OutputFilePath)
+        Try
+            Me.SetPosStyler_Style_To_Bitmap(bmpstyle, 0, 0, bmpstyle.Width, bmpstyle.Height, CGdiPDraw_GradStretchMode.CGdiPDraw_GradsStretchMode_Smart_Fit, False, False, False, 0, -1, -1, Drawing2D.InterpolationMode.Default)
+            Me.SetPosStyler_Mask_To_Bitmap(bmpmask, 0, 0, bmpmask.Width, bmpmask.Height, False, ClsGdiDraw_Mask_Channel.ClsGdiDraw_Channel_Visible, ClsGdiDraw_Mask_Channel.ClsGdiDraw_Channel_Visible, ClsGdiDraw_Mask_Channel.ClsGdiDraw_Channel_Visible, CGdiPDraw_GradStretchMode.CGdiPDraw_GradsStretchMode_Smart_Fit, False, False, False, 0, -1, -1, Drawing2D.InterpolationMode.Default)
+            SetSrcBitmap_As_DesBitmap_AlphaChannel_AnyBitmapSlow(bmpstyle, bmpmask, 0, 0, bmpmask.Width, bmpmask.Height, 0, 0, 0)
+            bmpstyle.Save(OutputFilePath)
+        Finally
+            bmpmask.Dispose()
+            bmpstyle.Dispose()
+        End Try
     End Sub
 
 
@@ -301,8 +306,12 @@ Partial Public Class Cls2010Styles
         If ActiveRectBound.Width > 0 And ActiveRectBound.Height > 0 Then
             ' The cache is replaced by the cropped image, so later calls crop the already cropped
             ' copy.
+            Dim OldPrevImage As Bitmap = Me.l_StylePrevImage
             Me.l_StylePrevImage = Me.l_StylePrevImage.Clone(ActiveRectBound, Me.l_StylePrevImage.PixelFormat)
+            OldPrevImage.Dispose()
+            Dim OldPrevImageMask As Bitmap = Me.l_StylePrevImageMask
             Me.l_StylePrevImageMask = Me.l_StylePrevImageMask.Clone(ActiveRectBound, Me.l_StylePrevImageMask.PixelFormat)
+            OldPrevImageMask.Dispose()
         End If
         MBF = Nothing
 
@@ -367,6 +376,7 @@ Partial Public Class Cls2010Styles
 
             pOutputBmp = TmpStyleBmp
             MdlBitmapFunctions.SetSrcBitmap_As_DesBitmap_AlphaChannel(pOutputBmp, TmpStyleBmpMask, 0, 0, pOutputBmp.Width, pOutputBmp.Height, 0, 0, 0)
+            GetFileFastStylePreviewWithoutLoadStyleToClass = True
 
         End If
     End Function
