@@ -269,6 +269,19 @@ Public Class MainFormTests
     End Sub
 
     <Fact>
+    Public Sub ColourSampler_WithAlpha_OverAnAreaOfOpaqueBlack_GivesOpaqueBlack()
+        Dim Imager As CtlPPPImager = Nothing
+        Using Main = ShowMain(Imager)
+            NewImage(Main, "60 x 40")
+            Click(Main, "MnuNegativeBitmap")
+            Dim Sampler As CtlPPPImager.SamplerToolProperties = Imager.Tool_Sampler_Properties
+            Sampler.ToolSamplerSize = New Size(9, 9)
+            Imager.Tool_Sampler_Properties = Sampler
+            Assert.Equal(Color.Black.ToArgb(), Imager.SampleColorAt(30, 20, True, True).ToArgb())
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub Exit_AsksToSaveChanges_AndCancelKeepsTheWindow()
         Dim Imager As CtlPPPImager = Nothing
         Using Main = ShowMain(Imager)
