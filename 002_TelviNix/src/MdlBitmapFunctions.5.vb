@@ -56,8 +56,9 @@ Partial Public Module MdlBitmapFunctions
                     ' l_Bmp is both destination and background here: the dark fill is blended onto
                     ' it wherever the red-eye mask is set.
                     PTmpRender.PosAlphaMaskBlt24_WithZoom(l_Bmp, l_Bmp, TmpBmp, TmpMskRedEye, 0, 0, CShort(TmpBmp.Width), CShort(TmpBmp.Height))
+                    TmpMskRedEye.Dispose() : TmpBmp.Dispose()
                 Case CtlPPPImager.RasterActionType.PPPNoiseReduction1Custom_Filter
-                    ReduceNoise(l_Bmp, CInt(ExtraModeParam1), CInt(Parm1), CInt(Parm2), CInt(Parm3), 5, 3)
+                    ReduceNoise(l_Bmp, CInt(ExtraModeParam1), CInt(Parm1), CInt(Parm2), CInt(Parm3), CInt(Parm4), CInt(Parm5))
 
                 Case CtlPPPImager.RasterActionType.PPPClassis_EdgeDetect
                     PPPCassicEdgesDetection(l_Bmp, CInt(ExtraModeParam1), CInt(Parm1), (ExtraModeParam2 <> 0)) 'Inline Contour
@@ -95,6 +96,7 @@ Partial Public Module MdlBitmapFunctions
             TmpOffsetX = 0 - Msk_X
             TmpOffsetY = 0 - Msk_Y
             clsGR.DrawImage(l_Bmp, New Rectangle(0, 0, TmpBmp.Width, TmpBmp.Height), New Rectangle(TmpOffsetX, TmpOffsetY, TmpBmp.Width, TmpBmp.Height), GraphicsUnit.Pixel)
+            clsGR.Dispose()
             Select Case RasterAction
                 Case CtlPPPImager.RasterActionType.[NegativeBitmap] : PTmpRender.NegativeBitmap(TmpBmp)
 
@@ -124,8 +126,9 @@ Partial Public Module MdlBitmapFunctions
                     PTmpRender.ApplyTmpAnuRlOpacityABS(TmpMskRedEye, -30)
 
                     PTmpRender.PosAlphaMaskBlt24_WithZoom(TmpBmp, TmpBmp, TmpBmp2, TmpMskRedEye, 0, 0, CShort(TmpBmp2.Width), CShort(TmpBmp2.Height))
+                    TmpMskRedEye.Dispose() : TmpBmp2.Dispose()
                 Case CtlPPPImager.RasterActionType.PPPNoiseReduction1Custom_Filter
-                    ReduceNoise(TmpBmp, CInt(ExtraModeParam1), CInt(Parm1), CInt(Parm2), CInt(Parm3), 5, 3)
+                    ReduceNoise(TmpBmp, CInt(ExtraModeParam1), CInt(Parm1), CInt(Parm2), CInt(Parm3), CInt(Parm4), CInt(Parm5))
 
                 Case CtlPPPImager.RasterActionType.PPPClassis_EdgeDetect
                     PPPCassicEdgesDetection(TmpBmp, CInt(ExtraModeParam1), CInt(Parm1), (ExtraModeParam2 <> 0)) 'Inline Contour
@@ -224,7 +227,7 @@ Partial Public Module MdlBitmapFunctions
         If l_Msk Is Nothing And BlendMode = VObj_BlendMode.Vobj_Blend_Normal And Opacity = 255 Then
             If ApplyGrayScaleBeforeLUT = True Then PTmpRender.GrayScale(l_Bmp)
             If ApplyBasicBlurBeforeLUT > 0 Then BlurNormalFast(l_Bmp, ApplyBasicBlurBeforeLUT, Nothing, ChannelMask.All_Channels)
-            If ApplyGaussianBlurBeforeLUT > 0 Then BlurNormalFast(l_Bmp, ApplyBasicBlurBeforeLUT, Nothing, ChannelMask.All_Channels)
+            If ApplyGaussianBlurBeforeLUT > 0 Then BlurGaussianFast(ApplyGaussianBlurBeforeLUT, l_Bmp, Nothing, ChannelMask.All_Channels)
             If ApplyHueBeforeLUT <> 0 Or ApplySatBeforeLUT <> 0 Or ApplyLumBeforeLUT <> 0 Then PTmpRender.ApplayHSL(l_Bmp, ApplyHueBeforeLUT, ApplySatBeforeLUT, ApplyLumBeforeLUT)
             PTmpRender.ApplayRgb3Lut(l_Bmp, TmpRednLUT, TmpGrnLUT, TmpBluLUT)
             If ApplyHueAfterLUT <> 0 Or ApplySatAfterLUT <> 0 Or ApplyLumAfterLUT <> 0 Then PTmpRender.ApplayHSL(l_Bmp, ApplyHueAfterLUT, ApplySatAfterLUT, ApplyLumAfterLUT)
@@ -243,9 +246,10 @@ Partial Public Module MdlBitmapFunctions
             TmpOffsetX = 0 - Msk_X
             TmpOffsetY = 0 - Msk_Y
             clsGR.DrawImage(l_Bmp, New Rectangle(0, 0, TmpBmp.Width, TmpBmp.Height), New Rectangle(TmpOffsetX, TmpOffsetY, TmpBmp.Width, TmpBmp.Height), GraphicsUnit.Pixel)
+            clsGR.Dispose()
             If ApplyGrayScaleBeforeLUT = True Then PTmpRender.GrayScale(TmpBmp)
             If ApplyBasicBlurBeforeLUT > 0 Then BlurNormalFast(TmpBmp, ApplyBasicBlurBeforeLUT, Nothing, ChannelMask.All_Channels)
-            If ApplyGaussianBlurBeforeLUT > 0 Then BlurNormalFast(TmpBmp, ApplyBasicBlurBeforeLUT, Nothing, ChannelMask.All_Channels)
+            If ApplyGaussianBlurBeforeLUT > 0 Then BlurGaussianFast(ApplyGaussianBlurBeforeLUT, TmpBmp, Nothing, ChannelMask.All_Channels)
             If ApplyHueBeforeLUT <> 0 Or ApplySatBeforeLUT <> 0 Or ApplyLumBeforeLUT <> 0 Then PTmpRender.ApplayHSL(TmpBmp, ApplyHueBeforeLUT, ApplySatBeforeLUT, ApplyLumBeforeLUT)
             PTmpRender.ApplayRgb3Lut(TmpBmp, TmpRednLUT, TmpGrnLUT, TmpBluLUT)
             If ApplyHueAfterLUT <> 0 Or ApplySatAfterLUT <> 0 Or ApplyLumAfterLUT <> 0 Then PTmpRender.ApplayHSL(TmpBmp, ApplyHueAfterLUT, ApplySatAfterLUT, ApplyLumAfterLUT)
