@@ -1,5 +1,5 @@
-' The raster adjustments of MdlIEvolutionRelateds1, run as the raster actions dialog runs them:
-' CtlPPPImager.ApplyRasterAction on the active layer of an image made here.
+' The raster adjustments of MdlIEvolutionRelateds1 and MdlBitmapFunctions, run as the raster
+' actions dialog runs them: CtlPPPImager.ApplyRasterAction on the active layer of an image made here.
 Public Class IEvolutionRasterActionsTests
 
     ' A picture of vertical stripes, one a colour, each W / Colours.Length pixels wide.
@@ -15,11 +15,11 @@ Public Class IEvolutionRasterActionsTests
         Return Bmp
     End Function
 
-    Private Shared Function Apply(ByVal Pic As Bitmap, ByVal Action As CtlPPPImager.RasterActionType, Optional ByVal Param1 As Double = 0, Optional ByVal Param2 As Double = 0, Optional ByVal ExtraMode As Double = 0, Optional ByVal SelectLeftHalf As Boolean = False) As Bitmap
+    Private Shared Function Apply(ByVal Pic As Bitmap, ByVal Action As CtlPPPImager.RasterActionType, Optional ByVal Param1 As Double = 0, Optional ByVal Param2 As Double = 0, Optional ByVal ExtraMode As Double = 0, Optional ByVal SelectLeftHalf As Boolean = False, Optional ByVal Param3 As Double = 0) As Bitmap
         Using Imager As New CtlPPPImager()
             Assert.True(Imager.CreateNewImage(Pic))
             If SelectLeftHalf Then Imager.SelectShapedArea(0, 0, Pic.Width \ 2, Pic.Height, AddActionToHistory:=False)
-            Imager.ApplyRasterAction(Action, Param1:=Param1, Param2:=Param2, ExtraModeParam1:=ExtraMode, ShowRaterizeMessageAlert:=False)
+            Imager.ApplyRasterAction(Action, Param1:=Param1, Param2:=Param2, Param3:=Param3, ExtraModeParam1:=ExtraMode, ShowRaterizeMessageAlert:=False)
             Dim Out As Bitmap = Nothing
             Imager.RenderImageToOuterBitmap(Out)
             Return Out
@@ -69,6 +69,14 @@ Public Class IEvolutionRasterActionsTests
         Dim Out As Bitmap = Apply(Stripes(20, 10, Color.FromArgb(200, 60, 20)), CtlPPPImager.RasterActionType.IEConvertToBWCustom, 128, 2, IEConvertToBWMode.ModeThreshold, True)
         AssertColor(Color.Black, Out.GetPixel(2, 5))
         AssertColor(Color.FromArgb(200, 60, 20), Out.GetPixel(17, 5))
+    End Sub
+
+    <Fact>
+    Public Sub FadeToGrayAtHalfLevel_LiesHalfwayToTheGray()
+        ' Param1 is the level, Param2 50 leaves the contrast and Param3 8 skips the posterizing.
+        Dim Gray As Color = Apply(Stripes(20, 10, Color.Red), CtlPPPImager.RasterActionType.FadeToGray, 255, 50, Param3:=8).GetPixel(2, 5)
+        Dim Half As Color = Apply(Stripes(20, 10, Color.Red), CtlPPPImager.RasterActionType.FadeToGray, 128, 50, Param3:=8).GetPixel(2, 5)
+        AssertColor(Color.FromArgb((255 + Gray.R) \ 2, Gray.G \ 2, Gray.B \ 2), Half, 2)
     End Sub
 
 End Class
