@@ -15,11 +15,11 @@ Public Class IEvolutionRasterActionsTests
         Return Bmp
     End Function
 
-    Private Shared Function Apply(ByVal Pic As Bitmap, ByVal Action As CtlPPPImager.RasterActionType, Optional ByVal Param1 As Double = 0, Optional ByVal Param2 As Double = 0, Optional ByVal ExtraMode As Double = 0, Optional ByVal SelectLeftHalf As Boolean = False, Optional ByVal Param3 As Double = 0) As Bitmap
+    Private Shared Function Apply(ByVal Pic As Bitmap, ByVal Action As CtlPPPImager.RasterActionType, Optional ByVal Param1 As Double = 0, Optional ByVal Param2 As Double = 0, Optional ByVal ExtraMode As Double = 0, Optional ByVal SelectLeftHalf As Boolean = False, Optional ByVal Param3 As Double = 0, Optional ByVal Param4 As Double = 0, Optional ByVal ExtraMode2 As Double = 0) As Bitmap
         Using Imager As New CtlPPPImager()
             Assert.True(Imager.CreateNewImage(Pic))
             If SelectLeftHalf Then Imager.SelectShapedArea(0, 0, Pic.Width \ 2, Pic.Height, AddActionToHistory:=False)
-            Imager.ApplyRasterAction(Action, Param1:=Param1, Param2:=Param2, Param3:=Param3, ExtraModeParam1:=ExtraMode, ShowRaterizeMessageAlert:=False)
+            Imager.ApplyRasterAction(Action, Param1:=Param1, Param2:=Param2, Param3:=Param3, Param4:=Param4, ExtraModeParam1:=ExtraMode, ExtraModeParam2:=ExtraMode2, ShowRaterizeMessageAlert:=False)
             Dim Out As Bitmap = Nothing
             Imager.RenderImageToOuterBitmap(Out)
             Return Out
@@ -77,6 +77,23 @@ Public Class IEvolutionRasterActionsTests
         Dim Gray As Color = Apply(Stripes(20, 10, Color.Red), CtlPPPImager.RasterActionType.FadeToGray, 255, 50, Param3:=8).GetPixel(2, 5)
         Dim Half As Color = Apply(Stripes(20, 10, Color.Red), CtlPPPImager.RasterActionType.FadeToGray, 128, 50, Param3:=8).GetPixel(2, 5)
         AssertColor(Color.FromArgb((255 + Gray.R) \ 2, Gray.G \ 2, Gray.B \ 2), Half, 2)
+    End Sub
+
+    <Fact>
+    Public Sub MaskedMedianNoiseReduction_FollowsTheInnerContourSet()
+        ' A grey picture with noise. Param1 and Param2 255 pick the plain median of size 3; Param3
+        ' and Param4 are the inner and outer contour sizes that build its mask.
+        Dim Noisy = Function() As Bitmap
+                        Dim Noise As New Random(1), Pic As New Bitmap(40, 20, Imaging.PixelFormat.Format24bppRgb)
+                        For i As Integer = 0 To 799
+                            Dim V As Integer = 120 + Noise.Next(-25, 26)
+                            Pic.SetPixel(i Mod 40, i \ 40, Color.FromArgb(V, V, V))
+                        Next
+                        Return Pic
+                    End Function
+        Dim Inner5 As Bitmap = Apply(Noisy(), CtlPPPImager.RasterActionType.PPPNoiseReduction1Custom_Filter, 255, 255, 3, Param3:=5, Param4:=3, ExtraMode2:=MdlBitmapFunctions.PPPNoiseReduceAlgorithm.DirectReduce_MaskedPPPMedian)
+        Dim Inner15 As Bitmap = Apply(Noisy(), CtlPPPImager.RasterActionType.PPPNoiseReduction1Custom_Filter, 255, 255, 3, Param3:=15, Param4:=3, ExtraMode2:=MdlBitmapFunctions.PPPNoiseReduceAlgorithm.DirectReduce_MaskedPPPMedian)
+        Assert.True(Enumerable.Range(0, 800).Any(Function(i) Inner5.GetPixel(i Mod 40, i \ 40) <> Inner15.GetPixel(i Mod 40, i \ 40)))
     End Sub
 
 End Class
