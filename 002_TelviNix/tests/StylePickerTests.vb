@@ -87,6 +87,28 @@ Public Class StylePickerTests
     End Sub
 
     <Fact>
+    Public Sub FillPicker_AThinStripImageFromAFile_IsTheFillImage()
+        ' Its thumbnail in the editor is less than half a pixel high before rounding.
+        Dim Png As String = IO.Path.Combine(Dir, "strip.png")
+        Using Bmp As New Bitmap(200, 2), G As Graphics = Graphics.FromImage(Bmp)
+            G.Clear(Color.Lime)
+            Bmp.Save(Png, Imaging.ImageFormat.Png)
+        End Using
+        Dim Imager As CtlPPPImager = Nothing
+        Using Main = ShowMain(Imager)
+            NewImage(Main, "60 x 40")
+            Dim Picker = Find(Of CtlStylePicker)(Main, "PickerFill")
+            Dim DropDown = OpenDropDown(Picker, "BtnEditStyle")
+            Dim Editor = Find(Of CtlStyleEditor)(DropDown, "CtlStyleEditor1")
+            ChooseStyleType(Editor, "MenuImage")
+            Answering(Sub() Find(Of Button)(Find(Of Control)(Editor, "CtlPosImageSelector1"), "BtnSelect").PerformClick(), Sub(Dlg) ChooseFile(Dlg, Png))
+            WaitFor(Function() Picker.ActiveStyle.StyleCustomImage IsNot Nothing)
+            Assert.Equal(200, Picker.ActiveStyle.StyleCustomImage.Width)
+            DropDown.Hide()
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub DropDown_BrowsesTheGradientLibrary_OfTheDataFolder()
         Dim Imager As CtlPPPImager = Nothing
         Using Main = ShowMain(Imager)
