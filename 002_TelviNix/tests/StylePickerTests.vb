@@ -109,6 +109,32 @@ Public Class StylePickerTests
     End Sub
 
     <Fact>
+    Public Sub PatternThumbs_ClickedThumbIsReported_AndKeptWhenTheFolderReloads()
+        Dim Folder As String = IO.Directory.CreateDirectory(IO.Path.Combine(Dir, "thumbs")).FullName
+        Using Bmp As New Bitmap(8, 8)
+            For Each Name In {"a.png", "b.png", "c.png"}
+                Bmp.Save(IO.Path.Combine(Folder, Name), Imaging.ImageFormat.Png)
+            Next
+        End Using
+        Using View As New CtlPosThumbMultiView With {.ThumbToLoadPerTick = 3}
+            Dim Loaded As Integer, Reported As Integer = -1
+            AddHandler View.LoadProgress, Sub(Cur, Total) Loaded = Cur
+            AddHandler View.SelectedIndexChanged, Sub(Index) Reported = Index
+            View.ViewDirThubms(Folder)
+            WaitFor(Function() Loaded = 3)
+            Happen(Find(Of FlowLayoutPanel)(View, "FlowLayoutPanel1").Controls(1), "OnClick", EventArgs.Empty)
+            Assert.Equal(1, Reported)
+            ' A new thumbnail size reloads the folder, here all three thumbnails in one tick.
+            Loaded = 0
+            View.SetThumbSize(100, 100)
+            WaitFor(Function() Loaded = 3)
+            Assert.EndsWith("b.png", View.SelectedFilePath)
+            View.SelectedIndex = -1
+            Assert.Equal("", View.SelectedFilePath)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub DropDown_BrowsesTheGradientLibrary_OfTheDataFolder()
         Dim Imager As CtlPPPImager = Nothing
         Using Main = ShowMain(Imager)
