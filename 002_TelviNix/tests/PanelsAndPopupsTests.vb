@@ -43,6 +43,20 @@ Public Class PanelsAndPopupsTests
     End Sub
 
     <Fact>
+    Public Sub LayerLineTogglesShowTheStateTheUserClicked()
+        Using Line As New CtlSingleLayerLine()
+            Dim Visibility = Find(Of CheckBox)(Line, "ChkLayerVisibility"), Mask = Find(Of CheckBox)(Line, "ChkDisableAlphaMask")
+            Visibility.Checked = True
+            Mask.Checked = True
+            ' The panel then sets the row to the state it already shows.
+            Line.LayerIsVisible = False
+            Line.AlphaMaskEnabled = False
+            Assert.Equal("VisibleOff", Visibility.ImageKey)
+            Assert.Equal("AlphaMaskDisabled", Mask.ImageKey)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub PopupManagerReportsOpeningAndClosingOfItsControl()
         Using Host As New Form(), Caller As New Button(), Shown As New ListBox()
             Host.Controls.Add(Caller) : Host.Show()
