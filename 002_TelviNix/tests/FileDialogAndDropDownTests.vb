@@ -44,6 +44,26 @@ Public Class FileDialogAndDropDownTests
     End Sub
 
     <Fact>
+    Public Sub OpenPanel_OpensAFileOfItsFolderTypedByName_ThatTheFilterHides()
+        Dim dir As String = IO.Directory.CreateDirectory(IO.Path.Combine(IO.Path.GetTempPath(), "tnx-open-" & Guid.NewGuid().ToString("N"))).FullName
+        Using bmp As New Bitmap(8, 8)
+            bmp.Save(IO.Path.Combine(dir, "b.jpg"), Imaging.ImageFormat.Jpeg)
+        End Using
+        Dim opened As String() = Nothing
+        Using host As New Form(), panel As New CtlPreviewDialog()
+            host.Controls.Add(panel) : host.Show()
+            panel.CurrentFolder = dir
+            panel.SetFileFilter("PNG|*.png")
+            AddHandler panel.OpenFiles, Sub(files) opened = files
+            Find(Of Control)(panel, "fileNameCombo").Text = "b.jpg"
+            Find(Of Button)(panel, "openButton").PerformClick()
+        End Using
+        IO.Directory.Delete(dir, True)
+
+        Assert.Equal({IO.Path.Combine(dir, "b.jpg")}, opened)
+    End Sub
+
+    <Fact>
     Public Sub CombinedPicker_DropDownEntryDecidesTheStyle()
         Using picker As New CtlCombinedPicker()
             Dim fore As New Cls2010Styles(True), back As New Cls2010Styles(True)
