@@ -96,4 +96,33 @@ Public Class IEvolutionRasterActionsTests
         Assert.True(Enumerable.Range(0, 800).Any(Function(i) Inner5.GetPixel(i Mod 40, i \ 40) <> Inner15.GetPixel(i Mod 40, i \ 40)))
     End Sub
 
+    <Fact>
+    Public Sub GaussianBlur_AboveLevelTen_RunsTheBoxPassesOfItsSigma()
+        ' Level 18 runs at 20, sigma 2: on a small picture five box passes of 3, 3, 3, 3 and 5.
+        Dim Expected As Bitmap = Stripes(40, 10, Color.Black, Color.White)
+        For Each Size As Integer In {3, 3, 3, 3, 5}
+            MdlBitmapFunctions.BlurNormalFast(Expected, Size)
+        Next
+        Dim Out As Bitmap = Apply(Stripes(40, 10, Color.Black, Color.White), CtlPPPImager.RasterActionType.Blur_Gaussian, 18)
+        For x As Integer = 14 To 25
+            AssertColor(Expected.GetPixel(x, 5), Out.GetPixel(x, 5), 0)
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub MultiPassBlur_OfASemiTransparentPicture_IsTheBoxBlurRepeated()
+        ' Gaussian levels up to 10 run this multi-pass blur, with no border colour.
+        Dim Pic As New Bitmap(40, 10, Imaging.PixelFormat.Format32bppArgb)
+        Using G As Graphics = Graphics.FromImage(Pic)
+            G.Clear(Color.FromArgb(128, 255, 0, 0))
+        End Using
+        Dim Expected As Bitmap = Pic.Clone()
+        MdlBitmapFunctions.BlurNormalFast(Expected, 3)
+        MdlBitmapFunctions.BlurNormalFast(Expected, 3)
+        MdlBitmapFunctions.BlurGaussianFast(Pic, 3, 2)
+        For x As Integer = 14 To 25
+            Assert.Equal(Expected.GetPixel(x, 5), Pic.GetPixel(x, 5))
+        Next
+    End Sub
+
 End Class
