@@ -95,6 +95,16 @@ Public Class RasterMenuTests
     End Sub
 
     <Fact>
+    Public Sub NewFilterDialog_IterationsPastTheIntegerRange_AreLimitedTo30()
+        Using Dlg As New FrmNewConvolutionFilter()
+            Dim Box = Find(Of TextBox)(Dlg, "TxtIterations")
+            Box.Text = "99999999999"
+            Happen(Box, "OnLostFocus", EventArgs.Empty)
+            Assert.Equal("30", Box.Text)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub FilterSavedThroughNew_IsListedChosenAndApplied()
         ' A first run: the filters folder is not there yet.
         Dim Field = GetType(FrmMain).Assembly.GetType("TelviNix.MdlMain").GetField("AppFiltersPath")
