@@ -39,6 +39,21 @@ Public Class SizingAndVersionTests
     End Sub
 
     <Fact>
+    Public Sub ResizeDialog_UsedAgain_ListsEachResizeTypeOnce()
+        Using Imager As New CtlPPPImager(), Dlg As New FrmResizeImage()
+            Assert.True(Imager.CreateNewImage(80, 60, Color.Red, 255))
+            Dim Types As Integer = 0
+            For Round As Integer = 1 To 2
+                Answering(Sub() Imager.Resize_ViaUserInterface(Dlg), Sub(F)
+                                                                          Types = Find(Of ComboBox)(F, "CmbResizeType").Items.Count
+                                                                          Find(Of Button)(F, "BtnCancel").PerformClick()
+                                                                      End Sub)
+            Next
+            Assert.Equal(2, Types)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub OldGradientStrings_AreReadWithTheSplittersOfTheirVersion()
         ' V1.00 wrote the long markers: three stops, each R, G, B, opacity and position.
         Dim Grad As New Cls2010Gradient
