@@ -79,12 +79,12 @@ Public Class FrmBoardSize
             Case ImageSizingMode.Expand, ImageSizingMode.Contract
                 CtlWiVal.MinValue = 0
                 CtlHeVal.MinValue = 0.001
-                l_DesWiPx = outNewBoardSize.DesWi
-                l_DesHePx = outNewBoardSize.DesHe
-                ' Expand and Contract start from a zero change, so the fields open showing no
-                ' growth or shrink.
-                CtlUnitsCombo1.WiInPixels = 0
-                CtlUnitsCombo1.HeInPixels = 0
+                ' DesWi and DesHe hold the change here, added in Expand and taken off in Contract.
+                Dim ContratExpFactor As Integer = IIf(l_CurSizeMode = ImageSizingMode.Contract, -1, 1)
+                l_DesWiPx = l_SrcWiPx + ContratExpFactor * outNewBoardSize.DesWi
+                l_DesHePx = l_SrcHePx + ContratExpFactor * outNewBoardSize.DesHe
+                CtlUnitsCombo1.WiInPixels = l_DesWiPx
+                CtlUnitsCombo1.HeInPixels = l_DesHePx
                 CtlDPIVal.Text = CtlUnitsCombo1.DPI
                 CtlWiVal.Text = CtlUnitsCombo1.WiInDefUnits
                 CtlHeVal.Text = CtlUnitsCombo1.HeInDefUnits
