@@ -1,5 +1,5 @@
 ' Styles, effects chains and vector objects written to their data strings and read back, as undo,
-' the clipboard and the files do; the flood fill tool; a curve made by its constructor.
+' the clipboard and the files do; long settings; the flood fill tool; a curve made by its constructor.
 Public Class DataStringsAndFillTests
 
     ' Images inside data strings pass through a file in the program's data folder, which the
@@ -53,6 +53,32 @@ Public Class DataStringsAndFillTests
         Assert.Null(ImageCopy.PosStyle_RelatedEffectsBuffer)
 
         Assert.False(New Cls2010Styles(True).SetClassDataFromString("not a style record", True))
+    End Sub
+
+    <Fact>
+    Public Sub PatternFromAGif_WrittenAndRead_KeepsItsPixels()
+        ' A GIF loads with a palette (indexed) pixel format, as a pattern picked from a GIF file does.
+        Dim Gif As New IO.MemoryStream()
+        StripesBitmap(Color.Red, Color.Blue).Save(Gif, Imaging.ImageFormat.Gif)
+        Dim Style As New Cls2010Styles(True)
+        Style.PosStyleType_SelectedStyle = PosStyleType.PosStyleType_Custom_Pattern
+        Style.PosStyle_Pattern.lImage = New Bitmap(Gif)
+        Assert.True((Style.PosStyle_Pattern.lImage.PixelFormat And Imaging.PixelFormat.Indexed) <> 0)
+
+        Dim Copy As New Cls2010Styles(True)
+        Assert.True(Copy.SetClassDataFromString(Style.GetClassDataToString(False, False), False))
+        AssertColor(Style.PosStyle_Pattern.lImage.GetPixel(5, 4), Copy.PosStyle_Pattern.lImage.GetPixel(5, 4))
+        AssertColor(Style.PosStyle_Pattern.lImage.GetPixel(15, 4), Copy.PosStyle_Pattern.lImage.GetPixel(15, 4))
+    End Sub
+
+    <Fact>
+    Public Sub LongSetting_SavedAgainShorter_ReadsBackTheShorterValue()
+        ' A setting of 10 x 1024 characters or more is kept in a file of the program's data folder.
+        Dim Main As Type = GetType(CtlPPPImager).Assembly.GetType("TelviNix.MdlMain")
+        Dim Section As String = "DataStringsAndFillTests"
+        Main.GetMethod("SaveSetting").Invoke(Nothing, {"TelviNixTests", Section, "Picker", New String("a"c, 12000)})
+        Main.GetMethod("SaveSetting").Invoke(Nothing, {"TelviNixTests", Section, "Picker", New String("b"c, 11000)})
+        Assert.Equal(New String("b"c, 11000), CStr(Main.GetMethod("GetSetting").Invoke(Nothing, {"TelviNixTests", Section, "Picker", ""})))
     End Sub
 
     <Fact>
