@@ -2465,11 +2465,11 @@ l0:
         'Last modifed : 2010_6_Apr
         FormIsOutOfScreen = False
 
-        ' Only the right and bottom edges are tested, against the primary screen's working area.
+        ' Only the right and bottom edges are tested, against the working area of the form's screen.
         ' Negative Left or Top is not detected.
-        If l_Frm.Left + l_Frm.Width > My.Computer.Screen.WorkingArea.Width Then
+        If l_Frm.Left + l_Frm.Width > Screen.FromControl(l_Frm).WorkingArea.Right Then
             FormIsOutOfScreen = True
-        ElseIf l_Frm.Top + l_Frm.Height > My.Computer.Screen.WorkingArea.Height Then
+        ElseIf l_Frm.Top + l_Frm.Height > Screen.FromControl(l_Frm).WorkingArea.Bottom Then
             FormIsOutOfScreen = True
         End If
 
@@ -2482,13 +2482,14 @@ l0:
         'First created : 2010_6_Apr
         'Last modifed : 2010_6_Apr
 
-        If l_Frm.Left + l_Frm.Width > My.Computer.Screen.WorkingArea.Width Then
+        Dim l_WorkArea As System.Drawing.Rectangle = Screen.FromControl(l_Frm).WorkingArea
+        If l_Frm.Left + l_Frm.Width > l_WorkArea.Right Then
             ' A form wider or taller than the working area ends up with a negative Left or Top.
-            l_Frm.Left = My.Computer.Screen.WorkingArea.Width - l_Frm.Width
+            l_Frm.Left = l_WorkArea.Right - l_Frm.Width
         End If
 
-        If l_Frm.Top + l_Frm.Height > My.Computer.Screen.WorkingArea.Height Then
-            l_Frm.Top = My.Computer.Screen.WorkingArea.Height - l_Frm.Height
+        If l_Frm.Top + l_Frm.Height > l_WorkArea.Bottom Then
+            l_Frm.Top = l_WorkArea.Bottom - l_Frm.Height
         End If
 
     End Sub
