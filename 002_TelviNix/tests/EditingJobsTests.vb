@@ -85,6 +85,15 @@ Public Class EditingJobsTests
     End Sub
 
     <Fact>
+    Public Sub TextOverPathEditor_OpensAtTheCanvasCorner()
+        Dim Imager As CtlPPPImager = Nothing
+        Using Main = ShowMain(Imager), Editor As New DlgTextOverPath
+            Editor.HookToPPPImg(Imager)
+            Assert.Equal(Imager.PointToScreen(Point.Empty), Editor.Location)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub RegularText_TypedIntoADraggedBox_IsTheLayersText()
         Dim Imager As CtlPPPImager = Nothing
         Dim Errors As New List(Of Exception)

@@ -137,4 +137,19 @@ Public Class RasterMenuTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub SolarizeWithInvertChecked_AppliesWhatThePreviewShows()
+        Dim Imager As CtlPPPImager = Nothing
+        Using Main = ShowMain(Imager)
+            NewImage(Main, "60 x 40")
+            ' Inverted, white lies above the thresholds of 128 and stays white.
+            ClickAnswering(Main, "MnuSolarize",
+                Sub(Dlg)
+                    Find(Of CheckBox)(Dlg, "ChkInvert").Checked = True
+                    Press(Dlg, "OK")
+                End Sub)
+            Assert.Equal(Color.White.ToArgb(), Pixel(Imager, 5, 5))
+        End Using
+    End Sub
+
 End Class

@@ -135,6 +135,26 @@ Public Class StylePickerTests
     End Sub
 
     <Fact>
+    Public Sub FillPicker_ImageOverTheStyleLimit_IsCutToTheLimitKeepingItsShape()
+        Dim Png As String = IO.Path.Combine(Dir, "large.png")
+        Using Bmp As New Bitmap(1200, 900)
+            Bmp.Save(Png, Imaging.ImageFormat.Png)
+        End Using
+        Dim Imager As CtlPPPImager = Nothing
+        Using Main = ShowMain(Imager)
+            Dim Picker = Find(Of CtlStylePicker)(Main, "PickerFill")
+            Dim DropDown = OpenDropDown(Picker, "BtnEditStyle")
+            Dim Editor = Find(Of CtlStyleEditor)(DropDown, "CtlStyleEditor1")
+            ChooseStyleType(Editor, "MenuImage")
+            Answering(Sub() Find(Of Button)(Find(Of Control)(Editor, "CtlPosImageSelector1"), "BtnSelect").PerformClick(), Sub(Dlg) ChooseFile(Dlg, Png))
+            WaitFor(Function() Picker.ActiveStyle.StyleCustomImage IsNot Nothing)
+            ' A style keeps at most 1000 pixels a side.
+            Assert.Equal(New Size(1000, 750), Picker.ActiveStyle.StyleCustomImage.Size)
+            DropDown.Hide()
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub DropDown_BrowsesTheGradientLibrary_OfTheDataFolder()
         Dim Imager As CtlPPPImager = Nothing
         Using Main = ShowMain(Imager)
