@@ -87,28 +87,6 @@ Public Class StylePickerTests
     End Sub
 
     <Fact>
-    Public Sub FillPicker_AThinStripImageFromAFile_IsTheFillImage()
-        ' Its thumbnail in the editor is less than half a pixel high before rounding.
-        Dim Png As String = IO.Path.Combine(Dir, "strip.png")
-        Using Bmp As New Bitmap(200, 2), G As Graphics = Graphics.FromImage(Bmp)
-            G.Clear(Color.Lime)
-            Bmp.Save(Png, Imaging.ImageFormat.Png)
-        End Using
-        Dim Imager As CtlPPPImager = Nothing
-        Using Main = ShowMain(Imager)
-            NewImage(Main, "60 x 40")
-            Dim Picker = Find(Of CtlStylePicker)(Main, "PickerFill")
-            Dim DropDown = OpenDropDown(Picker, "BtnEditStyle")
-            Dim Editor = Find(Of CtlStyleEditor)(DropDown, "CtlStyleEditor1")
-            ChooseStyleType(Editor, "MenuImage")
-            Answering(Sub() Find(Of Button)(Find(Of Control)(Editor, "CtlPosImageSelector1"), "BtnSelect").PerformClick(), Sub(Dlg) ChooseFile(Dlg, Png))
-            WaitFor(Function() Picker.ActiveStyle.StyleCustomImage IsNot Nothing)
-            Assert.Equal(200, Picker.ActiveStyle.StyleCustomImage.Width)
-            DropDown.Hide()
-        End Using
-    End Sub
-
-    <Fact>
     Public Sub PatternThumbs_ClickedThumbIsReported_AndKeptWhenTheFolderReloads()
         Dim Folder As String = IO.Directory.CreateDirectory(IO.Path.Combine(Dir, "thumbs")).FullName
         Using Bmp As New Bitmap(8, 8)
@@ -135,10 +113,13 @@ Public Class StylePickerTests
     End Sub
 
     <Fact>
-    Public Sub FillPicker_ImageOverTheStyleLimit_IsCutToTheLimitKeepingItsShape()
-        Dim Png As String = IO.Path.Combine(Dir, "large.png")
-        Using Bmp As New Bitmap(1200, 900)
-            Bmp.Save(Png, Imaging.ImageFormat.Png)
+    Public Sub FillPicker_ImagesOverTheStyleLimitOrThin_KeepTheirShape()
+        ' A style keeps at most 1000 pixels a side. The strip's thumbnail in the editor is less
+        ' than half a pixel high before rounding.
+        Dim Large As String = IO.Path.Combine(Dir, "large.png"), Strip As String = IO.Path.Combine(Dir, "strip.png")
+        Using Bmp As New Bitmap(1200, 900), Thin As New Bitmap(200, 2)
+            Bmp.Save(Large, Imaging.ImageFormat.Png)
+            Thin.Save(Strip, Imaging.ImageFormat.Png)
         End Using
         Dim Imager As CtlPPPImager = Nothing
         Using Main = ShowMain(Imager)
@@ -146,10 +127,12 @@ Public Class StylePickerTests
             Dim DropDown = OpenDropDown(Picker, "BtnEditStyle")
             Dim Editor = Find(Of CtlStyleEditor)(DropDown, "CtlStyleEditor1")
             ChooseStyleType(Editor, "MenuImage")
-            Answering(Sub() Find(Of Button)(Find(Of Control)(Editor, "CtlPosImageSelector1"), "BtnSelect").PerformClick(), Sub(Dlg) ChooseFile(Dlg, Png))
+            Dim BtnSelect = Find(Of Button)(Find(Of Control)(Editor, "CtlPosImageSelector1"), "BtnSelect")
+            Answering(Sub() BtnSelect.PerformClick(), Sub(Dlg) ChooseFile(Dlg, Large))
             WaitFor(Function() Picker.ActiveStyle.StyleCustomImage IsNot Nothing)
-            ' A style keeps at most 1000 pixels a side.
             Assert.Equal(New Size(1000, 750), Picker.ActiveStyle.StyleCustomImage.Size)
+            Answering(Sub() BtnSelect.PerformClick(), Sub(Dlg) ChooseFile(Dlg, Strip))
+            WaitFor(Function() Picker.ActiveStyle.StyleCustomImage.Width = 200)
             DropDown.Hide()
         End Using
     End Sub
