@@ -2280,7 +2280,7 @@ namespace AxImageEnXLibrary
 			// unlike the four-argument overload. GetMethod by name alone also needs the interface
 			// to declare exactly one member with this name.
 			System.Reflection.MethodInfo _m= _t.GetMethod("FillFromDirectory4");
-			_m.Invoke(ocx, (System.Object[])_p);
+			_m.Invoke(ocx, _p);
 		}
 
 		public virtual void FillFromDirectory4(System.String directory, System.Boolean allowUnknownFormats, System.String excludeExtensions, System.Boolean detectFileFormat)
@@ -2466,7 +2466,7 @@ namespace AxImageEnXLibrary
 			Object[] _p= new Object[]{(Object)directory, (Object)false, (Object)""};
 			System.Type  _t= typeof(ImageEnXLibrary.IImageEnMultiX);
 			System.Reflection.MethodInfo _m= _t.GetMethod("FillFromDirectory3");
-			_m.Invoke(ocx, (System.Object[])_p);
+			_m.Invoke(ocx, _p);
 		}
 
 		public virtual void FillFromDirectory3(System.String directory, System.Boolean allowUnknownFormats, System.String excludeExtensions)
@@ -2675,7 +2675,7 @@ namespace AxImageEnXLibrary
 			Object[] _p= new Object[]{(Object)"", (Object)"", (Object)true, (Object)1, (Object)"", (Object)false};
 			System.Type  _t= typeof(ImageEnXLibrary.IImageEnMultiX);
 			System.Reflection.MethodInfo _m= _t.GetMethod("ExecuteOpenDialog2");
-			System.String result = (System.String) _m.Invoke(ocx, (System.Object[])_p);
+			System.String result = (System.String) _m.Invoke(ocx, _p);
 			return result;
 		}
 
@@ -2784,7 +2784,7 @@ namespace AxImageEnXLibrary
 			Object[] _p= new Object[]{(Object)"", (Object)false, (Object)""};
 			System.Type  _t= typeof(ImageEnXLibrary.IImageEnMultiX);
 			System.Reflection.MethodInfo _m= _t.GetMethod("DoPrintPreviewDialog");
-			System.Boolean result = (System.Boolean) _m.Invoke(ocx, (System.Object[])_p);
+			System.Boolean result = (System.Boolean) _m.Invoke(ocx, _p);
 			return result;
 		}
 
@@ -2956,7 +2956,7 @@ namespace AxImageEnXLibrary
 			Object[] _p= new Object[]{(Object)"", (Object)"", (Object)true, (Object)1, (Object)""};
 			System.Type  _t= typeof(ImageEnXLibrary.IImageEnMultiX);
 			System.Reflection.MethodInfo _m= _t.GetMethod("ExecuteOpenDialog");
-			System.String result = (System.String) _m.Invoke(ocx, (System.Object[])_p);
+			System.String result = (System.String) _m.Invoke(ocx, _p);
 			return result;
 		}
 
@@ -2977,7 +2977,7 @@ namespace AxImageEnXLibrary
 			Object[] _p= new Object[]{(Object)"", (Object)"", (Object)true, (Object)1, (Object)""};
 			System.Type  _t= typeof(ImageEnXLibrary.IImageEnMultiX);
 			System.Reflection.MethodInfo _m= _t.GetMethod("ExecuteSaveDialog");
-			System.String result = (System.String) _m.Invoke(ocx, (System.Object[])_p);
+			System.String result = (System.String) _m.Invoke(ocx, _p);
 			return result;
 		}
 
@@ -3332,7 +3332,7 @@ namespace AxImageEnXLibrary
 			Object[] _p= new Object[]{(Object)nf, (Object)""};
 			System.Type  _t= typeof(ImageEnXLibrary.IImageEnMultiX);
 			System.Reflection.MethodInfo _m= _t.GetMethod("SaveToFileAVI");
-			_m.Invoke(ocx, (System.Object[])_p);
+			_m.Invoke(ocx, _p);
 		}
 
 		public virtual void SaveToFileAVI(System.String nf, System.String codec)

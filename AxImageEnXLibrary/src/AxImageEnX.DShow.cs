@@ -362,10 +362,8 @@ namespace AxImageEnXLibrary
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("SkewDetectionFine", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            // Defaults: starting angle 0, resolution 0.1, range 10, maxQuality true. The explicit
-            // double cast is kept on every double-returning call in this class, so the result is
-            // typed the same way in all of them.
-            double ocxRslt = (double)ocx.SkewDetectionFine(0d, 0.1d, 10, true);
+            // Defaults: starting angle 0, resolution 0.1, range 10, maxQuality true.
+            double ocxRslt = ocx.SkewDetectionFine(0d, 0.1d, 10, true);
             return ocxRslt;
         }
         public virtual double SkewDetectionFine(double startingAngle, double resolution, int range, bool maxQuality)
@@ -375,7 +373,7 @@ namespace AxImageEnXLibrary
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("SkewDetectionFine", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
             // Same call as the overload above, with caller-supplied arguments instead of defaults.
-            double ocxRslt = (double)ocx.SkewDetectionFine(startingAngle, resolution, range, maxQuality);
+            double ocxRslt = ocx.SkewDetectionFine(startingAngle, resolution, range, maxQuality);
             return ocxRslt;
         }
         public virtual int CopyObjectTo(int hobj, ImageEnXLibrary.ImageEnX dest)
@@ -432,7 +430,7 @@ namespace AxImageEnXLibrary
             }
             // The comparison target is another ImageEnX control, and the result comes back as a
             // double.
-            double ocxRslt = (double)ocx.CompareWith(secondImage);
+            double ocxRslt = ocx.CompareWith(secondImage);
             return ocxRslt;
         }
         public virtual double CompareWith2(ImageEnXLibrary.ImageEnX secondImage, ImageEnXLibrary.ImageEnX diffBitmap)
@@ -442,7 +440,7 @@ namespace AxImageEnXLibrary
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("CompareWith2", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
             // diffBitmap is a second ImageEnX passed alongside the comparison target.
-            double ocxRslt = (double)ocx.CompareWith2(secondImage, diffBitmap);
+            double ocxRslt = ocx.CompareWith2(secondImage, diffBitmap);
             return ocxRslt;
         }
         public virtual void CopySelectedRegionTo(ImageEnXLibrary.ImageEnX destination)
@@ -588,7 +586,7 @@ namespace AxImageEnXLibrary
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("DShowConvertTimeFormat2", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            double ocxRslt = (double)ocx.DShowConvertTimeFormat2(source, sourceFormat, targetFormat);
+            double ocxRslt = ocx.DShowConvertTimeFormat2(source, sourceFormat, targetFormat);
             return ocxRslt;
         }
         public virtual ulong DShowGetAverageTimePerFrame()
@@ -607,7 +605,7 @@ namespace AxImageEnXLibrary
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("DShowGetAverageTimePerFrame2", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            double ocxRslt = (double)ocx.DShowGetAverageTimePerFrame2();
+            double ocxRslt = ocx.DShowGetAverageTimePerFrame2();
             return ocxRslt;
         }
         public virtual string DShowGetNextEvent()
@@ -798,7 +796,7 @@ namespace AxImageEnXLibrary
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("DShowGetDuration2", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            double ocxRslt = (double)ocx.DShowGetDuration2();
+            double ocxRslt = ocx.DShowGetDuration2();
             return ocxRslt;
         }
         public virtual bool DShowIsEOF()

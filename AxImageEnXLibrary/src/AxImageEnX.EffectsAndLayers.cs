@@ -393,9 +393,7 @@ namespace AxImageEnXLibrary
             {
                 throw new AxHost.InvalidActiveXStateException("CompareHistogramWith", AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            // The explicit cast to double keeps the return type fixed even if the interop
-            // signature reports a different numeric type.
-            double ret = (double) this.ocx.CompareHistogramWith(secondImage, mode, grayScale);
+            double ret = this.ocx.CompareHistogramWith(secondImage, mode, grayScale);
             return ret;
         }
 
@@ -786,9 +784,8 @@ namespace AxImageEnXLibrary
             {
                 throw new AxHost.InvalidActiveXStateException("LayersGetRotate", AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            // The cast to double mirrors CompareHistogramWith. The rotation getters return exactly
-            // what the setter side stores through the control.
-            double ret = (double) this.ocx.LayersGetRotate(layer);
+            // The rotation getters return exactly what the setter side stores through the control.
+            double ret = this.ocx.LayersGetRotate(layer);
             return ret;
         }
 
@@ -807,7 +804,7 @@ namespace AxImageEnXLibrary
             {
                 throw new AxHost.InvalidActiveXStateException("LayersGetRotateCenterX", AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            double ret = (double) this.ocx.LayersGetRotateCenterX(layer);
+            double ret = this.ocx.LayersGetRotateCenterX(layer);
             return ret;
         }
 
@@ -826,7 +823,7 @@ namespace AxImageEnXLibrary
             {
                 throw new AxHost.InvalidActiveXStateException("LayersGetRotateCenterY", AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            double ret = (double) this.ocx.LayersGetRotateCenterY(layer);
+            double ret = this.ocx.LayersGetRotateCenterY(layer);
             return ret;
         }
 

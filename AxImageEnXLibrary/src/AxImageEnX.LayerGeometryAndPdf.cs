@@ -356,9 +356,7 @@ namespace AxImageEnXLibrary {
             if ((this.ocx == null)) {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("GetMeasureCoefX", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            // The explicit cast to double is kept so the return value has the same type whatever
-            // the interop signature declares.
-            double retVal = ((double)(this.ocx.GetMeasureCoefX()));
+            double retVal = this.ocx.GetMeasureCoefX();
             return retVal;
         }
         
@@ -370,7 +368,7 @@ namespace AxImageEnXLibrary {
             if ((this.ocx == null)) {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("GetMeasureCoefY", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            double retVal = ((double)(this.ocx.GetMeasureCoefY()));
+            double retVal = this.ocx.GetMeasureCoefY();
             return retVal;
         }
         
@@ -382,7 +380,7 @@ namespace AxImageEnXLibrary {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("GetObjDiagLen", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
             // Returns the length of the diagonal of object hobj.
-            double retVal = ((double)(this.ocx.GetObjDiagLen(hobj)));
+            double retVal = this.ocx.GetObjDiagLen(hobj);
             return retVal;
         }
         
@@ -416,7 +414,7 @@ namespace AxImageEnXLibrary {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("GetAngleValue", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
             // Returns the angle property of object hobj.
-            double retVal = ((double)(this.ocx.GetAngleValue(hobj)));
+            double retVal = this.ocx.GetAngleValue(hobj);
             return retVal;
         }
         
@@ -810,7 +808,7 @@ namespace AxImageEnXLibrary {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("GetDominantColorPercentage", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
             // A value above 50 means a dominant colour is present.
-            double retVal = ((double)(this.ocx.GetDominantColorPercentage()));
+            double retVal = this.ocx.GetDominantColorPercentage();
             return retVal;
         }
         
@@ -960,7 +958,7 @@ namespace AxImageEnXLibrary {
             if ((this.ocx == null)) {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("GetChannelOffset", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            double retVal = ((double)(this.ocx.GetChannelOffset(channel)));
+            double retVal = this.ocx.GetChannelOffset(channel);
             return retVal;
         }
         

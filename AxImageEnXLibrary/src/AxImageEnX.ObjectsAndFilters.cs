@@ -241,7 +241,7 @@ namespace AxImageEnXLibrary
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("ExecuteOpenDialog", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            string ret = this.ocx.ExecuteOpenDialog((string )(initialDir), (string )(initialFileName), (bool )(alwaysAnimate), (int )(filterIndex), (string )(extendedFilters));
+            string ret = this.ocx.ExecuteOpenDialog(initialDir, initialFileName, alwaysAnimate, filterIndex, extendedFilters);
             return ret;
         }
         public virtual string ExecuteSaveDialog()
@@ -268,7 +268,7 @@ namespace AxImageEnXLibrary
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("ExecuteSaveDialog", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            string ret = this.ocx.ExecuteSaveDialog((string )(initialDir), (string )(initialFileName), (bool )(alwaysAnimate), (int )(filterIndex), (string )(extendedFilters));
+            string ret = this.ocx.ExecuteSaveDialog(initialDir, initialFileName, alwaysAnimate, filterIndex, extendedFilters);
             return ret;
         }
         public virtual string GetVideoSourceName(int idx)
@@ -277,7 +277,7 @@ namespace AxImageEnXLibrary
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("GetVideoSourceName", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            string ret = this.ocx.GetVideoSourceName((int )(idx));
+            string ret = this.ocx.GetVideoSourceName(idx);
             return ret;
         }
         public virtual int GetClientWidth()
@@ -326,7 +326,7 @@ namespace AxImageEnXLibrary
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("DoIPPreviews", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            bool ret = this.ocx.DoIPPreviews((string )(effects));
+            bool ret = this.ocx.DoIPPreviews(effects);
             return ret;
         }
         public virtual void Clear()
@@ -351,7 +351,7 @@ namespace AxImageEnXLibrary
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("Threshold", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            this.ocx.Threshold((string )(downLimit), (string )(upLimit), (string )(downVal), (string )(upVal));
+            this.ocx.Threshold(downLimit, upLimit, downVal, upVal);
         }
         public virtual void HistEqualize(string loThresh, string hiThresh)
         {
@@ -359,7 +359,7 @@ namespace AxImageEnXLibrary
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("HistEqualize", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            this.ocx.HistEqualize((string )(loThresh), (string )(hiThresh));
+            this.ocx.HistEqualize(loThresh, hiThresh);
         }
         public virtual void HistAutoEqualize()
         {
@@ -447,7 +447,7 @@ namespace AxImageEnXLibrary
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("WriteHiddenText", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            int ret = this.ocx.WriteHiddenText((string )(text));
+            int ret = this.ocx.WriteHiddenText(text);
             return ret;
         }
         public virtual void Maximum(int windowSize)
@@ -555,7 +555,7 @@ namespace AxImageEnXLibrary
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("ParamsFromFile", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            this.ocx.ParamsFromFile((string )(nf));
+            this.ocx.ParamsFromFile(nf);
         }
         public virtual bool Acquire()
         {
@@ -572,7 +572,7 @@ namespace AxImageEnXLibrary
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("Acquire", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            bool ret = this.ocx.Acquire((int )(api));
+            bool ret = this.ocx.Acquire(api);
             return ret;
         }
         public virtual bool SelectAcquireSource()
@@ -590,7 +590,7 @@ namespace AxImageEnXLibrary
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("SelectAcquireSource", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            bool ret = this.ocx.SelectAcquireSource((int )(api));
+            bool ret = this.ocx.SelectAcquireSource(api);
             return ret;
         }
         public virtual string GetTWainProperty(string prop)
@@ -599,7 +599,7 @@ namespace AxImageEnXLibrary
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("GetTWainProperty", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            string ret = this.ocx.GetTWainProperty((string )(prop));
+            string ret = this.ocx.GetTWainProperty(prop);
             return ret;
         }
         public virtual void SetTWainProperty(string prop, string value)
@@ -608,7 +608,7 @@ namespace AxImageEnXLibrary
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("SetTWainProperty", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            this.ocx.SetTWainProperty((string )(prop), (string )(value));
+            this.ocx.SetTWainProperty(prop, value);
         }
         public virtual int FindFileFormat(string nf, bool verifyExtension)
         {
@@ -616,7 +616,7 @@ namespace AxImageEnXLibrary
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("FindFileFormat", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            int ret = this.ocx.FindFileFormat((string )(nf), (bool )(verifyExtension));
+            int ret = this.ocx.FindFileFormat(nf, verifyExtension);
             return ret;
         }
         public virtual int DeleteGifIm(string nf, int idx)
@@ -625,7 +625,7 @@ namespace AxImageEnXLibrary
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("DeleteGifIm", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            int ret = this.ocx.DeleteGifIm((string )(nf), (int )(idx));
+            int ret = this.ocx.DeleteGifIm(nf, idx);
             return ret;
         }
         public virtual int DeleteTIFFIm(string nf, int idx)
@@ -634,7 +634,7 @@ namespace AxImageEnXLibrary
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("DeleteTIFFIm", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            int ret = this.ocx.DeleteTIFFIm((string )(nf), (int )(idx));
+            int ret = this.ocx.DeleteTIFFIm(nf, idx);
             return ret;
         }
         public virtual int EnumGifIm(string nf)
@@ -643,7 +643,7 @@ namespace AxImageEnXLibrary
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("EnumGifIm", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            int ret = this.ocx.EnumGifIm((string )(nf));
+            int ret = this.ocx.EnumGifIm(nf);
             return ret;
         }
         public virtual int EnumTIFFIm(string nf)
@@ -652,7 +652,7 @@ namespace AxImageEnXLibrary
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("EnumTIFFIm", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            int ret = this.ocx.EnumTIFFIm((string )(nf));
+            int ret = this.ocx.EnumTIFFIm(nf);
             return ret;
         }
         public virtual bool CheckAniGif(string nf)
@@ -661,7 +661,7 @@ namespace AxImageEnXLibrary
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("CheckAniGif", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            bool ret = this.ocx.CheckAniGif((string )(nf));
+            bool ret = this.ocx.CheckAniGif(nf);
             return ret;
         }
         public virtual void Negative()
@@ -710,7 +710,7 @@ namespace AxImageEnXLibrary
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("ApplyFilter", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            this.ocx.ApplyFilter((string )(filter));
+            this.ocx.ApplyFilter(filter);
         }
         public virtual void ApplyFilterPreset(int filter)
         {
@@ -734,7 +734,7 @@ namespace AxImageEnXLibrary
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("CastColorRange", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            this.ocx.CastColorRange((string )(beginColor), (string )(endColor), (string )(castColor));
+            this.ocx.CastColorRange(beginColor, endColor, castColor);
         }
         public virtual void Rotate(double fangle)
         {
@@ -782,7 +782,7 @@ namespace AxImageEnXLibrary
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("Resample", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            this.ocx.Resample((int )(-1), (int )(-1), (int )(0));
+            this.ocx.Resample(-1, -1, 0);
         }
     }
 }

@@ -485,7 +485,7 @@ namespace AxImageEnXLibrary
             if ((this.ocx == null)) {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("SkewDetection", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            return ((double)(ocx.SkewDetection(0, 15, 0.1, false)));
+            return ocx.SkewDetection(0, 15, 0.1, false);
         }
         
         /// <summary>
@@ -499,7 +499,7 @@ namespace AxImageEnXLibrary
             if ((this.ocx == null)) {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("SkewDetection", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            return ((double)(ocx.SkewDetection(resampleWidth, angleRange, precision, edgeDetect)));
+            return ocx.SkewDetection(resampleWidth, angleRange, precision, edgeDetect);
         }
         
         /// <summary>
@@ -531,7 +531,7 @@ namespace AxImageEnXLibrary
             if ((this.ocx == null)) {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("CaptureFromScreen", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            this.ocx.CaptureFromScreen(0, ((int)(-1)));
+            this.ocx.CaptureFromScreen(0, -1);
         }
         
         /// <summary>

@@ -405,7 +405,7 @@ namespace AxImageEnXLibrary {
                 // The component stores colours as a 32-bit OLE colour, which ComAliasName marks as
                 // UInt32. GetColorFromOleColor turns it into a Color on the way out, so callers
                 // never handle the raw OLE value.
-                return ((System.Drawing.Color)(AxHost.GetColorFromOleColor(this.ocx.SelColor1)));
+                return AxHost.GetColorFromOleColor(this.ocx.SelColor1);
             }
             set {
                 if ((this.ocx == null)) {
@@ -425,7 +425,7 @@ namespace AxImageEnXLibrary {
                 if ((this.ocx == null)) {
                     throw new InvalidActiveXStateException("SelColor2", ActiveXInvokeKind.PropertyGet);
                 }
-                return ((System.Drawing.Color)(AxHost.GetColorFromOleColor(this.ocx.SelColor2)));
+                return AxHost.GetColorFromOleColor(this.ocx.SelColor2);
             }
             set {
                 if ((this.ocx == null)) {
@@ -596,7 +596,7 @@ namespace AxImageEnXLibrary {
                 if ((this.ocx == null)) {
                     throw new InvalidActiveXStateException("Background", ActiveXInvokeKind.PropertyGet);
                 }
-                return ((System.Drawing.Color)(AxHost.GetColorFromOleColor(this.ocx.Background)));
+                return AxHost.GetColorFromOleColor(this.ocx.Background);
             }
             set {
                 if ((this.ocx == null)) {
