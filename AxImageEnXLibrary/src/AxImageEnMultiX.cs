@@ -2248,16 +2248,14 @@ namespace AxImageEnXLibrary
 			if (ocx == null)
 				throw new AxHost.InvalidActiveXStateException("AppendSplit", AxHost.ActiveXInvokeKind.MethodInvoke);
 			// Overload that passes 0 as maxCount. Whatever 0 means is decided by the control.
-			System.Int32 result = ocx.AppendSplit(sourceGrid, cellWidth, cellHeight, 0);
-			return result;
+			return ocx.AppendSplit(sourceGrid, cellWidth, cellHeight, 0);
 		}
 
 		public virtual System.Int32 AppendSplit(ImageEnXLibrary.ImageEnX sourceGrid, System.Int32 cellWidth, System.Int32 cellHeight, System.Int32 maxCount)
 		{
 			if (ocx == null)
 				throw new AxHost.InvalidActiveXStateException("AppendSplit", AxHost.ActiveXInvokeKind.MethodInvoke);
-			System.Int32 result = ocx.AppendSplit(sourceGrid, cellWidth, cellHeight, maxCount);
-			return result;
+			return ocx.AppendSplit(sourceGrid, cellWidth, cellHeight, maxCount);
 		}
 
 		public virtual void SetImageRect(System.Int32 idx, ImageEnXLibrary.ImageEnX srcImage, System.Int32 x1, System.Int32 y1, System.Int32 x2, System.Int32 y2)
@@ -2274,13 +2272,11 @@ namespace AxImageEnXLibrary
 			// Overload that supplies the defaults directly: unknown formats allowed, no excluded
 			// extensions, no format detection.
 			Object[] _p= new Object[]{(Object)directory, (Object)true, (Object)"", (Object)false};
-			System.Type  _t= typeof(ImageEnXLibrary.IImageEnMultiX);
 			// The call goes through reflection on the interface instead of a direct call. Any
 			// exception the control raises therefore arrives wrapped in TargetInvocationException,
 			// unlike the four-argument overload. GetMethod by name alone also needs the interface
 			// to declare exactly one member with this name.
-			System.Reflection.MethodInfo _m= _t.GetMethod("FillFromDirectory4");
-			_m.Invoke(ocx, _p);
+			typeof(ImageEnXLibrary.IImageEnMultiX).GetMethod("FillFromDirectory4").Invoke(ocx, _p);
 		}
 
 		public virtual void FillFromDirectory4(System.String directory, System.Boolean allowUnknownFormats, System.String excludeExtensions, System.Boolean detectFileFormat)
@@ -2444,8 +2440,7 @@ namespace AxImageEnXLibrary
 		{
 			if (ocx == null)
 				throw new AxHost.InvalidActiveXStateException("IsVisible", AxHost.ActiveXInvokeKind.MethodInvoke);
-			System.Boolean result = ocx.IsVisible(idx);
-			return result;
+			return ocx.IsVisible(idx);
 		}
 
 		public virtual void PrepareSpaceFor(System.Int32 width, System.Int32 height, System.Int32 bitCount, System.Int32 imageCount)
@@ -2464,9 +2459,7 @@ namespace AxImageEnXLibrary
 			// default for unknown formats differs from the FillFromDirectory2 and
 			// FillFromDirectory4 defaults, which pass true.
 			Object[] _p= new Object[]{(Object)directory, (Object)false, (Object)""};
-			System.Type  _t= typeof(ImageEnXLibrary.IImageEnMultiX);
-			System.Reflection.MethodInfo _m= _t.GetMethod("FillFromDirectory3");
-			_m.Invoke(ocx, _p);
+			typeof(ImageEnXLibrary.IImageEnMultiX).GetMethod("FillFromDirectory3").Invoke(ocx, _p);
 		}
 
 		public virtual void FillFromDirectory3(System.String directory, System.Boolean allowUnknownFormats, System.String excludeExtensions)
@@ -2494,8 +2487,7 @@ namespace AxImageEnXLibrary
 		{
 			if (ocx == null)
 				throw new AxHost.InvalidActiveXStateException("RemoveBlankPages", AxHost.ActiveXInvokeKind.MethodInvoke);
-			System.Int32 result = ocx.RemoveBlankPages(tolerance, complete, leftToRight);
-			return result;
+			return ocx.RemoveBlankPages(tolerance, complete, leftToRight);
 		}
 
 		public virtual void AppendImage3(System.String fileName, ref System.Int32 value)
@@ -2511,8 +2503,7 @@ namespace AxImageEnXLibrary
 		{
 			if (ocx == null)
 				throw new AxHost.InvalidActiveXStateException("SetImageFromFile2", AxHost.ActiveXInvokeKind.MethodInvoke);
-			System.Boolean result = ocx.SetImageFromFile2(idx, fileName, sourceImageIndex);
-			return result;
+			return ocx.SetImageFromFile2(idx, fileName, sourceImageIndex);
 		}
 
 		public virtual void TWainSourceSettingsLoad(System.String fileName)
@@ -2526,16 +2517,14 @@ namespace AxImageEnXLibrary
 		{
 			if (ocx == null)
 				throw new AxHost.InvalidActiveXStateException("IOPropertyDICOMGetTagString", AxHost.ActiveXInvokeKind.MethodInvoke);
-			System.String result = ocx.IOPropertyDICOMGetTagString(imageIndex, tagIndex);
-			return result;
+			return ocx.IOPropertyDICOMGetTagString(imageIndex, tagIndex);
 		}
 
 		public virtual System.Int32 IOPropertyDICOMIndexOf(System.Int32 imageIndex, System.Int32 group, System.Int32 element)
 		{
 			if (ocx == null)
 				throw new AxHost.InvalidActiveXStateException("IOPropertyDICOMIndexOf", AxHost.ActiveXInvokeKind.MethodInvoke);
-			System.Int32 result = ocx.IOPropertyDICOMIndexOf(imageIndex, group, element);
-			return result;
+			return ocx.IOPropertyDICOMIndexOf(imageIndex, group, element);
 		}
 
 		public virtual void LoadFromFileDICOM(System.String fileName)
@@ -2624,16 +2613,14 @@ namespace AxImageEnXLibrary
 		{
 			if (ocx == null)
 				throw new AxHost.InvalidActiveXStateException("PrinterSetup", AxHost.ActiveXInvokeKind.MethodInvoke);
-			System.Boolean result = ocx.PrinterSetup();
-			return result;
+			return ocx.PrinterSetup();
 		}
 
 		public virtual System.String PrintersGetName(System.Int32 index)
 		{
 			if (ocx == null)
 				throw new AxHost.InvalidActiveXStateException("PrintersGetName", AxHost.ActiveXInvokeKind.MethodInvoke);
-			System.String result = ocx.PrintersGetName(index);
-			return result;
+			return ocx.PrintersGetName(index);
 		}
 
 		public virtual void PrintNewPage()
@@ -2673,18 +2660,14 @@ namespace AxImageEnXLibrary
 			// 1, no extra filters, single selection. The result is cast to string, and exceptions
 			// arrive wrapped in TargetInvocationException.
 			Object[] _p= new Object[]{(Object)"", (Object)"", (Object)true, (Object)1, (Object)"", (Object)false};
-			System.Type  _t= typeof(ImageEnXLibrary.IImageEnMultiX);
-			System.Reflection.MethodInfo _m= _t.GetMethod("ExecuteOpenDialog2");
-			System.String result = (System.String) _m.Invoke(ocx, _p);
-			return result;
+			return (System.String) typeof(ImageEnXLibrary.IImageEnMultiX).GetMethod("ExecuteOpenDialog2").Invoke(ocx, _p);
 		}
 
 		public virtual System.String ExecuteOpenDialog2(System.String initialDir, System.String initialFileName, System.Boolean alwaysAnimate, System.Int32 filterIndex, System.String extendedFilters, System.Boolean multiSelect)
 		{
 			if (ocx == null)
 				throw new AxHost.InvalidActiveXStateException("ExecuteOpenDialog2", AxHost.ActiveXInvokeKind.MethodInvoke);
-			System.String result = ocx.ExecuteOpenDialog2(initialDir, initialFileName, alwaysAnimate, filterIndex, extendedFilters, multiSelect);
-			return result;
+			return ocx.ExecuteOpenDialog2(initialDir, initialFileName, alwaysAnimate, filterIndex, extendedFilters, multiSelect);
 		}
 
 		public virtual void LoadFromFiles(System.String fileNames)
@@ -2706,8 +2689,7 @@ namespace AxImageEnXLibrary
 		{
 			if (ocx == null)
 				throw new AxHost.InvalidActiveXStateException("GetPPParameter", AxHost.ActiveXInvokeKind.MethodInvoke);
-			System.String result = ocx.GetPPParameter(prop);
-			return result;
+			return ocx.GetPPParameter(prop);
 		}
 
 		public virtual void PPParameterLoad(System.String fileName)
@@ -2764,8 +2746,7 @@ namespace AxImageEnXLibrary
 		{
 			if (ocx == null)
 				throw new AxHost.InvalidActiveXStateException("IOPropertyDICOMCount", AxHost.ActiveXInvokeKind.MethodInvoke);
-			System.Int32 result = ocx.IOPropertyDICOMCount(imageIndex);
-			return result;
+			return ocx.IOPropertyDICOMCount(imageIndex);
 		}
 
 		public virtual void IOPropertyDICOMDeleteTag(System.Int32 imageIndex, System.Int32 tagIndex)
@@ -2782,18 +2763,14 @@ namespace AxImageEnXLibrary
 			// Reflection call with an empty task name, no annotations and an empty caption. The
 			// returned object is unboxed to bool.
 			Object[] _p= new Object[]{(Object)"", (Object)false, (Object)""};
-			System.Type  _t= typeof(ImageEnXLibrary.IImageEnMultiX);
-			System.Reflection.MethodInfo _m= _t.GetMethod("DoPrintPreviewDialog");
-			System.Boolean result = (System.Boolean) _m.Invoke(ocx, _p);
-			return result;
+			return (System.Boolean) typeof(ImageEnXLibrary.IImageEnMultiX).GetMethod("DoPrintPreviewDialog").Invoke(ocx, _p);
 		}
 
 		public virtual System.Boolean DoPrintPreviewDialog(System.String taskName, System.Boolean printAnnotations, System.String caption)
 		{
 			if (ocx == null)
 				throw new AxHost.InvalidActiveXStateException("DoPrintPreviewDialog", AxHost.ActiveXInvokeKind.MethodInvoke);
-			System.Boolean result = ocx.DoPrintPreviewDialog(taskName, printAnnotations, caption);
-			return result;
+			return ocx.DoPrintPreviewDialog(taskName, printAnnotations, caption);
 		}
 
 		/// <summary>
@@ -2873,16 +2850,14 @@ namespace AxImageEnXLibrary
 		{
 			if (ocx == null)
 				throw new AxHost.InvalidActiveXStateException("WIAShowDialog", AxHost.ActiveXInvokeKind.MethodInvoke);
-			System.Boolean result = ocx.WIAShowDialog();
-			return result;
+			return ocx.WIAShowDialog();
 		}
 
 		public virtual System.String GetThumbnailTextCaption(System.Int32 idx, System.Int32 position)
 		{
 			if (ocx == null)
 				throw new AxHost.InvalidActiveXStateException("GetThumbnailTextCaption", AxHost.ActiveXInvokeKind.MethodInvoke);
-			System.String result = ocx.GetThumbnailTextCaption(idx, position);
-			return result;
+			return ocx.GetThumbnailTextCaption(idx, position);
 		}
 
 		public virtual void FillFromDirectory(System.String directory)
@@ -2905,16 +2880,14 @@ namespace AxImageEnXLibrary
 				throw new AxHost.InvalidActiveXStateException("GetMultiSelectedImages", AxHost.ActiveXInvokeKind.MethodInvoke);
 			// The argument is a position in the multi-selection list, from 0 up to
 			// GetMultiSelectedImagesCount() minus one. The result is an image index.
-			System.Int32 result = ocx.GetMultiSelectedImages(idx);
-			return result;
+			return ocx.GetMultiSelectedImages(idx);
 		}
 
 		public virtual System.Int32 GetMultiSelectedImagesCount()
 		{
 			if (ocx == null)
 				throw new AxHost.InvalidActiveXStateException("GetMultiSelectedImagesCount", AxHost.ActiveXInvokeKind.MethodInvoke);
-			System.Int32 result = ocx.GetMultiSelectedImagesCount();
-			return result;
+			return ocx.GetMultiSelectedImagesCount();
 		}
 
 		public virtual void UnSelectImage(System.Int32 idx)
@@ -2935,16 +2908,14 @@ namespace AxImageEnXLibrary
 		{
 			if (ocx == null)
 				throw new AxHost.InvalidActiveXStateException("GetImageOriginalWidth", AxHost.ActiveXInvokeKind.MethodInvoke);
-			System.Int32 result = ocx.GetImageOriginalWidth(idx);
-			return result;
+			return ocx.GetImageOriginalWidth(idx);
 		}
 
 		public virtual System.Int32 GetImageOriginalHeight(System.Int32 idx)
 		{
 			if (ocx == null)
 				throw new AxHost.InvalidActiveXStateException("GetImageOriginalHeight", AxHost.ActiveXInvokeKind.MethodInvoke);
-			System.Int32 result = ocx.GetImageOriginalHeight(idx);
-			return result;
+			return ocx.GetImageOriginalHeight(idx);
 		}
 
 		public virtual System.String ExecuteOpenDialog()
@@ -2954,18 +2925,14 @@ namespace AxImageEnXLibrary
 			// Reflection call with the same defaults as ExecuteOpenDialog2, minus the multi-select
 			// flag.
 			Object[] _p= new Object[]{(Object)"", (Object)"", (Object)true, (Object)1, (Object)""};
-			System.Type  _t= typeof(ImageEnXLibrary.IImageEnMultiX);
-			System.Reflection.MethodInfo _m= _t.GetMethod("ExecuteOpenDialog");
-			System.String result = (System.String) _m.Invoke(ocx, _p);
-			return result;
+			return (System.String) typeof(ImageEnXLibrary.IImageEnMultiX).GetMethod("ExecuteOpenDialog").Invoke(ocx, _p);
 		}
 
 		public virtual System.String ExecuteOpenDialog(System.String initialDir, System.String initialFileName, System.Boolean alwaysAnimate, System.Int32 filterIndex, System.String extendedFilters)
 		{
 			if (ocx == null)
 				throw new AxHost.InvalidActiveXStateException("ExecuteOpenDialog", AxHost.ActiveXInvokeKind.MethodInvoke);
-			System.String result = ocx.ExecuteOpenDialog(initialDir, initialFileName, alwaysAnimate, filterIndex, extendedFilters);
-			return result;
+			return ocx.ExecuteOpenDialog(initialDir, initialFileName, alwaysAnimate, filterIndex, extendedFilters);
 		}
 
 		public virtual System.String ExecuteSaveDialog()
@@ -2975,18 +2942,14 @@ namespace AxImageEnXLibrary
 			// Reflection call with an empty folder and file name, filter index 1 and no extra
 			// filters.
 			Object[] _p= new Object[]{(Object)"", (Object)"", (Object)true, (Object)1, (Object)""};
-			System.Type  _t= typeof(ImageEnXLibrary.IImageEnMultiX);
-			System.Reflection.MethodInfo _m= _t.GetMethod("ExecuteSaveDialog");
-			System.String result = (System.String) _m.Invoke(ocx, _p);
-			return result;
+			return (System.String) typeof(ImageEnXLibrary.IImageEnMultiX).GetMethod("ExecuteSaveDialog").Invoke(ocx, _p);
 		}
 
 		public virtual System.String ExecuteSaveDialog(System.String initialDir, System.String initialFileName, System.Boolean alwaysAnimate, System.Int32 filterIndex, System.String extendedFilters)
 		{
 			if (ocx == null)
 				throw new AxHost.InvalidActiveXStateException("ExecuteSaveDialog", AxHost.ActiveXInvokeKind.MethodInvoke);
-			System.String result = ocx.ExecuteSaveDialog(initialDir, initialFileName, alwaysAnimate, filterIndex, extendedFilters);
-			return result;
+			return ocx.ExecuteSaveDialog(initialDir, initialFileName, alwaysAnimate, filterIndex, extendedFilters);
 		}
 
 		public virtual System.Boolean AcquireOpen()
@@ -2994,8 +2957,7 @@ namespace AxImageEnXLibrary
 			if (ocx == null)
 				throw new AxHost.InvalidActiveXStateException("AcquireOpen", AxHost.ActiveXInvokeKind.MethodInvoke);
 			// Opens the acquisition source. Pair it with AcquireClose.
-			System.Boolean result = ocx.AcquireOpen();
-			return result;
+			return ocx.AcquireOpen();
 		}
 
 		public virtual void AcquireClose()
@@ -3009,8 +2971,7 @@ namespace AxImageEnXLibrary
 		{
 			if (ocx == null)
 				throw new AxHost.InvalidActiveXStateException("IsSelected", AxHost.ActiveXInvokeKind.MethodInvoke);
-			System.Boolean result = ocx.IsSelected(idx);
-			return result;
+			return ocx.IsSelected(idx);
 		}
 
 		public virtual void UpdateTWainProperties()
@@ -3024,16 +2985,14 @@ namespace AxImageEnXLibrary
 		{
 			if (ocx == null)
 				throw new AxHost.InvalidActiveXStateException("LoadTWainProperties", AxHost.ActiveXInvokeKind.MethodInvoke);
-			System.Boolean result = ocx.LoadTWainProperties();
-			return result;
+			return ocx.LoadTWainProperties();
 		}
 
 		public virtual System.Int32 GetDefaultTWainSource()
 		{
 			if (ocx == null)
 				throw new AxHost.InvalidActiveXStateException("GetDefaultTWainSource", AxHost.ActiveXInvokeKind.MethodInvoke);
-			System.Int32 result = ocx.GetDefaultTWainSource();
-			return result;
+			return ocx.GetDefaultTWainSource();
 		}
 
 		public virtual void MoveImage(System.Int32 idx, System.Int32 destination)
@@ -3089,8 +3048,7 @@ namespace AxImageEnXLibrary
 		{
 			if (ocx == null)
 				throw new AxHost.InvalidActiveXStateException("GetImageBitCount", AxHost.ActiveXInvokeKind.MethodInvoke);
-			System.Int32 result = ocx.GetImageBitCount(idx);
-			return result;
+			return ocx.GetImageBitCount(idx);
 		}
 
 		public virtual void SetDPI(System.Int32 dpiX, System.Int32 dpiY)
@@ -3104,8 +3062,7 @@ namespace AxImageEnXLibrary
 		{
 			if (ocx == null)
 				throw new AxHost.InvalidActiveXStateException("DrawTextBiDiModeFlagsReadingOnly", AxHost.ActiveXInvokeKind.MethodInvoke);
-			System.Int32 result = ocx.DrawTextBiDiModeFlagsReadingOnly();
-			return result;
+			return ocx.DrawTextBiDiModeFlagsReadingOnly();
 		}
 
 		public virtual void InitiateAction()
@@ -3119,24 +3076,21 @@ namespace AxImageEnXLibrary
 		{
 			if (ocx == null)
 				throw new AxHost.InvalidActiveXStateException("IsRightToLeft", AxHost.ActiveXInvokeKind.MethodInvoke);
-			System.Boolean result = ocx.IsRightToLeft();
-			return result;
+			return ocx.IsRightToLeft();
 		}
 
 		public virtual System.Boolean UseRightToLeftReading()
 		{
 			if (ocx == null)
 				throw new AxHost.InvalidActiveXStateException("UseRightToLeftReading", AxHost.ActiveXInvokeKind.MethodInvoke);
-			System.Boolean result = ocx.UseRightToLeftReading();
-			return result;
+			return ocx.UseRightToLeftReading();
 		}
 
 		public virtual System.Boolean UseRightToLeftScrollBar()
 		{
 			if (ocx == null)
 				throw new AxHost.InvalidActiveXStateException("UseRightToLeftScrollBar", AxHost.ActiveXInvokeKind.MethodInvoke);
-			System.Boolean result = ocx.UseRightToLeftScrollBar();
-			return result;
+			return ocx.UseRightToLeftScrollBar();
 		}
 
 		public virtual void AboutBox()
@@ -3157,8 +3111,7 @@ namespace AxImageEnXLibrary
 		{
 			if (ocx == null)
 				throw new AxHost.InvalidActiveXStateException("GetImagePicture", AxHost.ActiveXInvokeKind.MethodInvoke);
-			System.Object result = ocx.GetImagePicture(idx);
-			return result;
+			return ocx.GetImagePicture(idx);
 		}
 
 		public virtual void SetTempPath(System.String path)
@@ -3203,8 +3156,7 @@ namespace AxImageEnXLibrary
 				throw new AxHost.InvalidActiveXStateException("UnLockPaint", AxHost.ActiveXInvokeKind.MethodInvoke);
 			// The return value comes from the control. It appears to be the remaining lock count,
 			// as LockPaintCount reports.
-			System.Int32 result = ocx.UnLockPaint();
-			return result;
+			return ocx.UnLockPaint();
 		}
 
 		public virtual void UpdateImage(System.Int32 idx)
@@ -3225,8 +3177,7 @@ namespace AxImageEnXLibrary
 		{
 			if (ocx == null)
 				throw new AxHost.InvalidActiveXStateException("AppendImage", AxHost.ActiveXInvokeKind.MethodInvoke);
-			System.Int32 result = ocx.AppendImage();
-			return result;
+			return ocx.AppendImage();
 		}
 
 		public virtual void DeleteImage(System.Int32 idx)
@@ -3247,8 +3198,7 @@ namespace AxImageEnXLibrary
 		{
 			if (ocx == null)
 				throw new AxHost.InvalidActiveXStateException("SetImageFromFile", AxHost.ActiveXInvokeKind.MethodInvoke);
-			System.Boolean result = ocx.SetImageFromFile(idx, fileName);
-			return result;
+			return ocx.SetImageFromFile(idx, fileName);
 		}
 
 		public virtual void Clear()
@@ -3269,16 +3219,14 @@ namespace AxImageEnXLibrary
 		{
 			if (ocx == null)
 				throw new AxHost.InvalidActiveXStateException("GetImageVisibility", AxHost.ActiveXInvokeKind.MethodInvoke);
-			System.Int32 result = ocx.GetImageVisibility(idx);
-			return result;
+			return ocx.GetImageVisibility(idx);
 		}
 
 		public virtual System.Int32 ImageAtPos(System.Int32 x, System.Int32 y)
 		{
 			if (ocx == null)
 				throw new AxHost.InvalidActiveXStateException("ImageAtPos", AxHost.ActiveXInvokeKind.MethodInvoke);
-			System.Int32 result = ocx.ImageAtPos(x, y);
-			return result;
+			return ocx.ImageAtPos(x, y);
 		}
 
 		public virtual void DeSelect()
@@ -3330,9 +3278,7 @@ namespace AxImageEnXLibrary
 			// Reflection call passing an empty codec name, with the usual
 			// TargetInvocationException wrapping.
 			Object[] _p= new Object[]{(Object)nf, (Object)""};
-			System.Type  _t= typeof(ImageEnXLibrary.IImageEnMultiX);
-			System.Reflection.MethodInfo _m= _t.GetMethod("SaveToFileAVI");
-			_m.Invoke(ocx, _p);
+			typeof(ImageEnXLibrary.IImageEnMultiX).GetMethod("SaveToFileAVI").Invoke(ocx, _p);
 		}
 
 		public virtual void SaveToFileAVI(System.String nf, System.String codec)
@@ -3348,16 +3294,14 @@ namespace AxImageEnXLibrary
 				throw new AxHost.InvalidActiveXStateException("SelectAcquireSource", AxHost.ActiveXInvokeKind.MethodInvoke);
 			// Passes 0 as the api code, leaving the choice of source API to the control's meaning
 			// of 0.
-			System.Boolean result = ocx.SelectAcquireSource(0);
-			return result;
+			return ocx.SelectAcquireSource(0);
 		}
 
 		public virtual System.Boolean SelectAcquireSource(System.Int32 api)
 		{
 			if (ocx == null)
 				throw new AxHost.InvalidActiveXStateException("SelectAcquireSource", AxHost.ActiveXInvokeKind.MethodInvoke);
-			System.Boolean result = ocx.SelectAcquireSource(api);
-			return result;
+			return ocx.SelectAcquireSource(api);
 		}
 
 		public virtual System.Boolean Acquire()
@@ -3365,16 +3309,14 @@ namespace AxImageEnXLibrary
 			if (ocx == null)
 				throw new AxHost.InvalidActiveXStateException("Acquire", AxHost.ActiveXInvokeKind.MethodInvoke);
 			// Passes 0 as the api code, as SelectAcquireSource() does.
-			System.Boolean result = ocx.Acquire(0);
-			return result;
+			return ocx.Acquire(0);
 		}
 
 		public virtual System.Boolean Acquire(System.Int32 api)
 		{
 			if (ocx == null)
 				throw new AxHost.InvalidActiveXStateException("Acquire", AxHost.ActiveXInvokeKind.MethodInvoke);
-			System.Boolean result = ocx.Acquire(api);
-			return result;
+			return ocx.Acquire(api);
 		}
 
 		public virtual void LoadFromFile(System.String nf)
@@ -3395,16 +3337,14 @@ namespace AxImageEnXLibrary
 		{
 			if (ocx == null)
 				throw new AxHost.InvalidActiveXStateException("GetClientWidth", AxHost.ActiveXInvokeKind.MethodInvoke);
-			System.Int32 result = ocx.GetClientWidth();
-			return result;
+			return ocx.GetClientWidth();
 		}
 
 		public virtual System.Int32 GetClientHeight()
 		{
 			if (ocx == null)
 				throw new AxHost.InvalidActiveXStateException("GetClientHeight", AxHost.ActiveXInvokeKind.MethodInvoke);
-			System.Int32 result = ocx.GetClientHeight();
-			return result;
+			return ocx.GetClientHeight();
 		}
 
 		public virtual void Paint()
@@ -3432,64 +3372,56 @@ namespace AxImageEnXLibrary
 		{
 			if (ocx == null)
 				throw new AxHost.InvalidActiveXStateException("GetScrollBarProperty", AxHost.ActiveXInvokeKind.MethodInvoke);
-			System.String result = ocx.GetScrollBarProperty(scrollBar, prop);
-			return result;
+			return ocx.GetScrollBarProperty(scrollBar, prop);
 		}
 
 		public virtual System.Int32 GetImageWidth(System.Int32 idx)
 		{
 			if (ocx == null)
 				throw new AxHost.InvalidActiveXStateException("GetImageWidth", AxHost.ActiveXInvokeKind.MethodInvoke);
-			System.Int32 result = ocx.GetImageWidth(idx);
-			return result;
+			return ocx.GetImageWidth(idx);
 		}
 
 		public virtual System.Int32 GetImageHeight(System.Int32 idx)
 		{
 			if (ocx == null)
 				throw new AxHost.InvalidActiveXStateException("GetImageHeight", AxHost.ActiveXInvokeKind.MethodInvoke);
-			System.Int32 result = ocx.GetImageHeight(idx);
-			return result;
+			return ocx.GetImageHeight(idx);
 		}
 
 		public virtual System.Int32 GetImageX(System.Int32 idx)
 		{
 			if (ocx == null)
 				throw new AxHost.InvalidActiveXStateException("GetImageX", AxHost.ActiveXInvokeKind.MethodInvoke);
-			System.Int32 result = ocx.GetImageX(idx);
-			return result;
+			return ocx.GetImageX(idx);
 		}
 
 		public virtual System.Int32 GetImageY(System.Int32 idx)
 		{
 			if (ocx == null)
 				throw new AxHost.InvalidActiveXStateException("GetImageY", AxHost.ActiveXInvokeKind.MethodInvoke);
-			System.Int32 result = ocx.GetImageY(idx);
-			return result;
+			return ocx.GetImageY(idx);
 		}
 
 		public virtual System.Int32 GetImageRow(System.Int32 idx)
 		{
 			if (ocx == null)
 				throw new AxHost.InvalidActiveXStateException("GetImageRow", AxHost.ActiveXInvokeKind.MethodInvoke);
-			System.Int32 result = ocx.GetImageRow(idx);
-			return result;
+			return ocx.GetImageRow(idx);
 		}
 
 		public virtual System.Int32 GetImageCol(System.Int32 idx)
 		{
 			if (ocx == null)
 				throw new AxHost.InvalidActiveXStateException("GetImageCol", AxHost.ActiveXInvokeKind.MethodInvoke);
-			System.Int32 result = ocx.GetImageCol(idx);
-			return result;
+			return ocx.GetImageCol(idx);
 		}
 
 		public virtual System.String GetImageFileName(System.Int32 idx)
 		{
 			if (ocx == null)
 				throw new AxHost.InvalidActiveXStateException("GetImageFileName", AxHost.ActiveXInvokeKind.MethodInvoke);
-			System.String result = ocx.GetImageFileName(idx);
-			return result;
+			return ocx.GetImageFileName(idx);
 		}
 
 		public virtual void SetImageFileName(System.Int32 idx, System.String value)
@@ -3515,8 +3447,7 @@ namespace AxImageEnXLibrary
 			if (ocx == null)
 				throw new AxHost.InvalidActiveXStateException("GetImageBackground", AxHost.ActiveXInvokeKind.MethodInvoke);
 			// The raw OLE color is converted before it is returned.
-			System.UInt32 result = ocx.GetImageBackground(idx);
-			return GetColorFromOleColor(result);
+			return GetColorFromOleColor(ocx.GetImageBackground(idx));
 		}
 
 		public virtual void SetImageDelayTime(System.Int32 idx, System.Int32 value)
@@ -3530,8 +3461,7 @@ namespace AxImageEnXLibrary
 		{
 			if (ocx == null)
 				throw new AxHost.InvalidActiveXStateException("GetImageDelayTime", AxHost.ActiveXInvokeKind.MethodInvoke);
-			System.Int32 result = ocx.GetImageDelayTime(idx);
-			return result;
+			return ocx.GetImageDelayTime(idx);
 		}
 
 		public virtual void Seek(System.Int32 pos)
@@ -3552,8 +3482,7 @@ namespace AxImageEnXLibrary
 		{
 			if (ocx == null)
 				throw new AxHost.InvalidActiveXStateException("GetMouseInteractProperty", AxHost.ActiveXInvokeKind.MethodInvoke);
-			System.String result = ocx.GetMouseInteractProperty(prop);
-			return result;
+			return ocx.GetMouseInteractProperty(prop);
 		}
 
 		public virtual void SetKeyInteractProperty(System.String prop, System.String value)
@@ -3567,16 +3496,14 @@ namespace AxImageEnXLibrary
 		{
 			if (ocx == null)
 				throw new AxHost.InvalidActiveXStateException("GetKeyInteractProperty", AxHost.ActiveXInvokeKind.MethodInvoke);
-			System.String result = ocx.GetKeyInteractProperty(prop);
-			return result;
+			return ocx.GetKeyInteractProperty(prop);
 		}
 
 		public virtual System.String GetIOProperty(System.Int32 idx, System.String prop)
 		{
 			if (ocx == null)
 				throw new AxHost.InvalidActiveXStateException("GetIOProperty", AxHost.ActiveXInvokeKind.MethodInvoke);
-			System.String result = ocx.GetIOProperty(idx, prop);
-			return result;
+			return ocx.GetIOProperty(idx, prop);
 		}
 
 		public virtual void SetIOProperty(System.Int32 idx, System.String prop, System.String value)
@@ -3590,24 +3517,21 @@ namespace AxImageEnXLibrary
 		{
 			if (ocx == null)
 				throw new AxHost.InvalidActiveXStateException("GetIOPropertyCount", AxHost.ActiveXInvokeKind.MethodInvoke);
-			System.Int32 result = ocx.GetIOPropertyCount();
-			return result;
+			return ocx.GetIOPropertyCount();
 		}
 
 		public virtual System.Boolean DoIOPreviews(System.Int32 idx, System.String formats)
 		{
 			if (ocx == null)
 				throw new AxHost.InvalidActiveXStateException("DoIOPreviews", AxHost.ActiveXInvokeKind.MethodInvoke);
-			System.Boolean result = ocx.DoIOPreviews(idx, formats);
-			return result;
+			return ocx.DoIOPreviews(idx, formats);
 		}
 
 		public virtual System.String GetTWainProperty(System.String prop)
 		{
 			if (ocx == null)
 				throw new AxHost.InvalidActiveXStateException("GetTWainProperty", AxHost.ActiveXInvokeKind.MethodInvoke);
-			System.String result = ocx.GetTWainProperty(prop);
-			return result;
+			return ocx.GetTWainProperty(prop);
 		}
 
 		public virtual void SetTWainProperty(System.String prop, System.String value)

@@ -41,8 +41,7 @@ namespace AxImageEnXLibrary
             }
             // The parameterless overload always passes remove = true and options = 1. Calling it
             // is equivalent to RestoreSelection(true, 1).
-            bool retVal = this.ocx.RestoreSelection(true, 1);
-            return retVal;
+            return this.ocx.RestoreSelection(true, 1);
         }
 
         public virtual bool RestoreSelection(bool @remove, int options)
@@ -51,8 +50,7 @@ namespace AxImageEnXLibrary
             {
                 throw new InvalidActiveXStateException("RestoreSelection", AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            bool retVal = this.ocx.RestoreSelection(@remove, options);
-            return retVal;
+            return this.ocx.RestoreSelection(@remove, options);
         }
 
 
@@ -68,12 +66,10 @@ namespace AxImageEnXLibrary
             // or ArgumentException. Keep its entries in step with the three-argument overload
             // below.
             object[] argv = new object[] { "\"255,255,255\"", "\"255,255,255\"", 0 };
-            Type nameclass = typeof(IImageEnX);
-            MethodInfo method = nameclass.GetMethod("SetTransparentColors");
             // Any exception raised by the component reaches the caller wrapped in
             // TargetInvocationException, not as the raw COM exception the direct-call overload
             // throws. Callers that catch COMException will not see failures from this path.
-            method.Invoke(this.ocx, argv);
+            typeof(IImageEnX).GetMethod("SetTransparentColors").Invoke(this.ocx, argv);
         }
 
         /// <summary>
@@ -126,8 +122,7 @@ namespace AxImageEnXLibrary
             {
                 throw new InvalidActiveXStateException("GetHBitmap", AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            int retVal = this.ocx.GetHBitmap();
-            return retVal;
+            return this.ocx.GetHBitmap();
         }
 
         public virtual void SetAlphaValue(int x, int y, int value)
@@ -154,8 +149,7 @@ namespace AxImageEnXLibrary
             {
                 throw new InvalidActiveXStateException("CanvasTextHeight", AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            int retVal = this.ocx.CanvasTextHeight(text);
-            return retVal;
+            return this.ocx.CanvasTextHeight(text);
         }
 
         public virtual void CanvasTextOut(int x, int y, string text)
@@ -173,8 +167,7 @@ namespace AxImageEnXLibrary
             {
                 throw new InvalidActiveXStateException("CanvasTextWidth", AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            int retVal = this.ocx.CanvasTextWidth(text);
-            return retVal;
+            return this.ocx.CanvasTextWidth(text);
         }
 
         /// <summary>
@@ -189,8 +182,7 @@ namespace AxImageEnXLibrary
             }
             // obj is an int identifier handed to the component. No bounds or existence check is
             // made on this side.
-            object retVal = this.ocx.ObjectBitmapGetPicture(obj);
-            return retVal;
+            return this.ocx.ObjectBitmapGetPicture(obj);
         }
 
         public virtual void ObjectBitmapSave(int obj, string fileName)
@@ -211,8 +203,7 @@ namespace AxImageEnXLibrary
             {
                 throw new InvalidActiveXStateException("LayersAdd", AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            int retVal = this.ocx.LayersAdd();
-            return retVal;
+            return this.ocx.LayersAdd();
         }
 
         /// <summary>
@@ -301,11 +292,9 @@ namespace AxImageEnXLibrary
             // of the six-parameter overload below, because Invoke matches them by position, not by
             // name.
             object[] argv = new object[] { x, y, 20, "255,255,0", "255,255,255", 10 };
-            Type nameclass = typeof(IImageEnX);
-            MethodInfo method = nameclass.GetMethod("PaintPenMarker");
             // As with SetTransparentColors, errors from the component surface as
             // TargetInvocationException here. The explicit overload lets them through directly.
-            method.Invoke(this.ocx, argv);
+            typeof(IImageEnX).GetMethod("PaintPenMarker").Invoke(this.ocx, argv);
         }
 
         public virtual void PaintPenMarker(int x, int y, int width, string color, string backgroundColor, int tolerance)
@@ -377,8 +366,7 @@ namespace AxImageEnXLibrary
             {
                 throw new InvalidActiveXStateException("IEGetInternalObj", AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            int retVal = this.ocx.IEGetInternalObj(selector);
-            return retVal;
+            return this.ocx.IEGetInternalObj(selector);
         }
 
         public virtual void CanvasEllipse(int x1, int y1, int x2, int y2)
@@ -521,8 +509,7 @@ namespace AxImageEnXLibrary
             {
                 throw new InvalidActiveXStateException("GetImageDC", AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            int retVal = this.ocx.GetImageDC();
-            return retVal;
+            return this.ocx.GetImageDC();
         }
 
         /// <summary>
@@ -535,8 +522,7 @@ namespace AxImageEnXLibrary
             {
                 throw new InvalidActiveXStateException("AcquireOpen", AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            bool retVal = this.ocx.AcquireOpen();
-            return retVal;
+            return this.ocx.AcquireOpen();
         }
 
         public virtual void AcquireClose()
@@ -563,8 +549,7 @@ namespace AxImageEnXLibrary
             {
                 throw new InvalidActiveXStateException("CreateImageFromSelectedArea", AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            int retVal = this.ocx.CreateImageFromSelectedArea();
-            return retVal;
+            return this.ocx.CreateImageFromSelectedArea();
         }
 
         public virtual void SelectEllipse(int centerX, int centerY, int width, int height)
@@ -636,8 +621,7 @@ namespace AxImageEnXLibrary
             {
                 throw new InvalidActiveXStateException("CreatePolygonFromEdge", AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            int retVal = this.ocx.CreatePolygonFromEdge(x, y, maxfilter, tolerance);
-            return retVal;
+            return this.ocx.CreatePolygonFromEdge(x, y, maxfilter, tolerance);
         }
 
         /// <summary>
@@ -650,8 +634,7 @@ namespace AxImageEnXLibrary
             {
                 throw new InvalidActiveXStateException("GetPolylineLen", AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            double retVal = this.ocx.GetPolylineLen(hobj);
-            return retVal;
+            return this.ocx.GetPolylineLen(hobj);
         }
 
         public virtual double GetPolylineArea(int hobj)
@@ -660,8 +643,7 @@ namespace AxImageEnXLibrary
             {
                 throw new InvalidActiveXStateException("GetPolylineArea", AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            double retVal = this.ocx.GetPolylineArea(hobj);
-            return retVal;
+            return this.ocx.GetPolylineArea(hobj);
         }
 
         public virtual void SetSelectedPixelsColor(string color)
@@ -744,8 +726,7 @@ namespace AxImageEnXLibrary
             {
                 throw new InvalidActiveXStateException("PrintersGetName", AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            string retVal = this.ocx.PrintersGetName(index);
-            return retVal;
+            return this.ocx.PrintersGetName(index);
         }
 
         public virtual void RemoveAlphaChannel()
@@ -798,8 +779,7 @@ namespace AxImageEnXLibrary
             {
                 throw new InvalidActiveXStateException("IsKnownFormat", AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            bool retVal = this.ocx.IsKnownFormat(fileName);
-            return retVal;
+            return this.ocx.IsKnownFormat(fileName);
         }
 
         public virtual bool IOPropertyJPEGHasMarker(int marker)
@@ -808,8 +788,7 @@ namespace AxImageEnXLibrary
             {
                 throw new InvalidActiveXStateException("IOPropertyJPEGHasMarker", AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            bool retVal = this.ocx.IOPropertyJPEGHasMarker(marker);
-            return retVal;
+            return this.ocx.IOPropertyJPEGHasMarker(marker);
         }
 
         /// <summary>

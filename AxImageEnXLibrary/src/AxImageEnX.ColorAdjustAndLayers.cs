@@ -111,11 +111,9 @@ namespace AxImageEnXLibrary
 					"\"0,0,0\""};
 			// The method is looked up by name alone, so an added overload of AddInnerShadow on the
 			// interface would make GetMethod throw AmbiguousMatchException.
-			System.Type targ = typeof(ImageEnXLibrary.IImageEnX);
-			System.Reflection.MethodInfo svrResult = targ.GetMethod("AddInnerShadow");
 			// Exceptions raised by the control reach the caller wrapped in
 			// TargetInvocationException, not raised directly as in the other wrappers.
-			svrResult.Invoke(this.ocx, parameters);
+			typeof(ImageEnXLibrary.IImageEnX).GetMethod("AddInnerShadow").Invoke(this.ocx, parameters);
 		}
 		/// <summary>
 		/// Calls the control directly, so callers who need an inner shadow without the reflection
@@ -159,8 +157,7 @@ namespace AxImageEnXLibrary
 			{
 				throw new AxHost.InvalidActiveXStateException("CreatePolygonsFromSelection", AxHost.ActiveXInvokeKind.MethodInvoke);
 			}
-			int retVal = this.ocx.CreatePolygonsFromSelection();
-			return retVal;
+			return this.ocx.CreatePolygonsFromSelection();
 		}
 		public virtual void SetIPParamDefaults()
 		{
@@ -180,8 +177,7 @@ namespace AxImageEnXLibrary
 			{
 				throw new AxHost.InvalidActiveXStateException("DShowGetAudioInputs", AxHost.ActiveXInvokeKind.MethodInvoke);
 			}
-			string retVal = this.ocx.DShowGetAudioInputs(index);
-			return retVal;
+			return this.ocx.DShowGetAudioInputs(index);
 		}
 		public virtual int DShowGetAudioInputsCount()
 		{
@@ -189,8 +185,7 @@ namespace AxImageEnXLibrary
 			{
 				throw new AxHost.InvalidActiveXStateException("DShowGetAudioInputsCount", AxHost.ActiveXInvokeKind.MethodInvoke);
 			}
-			int retVal = this.ocx.DShowGetAudioInputsCount();
-			return retVal;
+			return this.ocx.DShowGetAudioInputsCount();
 		}
 		/// <summary>
 		/// The index is handed on unchecked. Keep it below DShowGetVideoInputsCount.
@@ -201,8 +196,7 @@ namespace AxImageEnXLibrary
 			{
 				throw new AxHost.InvalidActiveXStateException("DShowGetVideoInputs", AxHost.ActiveXInvokeKind.MethodInvoke);
 			}
-			string retVal = this.ocx.DShowGetVideoInputs(index);
-			return retVal;
+			return this.ocx.DShowGetVideoInputs(index);
 		}
 		public virtual int DShowGetVideoInputsCount()
 		{
@@ -210,8 +204,7 @@ namespace AxImageEnXLibrary
 			{
 				throw new AxHost.InvalidActiveXStateException("DShowGetVideoInputsCount", AxHost.ActiveXInvokeKind.MethodInvoke);
 			}
-			int retVal = this.ocx.DShowGetVideoInputsCount();
-			return retVal;
+			return this.ocx.DShowGetVideoInputsCount();
 		}
 		/// <summary>
 		/// The index is handed on unchecked. Keep it below DShowGetVideoCodecsCount.
@@ -222,8 +215,7 @@ namespace AxImageEnXLibrary
 			{
 				throw new AxHost.InvalidActiveXStateException("DShowGetVideoCodecs", AxHost.ActiveXInvokeKind.MethodInvoke);
 			}
-			string retVal = this.ocx.DShowGetVideoCodecs(index);
-			return retVal;
+			return this.ocx.DShowGetVideoCodecs(index);
 		}
 		public virtual int DShowGetVideoCodecsCount()
 		{
@@ -231,8 +223,7 @@ namespace AxImageEnXLibrary
 			{
 				throw new AxHost.InvalidActiveXStateException("DShowGetVideoCodecsCount", AxHost.ActiveXInvokeKind.MethodInvoke);
 			}
-			int retVal = this.ocx.DShowGetVideoCodecsCount();
-			return retVal;
+			return this.ocx.DShowGetVideoCodecsCount();
 		}
 		/// <summary>
 		/// The index is handed on unchecked. Keep it below DShowGetAudioCodecsCount.
@@ -243,8 +234,7 @@ namespace AxImageEnXLibrary
 			{
 				throw new AxHost.InvalidActiveXStateException("DShowGetAudioCodecs", AxHost.ActiveXInvokeKind.MethodInvoke);
 			}
-			string retVal = this.ocx.DShowGetAudioCodecs(index);
-			return retVal;
+			return this.ocx.DShowGetAudioCodecs(index);
 		}
 		public virtual int DShowGetAudioCodecsCount()
 		{
@@ -252,8 +242,7 @@ namespace AxImageEnXLibrary
 			{
 				throw new AxHost.InvalidActiveXStateException("DShowGetAudioCodecsCount", AxHost.ActiveXInvokeKind.MethodInvoke);
 			}
-			int retVal = this.ocx.DShowGetAudioCodecsCount();
-			return retVal;
+			return this.ocx.DShowGetAudioCodecsCount();
 		}
 		/// <summary>
 		/// The device index comes from the DShowGetVideoInputs enumeration. This wrapper does not
@@ -297,8 +286,7 @@ namespace AxImageEnXLibrary
 			{
 				throw new AxHost.InvalidActiveXStateException("ConvYScr2Bmp", AxHost.ActiveXInvokeKind.MethodInvoke);
 			}
-			int retVal = this.ocx.ConvYScr2Bmp(layer, y);
-			return retVal;
+			return this.ocx.ConvYScr2Bmp(layer, y);
 		}
 		public virtual void LoadCursorFromFile(string fileName)
 		{
@@ -334,8 +322,7 @@ namespace AxImageEnXLibrary
 			{
 				throw new AxHost.InvalidActiveXStateException("GetPPParameter", AxHost.ActiveXInvokeKind.MethodInvoke);
 			}
-			string retVal = this.ocx.GetPPParameter(prop);
-			return retVal;
+			return this.ocx.GetPPParameter(prop);
 		}
 		public virtual void SetPPParameter(string prop, string value)
 		{
@@ -460,8 +447,7 @@ namespace AxImageEnXLibrary
 			{
 				throw new AxHost.InvalidActiveXStateException("LayersGetName", AxHost.ActiveXInvokeKind.MethodInvoke);
 			}
-			string retVal = this.ocx.LayersGetName(layer);
-			return retVal;
+			return this.ocx.LayersGetName(layer);
 		}
 		public virtual void LayersSetResampleFilter(int layer, int filter)
 		{
@@ -477,8 +463,7 @@ namespace AxImageEnXLibrary
 			{
 				throw new AxHost.InvalidActiveXStateException("LayersGetResampleFilter", AxHost.ActiveXInvokeKind.MethodInvoke);
 			}
-			int retVal = this.ocx.LayersGetResampleFilter(layer);
-			return retVal;
+			return this.ocx.LayersGetResampleFilter(layer);
 		}
 		public virtual void LayersSetMagnifySource(int layer, int source)
 		{
@@ -494,8 +479,7 @@ namespace AxImageEnXLibrary
 			{
 				throw new AxHost.InvalidActiveXStateException("LayersGetMagnifySource", AxHost.ActiveXInvokeKind.MethodInvoke);
 			}
-			int retVal = this.ocx.LayersGetMagnifySource(layer);
-			return retVal;
+			return this.ocx.LayersGetMagnifySource(layer);
 		}
 		public virtual void LayersSetDrawOuter(int layer, bool value)
 		{
@@ -511,8 +495,7 @@ namespace AxImageEnXLibrary
 			{
 				throw new AxHost.InvalidActiveXStateException("LayersGetDrawOuter", AxHost.ActiveXInvokeKind.MethodInvoke);
 			}
-			bool retVal = this.ocx.LayersGetDrawOuter(layer);
-			return retVal;
+			return this.ocx.LayersGetDrawOuter(layer);
 		}
 		public virtual void LayersSetSelectable(int layer, bool value)
 		{
@@ -528,8 +511,7 @@ namespace AxImageEnXLibrary
 			{
 				throw new AxHost.InvalidActiveXStateException("LayersGetSelectable", AxHost.ActiveXInvokeKind.MethodInvoke);
 			}
-			bool retVal = this.ocx.LayersGetSelectable(layer);
-			return retVal;
+			return this.ocx.LayersGetSelectable(layer);
 		}
 		public virtual void AdjustBrightnessContrastSaturation(int brightness, int contrast, int saturation)
 		{
@@ -676,8 +658,7 @@ namespace AxImageEnXLibrary
 			{
 				throw new AxHost.InvalidActiveXStateException("LayersGetIsMask", AxHost.ActiveXInvokeKind.MethodInvoke);
 			}
-			bool retVal = this.ocx.LayersGetIsMask(index);
-			return retVal;
+			return this.ocx.LayersGetIsMask(index);
 		}
 		public virtual void LayersSetIsMask(int index, bool value)
 		{
@@ -696,8 +677,7 @@ namespace AxImageEnXLibrary
 			{
 				throw new AxHost.InvalidActiveXStateException("LayersCreateFromSelection", AxHost.ActiveXInvokeKind.MethodInvoke);
 			}
-			int retVal = this.ocx.LayersCreateFromSelection();
-			return retVal;
+			return this.ocx.LayersCreateFromSelection();
 		}
 		/// <summary>
 		/// Saves with compression 8. Callers wanting another level must use the two-argument
@@ -729,8 +709,7 @@ namespace AxImageEnXLibrary
 			{
 				throw new AxHost.InvalidActiveXStateException("LoadFromFileAll", AxHost.ActiveXInvokeKind.MethodInvoke);
 			}
-			bool retVal = this.ocx.LoadFromFileAll(fileName);
-			return retVal;
+			return this.ocx.LoadFromFileAll(fileName);
 		}
 		public virtual void MakeTile(int columns, int rows)
 		{
@@ -766,8 +745,7 @@ namespace AxImageEnXLibrary
 			{
 				throw new AxHost.InvalidActiveXStateException("ConvXBmp2Scr", AxHost.ActiveXInvokeKind.MethodInvoke);
 			}
-			int retVal = this.ocx.ConvXBmp2Scr(layer, x);
-			return retVal;
+			return this.ocx.ConvXBmp2Scr(layer, x);
 		}
 		public virtual int ConvYBmp2Scr(int layer, int y)
 		{
@@ -775,8 +753,7 @@ namespace AxImageEnXLibrary
 			{
 				throw new AxHost.InvalidActiveXStateException("ConvYBmp2Scr", AxHost.ActiveXInvokeKind.MethodInvoke);
 			}
-			int retVal = this.ocx.ConvYBmp2Scr(layer, y);
-			return retVal;
+			return this.ocx.ConvYBmp2Scr(layer, y);
 		}
 		public virtual int ConvXScr2Bmp(int layer, int x)
 		{
@@ -784,8 +761,7 @@ namespace AxImageEnXLibrary
 			{
 				throw new AxHost.InvalidActiveXStateException("ConvXScr2Bmp", AxHost.ActiveXInvokeKind.MethodInvoke);
 			}
-			int retVal = this.ocx.ConvXScr2Bmp(layer, x);
-			return retVal;
+			return this.ocx.ConvXScr2Bmp(layer, x);
 		}
 		public virtual void LayersLoadFromFile(string fileName)
 		{
@@ -845,8 +821,7 @@ namespace AxImageEnXLibrary
 			{
 				throw new AxHost.InvalidActiveXStateException("GetIPParameter", AxHost.ActiveXInvokeKind.MethodInvoke);
 			}
-			string retVal = this.ocx.GetIPParameter(prop);
-			return retVal;
+			return this.ocx.GetIPParameter(prop);
 		}
 		public virtual void SetIPParameter(string prop, string value)
 		{

@@ -62,8 +62,7 @@ namespace AxImageEnXLibrary
             }
             // The count is returned unchanged. Use it as the bound for the index passed to
             // AVIGetCodecs and AVIGetCodecsDescription.
-            int ocxRslt = ocx.AVIGetCodecsCount();
-            return ocxRslt;
+            return ocx.AVIGetCodecsCount();
         }
         public virtual string AVIGetCodecs(int index)
         {
@@ -73,8 +72,7 @@ namespace AxImageEnXLibrary
             }
             // index is forwarded without a range check, so out-of-range handling is left to the
             // control.
-            string ocxRslt = ocx.AVIGetCodecs(index);
-            return ocxRslt;
+            return ocx.AVIGetCodecs(index);
         }
         public virtual string AVIGetCodecsDescription(int index)
         {
@@ -82,8 +80,7 @@ namespace AxImageEnXLibrary
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("AVIGetCodecsDescription", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            string ocxRslt = ocx.AVIGetCodecsDescription(index);
-            return ocxRslt;
+            return ocx.AVIGetCodecsDescription(index);
         }
         public virtual void Deinterlace(int mode)
         {
@@ -139,18 +136,15 @@ namespace AxImageEnXLibrary
             paramsArray[3] = true;
             paramsArray[4] = "";
             paramsArray[5] = 100;
-            object[] tempRef_paramsArray = paramsArray;
-            System.Type tempRef_var_Type = typeof(ImageEnXLibrary.IImageEnX);
             // GetMethod looks the method up by name only. If IImageEnX ever gained a second
             // overload with this name, GetMethod would throw AmbiguousMatchException. If the name
-            // did not match, it would return null and the next line would throw a
+            // did not match, it would return null and Invoke would throw a
             // NullReferenceException.
-            System.Reflection.MethodInfo tempRef_var_TheMethodInfo = tempRef_var_Type.GetMethod("AddSoftShadow2");
             // Any exception raised by the control reaches the caller wrapped in a
             // TargetInvocationException. The other overload, which calls ocx directly, does not
             // wrap it, so callers that catch specific COM errors must handle both forms. Values
             // written back to ref parameters end up only in the local array and are discarded.
-            tempRef_var_TheMethodInfo.Invoke(ocx, tempRef_paramsArray);
+            typeof(ImageEnXLibrary.IImageEnX).GetMethod("AddSoftShadow2").Invoke(ocx, paramsArray);
         }
         public virtual void AddSoftShadow2(double radius, int offsetX, int offsetY, bool adaptSize, ref string shadowColor, int intensity)
         {
@@ -182,13 +176,9 @@ namespace AxImageEnXLibrary
             paramsArray[3] = -1;
             paramsArray[4] = -1;
             paramsArray[5] = -1;
-            object[] tempRef_paramsArray = paramsArray;
-            System.Type tempRef_var_Type = typeof(ImageEnXLibrary.IImageEnX);
-            System.Reflection.MethodInfo tempRef_var_TheMethodInfo = tempRef_var_Type.GetMethod("DoIPPreviews3");
             // Invoke returns object, so the result is unboxed to bool. Failures surface as
             // TargetInvocationException, unlike the typed overload below.
-            bool result = (bool)tempRef_var_TheMethodInfo.Invoke(ocx, tempRef_paramsArray);
-            return result;
+            return (bool)typeof(ImageEnXLibrary.IImageEnX).GetMethod("DoIPPreviews3").Invoke(ocx, paramsArray);
         }
         public virtual bool DoIPPreviews3(string effects, bool isResizeable, int formWidth, int formHeight, int formLeft, int formTop)
         {
@@ -198,8 +188,7 @@ namespace AxImageEnXLibrary
             }
             // The typed overload passes arguments by value straight to the interface, so it needs
             // no reflection and exceptions are not wrapped.
-            bool ocxRslt = ocx.DoIPPreviews3(effects, isResizeable, formWidth, formHeight, formLeft, formTop);
-            return ocxRslt;
+            return ocx.DoIPPreviews3(effects, isResizeable, formWidth, formHeight, formLeft, formTop);
         }
         public virtual void AutoImageEnhance3()
         {
@@ -224,8 +213,7 @@ namespace AxImageEnXLibrary
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("LayersCreateFromClipboard", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            int ocxRslt = ocx.LayersCreateFromClipboard();
-            return ocxRslt;
+            return ocx.LayersCreateFromClipboard();
         }
         public virtual void IOPropertyDICOMClear()
         {
@@ -243,8 +231,7 @@ namespace AxImageEnXLibrary
             }
             // The returned index is what IOPropertyDICOMGetTagString and IOPropertyDICOMDeleteTag
             // take.
-            int ocxRslt = ocx.IOPropertyDICOMIndexOf(group, element);
-            return ocxRslt;
+            return ocx.IOPropertyDICOMIndexOf(group, element);
         }
         public virtual string IOPropertyDICOMGetTagString(int index)
         {
@@ -252,8 +239,7 @@ namespace AxImageEnXLibrary
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("IOPropertyDICOMGetTagString", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            string ocxRslt = ocx.IOPropertyDICOMGetTagString(index);
-            return ocxRslt;
+            return ocx.IOPropertyDICOMGetTagString(index);
         }
         public virtual void IOPropertyDICOMDeleteTag(int index)
         {
@@ -271,8 +257,7 @@ namespace AxImageEnXLibrary
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("IOPropertyDICOMCount", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            int ocxRslt = ocx.IOPropertyDICOMCount();
-            return ocxRslt;
+            return ocx.IOPropertyDICOMCount();
         }
         public virtual void LoadFromFileDICOM(string fileName)
         {
@@ -312,8 +297,7 @@ namespace AxImageEnXLibrary
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("GetFileFrameCount", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            int ocxRslt = ocx.GetFileFrameCount(fileName);
-            return ocxRslt;
+            return ocx.GetFileFrameCount(fileName);
         }
         public virtual int ExtToFileFormat(string extension)
         {
@@ -321,8 +305,7 @@ namespace AxImageEnXLibrary
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("ExtToFileFormat", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            int ocxRslt = ocx.ExtToFileFormat(extension);
-            return ocxRslt;
+            return ocx.ExtToFileFormat(extension);
         }
         public virtual string AVISelectCodec()
         {
@@ -330,8 +313,7 @@ namespace AxImageEnXLibrary
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("AVISelectCodec", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            string ocxRslt = ocx.AVISelectCodec();
-            return ocxRslt;
+            return ocx.AVISelectCodec();
         }
         /// <summary>
         /// buffer is an int handed to the control unchanged. The caller must keep the memory it
@@ -353,8 +335,7 @@ namespace AxImageEnXLibrary
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("ReplaceFileGIF", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            int ocxRslt = ocx.ReplaceFileGIF(fileName);
-            return ocxRslt;
+            return ocx.ReplaceFileGIF(fileName);
         }
         public virtual double SkewDetectionFine()
         {
@@ -363,8 +344,7 @@ namespace AxImageEnXLibrary
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("SkewDetectionFine", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
             // Defaults: starting angle 0, resolution 0.1, range 10, maxQuality true.
-            double ocxRslt = ocx.SkewDetectionFine(0d, 0.1d, 10, true);
-            return ocxRslt;
+            return ocx.SkewDetectionFine(0d, 0.1d, 10, true);
         }
         public virtual double SkewDetectionFine(double startingAngle, double resolution, int range, bool maxQuality)
         {
@@ -373,8 +353,7 @@ namespace AxImageEnXLibrary
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("SkewDetectionFine", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
             // Same call as the overload above, with caller-supplied arguments instead of defaults.
-            double ocxRslt = ocx.SkewDetectionFine(startingAngle, resolution, range, maxQuality);
-            return ocxRslt;
+            return ocx.SkewDetectionFine(startingAngle, resolution, range, maxQuality);
         }
         public virtual int CopyObjectTo(int hobj, ImageEnXLibrary.ImageEnX dest)
         {
@@ -384,8 +363,7 @@ namespace AxImageEnXLibrary
             }
             // dest must be a control from ImageEnXLibrary, not this AxHost wrapper. Pass the other
             // wrapper's underlying control object.
-            int ocxRslt = ocx.CopyObjectTo(hobj, dest);
-            return ocxRslt;
+            return ocx.CopyObjectTo(hobj, dest);
         }
         public virtual void CopyAllObjectsTo(ImageEnXLibrary.ImageEnX dest)
         {
@@ -430,8 +408,7 @@ namespace AxImageEnXLibrary
             }
             // The comparison target is another ImageEnX control, and the result comes back as a
             // double.
-            double ocxRslt = ocx.CompareWith(secondImage);
-            return ocxRslt;
+            return ocx.CompareWith(secondImage);
         }
         public virtual double CompareWith2(ImageEnXLibrary.ImageEnX secondImage, ImageEnXLibrary.ImageEnX diffBitmap)
         {
@@ -440,8 +417,7 @@ namespace AxImageEnXLibrary
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("CompareWith2", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
             // diffBitmap is a second ImageEnX passed alongside the comparison target.
-            double ocxRslt = ocx.CompareWith2(secondImage, diffBitmap);
-            return ocxRslt;
+            return ocx.CompareWith2(secondImage, diffBitmap);
         }
         public virtual void CopySelectedRegionTo(ImageEnXLibrary.ImageEnX destination)
         {
@@ -457,8 +433,7 @@ namespace AxImageEnXLibrary
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("GetObjPolylinePoints", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            string ocxRslt = ocx.GetObjPolylinePoints(hobj);
-            return ocxRslt;
+            return ocx.GetObjPolylinePoints(hobj);
         }
         public virtual void RotateAndCrop(double angle)
         {
@@ -484,8 +459,7 @@ namespace AxImageEnXLibrary
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("DShowDisplayPropertyPages", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
             // The two-argument overload passes checkOnly as false.
-            bool ocxRslt = ocx.DShowDisplayPropertyPages(proppages, proptype, false);
-            return ocxRslt;
+            return ocx.DShowDisplayPropertyPages(proppages, proptype, false);
         }
         public virtual bool DShowDisplayPropertyPages(int proppages, int proptype, bool checkOnly)
         {
@@ -493,8 +467,7 @@ namespace AxImageEnXLibrary
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("DShowDisplayPropertyPages", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            bool ocxRslt = ocx.DShowDisplayPropertyPages(proppages, proptype, checkOnly);
-            return ocxRslt;
+            return ocx.DShowDisplayPropertyPages(proppages, proptype, checkOnly);
         }
         public virtual void DShowSetCurrentVideoFormat(int width, int height, string format)
         {
@@ -510,8 +483,7 @@ namespace AxImageEnXLibrary
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("DShowGetCurrentVideoFormatProp", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            string ocxRslt = ocx.DShowGetCurrentVideoFormatProp(prop);
-            return ocxRslt;
+            return ocx.DShowGetCurrentVideoFormatProp(prop);
         }
         public virtual string DShowGetVideoFormatProp(int index, string prop)
         {
@@ -519,8 +491,7 @@ namespace AxImageEnXLibrary
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("DShowGetVideoFormatProp", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            string ocxRslt = ocx.DShowGetVideoFormatProp(index, prop);
-            return ocxRslt;
+            return ocx.DShowGetVideoFormatProp(index, prop);
         }
         public virtual int DShowGetVideoFormatCount()
         {
@@ -529,8 +500,7 @@ namespace AxImageEnXLibrary
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("DShowGetVideoFormatCount", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
             // The upper bound for the index passed to DShowGetVideoFormatProp.
-            int ocxRslt = ocx.DShowGetVideoFormatCount();
-            return ocxRslt;
+            return ocx.DShowGetVideoFormatCount();
         }
         public virtual string DShowGetVideoInputSources(int index)
         {
@@ -538,8 +508,7 @@ namespace AxImageEnXLibrary
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("DShowGetVideoInputSources", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            string ocxRslt = ocx.DShowGetVideoInputSources(index);
-            return ocxRslt;
+            return ocx.DShowGetVideoInputSources(index);
         }
         public virtual int DShowGetVideoInputSourcesCount()
         {
@@ -548,8 +517,7 @@ namespace AxImageEnXLibrary
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("DShowGetVideoInputSourcesCount", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
             // The upper bound for the index passed to DShowGetVideoInputSources.
-            int ocxRslt = ocx.DShowGetVideoInputSourcesCount();
-            return ocxRslt;
+            return ocx.DShowGetVideoInputSourcesCount();
         }
         public virtual bool DShowTunerFindSignal()
         {
@@ -557,8 +525,7 @@ namespace AxImageEnXLibrary
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("DShowTunerFindSignal", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            bool ocxRslt = ocx.DShowTunerFindSignal();
-            return ocxRslt;
+            return ocx.DShowTunerFindSignal();
         }
         public virtual bool DShowStep(int frames)
         {
@@ -566,8 +533,7 @@ namespace AxImageEnXLibrary
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("DShowStep", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            bool ocxRslt = ocx.DShowStep(frames);
-            return ocxRslt;
+            return ocx.DShowStep(frames);
         }
         public virtual ulong DShowConvertTimeFormat(ulong source, int sourceFormat, int targetFormat)
         {
@@ -577,8 +543,7 @@ namespace AxImageEnXLibrary
             }
             // Times are carried as ulong in this overload. DShowConvertTimeFormat2 carries the
             // same conversion as a double.
-            ulong ocxRslt = ocx.DShowConvertTimeFormat(source, sourceFormat, targetFormat);
-            return ocxRslt;
+            return ocx.DShowConvertTimeFormat(source, sourceFormat, targetFormat);
         }
         public virtual double DShowConvertTimeFormat2(double source, int sourceFormat, int targetFormat)
         {
@@ -586,8 +551,7 @@ namespace AxImageEnXLibrary
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("DShowConvertTimeFormat2", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            double ocxRslt = ocx.DShowConvertTimeFormat2(source, sourceFormat, targetFormat);
-            return ocxRslt;
+            return ocx.DShowConvertTimeFormat2(source, sourceFormat, targetFormat);
         }
         public virtual ulong DShowGetAverageTimePerFrame()
         {
@@ -596,8 +560,7 @@ namespace AxImageEnXLibrary
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("DShowGetAverageTimePerFrame", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
             // The ulong form of this value. The ...2 variant below returns a double.
-            ulong ocxRslt = ocx.DShowGetAverageTimePerFrame();
-            return ocxRslt;
+            return ocx.DShowGetAverageTimePerFrame();
         }
         public virtual double DShowGetAverageTimePerFrame2()
         {
@@ -605,8 +568,7 @@ namespace AxImageEnXLibrary
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("DShowGetAverageTimePerFrame2", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            double ocxRslt = ocx.DShowGetAverageTimePerFrame2();
-            return ocxRslt;
+            return ocx.DShowGetAverageTimePerFrame2();
         }
         public virtual string DShowGetNextEvent()
         {
@@ -614,8 +576,7 @@ namespace AxImageEnXLibrary
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("DShowGetNextEvent", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            string ocxRslt = ocx.DShowGetNextEvent();
-            return ocxRslt;
+            return ocx.DShowGetNextEvent();
         }
         public virtual void SetObjPolylinePoints(int hobj, string points)
         {
@@ -635,8 +596,7 @@ namespace AxImageEnXLibrary
             }
             // The short overload passes grayScale false, copyMarkers 2 and updateEXIF true.
             // Callers that need different marker handling must use the full overload.
-            bool ocxRslt = ocx.JpegLosslessTransform2(sourceFile, destFile, transform, false, 2, true);
-            return ocxRslt;
+            return ocx.JpegLosslessTransform2(sourceFile, destFile, transform, false, 2, true);
         }
         public virtual bool JpegLosslessTransform2(string sourceFile, string destFile, int transform, bool grayScale, int copyMarkers, bool updateEXIF)
         {
@@ -644,8 +604,7 @@ namespace AxImageEnXLibrary
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("JpegLosslessTransform2", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            bool ocxRslt = ocx.JpegLosslessTransform2(sourceFile, destFile, transform, grayScale, copyMarkers, updateEXIF);
-            return ocxRslt;
+            return ocx.JpegLosslessTransform2(sourceFile, destFile, transform, grayScale, copyMarkers, updateEXIF);
         }
         public virtual bool DoIPPreviews2()
         {
@@ -663,12 +622,8 @@ namespace AxImageEnXLibrary
             paramsArray[1] = true;
             paramsArray[2] = -1;
             paramsArray[3] = -1;
-            object[] tempRef_paramsArray = paramsArray;
-            System.Type tempRef_var_Type = typeof(ImageEnXLibrary.IImageEnX);
-            System.Reflection.MethodInfo tempRef_var_TheMethodInfo = tempRef_var_Type.GetMethod("DoIPPreviews2");
             // Exceptions from the control arrive wrapped in TargetInvocationException here.
-            bool result = (bool)tempRef_var_TheMethodInfo.Invoke(ocx, tempRef_paramsArray);
-            return result;
+            return (bool)typeof(ImageEnXLibrary.IImageEnX).GetMethod("DoIPPreviews2").Invoke(ocx, paramsArray);
         }
         public virtual bool DoIPPreviews2(string effects, bool isResizeable, int formWidth, int formHeight)
         {
@@ -676,8 +631,7 @@ namespace AxImageEnXLibrary
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("DoIPPreviews2", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            bool ocxRslt = ocx.DoIPPreviews2(effects, isResizeable, formWidth, formHeight);
-            return ocxRslt;
+            return ocx.DoIPPreviews2(effects, isResizeable, formWidth, formHeight);
         }
         public virtual void SetImageDIB2(int bitmapInfo)
         {
@@ -744,8 +698,7 @@ namespace AxImageEnXLibrary
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("DShowIsConnected", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            bool ocxRslt = ocx.DShowIsConnected();
-            return ocxRslt;
+            return ocx.DShowIsConnected();
         }
         public virtual void DShowRun()
         {
@@ -777,8 +730,7 @@ namespace AxImageEnXLibrary
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("DShowGetState", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            int ocxRslt = ocx.DShowGetState();
-            return ocxRslt;
+            return ocx.DShowGetState();
         }
         public virtual ulong DShowGetDuration()
         {
@@ -787,8 +739,7 @@ namespace AxImageEnXLibrary
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("DShowGetDuration", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
             // The ulong form of this value. DShowGetDuration2 returns a double.
-            ulong ocxRslt = ocx.DShowGetDuration();
-            return ocxRslt;
+            return ocx.DShowGetDuration();
         }
         public virtual double DShowGetDuration2()
         {
@@ -796,8 +747,7 @@ namespace AxImageEnXLibrary
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("DShowGetDuration2", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            double ocxRslt = ocx.DShowGetDuration2();
-            return ocxRslt;
+            return ocx.DShowGetDuration2();
         }
         public virtual bool DShowIsEOF()
         {
@@ -805,8 +755,7 @@ namespace AxImageEnXLibrary
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("DShowIsEOF", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            bool ocxRslt = ocx.DShowIsEOF();
-            return ocxRslt;
+            return ocx.DShowIsEOF();
         }
         public virtual void DShowGetSample()
         {

@@ -77,8 +77,7 @@ namespace AxImageEnXLibrary
             // The cast to double and back never changes the value, because every int is exactly
             // representable as a double and rounding a whole number returns it unchanged. The same
             // holds for every Math.Round return below.
-            int ret = this.ocx.GetThreadsCount();
-            return (int) Math.Round((double) ret);
+            return (int) Math.Round((double) this.ocx.GetThreadsCount());
         }
 
         public virtual int CreateImageFromSelectedArea2()
@@ -89,8 +88,7 @@ namespace AxImageEnXLibrary
             }
             // This overload is the same as calling the two-argument version with feather 0 and
             // smooth false.
-            int ret = this.ocx.CreateImageFromSelectedArea2(0, false);
-            return (int) Math.Round((double) ret);
+            return (int) Math.Round((double) this.ocx.CreateImageFromSelectedArea2(0, false));
         }
 
         public virtual int CreateImageFromSelectedArea2(int feather, bool smooth)
@@ -99,8 +97,7 @@ namespace AxImageEnXLibrary
             {
                 throw new AxHost.InvalidActiveXStateException("CreateImageFromSelectedArea2", AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            int ret = this.ocx.CreateImageFromSelectedArea2(feather, smooth);
-            return (int) Math.Round((double) ret);
+            return (int) Math.Round((double) this.ocx.CreateImageFromSelectedArea2(feather, smooth));
         }
 
         public virtual bool MoveContentTo2(ImageEnXLibrary.ImageEnX destination)
@@ -111,8 +108,7 @@ namespace AxImageEnXLibrary
             }
             // The result is returned as the control reports it. Unlike MoveContentTo, this variant
             // gives the caller a success flag.
-            bool ret = this.ocx.MoveContentTo2(destination);
-            return ret;
+            return this.ocx.MoveContentTo2(destination);
         }
 
         public virtual void BeginPostFrames(ImageEnXLibrary.ImageEnX target, int delay, int interval)
@@ -168,8 +164,7 @@ namespace AxImageEnXLibrary
             {
                 throw new AxHost.InvalidActiveXStateException("LayersCreateFromAlpha", AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            int ret = this.ocx.LayersCreateFromAlpha();
-            return (int) Math.Round((double) ret);
+            return (int) Math.Round((double) this.ocx.LayersCreateFromAlpha());
         }
 
         public virtual void CopyRectTo(ImageEnXLibrary.ImageEnX dest, int srcX, int srcY, int dstX, int dstY, int rectWidth, int rectHeight)
@@ -210,8 +205,7 @@ namespace AxImageEnXLibrary
                 throw new AxHost.InvalidActiveXStateException("LayersAdd1", AxHost.ActiveXInvokeKind.MethodInvoke);
             }
             // The returned int is the control's result for the new layer, passed back unchanged.
-            int ret = this.ocx.LayersAdd1(width, height, pixelFormat);
-            return (int) Math.Round((double) ret);
+            return (int) Math.Round((double) this.ocx.LayersAdd1(width, height, pixelFormat));
         }
 
         public virtual int LayersAdd2(string fileName)
@@ -221,8 +215,7 @@ namespace AxImageEnXLibrary
                 throw new AxHost.InvalidActiveXStateException("LayersAdd2", AxHost.ActiveXInvokeKind.MethodInvoke);
             }
             // Same as LayersAdd1, but the layer content comes from the file named by fileName.
-            int ret = this.ocx.LayersAdd2(fileName);
-            return (int) Math.Round((double) ret);
+            return (int) Math.Round((double) this.ocx.LayersAdd2(fileName));
         }
 
         public virtual void TWainSourceSettingsLoad(string fileName)
@@ -298,8 +291,7 @@ namespace AxImageEnXLibrary
             {
                 throw new AxHost.InvalidActiveXStateException("IsClipboardAvailable", AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            bool ret = this.ocx.IsClipboardAvailable();
-            return ret;
+            return this.ocx.IsClipboardAvailable();
         }
 
         public virtual int SeparateObjects_Action(int objects, string action)
@@ -309,8 +301,7 @@ namespace AxImageEnXLibrary
                 throw new AxHost.InvalidActiveXStateException("SeparateObjects_Action", AxHost.ActiveXInvokeKind.MethodInvoke);
             }
             // The action string is forwarded as is, and the count result comes back unchanged.
-            int ret = this.ocx.SeparateObjects_Action(objects, action);
-            return (int) Math.Round((double) ret);
+            return (int) Math.Round((double) this.ocx.SeparateObjects_Action(objects, action));
         }
 
         public virtual void SetHighlightedPixel(int x, int y)
@@ -393,8 +384,7 @@ namespace AxImageEnXLibrary
             {
                 throw new AxHost.InvalidActiveXStateException("CompareHistogramWith", AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            double ret = this.ocx.CompareHistogramWith(secondImage, mode, grayScale);
-            return ret;
+            return this.ocx.CompareHistogramWith(secondImage, mode, grayScale);
         }
 
         public virtual bool MergeSelectionFromFile(string fileName)
@@ -403,8 +393,7 @@ namespace AxImageEnXLibrary
             {
                 throw new AxHost.InvalidActiveXStateException("MergeSelectionFromFile", AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            bool ret = this.ocx.MergeSelectionFromFile(fileName);
-            return ret;
+            return this.ocx.MergeSelectionFromFile(fileName);
         }
 
         public virtual void LoadFromFileBMPRAW(string fileName)
@@ -594,8 +583,7 @@ namespace AxImageEnXLibrary
                 throw new AxHost.InvalidActiveXStateException("SeparateObjects", AxHost.ActiveXInvokeKind.MethodInvoke);
             }
             // The default separation uses quality 4 with mergeCommonAreas true.
-            int ret = this.ocx.SeparateObjects(4, true);
-            return (int) Math.Round((double) ret);
+            return (int) Math.Round((double) this.ocx.SeparateObjects(4, true));
         }
 
         public virtual int SeparateObjects(int quality, bool mergeCommonAreas)
@@ -604,8 +592,7 @@ namespace AxImageEnXLibrary
             {
                 throw new AxHost.InvalidActiveXStateException("SeparateObjects", AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            int ret = this.ocx.SeparateObjects(quality, mergeCommonAreas);
-            return (int) Math.Round((double) ret);
+            return (int) Math.Round((double) this.ocx.SeparateObjects(quality, mergeCommonAreas));
         }
 
         public virtual int SeparateObjects2(int quality, bool mergeCommonAreas, string backgroundColorBegin, string backgroundColorEnd)
@@ -614,8 +601,7 @@ namespace AxImageEnXLibrary
             {
                 throw new AxHost.InvalidActiveXStateException("SeparateObjects2", AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            int ret = this.ocx.SeparateObjects2(quality, mergeCommonAreas, backgroundColorBegin, backgroundColorEnd);
-            return (int) Math.Round((double) ret);
+            return (int) Math.Round((double) this.ocx.SeparateObjects2(quality, mergeCommonAreas, backgroundColorBegin, backgroundColorEnd));
         }
 
         public virtual void LockUpdate()
@@ -672,8 +658,7 @@ namespace AxImageEnXLibrary
             {
                 throw new AxHost.InvalidActiveXStateException("GetPreviewsLogCount", AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            int ret = this.ocx.GetPreviewsLogCount();
-            return (int) Math.Round((double) ret);
+            return (int) Math.Round((double) this.ocx.GetPreviewsLogCount());
         }
 
         public virtual string GetPreviewsLog(int index)
@@ -684,8 +669,7 @@ namespace AxImageEnXLibrary
             }
             // The index should fall between 0 and GetPreviewsLogCount() minus one. This wrapper
             // does not check the range before passing it on.
-            string ret = this.ocx.GetPreviewsLog(index);
-            return ret;
+            return this.ocx.GetPreviewsLog(index);
         }
 
         public virtual void CopyImageTo(ImageEnXLibrary.ImageEnX destination)
@@ -723,8 +707,7 @@ namespace AxImageEnXLibrary
             }
             // hobj is an object handle supplied by the caller. It is forwarded unchecked, and the
             // visibility result comes straight from the control.
-            bool ret = this.ocx.ObjIsVisible(hobj);
-            return ret;
+            return this.ocx.ObjIsVisible(hobj);
         }
 
         public virtual void Encrypt(string passkey)
@@ -785,8 +768,7 @@ namespace AxImageEnXLibrary
                 throw new AxHost.InvalidActiveXStateException("LayersGetRotate", AxHost.ActiveXInvokeKind.MethodInvoke);
             }
             // The rotation getters return exactly what the setter side stores through the control.
-            double ret = this.ocx.LayersGetRotate(layer);
-            return ret;
+            return this.ocx.LayersGetRotate(layer);
         }
 
         public virtual void LayersSetRotateCenterX(int layer, double value)
@@ -804,8 +786,7 @@ namespace AxImageEnXLibrary
             {
                 throw new AxHost.InvalidActiveXStateException("LayersGetRotateCenterX", AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            double ret = this.ocx.LayersGetRotateCenterX(layer);
-            return ret;
+            return this.ocx.LayersGetRotateCenterX(layer);
         }
 
         public virtual void LayersSetRotateCenterY(int layer, double value)
@@ -823,8 +804,7 @@ namespace AxImageEnXLibrary
             {
                 throw new AxHost.InvalidActiveXStateException("LayersGetRotateCenterY", AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            double ret = this.ocx.LayersGetRotateCenterY(layer);
-            return ret;
+            return this.ocx.LayersGetRotateCenterY(layer);
         }
 
         public virtual void LayersFixRotations()

@@ -355,8 +355,7 @@ namespace AxImageEnXLibrary
 			}
 			// The returned index comes straight from the control. No translation or sentinel
 			// handling happens in this wrapper.
-			int result = ocx.GetIndexFromObj(hobj);
-			return result;
+			return ocx.GetIndexFromObj(hobj);
 		}
 
 		/// <summary>
@@ -434,8 +433,7 @@ namespace AxImageEnXLibrary
 			}
 			// The algorithm name and the returned hash string pass through unchanged. An empty or
 			// unknown name reaches the control as is.
-			string result = ocx.GetHash(algorithm);
-			return result;
+			return ocx.GetHash(algorithm);
 		}
 
 		/// <summary>
@@ -462,8 +460,7 @@ namespace AxImageEnXLibrary
 			{
 				throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("CalcAverageRGB", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
 			}
-			string result = ocx.CalcAverageRGB();
-			return result;
+			return ocx.CalcAverageRGB();
 		}
 
 		/// <summary>
@@ -508,8 +505,7 @@ namespace AxImageEnXLibrary
 			}
 			// All six range bounds and both colour strings are forwarded unchecked. Reversed or
 			// out-of-range bounds are handled only by the control.
-			int result = ocx.MatchHSVRange(hueBegin, hueEnd, satBegin, satEnd, valBegin, valEnd, colorizeMatched, matchColor, colorizeNonMatched, nonMatchColor);
-			return result;
+			return ocx.MatchHSVRange(hueBegin, hueEnd, satBegin, satEnd, valBegin, valEnd, colorizeMatched, matchColor, colorizeNonMatched, nonMatchColor);
 		}
 
 		/// <summary>
@@ -587,8 +583,7 @@ namespace AxImageEnXLibrary
 			{
 				throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("ObjIsClipboardAvailable", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
 			}
-			bool result = ocx.ObjIsClipboardAvailable();
-			return result;
+			return ocx.ObjIsClipboardAvailable();
 		}
 
 		/// <summary>
@@ -602,8 +597,7 @@ namespace AxImageEnXLibrary
 			}
 			// The boolean result comes from the control. This wrapper does not throw when it is
 			// false, so callers must check it.
-			bool result = ocx.InjectTIFFEXIF1(fileName, pageIndex);
-			return result;
+			return ocx.InjectTIFFEXIF1(fileName, pageIndex);
 		}
 
 		/// <summary>
@@ -616,8 +610,7 @@ namespace AxImageEnXLibrary
 				throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("InjectTIFFEXIF2", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
 			}
 			// The same rule applies here. A false result is returned, not thrown.
-			bool result = ocx.InjectTIFFEXIF2(inputFileName, outputFileName, pageIndex);
-			return result;
+			return ocx.InjectTIFFEXIF2(inputFileName, outputFileName, pageIndex);
 		}
 
 		/// <summary>
@@ -629,8 +622,7 @@ namespace AxImageEnXLibrary
 			{
 				throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("IsWICAvailable", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
 			}
-			bool result = ocx.IsWICAvailable();
-			return result;
+			return ocx.IsWICAvailable();
 		}
 
 		/// <summary>
@@ -682,8 +674,7 @@ namespace AxImageEnXLibrary
 			}
 			// The row length is returned unchanged from the control. Callers that walk pixel rows
 			// should use this value rather than width times bytes per pixel.
-			int result = ocx.BitmapRowLen();
-			return result;
+			return ocx.BitmapRowLen();
 		}
 
 		/// <summary>
@@ -737,8 +728,7 @@ namespace AxImageEnXLibrary
 			}
 			// The dialog result string is returned exactly as the control produced it. Callers
 			// must handle whatever value it gives when the dialog is cancelled.
-			string result = ocx.ExecuteOpenDialog2(initialDir, initialFileName, alwaysAnimate, filterIndex, extendedFilters, title, filter);
-			return result;
+			return ocx.ExecuteOpenDialog2(initialDir, initialFileName, alwaysAnimate, filterIndex, extendedFilters, title, filter);
 		}
 
 		/// <summary>
@@ -752,8 +742,7 @@ namespace AxImageEnXLibrary
 			}
 			// This follows the same rule as the open dialog. The returned string is passed through
 			// untouched.
-			string result = ocx.ExecuteSaveDialog2(initialDir, initialFileName, alwaysAnimate, filterIndex, extendedFilters, title, filter);
-			return result;
+			return ocx.ExecuteSaveDialog2(initialDir, initialFileName, alwaysAnimate, filterIndex, extendedFilters, title, filter);
 		}
 
 		/// <summary>
@@ -767,8 +756,7 @@ namespace AxImageEnXLibrary
 			}
 			// This overload places the new layer at position (0, 0). The value returned by the
 			// control is passed back unchanged, as it is in the positioned overload.
-			int result = ocx.LayersAdd3(fileName, 0, 0);
-			return result;
+			return ocx.LayersAdd3(fileName, 0, 0);
 		}
 
 		/// <summary>
@@ -781,8 +769,7 @@ namespace AxImageEnXLibrary
 				throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("LayersAdd3", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
 			}
 			// posX and posY are forwarded without bounds checks against the image size.
-			int result = ocx.LayersAdd3(fileName, posX, posY);
-			return result;
+			return ocx.LayersAdd3(fileName, posX, posY);
 		}
         #endregion
 	}

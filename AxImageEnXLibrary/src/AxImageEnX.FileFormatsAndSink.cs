@@ -25,8 +25,7 @@ namespace AxImageEnXLibrary {
             if ((this.ocx == null)) {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("IOPropertyIPTCAdd", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            int retVal = this.ocx.IOPropertyIPTCAdd(recordNumber, dataSet, param3);
-            return retVal;
+            return this.ocx.IOPropertyIPTCAdd(recordNumber, dataSet, param3);
         }
         
         /// <summary>
@@ -55,8 +54,7 @@ namespace AxImageEnXLibrary {
             if ((this.ocx == null)) {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("IOPropertyIPTCIndexOf", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            int retVal = this.ocx.IOPropertyIPTCIndexOf(recordNumber, dataSet);
-            return retVal;
+            return this.ocx.IOPropertyIPTCIndexOf(recordNumber, dataSet);
         }
 
         /// <summary>
@@ -99,8 +97,7 @@ namespace AxImageEnXLibrary {
             if ((this.ocx == null)) {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("LoadFromFileGif", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            int retVal = this.ocx.LoadFromFileGif(nf);
-            return retVal;
+            return this.ocx.LoadFromFileGif(nf);
         }
         
         public virtual void SaveToFileGif(string nf) {
@@ -117,8 +114,7 @@ namespace AxImageEnXLibrary {
             if ((this.ocx == null)) {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("InsertToFileGif", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            int retVal = this.ocx.InsertToFileGif(nf);
-            return retVal;
+            return this.ocx.InsertToFileGif(nf);
         }
         
         public virtual void SaveToFilePCX(string nf) {
@@ -142,8 +138,7 @@ namespace AxImageEnXLibrary {
             if ((this.ocx == null)) {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("LoadFromFileTIFF", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            int retVal = this.ocx.LoadFromFileTIFF(nf);
-            return retVal;
+            return this.ocx.LoadFromFileTIFF(nf);
         }
         
         public virtual void SaveToFileTIFF(string nf) {
@@ -160,8 +155,7 @@ namespace AxImageEnXLibrary {
             if ((this.ocx == null)) {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("InsertToFileTIFF", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            int retVal = this.ocx.InsertToFileTIFF(nf);
-            return retVal;
+            return this.ocx.InsertToFileTIFF(nf);
         }
         
         public virtual void SaveToFileBMP(string nf) {
@@ -307,16 +301,14 @@ namespace AxImageEnXLibrary {
             if ((this.ocx == null)) {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("GetPolySelX", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            int retVal = this.ocx.GetPolySelX(idx);
-            return retVal;
+            return this.ocx.GetPolySelX(idx);
         }
         
         public virtual int GetPolySelY(int idx) {
             if ((this.ocx == null)) {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("GetPolySelY", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            int retVal = this.ocx.GetPolySelY(idx);
-            return retVal;
+            return this.ocx.GetPolySelY(idx);
         }
 
         /// <summary>
@@ -334,8 +326,7 @@ namespace AxImageEnXLibrary {
             if ((this.ocx == null)) {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("GetScrollBarProperty", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            string retVal = this.ocx.GetScrollBarProperty(scrollBar, prop);
-            return retVal;
+            return this.ocx.GetScrollBarProperty(scrollBar, prop);
         }
         
         /// <summary>
@@ -352,8 +343,7 @@ namespace AxImageEnXLibrary {
             if ((this.ocx == null)) {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("GetMouseInteractProperty", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            string retVal = this.ocx.GetMouseInteractProperty(prop);
-            return retVal;
+            return this.ocx.GetMouseInteractProperty(prop);
         }
         
         /// <summary>
@@ -364,16 +354,14 @@ namespace AxImageEnXLibrary {
             if ((this.ocx == null)) {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("GetSelectionCentroidX", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            int retVal = this.ocx.GetSelectionCentroidX();
-            return retVal;
+            return this.ocx.GetSelectionCentroidX();
         }
         
         public virtual int GetSelectionCentroidY() {
             if ((this.ocx == null)) {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("GetSelectionCentroidY", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            int retVal = this.ocx.GetSelectionCentroidY();
-            return retVal;
+            return this.ocx.GetSelectionCentroidY();
         }
         
         /// <summary>
@@ -383,16 +371,14 @@ namespace AxImageEnXLibrary {
             if ((this.ocx == null)) {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("GetObjectsExtentX", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            int retVal = this.ocx.GetObjectsExtentX();
-            return retVal;
+            return this.ocx.GetObjectsExtentX();
         }
         
         public virtual int GetObjectsExtentY() {
             if ((this.ocx == null)) {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("GetObjectsExtentY", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            int retVal = this.ocx.GetObjectsExtentY();
-            return retVal;
+            return this.ocx.GetObjectsExtentY();
         }
         
         /// <summary>
@@ -410,8 +396,7 @@ namespace AxImageEnXLibrary {
             if ((this.ocx == null)) {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("GetObjectProperty", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            string retVal = this.ocx.GetObjectProperty(obj, prop);
-            return retVal;
+            return this.ocx.GetObjectProperty(obj, prop);
         }
 
         public virtual void ObjectBitmapLoad(int obj, string fileName) {
@@ -430,8 +415,7 @@ namespace AxImageEnXLibrary {
             if ((this.ocx == null)) {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("GetSelObjects", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            int retVal = this.ocx.GetSelObjects(idx);
-            return retVal;
+            return this.ocx.GetSelObjects(idx);
         }
         
         /// <summary>
@@ -442,8 +426,7 @@ namespace AxImageEnXLibrary {
             if ((this.ocx == null)) {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("DoIOPreviews", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            bool retVal = this.ocx.DoIOPreviews(formats);
-            return retVal;
+            return this.ocx.DoIOPreviews(formats);
         }
 
         /// <summary>
@@ -454,8 +437,7 @@ namespace AxImageEnXLibrary {
             if ((this.ocx == null)) {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("GetIOProperty", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            string retVal = this.ocx.GetIOProperty(prop);
-            return retVal;
+            return this.ocx.GetIOProperty(prop);
         }
         
         public virtual void SetIOProperty(string prop, string value) {

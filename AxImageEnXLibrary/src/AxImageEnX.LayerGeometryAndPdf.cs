@@ -56,8 +56,7 @@ namespace AxImageEnXLibrary {
             }
             // The return value identifies the added plugin's format. Per the summary these
             // identifiers are negative, which keeps them apart from the built-in formats.
-            int retVal = this.ocx.AddExtIOPlugin(libPath);
-            return retVal;
+            return this.ocx.AddExtIOPlugin(libPath);
         }
         
         /// <summary>
@@ -69,8 +68,7 @@ namespace AxImageEnXLibrary {
             }
             // Maps an extension to the control's format code. The result can be passed to
             // FileFormatRemove or other format-based calls.
-            int retVal = this.ocx.FileFormatGetType(extension);
-            return retVal;
+            return this.ocx.FileFormatGetType(extension);
         }
         
         /// <summary>
@@ -356,8 +354,7 @@ namespace AxImageEnXLibrary {
             if ((this.ocx == null)) {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("GetMeasureCoefX", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            double retVal = this.ocx.GetMeasureCoefX();
-            return retVal;
+            return this.ocx.GetMeasureCoefX();
         }
         
         /// <summary>
@@ -368,8 +365,7 @@ namespace AxImageEnXLibrary {
             if ((this.ocx == null)) {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("GetMeasureCoefY", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            double retVal = this.ocx.GetMeasureCoefY();
-            return retVal;
+            return this.ocx.GetMeasureCoefY();
         }
         
         /// <summary>
@@ -380,8 +376,7 @@ namespace AxImageEnXLibrary {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("GetObjDiagLen", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
             // Returns the length of the diagonal of object hobj.
-            double retVal = this.ocx.GetObjDiagLen(hobj);
-            return retVal;
+            return this.ocx.GetObjDiagLen(hobj);
         }
         
         /// <summary>
@@ -392,8 +387,7 @@ namespace AxImageEnXLibrary {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("EnumICOIm", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
             // Returns the number of images in the icon file, 1 for an ordinary icon.
-            int retVal = this.ocx.EnumICOIm(fileName);
-            return retVal;
+            return this.ocx.EnumICOIm(fileName);
         }
         
         /// <summary>
@@ -414,8 +408,7 @@ namespace AxImageEnXLibrary {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("GetAngleValue", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
             // Returns the angle property of object hobj.
-            double retVal = this.ocx.GetAngleValue(hobj);
-            return retVal;
+            return this.ocx.GetAngleValue(hobj);
         }
         
         /// <summary>
@@ -463,8 +456,7 @@ namespace AxImageEnXLibrary {
             }
             // The result is 101 for lossless, 1 to 100 for the JPEG quality, and 0 for an error or
             // unknown. Treat 0 as "no answer", not as the lowest quality.
-            int retVal = this.ocx.CalcJpegFileQuality(fileName);
-            return retVal;
+            return this.ocx.CalcJpegFileQuality(fileName);
         }
         
         /// <summary>
@@ -500,8 +492,7 @@ namespace AxImageEnXLibrary {
             }
             // The value is a buffer address returned as a 32-bit int. It is only meaningful while
             // the bitmap stays unchanged, because edits can move the buffer.
-            int retVal = this.ocx.BitmapScanline(row);
-            return retVal;
+            return this.ocx.BitmapScanline(row);
         }
         
         /// <summary>
@@ -524,8 +515,7 @@ namespace AxImageEnXLibrary {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("EnumDCXIm", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
             // Returns the page count. A plain single-image file gives 1.
-            int retVal = this.ocx.EnumDCXIm(fileName);
-            return retVal;
+            return this.ocx.EnumDCXIm(fileName);
         }
         
         /// <summary>
@@ -582,8 +572,7 @@ namespace AxImageEnXLibrary {
             if ((this.ocx == null)) {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("LayersGetPosX", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            int retVal = this.ocx.LayersGetPosX(layer);
-            return retVal;
+            return this.ocx.LayersGetPosX(layer);
         }
         
         /// <summary>
@@ -605,8 +594,7 @@ namespace AxImageEnXLibrary {
             if ((this.ocx == null)) {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("LayersGetPosY", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            int retVal = this.ocx.LayersGetPosY(layer);
-            return retVal;
+            return this.ocx.LayersGetPosY(layer);
         }
         
         /// <summary>
@@ -626,8 +614,7 @@ namespace AxImageEnXLibrary {
             if ((this.ocx == null)) {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("LayersGetWidth", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            int retVal = this.ocx.LayersGetWidth(layer);
-            return retVal;
+            return this.ocx.LayersGetWidth(layer);
         }
         
         /// <summary>
@@ -647,8 +634,7 @@ namespace AxImageEnXLibrary {
             if ((this.ocx == null)) {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("LayersGetHeight", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            int retVal = this.ocx.LayersGetHeight(layer);
-            return retVal;
+            return this.ocx.LayersGetHeight(layer);
         }
         
         /// <summary>
@@ -712,8 +698,7 @@ namespace AxImageEnXLibrary {
             if ((this.ocx == null)) {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("FindLayerAt", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            int retVal = this.ocx.FindLayerAt(x, y);
-            return retVal;
+            return this.ocx.FindLayerAt(x, y);
         }
         
         /// <summary>
@@ -808,8 +793,7 @@ namespace AxImageEnXLibrary {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("GetDominantColorPercentage", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
             // A value above 50 means a dominant colour is present.
-            double retVal = this.ocx.GetDominantColorPercentage();
-            return retVal;
+            return this.ocx.GetDominantColorPercentage();
         }
         
         /// <summary>
@@ -820,8 +804,7 @@ namespace AxImageEnXLibrary {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("GetAlphaValue", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
             // Returns the alpha value of the pixel at x, y.
-            int retVal = this.ocx.GetAlphaValue(x, y);
-            return retVal;
+            return this.ocx.GetAlphaValue(x, y);
         }
         
         /// <summary>
@@ -832,8 +815,7 @@ namespace AxImageEnXLibrary {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("CalcOrientation", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
             // Uses IPP.OrientationTolerance to work out the offset for the input image.
-            int retVal = this.ocx.CalcOrientation();
-            return retVal;
+            return this.ocx.CalcOrientation();
         }
         
         /// <summary>
@@ -958,8 +940,7 @@ namespace AxImageEnXLibrary {
             if ((this.ocx == null)) {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("GetChannelOffset", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            double retVal = this.ocx.GetChannelOffset(channel);
-            return retVal;
+            return this.ocx.GetChannelOffset(channel);
         }
         
         /// <summary>
@@ -986,8 +967,7 @@ namespace AxImageEnXLibrary {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("WIAShowDialog", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
             // Returns the result of the WIA dialog as a bool.
-            bool retVal = this.ocx.WIAShowDialog();
-            return retVal;
+            return this.ocx.WIAShowDialog();
         }
         
         /// <summary>
@@ -1042,12 +1022,10 @@ namespace AxImageEnXLibrary {
             // ocx.AddSoftShadow call. The array order must match the interface method's parameter
             // order exactly, and each element must convert to the declared parameter type, or
             // Invoke throws an ArgumentException.
-            System.Type myArgType = typeof(ImageEnXLibrary.IImageEnX);
-            System.Reflection.MethodInfo method = myArgType.GetMethod("AddSoftShadow");
             // Invoke wraps any exception thrown inside the control in a TargetInvocationException.
             // Callers that catch COM errors from this method must unwrap InnerException, unlike
             // every other method in this class.
-            method.Invoke(ocx, paramaters);
+            typeof(ImageEnXLibrary.IImageEnX).GetMethod("AddSoftShadow").Invoke(ocx, paramaters);
         }
     }
 }

@@ -32,8 +32,7 @@ namespace AxImageEnXLibrary
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("IsSelObject", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            bool ret = this.ocx.IsSelObject(hobj);
-            return ret;
+            return this.ocx.IsSelObject(hobj);
         }
         public virtual void UnSelObject(int hobj)
         {
@@ -89,8 +88,7 @@ namespace AxImageEnXLibrary
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("AddNewObject", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            int ret = this.ocx.AddNewObject();
-            return ret;
+            return this.ocx.AddNewObject();
         }
         public virtual void CopyObjectsToBack()
         {
@@ -122,8 +120,7 @@ namespace AxImageEnXLibrary
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("DoConfigureSource", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            bool ret = this.ocx.DoConfigureSource();
-            return ret;
+            return this.ocx.DoConfigureSource();
         }
         public virtual bool DoConfigureFormat()
         {
@@ -131,8 +128,7 @@ namespace AxImageEnXLibrary
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("DoConfigureFormat", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            bool ret = this.ocx.DoConfigureFormat();
-            return ret;
+            return this.ocx.DoConfigureFormat();
         }
         public virtual bool DoConfigureDisplay()
         {
@@ -140,8 +136,7 @@ namespace AxImageEnXLibrary
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("DoConfigureDisplay", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            bool ret = this.ocx.DoConfigureDisplay();
-            return ret;
+            return this.ocx.DoConfigureDisplay();
         }
         public virtual bool DoConfigureCompression()
         {
@@ -149,8 +144,7 @@ namespace AxImageEnXLibrary
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("DoConfigureCompression", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            bool ret = this.ocx.DoConfigureCompression();
-            return ret;
+            return this.ocx.DoConfigureCompression();
         }
         public virtual bool StartRecord()
         {
@@ -158,8 +152,7 @@ namespace AxImageEnXLibrary
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("StartRecord", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            bool ret = this.ocx.StartRecord();
-            return ret;
+            return this.ocx.StartRecord();
         }
         public virtual void StopRecord()
         {
@@ -229,11 +222,7 @@ namespace AxImageEnXLibrary
             paramsArray[2] = true;
             paramsArray[3] = 1;
             paramsArray[4] = "";
-            object[] paramsToUse = paramsArray;
-            System.Type iType = typeof(ImageEnXLibrary.IImageEnX);
-            System.Reflection.MethodInfo mInfo = iType.GetMethod("ExecuteOpenDialog");
-            string ret = (string)mInfo.Invoke(this.ocx, paramsToUse);
-            return ret;
+            return (string)typeof(ImageEnXLibrary.IImageEnX).GetMethod("ExecuteOpenDialog").Invoke(this.ocx, paramsArray);
         }
         public virtual string ExecuteOpenDialog(string initialDir, string initialFileName, bool alwaysAnimate, int filterIndex, string extendedFilters)
         {
@@ -241,8 +230,7 @@ namespace AxImageEnXLibrary
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("ExecuteOpenDialog", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            string ret = this.ocx.ExecuteOpenDialog(initialDir, initialFileName, alwaysAnimate, filterIndex, extendedFilters);
-            return ret;
+            return this.ocx.ExecuteOpenDialog(initialDir, initialFileName, alwaysAnimate, filterIndex, extendedFilters);
         }
         public virtual string ExecuteSaveDialog()
         {
@@ -256,11 +244,7 @@ namespace AxImageEnXLibrary
             paramsArray[2] = true;
             paramsArray[3] = 1;
             paramsArray[4] = "";
-            object[] paramsToUse = paramsArray;
-            System.Type iType = typeof(ImageEnXLibrary.IImageEnX);
-            System.Reflection.MethodInfo mInfo = iType.GetMethod("ExecuteSaveDialog");
-            string ret = (string)mInfo.Invoke(this.ocx, paramsToUse);
-            return ret;
+            return (string)typeof(ImageEnXLibrary.IImageEnX).GetMethod("ExecuteSaveDialog").Invoke(this.ocx, paramsArray);
         }
         public virtual string ExecuteSaveDialog(string initialDir, string initialFileName, bool alwaysAnimate, int filterIndex, string extendedFilters)
         {
@@ -268,8 +252,7 @@ namespace AxImageEnXLibrary
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("ExecuteSaveDialog", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            string ret = this.ocx.ExecuteSaveDialog(initialDir, initialFileName, alwaysAnimate, filterIndex, extendedFilters);
-            return ret;
+            return this.ocx.ExecuteSaveDialog(initialDir, initialFileName, alwaysAnimate, filterIndex, extendedFilters);
         }
         public virtual string GetVideoSourceName(int idx)
         {
@@ -277,8 +260,7 @@ namespace AxImageEnXLibrary
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("GetVideoSourceName", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            string ret = this.ocx.GetVideoSourceName(idx);
-            return ret;
+            return this.ocx.GetVideoSourceName(idx);
         }
         public virtual int GetClientWidth()
         {
@@ -286,8 +268,7 @@ namespace AxImageEnXLibrary
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("GetClientWidth", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            int ret = this.ocx.GetClientWidth();
-            return ret;
+            return this.ocx.GetClientWidth();
         }
         public virtual int GetClientHeight()
         {
@@ -295,8 +276,7 @@ namespace AxImageEnXLibrary
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("GetClientHeight", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            int ret = this.ocx.GetClientHeight();
-            return ret;
+            return this.ocx.GetClientHeight();
         }
         public virtual void UpdateImage()
         {
@@ -314,11 +294,7 @@ namespace AxImageEnXLibrary
             }
             object[] paramsArray = new object[1];
             paramsArray[0] = "\"ALL\"";
-            object[] paramsToUse = paramsArray;
-            System.Type iType = typeof(ImageEnXLibrary.IImageEnX);
-            System.Reflection.MethodInfo mInfo = iType.GetMethod("DoIPPreviews");
-            bool ret = (bool)mInfo.Invoke(this.ocx, paramsToUse);
-            return ret;
+            return (bool)typeof(ImageEnXLibrary.IImageEnX).GetMethod("DoIPPreviews").Invoke(this.ocx, paramsArray);
         }
         public virtual bool DoIPPreviews(string effects)
         {
@@ -326,8 +302,7 @@ namespace AxImageEnXLibrary
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("DoIPPreviews", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            bool ret = this.ocx.DoIPPreviews(effects);
-            return ret;
+            return this.ocx.DoIPPreviews(effects);
         }
         public virtual void Clear()
         {
@@ -447,8 +422,7 @@ namespace AxImageEnXLibrary
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("WriteHiddenText", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            int ret = this.ocx.WriteHiddenText(text);
-            return ret;
+            return this.ocx.WriteHiddenText(text);
         }
         public virtual void Maximum(int windowSize)
         {
@@ -488,8 +462,7 @@ namespace AxImageEnXLibrary
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("CalcImageNumColors", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            int ret = this.ocx.CalcImageNumColors();
-            return ret;
+            return this.ocx.CalcImageNumColors();
         }
         public virtual string ReadHiddenText()
         {
@@ -497,8 +470,7 @@ namespace AxImageEnXLibrary
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("ReadHiddenText", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            string ret = this.ocx.ReadHiddenText();
-            return ret;
+            return this.ocx.ReadHiddenText();
         }
         public virtual int GetHiddenDataSpace()
         {
@@ -506,8 +478,7 @@ namespace AxImageEnXLibrary
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("GetHiddenDataSpace", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            int ret = this.ocx.GetHiddenDataSpace();
-            return ret;
+            return this.ocx.GetHiddenDataSpace();
         }
         public virtual void SaveUndo()
         {
@@ -563,8 +534,7 @@ namespace AxImageEnXLibrary
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("Acquire", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            bool ret = this.ocx.Acquire(0);
-            return ret;
+            return this.ocx.Acquire(0);
         }
         public virtual bool Acquire(int api)
         {
@@ -572,8 +542,7 @@ namespace AxImageEnXLibrary
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("Acquire", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            bool ret = this.ocx.Acquire(api);
-            return ret;
+            return this.ocx.Acquire(api);
         }
         public virtual bool SelectAcquireSource()
         {
@@ -581,8 +550,7 @@ namespace AxImageEnXLibrary
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("SelectAcquireSource", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            bool ret = this.ocx.SelectAcquireSource(0);
-            return ret;
+            return this.ocx.SelectAcquireSource(0);
         }
         public virtual bool SelectAcquireSource(int api)
         {
@@ -590,8 +558,7 @@ namespace AxImageEnXLibrary
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("SelectAcquireSource", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            bool ret = this.ocx.SelectAcquireSource(api);
-            return ret;
+            return this.ocx.SelectAcquireSource(api);
         }
         public virtual string GetTWainProperty(string prop)
         {
@@ -599,8 +566,7 @@ namespace AxImageEnXLibrary
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("GetTWainProperty", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            string ret = this.ocx.GetTWainProperty(prop);
-            return ret;
+            return this.ocx.GetTWainProperty(prop);
         }
         public virtual void SetTWainProperty(string prop, string value)
         {
@@ -616,8 +582,7 @@ namespace AxImageEnXLibrary
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("FindFileFormat", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            int ret = this.ocx.FindFileFormat(nf, verifyExtension);
-            return ret;
+            return this.ocx.FindFileFormat(nf, verifyExtension);
         }
         public virtual int DeleteGifIm(string nf, int idx)
         {
@@ -625,8 +590,7 @@ namespace AxImageEnXLibrary
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("DeleteGifIm", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            int ret = this.ocx.DeleteGifIm(nf, idx);
-            return ret;
+            return this.ocx.DeleteGifIm(nf, idx);
         }
         public virtual int DeleteTIFFIm(string nf, int idx)
         {
@@ -634,8 +598,7 @@ namespace AxImageEnXLibrary
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("DeleteTIFFIm", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            int ret = this.ocx.DeleteTIFFIm(nf, idx);
-            return ret;
+            return this.ocx.DeleteTIFFIm(nf, idx);
         }
         public virtual int EnumGifIm(string nf)
         {
@@ -643,8 +606,7 @@ namespace AxImageEnXLibrary
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("EnumGifIm", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            int ret = this.ocx.EnumGifIm(nf);
-            return ret;
+            return this.ocx.EnumGifIm(nf);
         }
         public virtual int EnumTIFFIm(string nf)
         {
@@ -652,8 +614,7 @@ namespace AxImageEnXLibrary
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("EnumTIFFIm", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            int ret = this.ocx.EnumTIFFIm(nf);
-            return ret;
+            return this.ocx.EnumTIFFIm(nf);
         }
         public virtual bool CheckAniGif(string nf)
         {
@@ -661,8 +622,7 @@ namespace AxImageEnXLibrary
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("CheckAniGif", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            bool ret = this.ocx.CheckAniGif(nf);
-            return ret;
+            return this.ocx.CheckAniGif(nf);
         }
         public virtual void Negative()
         {

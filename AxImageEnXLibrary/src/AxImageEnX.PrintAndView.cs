@@ -42,8 +42,7 @@ namespace AxImageEnXLibrary
             if ((this.ocx == null)) {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("JpegLosslessTransform", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            bool pRetVal = this.ocx.JpegLosslessTransform(sourceFile, destFile, transform, grayScale, copyMarkers);
-            return pRetVal;
+            return this.ocx.JpegLosslessTransform(sourceFile, destFile, transform, grayScale, copyMarkers);
         }
         
         /// <summary>
@@ -54,8 +53,7 @@ namespace AxImageEnXLibrary
             if ((this.ocx == null)) {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("GetObjFromIndex", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            int pRetVal = this.ocx.GetObjFromIndex(idx);
-            return pRetVal;
+            return this.ocx.GetObjFromIndex(idx);
         }
         
         /// <summary>
@@ -132,8 +130,7 @@ namespace AxImageEnXLibrary
             if ((this.ocx == null)) {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("SetObjBitmapFromFile", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            bool pRetVal = this.ocx.SetObjBitmapFromFile(hobj, fileName);
-            return pRetVal;
+            return this.ocx.SetObjBitmapFromFile(hobj, fileName);
         }
         
         /// <summary>
@@ -145,8 +142,7 @@ namespace AxImageEnXLibrary
             if ((this.ocx == null)) {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("FindObjectAt", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            int pRetVal = this.ocx.FindObjectAt(x, y);
-            return pRetVal;
+            return this.ocx.FindObjectAt(x, y);
         }
         
         /// <summary>
@@ -162,8 +158,7 @@ namespace AxImageEnXLibrary
             if ((this.ocx == null)) {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("JpegLosslessCut", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            bool pRetVal = this.ocx.JpegLosslessCut(sourceFile, destFile, left, top, right, bottom);
-            return pRetVal;
+            return this.ocx.JpegLosslessCut(sourceFile, destFile, left, top, right, bottom);
         }
         
         /// <summary>
@@ -195,8 +190,7 @@ namespace AxImageEnXLibrary
             if ((this.ocx == null)) {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("OpenAVIFile", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            int pRetVal = this.ocx.OpenAVIFile(fileName);
-            return pRetVal;
+            return this.ocx.OpenAVIFile(fileName);
         }
         
         /// <summary>
@@ -261,8 +255,7 @@ namespace AxImageEnXLibrary
             if ((this.ocx == null)) {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("GetImageDIB", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            int pRetVal = this.ocx.GetImageDIB();
-            return pRetVal;
+            return this.ocx.GetImageDIB();
         }
         
         /// <summary>
@@ -295,8 +288,7 @@ namespace AxImageEnXLibrary
             if ((this.ocx == null)) {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("InjectJpegIPTC", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            bool pRetVal = this.ocx.InjectJpegIPTC(nf);
-            return pRetVal;
+            return this.ocx.InjectJpegIPTC(nf);
         }
         
         /// <summary>
@@ -319,8 +311,7 @@ namespace AxImageEnXLibrary
             if ((this.ocx == null)) {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("IsPointInsideSelection", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            bool pRetVal = this.ocx.IsPointInsideSelection(x, y);
-            return pRetVal;
+            return this.ocx.IsPointInsideSelection(x, y);
         }
         
         /// <summary>
@@ -337,16 +328,7 @@ namespace AxImageEnXLibrary
             paramArray[1] = "";
             paramArray[2] = false;
             paramArray[3] = "";
-            object[] temp_object;
-            temp_object = paramArray;
-            System.Type type0;
-            type0 = typeof(ImageEnXLibrary.IImageEnX);
-            System.Reflection.MethodInfo methodInfo0;
-            methodInfo0 = type0.GetMethod("DoPrintPreviewDialog");
-            bool tempByRefParam0;
-            tempByRefParam0 = ((bool)(methodInfo0.Invoke(this.ocx, temp_object)));
-            bool pRetVal = tempByRefParam0;
-            return pRetVal;
+            return ((bool)(typeof(ImageEnXLibrary.IImageEnX).GetMethod("DoPrintPreviewDialog").Invoke(this.ocx, paramArray)));
         }
         
         /// <summary>
@@ -362,8 +344,7 @@ namespace AxImageEnXLibrary
             if ((this.ocx == null)) {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("DoPrintPreviewDialog", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            bool pRetVal = this.ocx.DoPrintPreviewDialog(dialogType, taskName, printAnnotations, caption);
-            return pRetVal;
+            return this.ocx.DoPrintPreviewDialog(dialogType, taskName, printAnnotations, caption);
         }
         
         /// <summary>
@@ -383,8 +364,7 @@ namespace AxImageEnXLibrary
             if ((this.ocx == null)) {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("PrinterSetup", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            bool pRetVal = this.ocx.PrinterSetup();
-            return pRetVal;
+            return this.ocx.PrinterSetup();
         }
         
         /// <summary>
@@ -424,8 +404,7 @@ namespace AxImageEnXLibrary
             if ((this.ocx == null)) {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("LoadTWainProperties", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            bool pRetVal = this.ocx.LoadTWainProperties();
-            return pRetVal;
+            return this.ocx.LoadTWainProperties();
         }
         
         /// <summary>
@@ -451,8 +430,7 @@ namespace AxImageEnXLibrary
             if ((this.ocx == null)) {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("GetPixel", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            string pRetVal = this.ocx.GetPixel(x, y);
-            return pRetVal;
+            return this.ocx.GetPixel(x, y);
         }
         
         /// <summary>
@@ -463,8 +441,7 @@ namespace AxImageEnXLibrary
             if ((this.ocx == null)) {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("GetDefaultTWainSource", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            int pRetVal = this.ocx.GetDefaultTWainSource();
-            return pRetVal;
+            return this.ocx.GetDefaultTWainSource();
         }
         
         /// <summary>
@@ -563,8 +540,7 @@ namespace AxImageEnXLibrary
             if ((this.ocx == null)) {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("DrawTextBiDiModeFlagsReadingOnly", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            int pRetVal = this.ocx.DrawTextBiDiModeFlagsReadingOnly();
-            return pRetVal;
+            return this.ocx.DrawTextBiDiModeFlagsReadingOnly();
         }
         
         /// <summary>
@@ -584,8 +560,7 @@ namespace AxImageEnXLibrary
             if ((this.ocx == null)) {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("IsRightToLeft", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            bool pRetVal = this.ocx.IsRightToLeft();
-            return pRetVal;
+            return this.ocx.IsRightToLeft();
         }
         
         /// <summary>
@@ -595,8 +570,7 @@ namespace AxImageEnXLibrary
             if ((this.ocx == null)) {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("UseRightToLeftReading", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            bool pRetVal = this.ocx.UseRightToLeftReading();
-            return pRetVal;
+            return this.ocx.UseRightToLeftReading();
         }
         
         /// <summary>
@@ -606,8 +580,7 @@ namespace AxImageEnXLibrary
             if ((this.ocx == null)) {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("UseRightToLeftScrollBar", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            bool pRetVal = this.ocx.UseRightToLeftScrollBar();
-            return pRetVal;
+            return this.ocx.UseRightToLeftScrollBar();
         }
         
         /// <summary>
@@ -638,8 +611,7 @@ namespace AxImageEnXLibrary
             if ((this.ocx == null)) {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("ExtractRed", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            int pRetVal = this.ocx.ExtractRed(rgb);
-            return pRetVal;
+            return this.ocx.ExtractRed(rgb);
         }
         
         /// <summary>
@@ -650,8 +622,7 @@ namespace AxImageEnXLibrary
             if ((this.ocx == null)) {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("ExtractGreen", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            int pRetVal = this.ocx.ExtractGreen(rgb);
-            return pRetVal;
+            return this.ocx.ExtractGreen(rgb);
         }
         
         /// <summary>
@@ -662,8 +633,7 @@ namespace AxImageEnXLibrary
             if ((this.ocx == null)) {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("ExtractBlue", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            int pRetVal = this.ocx.ExtractBlue(rgb);
-            return pRetVal;
+            return this.ocx.ExtractBlue(rgb);
         }
         
         /// <summary>
@@ -685,8 +655,7 @@ namespace AxImageEnXLibrary
             if ((this.ocx == null)) {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("GetSelectedObjectProperty", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            string pRetVal = this.ocx.GetSelectedObjectProperty(prop);
-            return pRetVal;
+            return this.ocx.GetSelectedObjectProperty(prop);
         }
         
         /// <summary>
@@ -698,8 +667,7 @@ namespace AxImageEnXLibrary
             if ((this.ocx == null)) {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("IOPropertyIPTCGet", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            string pRetVal = this.ocx.IOPropertyIPTCGet(idx);
-            return pRetVal;
+            return this.ocx.IOPropertyIPTCGet(idx);
         }
         
         /// <summary>
@@ -711,8 +679,7 @@ namespace AxImageEnXLibrary
             if ((this.ocx == null)) {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("IOPropertyIPTCGetRecordNumber", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            int pRetVal = this.ocx.IOPropertyIPTCGetRecordNumber(idx);
-            return pRetVal;
+            return this.ocx.IOPropertyIPTCGetRecordNumber(idx);
         }
         
         /// <summary>
@@ -724,8 +691,7 @@ namespace AxImageEnXLibrary
             if ((this.ocx == null)) {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("IOPropertyIPTCGetDataSet", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            int pRetVal = this.ocx.IOPropertyIPTCGetDataSet(idx);
-            return pRetVal;
+            return this.ocx.IOPropertyIPTCGetDataSet(idx);
         }
         
         /// <summary>
@@ -748,8 +714,7 @@ namespace AxImageEnXLibrary
             if ((this.ocx == null)) {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("YBmp2Scr", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            int pRetVal = this.ocx.YBmp2Scr(y);
-            return pRetVal;
+            return this.ocx.YBmp2Scr(y);
         }
         
         /// <summary>
@@ -760,8 +725,7 @@ namespace AxImageEnXLibrary
             if ((this.ocx == null)) {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("XBmp2Scr", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            int pRetVal = this.ocx.XBmp2Scr(x);
-            return pRetVal;
+            return this.ocx.XBmp2Scr(x);
         }
         
         /// <summary>
@@ -899,8 +863,7 @@ namespace AxImageEnXLibrary
             if ((this.ocx == null)) {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("UnLockPaint", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            int pRetVal = this.ocx.UnLockPaint();
-            return pRetVal;
+            return this.ocx.UnLockPaint();
         }
         
         /// <summary>
@@ -911,8 +874,7 @@ namespace AxImageEnXLibrary
             if ((this.ocx == null)) {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("YScr2Bmp", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            int pRetVal = this.ocx.YScr2Bmp(y);
-            return pRetVal;
+            return this.ocx.YScr2Bmp(y);
         }
         
         /// <summary>
@@ -923,8 +885,7 @@ namespace AxImageEnXLibrary
             if ((this.ocx == null)) {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("XScr2Bmp", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            int pRetVal = this.ocx.XScr2Bmp(x);
-            return pRetVal;
+            return this.ocx.XScr2Bmp(x);
         }
         
         /// <summary>
@@ -935,8 +896,7 @@ namespace AxImageEnXLibrary
             if ((this.ocx == null)) {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("GetObjFromName", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            int pRetVal = this.ocx.GetObjFromName(oName);
-            return pRetVal;
+            return this.ocx.GetObjFromName(oName);
         }
         
         /// <summary>
@@ -947,8 +907,7 @@ namespace AxImageEnXLibrary
             if ((this.ocx == null)) {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("GetObjFromID", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            int pRetVal = this.ocx.GetObjFromID(oID);
-            return pRetVal;
+            return this.ocx.GetObjFromID(oID);
         }
         
         /// <summary>
@@ -960,8 +919,7 @@ namespace AxImageEnXLibrary
             if ((this.ocx == null)) {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("ImportDXF", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            bool pRetVal = this.ocx.ImportDXF(nf);
-            return pRetVal;
+            return this.ocx.ImportDXF(nf);
         }
         
         /// <summary>
@@ -983,8 +941,7 @@ namespace AxImageEnXLibrary
             if ((this.ocx == null)) {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("LoadFromFileIEV", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            bool pRetVal = this.ocx.LoadFromFileIEV(nf);
-            return pRetVal;
+            return this.ocx.LoadFromFileIEV(nf);
         }
         
         /// <summary>
@@ -1019,8 +976,7 @@ namespace AxImageEnXLibrary
             if ((this.ocx == null)) {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("AnimPolygonNew", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            int pRetVal = this.ocx.AnimPolygonNew(vColor1, vColor2, vAnimated, vSizeable);
-            return pRetVal;
+            return this.ocx.AnimPolygonNew(vColor1, vColor2, vAnimated, vSizeable);
         }
         
         /// <summary>
@@ -1031,8 +987,7 @@ namespace AxImageEnXLibrary
             if ((this.ocx == null)) {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("GetSelectionArea", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            double pRetVal = this.ocx.GetSelectionArea();
-            return pRetVal;
+            return this.ocx.GetSelectionArea();
         }
         
         /// <summary>
@@ -1043,8 +998,7 @@ namespace AxImageEnXLibrary
             if ((this.ocx == null)) {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("GetSelectionLen", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            double pRetVal = this.ocx.GetSelectionLen();
-            return pRetVal;
+            return this.ocx.GetSelectionLen();
         }
         
         /// <summary>
