@@ -60,8 +60,8 @@ namespace AxImageEnXLibrary
 		/// </summary>
 		public event System.EventHandler OnSelectObject
 		{
-			add { i += value; }
-			remove { i -= value; }
+			add { onSelectObjectEvent += value; }
+			remove { onSelectObjectEvent -= value; }
 		}
 
 		/// <summary>
@@ -78,8 +78,8 @@ namespace AxImageEnXLibrary
 		/// </summary>
 		public event System.EventHandler OnVectorialChanged
 		{
-			add { k += value; }
-			remove { k -= value; }
+			add { onVectorialChangedEvent += value; }
+			remove { onVectorialChangedEvent -= value; }
 		}
 
 		/// <summary>
@@ -105,8 +105,8 @@ namespace AxImageEnXLibrary
 		/// </summary>
 		public event System.EventHandler OnImageChange
 		{
-			add { n += value; }
-			remove { n -= value; }
+			add { onImageChangeEvent += value; }
+			remove { onImageChangeEvent -= value; }
 		}
 
 		/// <summary>
@@ -114,8 +114,8 @@ namespace AxImageEnXLibrary
 		/// </summary>
 		public event System.EventHandler OnSelectionChange
 		{
-			add { o += value; }
-			remove { o -= value; }
+			add { onSelectionChangeEvent += value; }
+			remove { onSelectionChangeEvent -= value; }
 		}
 
 		/// <summary>
@@ -123,8 +123,8 @@ namespace AxImageEnXLibrary
 		/// </summary>
 		public event System.EventHandler OnSelectionChanging
 		{
-			add { p += value; }
-			remove { p -= value; }
+			add { onSelectionChangingEvent += value; }
+			remove { onSelectionChangingEvent -= value; }
 		}
 
 		/// <summary>
@@ -132,8 +132,8 @@ namespace AxImageEnXLibrary
 		/// </summary>
 		public event System.EventHandler OnMouseInSel
 		{
-			add { q += value; }
-			remove { q -= value; }
+			add { onMouseInSelEvent += value; }
+			remove { onMouseInSelEvent -= value; }
 		}
 
 		/// <summary>
@@ -234,8 +234,8 @@ namespace AxImageEnXLibrary
 		/// </summary>
 		public event System.EventHandler OnDShowNewFrame
 		{
-			add { ae += value; }
-			remove { ae -= value; }
+			add { onDShowNewFrameEvent += value; }
+			remove { onDShowNewFrameEvent -= value; }
 		}
 
 		/// <summary>
@@ -243,8 +243,8 @@ namespace AxImageEnXLibrary
 		/// </summary>
 		public event System.EventHandler OnDShowEvent
 		{
-			add { af += value; }
-			remove { af -= value; }
+			add { onDShowEventEvent += value; }
+			remove { onDShowEventEvent -= value; }
 		}
 
 		/// <summary>
@@ -270,8 +270,8 @@ namespace AxImageEnXLibrary
 		/// </summary>
 		public event System.EventHandler OnFinishWork
 		{
-			add { ai += value; }
-			remove { ai -= value; }
+			add { onFinishWorkEvent += value; }
+			remove { onFinishWorkEvent -= value; }
 		}
 
 		/// <summary>
@@ -279,8 +279,8 @@ namespace AxImageEnXLibrary
 		/// </summary>
 		public event System.EventHandler OnActivateTextEdit
 		{
-			add { aj += value; }
-			remove { aj -= value; }
+			add { onActivateTextEditEvent += value; }
+			remove { onActivateTextEditEvent -= value; }
 		}
 
 		/// <summary>
@@ -288,8 +288,8 @@ namespace AxImageEnXLibrary
 		/// </summary>
 		public event System.EventHandler OnDeactivateTextEdit
 		{
-			add { ak += value; }
-			remove { ak -= value; }
+			add { onDeactivateTextEditEvent += value; }
+			remove { onDeactivateTextEditEvent -= value; }
 		}
 
 		/// <summary>
@@ -297,8 +297,8 @@ namespace AxImageEnXLibrary
 		/// </summary>
 		public event System.EventHandler OnBeforeVectorialChanged
 		{
-			add { al += value; }
-			remove { al -= value; }
+			add { onBeforeVectorialChangedEvent += value; }
+			remove { onBeforeVectorialChangedEvent -= value; }
 		}
 
         #region Methods

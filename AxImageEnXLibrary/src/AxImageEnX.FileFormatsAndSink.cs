@@ -534,8 +534,8 @@ namespace AxImageEnXLibrary {
         /// current selection.
         /// </summary>
         internal void RaiseOnOnSelectObject(object sender, System.EventArgs e){
-            if ((this.i != null)) {
-                this.i(sender, e);
+            if ((this.onSelectObjectEvent != null)) {
+                this.onSelectObjectEvent(sender, e);
             }
         }
 
@@ -546,8 +546,8 @@ namespace AxImageEnXLibrary {
         }
 
         internal void RaiseOnOnVectorialChanged(object sender, System.EventArgs e){
-            if ((this.k != null)) {
-                this.k(sender, e);
+            if ((this.onVectorialChangedEvent != null)) {
+                this.onVectorialChangedEvent(sender, e);
             }
         }
 
@@ -567,14 +567,14 @@ namespace AxImageEnXLibrary {
         }
 
         internal void RaiseOnOnImageChange(object sender, System.EventArgs e){
-            if ((this.n != null)) {
-                this.n(sender, e);
+            if ((this.onImageChangeEvent != null)) {
+                this.onImageChangeEvent(sender, e);
             }
         }
 
         internal void RaiseOnOnSelectionChange(object sender, System.EventArgs e){
-            if ((this.o != null)) {
-                this.o(sender, e);
+            if ((this.onSelectionChangeEvent != null)) {
+                this.onSelectionChangeEvent(sender, e);
             }
         }
 
@@ -583,14 +583,14 @@ namespace AxImageEnXLibrary {
         /// receive the other.
         /// </summary>
         internal void RaiseOnOnSelectionChanging(object sender, System.EventArgs e){
-            if ((this.p != null)) {
-                this.p(sender, e);
+            if ((this.onSelectionChangingEvent != null)) {
+                this.onSelectionChangingEvent(sender, e);
             }
         }
 
         internal void RaiseOnOnMouseInSel(object sender, System.EventArgs e){
-            if ((this.q != null)) {
-                this.q(sender, e);
+            if ((this.onMouseInSelEvent != null)) {
+                this.onMouseInSelEvent(sender, e);
             }
         }
 
@@ -659,14 +659,14 @@ namespace AxImageEnXLibrary {
         }
 
         internal void RaiseOnOnDShowNewFrame(object sender, System.EventArgs e){
-            if ((this.ae != null)) {
-                this.ae(sender, e);
+            if ((this.onDShowNewFrameEvent != null)) {
+                this.onDShowNewFrameEvent(sender, e);
             }
         }
 
         internal void RaiseOnOnDShowEvent(object sender, System.EventArgs e){
-            if ((this.af != null)) {
-                this.af(sender, e);
+            if ((this.onDShowEventEvent != null)) {
+                this.onDShowEventEvent(sender, e);
             }
         }
 
@@ -686,29 +686,30 @@ namespace AxImageEnXLibrary {
         }
 
         internal void RaiseOnOnFinishWork(object sender, System.EventArgs e){
-            if ((this.ai != null)) {
-                this.ai(sender, e);
+            if ((this.onFinishWorkEvent != null)) {
+                this.onFinishWorkEvent(sender, e);
             }
         }
 
         internal void RaiseOnOnActivateTextEdit(object sender, System.EventArgs e){
-            if ((this.aj != null)) {
-                this.aj(sender, e);
+            if ((this.onActivateTextEditEvent != null)) {
+                this.onActivateTextEditEvent(sender, e);
             }
         }
 
         internal void RaiseOnOnDeactivateTextEdit(object sender, System.EventArgs e){
-            if ((this.ak != null)) {
-                this.ak(sender, e);
+            if ((this.onDeactivateTextEditEvent != null)) {
+                this.onDeactivateTextEditEvent(sender, e);
             }
         }
 
         /// <summary>
-        /// Separate from RaiseOnOnVectorialChanged, which uses delegate k. This one uses al.
+        /// Separate from RaiseOnOnVectorialChanged, which uses onVectorialChangedEvent. This one
+        /// uses onBeforeVectorialChangedEvent.
         /// </summary>
         internal void RaiseOnOnBeforeVectorialChanged(object sender, System.EventArgs e){
-            if ((this.al != null)) {
-                this.al(sender, e);
+            if ((this.onBeforeVectorialChangedEvent != null)) {
+                this.onBeforeVectorialChangedEvent(sender, e);
             }
         }
     }

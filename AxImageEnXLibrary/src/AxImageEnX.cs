@@ -62,7 +62,9 @@ namespace AxImageEnXLibrary
         /// Handler fields of the events that have none above, under the names their events and
         /// RaiseOnOn* methods use.
         /// </summary>
-        System.EventHandler i, k, n, o, p, q, ae, af, ai, aj, ak, al;
+        System.EventHandler onSelectObjectEvent, onVectorialChangedEvent, onImageChangeEvent, onSelectionChangeEvent,
+            onSelectionChangingEvent, onMouseInSelEvent, onDShowNewFrameEvent, onDShowEventEvent, onFinishWorkEvent,
+            onActivateTextEditEvent, onDeactivateTextEditEvent, onBeforeVectorialChangedEvent;
 
         /// <summary>
         /// The CLSID passed here must match the ClsidAttribute on the class, or the host would
