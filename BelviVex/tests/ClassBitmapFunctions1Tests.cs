@@ -7,7 +7,7 @@ public class ClassBitmapFunctions1Tests
 {
     private readonly ClassBitmapFunctions1 f = new ClassBitmapFunctions1();
 
-    private static Bitmap Fill(int w, int h, Color c) => ClassBitmapFunctions1_2Tests.Paint(w, h, (x, y) => c);
+    private static Bitmap Fill(int w, int h, Color c) => ClassBitmapFunctions1_FiltersAndSelectionTests.Paint(w, h, (x, y) => c);
 
     private static void Near(int expected, int actual) => Assert.InRange(actual, expected - 2, expected + 2);
 
