@@ -211,11 +211,11 @@ namespace BelviVex
 
                 int yy = offsetY + y;
 
-                D_ptr = (byte*)(D_ptr + (bits_Des.Stride * yy) + (x + offsetX));
-                S_ptr = (byte*)(S_ptr + (bits_Src.Stride * yy) + (x + offsetX));
+                D_ptr = D_ptr + (bits_Des.Stride * yy) + (x + offsetX);
+                S_ptr = S_ptr + (bits_Src.Stride * yy) + (x + offsetX);
 
-                P_ptr = (byte*)(P_ptr + (bits_Spr.Stride * (sy + offsetY)) + (sx + offsetX));
-                M_ptr = (byte*)(M_ptr + (bits_Msk.Stride * (my + offsetY)) + (mx + offsetX));
+                P_ptr = P_ptr + (bits_Spr.Stride * (sy + offsetY)) + (sx + offsetX);
+                M_ptr = M_ptr + (bits_Msk.Stride * (my + offsetY)) + (mx + offsetX);
 
                 int scan_x, scan_y;
                 scan_x = offsetX;
@@ -274,23 +274,23 @@ namespace BelviVex
                                     byte oak = (byte)(256 - clmsk);
 
                                     *(sbyte*)(DesOffset + M_ptr) =
-                                        (sbyte)((clmsk * *sprpx + oak * *(byte*)(offset_mul2560 + M_ptr)) / 256);
+                                        (sbyte)((clmsk * *sprpx + oak * *(offset_mul2560 + M_ptr)) / 256);
 
                                     *(sbyte*)(DesOffset + M_ptr + 1) =
-                                        (sbyte)(((*(sprpx + 1)) * clmsk + (*(byte*)(offset_mul2560 + M_ptr + 1)) * oak) / 256);
+                                        (sbyte)(((*(sprpx + 1)) * clmsk + (*(offset_mul2560 + M_ptr + 1)) * oak) / 256);
 
                                     *(sbyte*)(DesOffset + M_ptr + 2) =
-                                        (sbyte)(((*(sprpx + 2)) * clmsk + (*(byte*)(offset_mul2560 + M_ptr + 2)) * oak) / 256);
+                                        (sbyte)(((*(sprpx + 2)) * clmsk + (*(offset_mul2560 + M_ptr + 2)) * oak) / 256);
 
                                     break;
                             }
                         }
                     }
 
-                    D_ptr = (byte*)(bits_Des.Stride * zoom + D_ptr);
-                    S_ptr = (byte*)(bits_Src.Stride * zoom + S_ptr);
-                    P_ptr = (byte*)(bits_Spr.Stride * zoom + P_ptr);
-                    M_ptr = (byte*)(bits_Msk.Stride * zoom + mtemp);
+                    D_ptr = bits_Des.Stride * zoom + D_ptr;
+                    S_ptr = bits_Src.Stride * zoom + S_ptr;
+                    P_ptr = bits_Spr.Stride * zoom + P_ptr;
+                    M_ptr = bits_Msk.Stride * zoom + mtemp;
                 }
 
             }
@@ -302,11 +302,11 @@ namespace BelviVex
 
                 int yy = offsetY + y;
 
-                D_ptr = (byte*)(D_ptr + bits_Des.Stride * yy + (x + offsetX));
-                S_ptr = (byte*)(S_ptr + bits_Src.Stride * yy + (x + offsetX));
+                D_ptr = D_ptr + bits_Des.Stride * yy + (x + offsetX);
+                S_ptr = S_ptr + bits_Src.Stride * yy + (x + offsetX);
 
-                P_ptr = (byte*)(P_ptr + (bits_Spr.Stride * (sy + offsetY)) + (sx + offsetX));
-                M_ptr = (byte*)(M_ptr + (bits_Msk.Stride * (my + offsetY)) + (mx + offsetX));
+                P_ptr = P_ptr + (bits_Spr.Stride * (sy + offsetY)) + (sx + offsetX);
+                M_ptr = M_ptr + (bits_Msk.Stride * (my + offsetY)) + (mx + offsetX);
 
                 int scan_x, scan_y;
                 scan_x = offsetX;
@@ -327,7 +327,7 @@ namespace BelviVex
 
                         for (; (long)P_ptr + looxinit < xmaxline; P_ptr = zfac3 + P_ptr)
                         {
-                            byte clmsk = *(byte*)((long)srcoffset1 + (long)P_ptr);
+                            byte clmsk = *(byte*)(srcoffset1 + (long)P_ptr);
 
                             if ((clmsk > 0) && (clmsk > 254))
                             {
@@ -341,10 +341,10 @@ namespace BelviVex
                     }
 
 
-                    D_ptr = (byte*)(bits_Des.Stride * zoom + D_ptr);
-                    S_ptr = (byte*)(bits_Src.Stride * zoom + S_ptr);
-                    P_ptr = (byte*)(bits_Spr.Stride * zoom + ptemp);
-                    M_ptr = (byte*)(bits_Msk.Stride * zoom + M_ptr);
+                    D_ptr = bits_Des.Stride * zoom + D_ptr;
+                    S_ptr = bits_Src.Stride * zoom + S_ptr;
+                    P_ptr = bits_Spr.Stride * zoom + ptemp;
+                    M_ptr = bits_Msk.Stride * zoom + M_ptr;
                 }
 
             }
@@ -941,7 +941,7 @@ namespace BelviVex
                     byte b = pp[0];
                     pp[0] = pp[2]; // R -> B
                     pp[2] = b; // B -> R
-                    pp = (byte*)(((int)(factor)) + (long)pp);
+                    pp = (byte*)(factor + (long)pp);
 
                 }
                 pp = (byte*)(bits.Stride * (i + 1) + (long)pp2);
@@ -1759,7 +1759,7 @@ namespace BelviVex
             float filter_sizef = (float)filter_size;
             float px, py, pz;
 
-            int I_incl_filtersize = (int)(filter_size / 2 + 1);
+            int I_incl_filtersize = filter_size / 2 + 1;
 
             int Columperfilter = k * I_incl_filtersize;
 
@@ -2077,7 +2077,7 @@ namespace BelviVex
             }
 
 
-            int I_incl_filtersize = (int)(filter_size / 2 + 1);
+            int I_incl_filtersize = filter_size / 2 + 1;
 
             int Columperfilter = factor * I_incl_filtersize;
             float filter_sizef = filter_size;
@@ -2260,7 +2260,7 @@ namespace BelviVex
                     break;
             }
 
-            int I_incl_filtersize = (int)(filter_size / 2 + 1);
+            int I_incl_filtersize = filter_size / 2 + 1;
 
             BitmapData bits = bmp.LockBits(
                      new Rectangle(0, 0, bmp.Width, bmp.Height),
@@ -2283,7 +2283,7 @@ namespace BelviVex
 
             int imageW = bmp.Width * factor;
 
-            int Columperfilter = (int)(I_incl_filtersize * factor);
+            int Columperfilter = I_incl_filtersize * factor;
 
             // Centre weight is minus the box area, so pixel*pf + box sum is zero on flat regions
             // and only edges survive the 0..255 clamp. For a 3x3 filter pf is -9.
@@ -2426,7 +2426,7 @@ namespace BelviVex
                 case PixelFormat.Format32bppArgb: factor = 4; break;
             }
 
-            int I_incl_filtersize = (int)(filter_size / 2 + 1);
+            int I_incl_filtersize = filter_size / 2 + 1;
 
             BitmapData bits = bmp.LockBits(
                      new Rectangle(0, 0, bmp.Width, bmp.Height),
@@ -2446,7 +2446,7 @@ namespace BelviVex
 
             int imageW = bmp.Width * factor;
 
-            int Columperfilter = (int)(I_incl_filtersize * factor);
+            int Columperfilter = I_incl_filtersize * factor;
 
             int pf = -(filter_size * filter_size);
 
@@ -2630,7 +2630,7 @@ namespace BelviVex
                 case PixelFormat.Format32bppArgb: factor = 4; break;
             }
 
-            int I_incl_filtersize = (int)(filter_size / 2 + 1);
+            int I_incl_filtersize = filter_size / 2 + 1;
 
 
             // MASK EDGE TEMPORARY PROCESS
@@ -2661,8 +2661,8 @@ namespace BelviVex
 
             int stimator = (I_incl_filtersize + xin) * factor;
 
-            int finityH = (int)(yin + I_incl_filtersize);
-            int hefinityH = (int)(finityH - filter_size + he);
+            int finityH = (yin + I_incl_filtersize);
+            int hefinityH = finityH - filter_size + he;
 
             int Stimator_With_WIOFFSET = (wi - filter_size) * factor + stimator;
 
@@ -2864,7 +2864,7 @@ namespace BelviVex
                 float value1;
 
 
-                byte* pc = (byte*)PColor;
+                byte* pc = PColor;
 
                 int hypoz;
                 int ypoz;
@@ -2881,8 +2881,8 @@ namespace BelviVex
                     for (hypoz = 0; hypoz < imageW; hypoz += factor)
                     {
                         int nnn = (int)((*pc - halfIntense - 128) * (double)value1 + 128d);
-                        int nn1 = (int)((*(byte*)(1 + pc) - halfIntense - 128) * (double)value1 + 128d);
-                        int nn2 = (int)((*(byte*)(2 + pc) - halfIntense - 128) * (double)value1 + 128d);
+                        int nn1 = (int)((*(1 + pc) - halfIntense - 128) * (double)value1 + 128d);
+                        int nn2 = (int)((*(2 + pc) - halfIntense - 128) * (double)value1 + 128d);
 
 
                         if (nnn > 255)
@@ -3271,15 +3271,15 @@ namespace BelviVex
 
 
                 if (*H < 0)
-                    *H = (float)(*H + (double)Module1.HSLMAX);
+                    *H = (float)(*H + Module1.HSLMAX);
 
             }
 
 
 
-            *H = (float)(*H / (double)Module1.HSLMAX * 360d);
-            *S = (float)(*S / (double)Module1.HSLMAX * 100d);
-            *L = (float)(*L / (double)Module1.HSLMAX * 100d);
+            *H = (float)(*H / Module1.HSLMAX * 360d);
+            *S = (float)(*S / Module1.HSLMAX * 100d);
+            *L = (float)(*L / Module1.HSLMAX * 100d);
 
 
             return 1;
@@ -3365,15 +3365,15 @@ namespace BelviVex
 
 
                 if (*H < 0)
-                    *H = (float)(*H + (double)Module1.HSLMAX);
+                    *H = (float)(*H + Module1.HSLMAX);
 
             }
 
 
 
-            *H = (float)(*H / (double)Module1.HSLMAX * 255d);
-            *S = (float)(*S / (double)Module1.HSLMAX * 255d);
-            *L = (float)(*L / (double)Module1.HSLMAX * 255d);
+            *H = (float)(*H / Module1.HSLMAX * 255d);
+            *S = (float)(*S / Module1.HSLMAX * 255d);
+            *L = (float)(*L / Module1.HSLMAX * 255d);
 
 
             return 1;
@@ -3420,9 +3420,9 @@ namespace BelviVex
                 magic1 = (int)(L * 2d - magic2);
 
 
-                *r1 = (int)(((float)HuetoRGB(magic1, magic2, (float)(Module1.HSLMAX_Div_3 + (double)H)) * (double)Module1.RGBMAX + Module1.HSLMAX_Div_2) / Module1.HSLMAX);
-                *g1 = (int)(((float)HuetoRGB(magic1, magic2, (float)H) * (double)Module1.RGBMAX + Module1.HSLMAX_Div_2) / Module1.HSLMAX);
-                *b1 = (int)(((float)HuetoRGB(magic1, magic2, (float)(H - (double)Module1.HSLMAX_Div_3)) * (double)Module1.RGBMAX + Module1.HSLMAX_Div_2) / Module1.HSLMAX);
+                *r1 = (int)(((float)HuetoRGB(magic1, magic2, (float)(Module1.HSLMAX_Div_3 + (double)H)) * Module1.RGBMAX + Module1.HSLMAX_Div_2) / Module1.HSLMAX);
+                *g1 = (int)(((float)HuetoRGB(magic1, magic2, H) * Module1.RGBMAX + Module1.HSLMAX_Div_2) / Module1.HSLMAX);
+                *b1 = (int)(((float)HuetoRGB(magic1, magic2, (float)(H - Module1.HSLMAX_Div_3)) * Module1.RGBMAX + Module1.HSLMAX_Div_2) / Module1.HSLMAX);
 
             }
 
@@ -3484,9 +3484,9 @@ namespace BelviVex
                 magic1 = (int)(L * 2d - magic2);
 
 
-                *r1 = (int)(((float)HuetoRGB(magic1, magic2, (float)(Module1.HSLMAX_Div_3 + (double)H)) * (double)Module1.RGBMAX + Module1.HSLMAX_Div_2) / Module1.HSLMAX);
-                *g1 = (int)(((float)HuetoRGB(magic1, magic2, (float)H) * (double)Module1.RGBMAX + Module1.HSLMAX_Div_2) / Module1.HSLMAX);
-                *b1 = (int)(((float)HuetoRGB(magic1, magic2, (float)(H - (double)Module1.HSLMAX_Div_3)) * (double)Module1.RGBMAX + Module1.HSLMAX_Div_2) / Module1.HSLMAX);
+                *r1 = (int)(((float)HuetoRGB(magic1, magic2, (float)(Module1.HSLMAX_Div_3 + (double)H)) * Module1.RGBMAX + Module1.HSLMAX_Div_2) / Module1.HSLMAX);
+                *g1 = (int)(((float)HuetoRGB(magic1, magic2, H) * Module1.RGBMAX + Module1.HSLMAX_Div_2) / Module1.HSLMAX);
+                *b1 = (int)(((float)HuetoRGB(magic1, magic2, (float)(H - Module1.HSLMAX_Div_3)) * Module1.RGBMAX + Module1.HSLMAX_Div_2) / Module1.HSLMAX);
 
             }
 
@@ -3533,7 +3533,7 @@ namespace BelviVex
             {
                 if (Hue > Module1.HSLMAX)
                 {
-                    Hue = (float)(Hue - (double)Module1.HSLMAX);
+                    Hue = (float)(Hue - Module1.HSLMAX);
                 }
 
             }
@@ -3598,7 +3598,7 @@ namespace BelviVex
             int imageH = bmp.Height;
             int imageW = bmp.Width * factor;
 
-            byte* tp = (byte*)PColor;
+            byte* tp = PColor;
 
 
             int ypoz, hfor;
@@ -3619,7 +3619,7 @@ namespace BelviVex
 
 
 
-                    ti = *(byte*)(tp + 1) + Level;
+                    ti = *(tp + 1) + Level;
 
                     if (ti < 0)
                         ti = 0;
@@ -3631,7 +3631,7 @@ namespace BelviVex
 
 
 
-                    ti = *(byte*)(tp + 2) + Level;
+                    ti = *(tp + 2) + Level;
 
                     if (ti < 0)
                         ti = 0;
@@ -3642,7 +3642,7 @@ namespace BelviVex
                     *(tp + 2) = (byte)ti;
 
 
-                    tp = (byte*)(factor + tp);
+                    tp = factor + tp;
                 }
 
                 tp = (byte*)(bits.Stride * (ypoz + 1) + (long)PHclr);
@@ -3715,11 +3715,11 @@ namespace BelviVex
                             uint radf = (uint)*(byte*)((long)pcc2 - 1);
                             uint r = radf;
 
-                            uint gradf = *(byte*)(pcc2 + 0);
+                            uint gradf = *(pcc2 + 0);
                             uint g = gradf;
 
 
-                            uint bradf = *(byte*)(1 + pcc2);
+                            uint bradf = *(1 + pcc2);
                             uint b = bradf;
 
 
@@ -3739,7 +3739,7 @@ namespace BelviVex
                                         {
                                             *(byte*)((long)p_stemper - 1) = (byte)r;
                                             *p_stemper = (byte)g;
-                                            *(byte*)(p_stemper + 1) = (byte)b;
+                                            *(p_stemper + 1) = (byte)b;
 
                                             p_stemper = (byte*)(factor * 1 + (long)p_stemper);
                                             tvr = factor + tvr;
@@ -3892,10 +3892,10 @@ namespace BelviVex
                     {
 
                         // Get RGB
-                        r = *(byte*)(pSource + 2);
+                        r = *(pSource + 2);
                         R = r;
 
-                        g = *(byte*)(pSource + 1);
+                        g = *(pSource + 1);
                         G = g;
 
                         b = *pSource;
@@ -4286,8 +4286,8 @@ namespace BelviVex
                             do
                             {
 
-                                X2C = *(float*)(pMX);
-                                X1C = *(float*)(pMY);
+                                X2C = *pMX;
+                                X1C = *pMY;
 
                                 PColC = SrcWf;
 
@@ -4295,8 +4295,8 @@ namespace BelviVex
 
                                 tmps = (float)(PColC / (PColC - BClRight * XPersC));
 
-                                *(float*)pMX = (float)((X2C - BClLeft * XPersC) * tmps);
-                                *(float*)(pMY) = (float)(tmps * X1C);
+                                *pMX = (float)((X2C - BClLeft * XPersC) * tmps);
+                                *pMY = (float)(tmps * X1C);
 
                                 pMX = (float*)(4 + (long)pMX);
                                 pMY = (float*)(4 + (long)pMY);
@@ -4318,8 +4318,8 @@ namespace BelviVex
 
             // The Y pass restarts at the top of the matrices and applies on top of the X pass
             // result.
-            vVar = (float*)pMx_old;
-            mVar = (float*)pPMy_old;
+            vVar = pMx_old;
+            mVar = pPMy_old;
 
             // Y perspective ------------------------------------
 
@@ -4577,9 +4577,9 @@ namespace BelviVex
 
                                 cxtmper = cxtmper + MatWf_inv;
 
-                                *(float*)pMX = (float)(((double)rSDbl - setpos) / XResf - tptrexpos + texlp3x05 + wxfrq2_aEnd);
+                                *pMX = (float)(((double)rSDbl - setpos) / XResf - tptrexpos + texlp3x05 + wxfrq2_aEnd);
 
-                                *(float*)pMY = (float)(GetWaveValue(WaveModeY, wv23_pos, MatW, WavesFreqY, WaveAmplitudeY) + (((double)tBDbl - tParam3) / XResf - cxtmper + szindicatorx05));
+                                *pMY = (float)(GetWaveValue(WaveModeY, wv23_pos, MatW, WavesFreqY, WaveAmplitudeY) + (((double)tBDbl - tParam3) / XResf - cxtmper + szindicatorx05));
 
                                 pMX = (float*)(4 + (long)pMX);
                                 pMY = (float*)(4 + (long)pMY);
@@ -4659,15 +4659,15 @@ namespace BelviVex
                     ransinx = GetWaveValue(WaveModeX, j, MatH, WavesFreqX, WaveAmplitudeX);
 
 
-                    float tmpCalx = *(float*)(pMX);
-                    float tmpCaly = *(float*)(pMY);
+                    float tmpCalx = *pMX;
+                    float tmpCaly = *pMY;
 
 
-                    *(float*)pMX = (float)((((double)tmpCalx - trmpX) / ResizeFactorf + ransinx));
+                    *pMX = (float)((((double)tmpCalx - trmpX) / ResizeFactorf + ransinx));
 
                     float ransiny = GetWaveValue(WaveModeY, i, MatW, WavesFreqY, WaveAmplitudeY);
 
-                    *(float*)(pMY) = (float)(ransiny + (((double)tmpCaly - trmpY) / ResizeFactorf));
+                    *pMY = (float)(ransiny + (((double)tmpCaly - trmpY) / ResizeFactorf));
 
 
                     pMX = (float*)(4 + (long)pMX);
@@ -4710,11 +4710,11 @@ namespace BelviVex
         {
             for (i = 0; i < MatW; i++)
             {
-                float tmpCalx = *(float*)(pMX);
-                float tmpCaly = *(float*)(pMY);
+                float tmpCalx = *pMX;
+                float tmpCaly = *pMY;
 
-                *(float*)pMX = (float)(tmpCalx / XResf);
-                *(float*)pMY = (float)(tmpCaly / XResf);
+                *pMX = (float)(tmpCalx / XResf);
+                *pMY = (float)(tmpCaly / XResf);
 
                 pMX = (float*)(4 + (long)pMX);
                 pMY = (float*)(4 + (long)pMY);
@@ -4744,7 +4744,7 @@ namespace BelviVex
             // 0 to about 2*pi. TotalWavesLen must be non-zero, and the period length must be at
             // least 1, or the modulo divides by zero.
             float SnPrT = (float)((float)TotalWavesLen / (double)TotalWavesCycle);
-            CurXPoint = (int)((CurXPoint % TotalWavesLen) % (int)SnPrT);
+            CurXPoint = (CurXPoint % TotalWavesLen) % (int)SnPrT;
 
 
             AngleR = (float)(CurXPoint * 6.28 / SnPrT);
@@ -4807,7 +4807,7 @@ namespace BelviVex
                             else if (AngleR < 5.945)
                                 return 0;
                             else
-                                return (float)((WaveAmplitude * 0.5f));
+                                return (WaveAmplitude * 0.5f);
 
                         }
 
