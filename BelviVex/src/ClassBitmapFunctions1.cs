@@ -220,8 +220,7 @@ namespace BelviVex
                 int scan_x, scan_y;
                 scan_x = offsetX;
                 int xmaxline;
-                int xmul = wid * 3;
-                xmaxline = xmul - 2;
+                xmaxline = wid * 3 - 2;
 
 
                 for (scan_y = offsetY; scan_y <= hgt; scan_y = scan_y + zoom)
@@ -311,8 +310,7 @@ namespace BelviVex
                 int scan_x, scan_y;
                 scan_x = offsetX;
                 int xmaxline;
-                int xmul = wid * 3;
-                xmaxline = xmul - 2;
+                xmaxline = wid * 3 - 2;
 
                 for (scan_y = offsetY; scan_y <= hgt; scan_y = scan_y + zoom)
                 {
@@ -1371,9 +1369,7 @@ namespace BelviVex
 
         public int ApplayRgb3Lut(Bitmap bmp, System.IntPtr pRlut, System.IntPtr pGlut, System.IntPtr pBlut)
         {
-            FuncProgress FProg = null;
-
-            return ApplayRgb3Lut(bmp, pRlut, pGlut, pBlut, FProg);
+            return ApplayRgb3Lut(bmp, pRlut, pGlut, pBlut, null);
         }
 
 
@@ -1442,8 +1438,7 @@ namespace BelviVex
 
         public int ApplayHSL(Bitmap bmp, int phue, int psat, int plum)
         {
-            FuncProgress FProg = null;
-            return ApplayHSL(bmp, phue, psat, plum, FProg);
+            return ApplayHSL(bmp, phue, psat, plum, null);
 
         }
 
@@ -3712,15 +3707,12 @@ namespace BelviVex
 
                         do
                         {
-                            uint radf = (uint)*(byte*)((long)pcc2 - 1);
-                            uint r = radf;
+                            uint r = (uint)*(byte*)((long)pcc2 - 1);
 
-                            uint gradf = *(pcc2 + 0);
-                            uint g = gradf;
+                            uint g = *(pcc2 + 0);
 
 
-                            uint bradf = *(1 + pcc2);
-                            uint b = bradf;
+                            uint b = *(1 + pcc2);
 
 
                             if (0 < win_size)
@@ -4149,10 +4141,8 @@ namespace BelviVex
 
                 for (i = 0; i < MatW; i++)
                 {
-                    float tvar = j;
-
                     *PTmpX = i;
-                    *PTmpY = tvar;
+                    *PTmpY = j;
 
                     // Advances by 4 bytes, the size of one float.
                     PTmpX = (float*)(4 + (long)PTmpX);
@@ -4737,7 +4727,7 @@ namespace BelviVex
             if (WaveMode < 1)
                 return 0;
 
-            float AngleR, dr;
+            float AngleR;
             double vd;
 
             // Samples per wave period. The position is folded into one period, so AngleR runs from
@@ -4757,8 +4747,7 @@ namespace BelviVex
                 {
                     case 3000:
                         {
-                            dr = WaveAmplitude;
-                            vd = dr;
+                            vd = WaveAmplitude;
                             // Mode 3000 is a sawtooth falling from +amplitude to -amplitude over
                             // each period. Mode 4000 falls over the first half-period and rises
                             // over the second.
@@ -4769,8 +4758,7 @@ namespace BelviVex
                         {
                             if (AngleR < 3.14)
                             {
-                                dr = WaveAmplitude;
-                                vd = dr;
+                                vd = WaveAmplitude;
                                 return (float)(vd - (((float)CurXPoint / (double)SnPrT) * (vd * 2)));
 
                             }
@@ -4813,9 +4801,7 @@ namespace BelviVex
 
                     case 1:  //Sin Function
                         {
-                            float shiney = (float)((float)Math.Sin(AngleR) * (double)WaveAmplitude);
-
-                            return shiney;
+                            return (float)((float)Math.Sin(AngleR) * (double)WaveAmplitude);
                         }
 
                     case 2: // Cos Function
