@@ -233,8 +233,8 @@ namespace BelviVex
                         // increment walks the mask, sprite, source and destination together. Each
                         // other buffer is reached by adding its constant difference to M_ptr.
                         long looxinit = scan_x - (long)M_ptr;
-                        long scrOffset = (long)P_ptr - (long)M_ptr;
-                        long offset_mul2560 = (long)S_ptr - (long)M_ptr;
+                        long SprOffset = (long)P_ptr - (long)M_ptr;
+                        long SrcOffset = (long)S_ptr - (long)M_ptr;
                         long DesOffset = (long)D_ptr - (long)M_ptr;
 
                         // Steps zoom pixels (zfac3 bytes) per iteration, so with zoom above 1 only
@@ -246,11 +246,11 @@ namespace BelviVex
                             if (opacity != 255)
                                 clmsk = (byte)(clmsk * opacity / 255);
 
-                            byte* sprpx = scrOffset + M_ptr;
+                            byte* sprpx = SprOffset + M_ptr;
 
                             if (pixblend && (clmsk != 0))
                             {
-                                BlendPixel24(bmode, sprpx, offset_mul2560 + M_ptr, highlight, blendpx);
+                                BlendPixel24(bmode, sprpx, SrcOffset + M_ptr, highlight, blendpx);
                                 sprpx = blendpx;
                             }
 
@@ -270,16 +270,16 @@ namespace BelviVex
                                     // 128/256 sprite and 128/256 source. Mask values 0 and 255
                                     // never reach this branch, so the sum of weights is always
                                     // 256.
-                                    byte oak = (byte)(256 - clmsk);
+                                    byte srcweight = (byte)(256 - clmsk);
 
                                     *(sbyte*)(DesOffset + M_ptr) =
-                                        (sbyte)((clmsk * *sprpx + oak * *(offset_mul2560 + M_ptr)) / 256);
+                                        (sbyte)((clmsk * *sprpx + srcweight * *(SrcOffset + M_ptr)) / 256);
 
                                     *(sbyte*)(DesOffset + M_ptr + 1) =
-                                        (sbyte)(((*(sprpx + 1)) * clmsk + (*(offset_mul2560 + M_ptr + 1)) * oak) / 256);
+                                        (sbyte)(((*(sprpx + 1)) * clmsk + (*(SrcOffset + M_ptr + 1)) * srcweight) / 256);
 
                                     *(sbyte*)(DesOffset + M_ptr + 2) =
-                                        (sbyte)(((*(sprpx + 2)) * clmsk + (*(offset_mul2560 + M_ptr + 2)) * oak) / 256);
+                                        (sbyte)(((*(sprpx + 2)) * clmsk + (*(SrcOffset + M_ptr + 2)) * srcweight) / 256);
 
                                     break;
                             }
@@ -319,19 +319,19 @@ namespace BelviVex
                     if (scan_x < xmaxline)
                     {
                         long looxinit = scan_x - (long)P_ptr;
-                        long srcoffset1 = (long)M_ptr - (long)P_ptr;
-                        long offset_mul2560 = (long)D_ptr - (long)P_ptr;
+                        long MskOffset = (long)M_ptr - (long)P_ptr;
+                        long DesOffset = (long)D_ptr - (long)P_ptr;
 
 
                         for (; (long)P_ptr + looxinit < xmaxline; P_ptr = zfac3 + P_ptr)
                         {
-                            byte clmsk = *(byte*)(srcoffset1 + (long)P_ptr);
+                            byte clmsk = *(byte*)(MskOffset + (long)P_ptr);
 
                             if ((clmsk > 0) && (clmsk > 254))
                             {
-                                *(byte*)(offset_mul2560 + (long)P_ptr) = *P_ptr;
-                                *(byte*)(offset_mul2560 + (long)P_ptr + 1) = *(P_ptr + 1);
-                                *(byte*)(offset_mul2560 + (long)P_ptr + 2) = *(P_ptr + 2);
+                                *(byte*)(DesOffset + (long)P_ptr) = *P_ptr;
+                                *(byte*)(DesOffset + (long)P_ptr + 1) = *(P_ptr + 1);
+                                *(byte*)(DesOffset + (long)P_ptr + 2) = *(P_ptr + 2);
                             }
 
                         }
@@ -677,9 +677,9 @@ namespace BelviVex
             {
                 for (j = y1; j < y2; j++)
                 {
-                    byte* puffu = (byte*)(bits.Stride * j + i + (long)pp);
+                    byte* pbyte = (byte*)(bits.Stride * j + i + (long)pp);
 
-                    if (*puffu > 0)
+                    if (*pbyte > 0)
                     {
                         result = 1;
                         // Setting both counters past their limits ends both loops after the first
@@ -1045,10 +1045,10 @@ namespace BelviVex
 
             byte* pp2 = pp; int i, j;
 
-            int maxX = bmp.Width - 1;
-            int maxY = bmp.Height - 1;
-            int minX = 0;
-            int minY = 0;
+            int minX = bmp.Width - 1;
+            int minY = bmp.Height - 1;
+            int maxX = 0;
+            int maxY = 0;
 
             for (i = 0; i < imageH; i++)
             {
@@ -1056,18 +1056,18 @@ namespace BelviVex
                 {
 
                     // Only the first byte (blue on these formats) decides whether a pixel counts
-                    // as set. maxX/maxY start at the far edge and hold the minimum, while
-                    // minX/minY hold the maximum. With no set pixel the width and height come out
+                    // as set. minX/minY start at the far edge and hold the minimum, while
+                    // maxX/maxY hold the maximum. With no set pixel the width and height come out
                     // negative plus one.
                     if (*pp > 0)
                     {
                         tempx = j / factor;
 
-                        if (tempx < maxX) maxX = tempx;
-                        if (tempx > minX) minX = tempx;
+                        if (tempx < minX) minX = tempx;
+                        if (tempx > maxX) maxX = tempx;
 
-                        if (i < maxY) maxY = i;
-                        if (i > minY) minY = i;
+                        if (i < minY) minY = i;
+                        if (i > maxY) maxY = i;
                     }
 
                     pp = (byte*)(factor + (long)pp);
@@ -1076,10 +1076,10 @@ namespace BelviVex
 
             }
 
-            rect.X = maxX;
-            rect.Y = maxY;
-            rect.Width = minX - maxX + 1;
-            rect.Height = minY - maxY + 1;
+            rect.X = minX;
+            rect.Y = minY;
+            rect.Width = maxX - minX + 1;
+            rect.Height = maxY - minY + 1;
 
 
             bmp.UnlockBits(bits);
@@ -1095,7 +1095,7 @@ namespace BelviVex
         // Detect selection area for sprite sheet resizes
         public unsafe Rectangle SelectionRectBoundDetect_OLD25072014(Bitmap bmpSrc)
         {
-            int maxx, maxy, minx, miny, tempx;
+            int minx, miny, maxx, maxy, tempx;
 
             BitmapData bitsSource = bmpSrc.LockBits(
                        new Rectangle(0, 0, bmpSrc.Width, bmpSrc.Height),
@@ -1108,11 +1108,11 @@ namespace BelviVex
 
             int i, j;
 
-            maxx = bmpSrc.Width - 1;
-            maxy = bmpSrc.Height - 1;
+            minx = bmpSrc.Width - 1;
+            miny = bmpSrc.Height - 1;
 
-            minx = 0;
-            miny = 0;
+            maxx = 0;
+            maxy = 0;
 
 
             for (i = 0; i < bmpSrc.Height; i++)
@@ -1124,19 +1124,19 @@ namespace BelviVex
                     {
                         tempx = j / 3;
 
-                        if (tempx < maxx) maxx = tempx;
-                        if (tempx > minx) minx = tempx;
+                        if (tempx < minx) minx = tempx;
+                        if (tempx > maxx) maxx = tempx;
 
-                        if (i < maxy) maxy = i;
-                        if (i > miny) miny = i;
+                        if (i < miny) miny = i;
+                        if (i > maxy) maxy = i;
                     }
                 }
             }
 
-            result.X = maxx;
-            result.Y = maxy;
-            result.Width = minx - maxx + 1;
-            result.Height = miny - maxy + 1;
+            result.X = minx;
+            result.Y = miny;
+            result.Width = maxx - minx + 1;
+            result.Height = maxy - miny + 1;
 
 
             bmpSrc.UnlockBits(bitsSource);
@@ -2263,14 +2263,14 @@ namespace BelviVex
 
             byte* PColor = (byte*)bits.Scan0.ToPointer();
 
-            uint v85 = (uint)(bmp.Width * bmp.Height * factor - 1);
+            uint lastIndex = (uint)(bmp.Width * bmp.Height * factor - 1);
             uint cachesize;
 
-            // Caps the byte count for the int cache: v85 is one less than width*height*factor, and
+            // Caps the byte count for the int cache: lastIndex is one less than width*height*factor, and
             // counts above 0x3fffffff would overflow when multiplied by 4, so they request
             // uint.MaxValue instead.
-            if (v85 <= 0x3fffffff)
-                cachesize = v85 * 4;
+            if (lastIndex <= 0x3fffffff)
+                cachesize = lastIndex * 4;
             else
                 cachesize = uint.MaxValue;
 
@@ -2429,11 +2429,11 @@ namespace BelviVex
 
             byte* PColor = (byte*)bits.Scan0.ToPointer();
 
-            uint v85 = (uint)(bmp.Width * bmp.Height * factor - 1);
+            uint lastIndex = (uint)(bmp.Width * bmp.Height * factor - 1);
             uint cachesize;
 
-            if (v85 <= 0x3fffffff)
-                cachesize = v85 * 4;
+            if (lastIndex <= 0x3fffffff)
+                cachesize = lastIndex * 4;
             else
                 cachesize = uint.MaxValue;
 
@@ -2493,12 +2493,12 @@ namespace BelviVex
                     }
                     else
                     {
-                        byte* pcache = PSrc - cval2;
-                        byte* ptrreg = PSrc + cval3;
+                        byte* pold = PSrc - cval2;
+                        byte* pnew = PSrc + cval3;
 
-                        sumRed = ptrreg[0] - pcache[0] + sumRed;
-                        sumGreen = ptrreg[1] - pcache[1] + sumGreen;
-                        sumBlue = ptrreg[2] - pcache[2] + sumBlue;
+                        sumRed = pnew[0] - pold[0] + sumRed;
+                        sumGreen = pnew[1] - pold[1] + sumGreen;
+                        sumBlue = pnew[2] - pold[2] + sumBlue;
                     }
 
                     PCache[0] = sumRed;
@@ -2640,11 +2640,11 @@ namespace BelviVex
 
             // -------- EDGE PROCESS ----
 
-            uint v85 = (uint)(bmp.Width * bmp.Height * factor - 1);
+            uint lastIndex = (uint)(bmp.Width * bmp.Height * factor - 1);
             uint cachesize;
 
-            if (v85 <= 0x3fffffff)
-                cachesize = v85 * 4;
+            if (lastIndex <= 0x3fffffff)
+                cachesize = lastIndex * 4;
             else
                 cachesize = uint.MaxValue;
 
@@ -2702,12 +2702,12 @@ namespace BelviVex
                     }
                     else
                     {
-                        byte* pcache = PSrc - cval2;
-                        byte* ptrreg = PSrc + cval3;
+                        byte* pold = PSrc - cval2;
+                        byte* pnew = PSrc + cval3;
 
-                        sumRed = ptrreg[0] - pcache[0] + sumRed;
-                        sumGreen = ptrreg[1] - pcache[1] + sumGreen;
-                        sumBlue = ptrreg[2] - pcache[2] + sumBlue;
+                        sumRed = pnew[0] - pold[0] + sumRed;
+                        sumGreen = pnew[1] - pold[1] + sumGreen;
+                        sumBlue = pnew[2] - pold[2] + sumBlue;
                     }
 
                     PCache[0] = sumRed;
@@ -4448,19 +4448,19 @@ namespace BelviVex
             float XResf = (float)(ResizeFactor / 100.0);
 
 
-            float lScan0 = SrcW;
-            float lScan0F = lScan0 * XResf;
+            float SrcWidth = SrcW;
+            float SrcWidthRes = SrcWidth * XResf;
 
-            float lInt2 = SrcH;
-            float lInt2F = lInt2 * XResf;
-
-
+            float SrcHeight = SrcH;
+            float SrcHeightRes = SrcHeight * XResf;
 
 
-            texlp3 = (float)(ShearXLevel / 100d * lScan0F);
 
 
-            float szindicator = (float)(ShearYLevel / 100d * lInt2F);
+            texlp3 = (float)(ShearXLevel / 100d * SrcWidthRes);
+
+
+            float szindicator = (float)(ShearYLevel / 100d * SrcHeightRes);
 
 
 
@@ -4481,8 +4481,8 @@ namespace BelviVex
             float tptrexpos = 0;
             // Offsets that centre the resized source inside the full source size before dividing
             // by the scale.
-            float setpos = (float)((lScan0 - (double)lScan0F) * 0.5);
-            float tParam3 = (float)((lInt2 - (double)lInt2F) * 0.5);
+            float setpos = (float)((SrcWidth - (double)SrcWidthRes) * 0.5);
+            float setposY = (float)((SrcHeight - (double)SrcHeightRes) * 0.5);
 
 
             // Wave amplitudes are percents of the matrix width and height.
@@ -4522,7 +4522,7 @@ namespace BelviVex
 
                                 *pMX = (float)(((double)rSDbl - setpos) / XResf - tptrexpos + texlp3x05);
 
-                                *pMY = (float)(((double)tBDbl - tParam3) / XResf - cxtmper + szindicatorx05);
+                                *pMY = (float)(((double)tBDbl - setposY) / XResf - cxtmper + szindicatorx05);
 
 
                                 pMX = (float*)(4 + (long)pMX);
@@ -4569,7 +4569,7 @@ namespace BelviVex
 
                                 *pMX = (float)(((double)rSDbl - setpos) / XResf - tptrexpos + texlp3x05 + wxfrq2_aEnd);
 
-                                *pMY = (float)(GetWaveValue(WaveModeY, wv23_pos, MatW, WavesFreqY, WaveAmplitudeY) + (((double)tBDbl - tParam3) / XResf - cxtmper + szindicatorx05));
+                                *pMY = (float)(GetWaveValue(WaveModeY, wv23_pos, MatW, WavesFreqY, WaveAmplitudeY) + (((double)tBDbl - setposY) / XResf - cxtmper + szindicatorx05));
 
                                 pMX = (float*)(4 + (long)pMX);
                                 pMY = (float*)(4 + (long)pMY);
@@ -4628,11 +4628,11 @@ namespace BelviVex
             float ResizeFactorf = (float)(ResizeFactor / 100d);
 
 
-            double lScan0 = (float)SrcW;
-            float trmpX = (float)((lScan0 - (float)(ResizeFactorf * lScan0)) * 0.5);
+            double SrcWidth = (float)SrcW;
+            float trmpX = (float)((SrcWidth - (float)(ResizeFactorf * SrcWidth)) * 0.5);
 
-            double lInt2 = (float)SrcH;
-            float trmpY = (float)((lInt2 - (float)(ResizeFactorf * lInt2)) * 0.5);
+            double SrcHeight = (float)SrcH;
+            float trmpY = (float)((SrcHeight - (float)(ResizeFactorf * SrcHeight)) * 0.5);
 
 
 
