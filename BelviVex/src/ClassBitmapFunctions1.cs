@@ -2274,7 +2274,7 @@ namespace BelviVex
             else
                 cachesize = uint.MaxValue;
 
-            int* i_cache = (int*)Module1.qe(cachesize);
+            int* i_cache = (int*)Module1.@new(cachesize);
 
             int imageW = bmp.Width * factor;
 
@@ -2437,7 +2437,7 @@ namespace BelviVex
             else
                 cachesize = uint.MaxValue;
 
-            int* i_cache = (int*)Module1.qe(cachesize);
+            int* i_cache = (int*)Module1.@new(cachesize);
 
             int imageW = bmp.Width * factor;
 
@@ -2648,7 +2648,7 @@ namespace BelviVex
             else
                 cachesize = uint.MaxValue;
 
-            int* i_cache = (int*)Module1.qe(cachesize);
+            int* i_cache = (int*)Module1.@new(cachesize);
             int imageW = bmp.Width * factor;
             int Columperfilter = I_incl_filtersize * factor;
 

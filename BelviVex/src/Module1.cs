@@ -29,7 +29,7 @@ namespace BelviVex
         }
 
         /// <summary>Allocates an unmanaged work buffer of the given byte count; free it with delete.</summary>
-        public static unsafe void* qe(uint bytes)
+        public static unsafe void* @new(uint bytes)
         {
             return (void*)Marshal.AllocHGlobal((IntPtr)(long)bytes);
         }
