@@ -34,8 +34,8 @@ Partial Public Class CtlPPPImager
             ' reach the matching object resize value.
             If OptionalMouseMoveOrTransformAction <> ObjectResizeAndMoveModeEnum.NoResizeOrMoveAction And (OptionalMouseMoveOrTransformAction < 500000 And PPPImgActiveFrame_ActiveObject_DrawMoveResizeRotateInterface) Then
                 Dim TmpViewAdapter As New ClsViewAdapter
-                Dim TmpAngleRealWidth As Double
-                Dim BiasBr As Double
+                Dim FlipAngleOffset As Double
+                Dim SwingAngle As Double
                 Dim IsBiasedOnX As Boolean
                 Dim IsBiasedOnY As Boolean
                 Dim InteractiveObjectTagParameters() As String
@@ -45,10 +45,10 @@ Partial Public Class CtlPPPImager
                 Dim ObjectInfo_Y As Double
                 Dim ObjectInfo_NewX As Double
                 Dim ObjectInfo_NewY As Double
-                Dim ObjectInfo_Angle_BiasDegreeRadian As Double
-                Dim ObjectInfo_InterfaceSmoothZoom As Double
+                Dim DragDeltaX As Double
+                Dim DragDeltaY As Double
 
-                TmpAngleRealWidth = 0
+                FlipAngleOffset = 0
                 IsBiasedOnY = False
                 IsBiasedOnX = False
 
@@ -89,10 +89,10 @@ Partial Public Class CtlPPPImager
                                 ' also marks X as reversed for the resize step. A negative height
                                 ' only marks Y, since the angle correction uses width alone.
                                 If LayerObject.Width < 0 Then
-                                    TmpAngleRealWidth = -180
+                                    FlipAngleOffset = -180
                                     IsBiasedOnX = True
                                 Else
-                                    TmpAngleRealWidth = 0
+                                    FlipAngleOffset = 0
                                     IsBiasedOnX = False
                                 End If
 
@@ -115,10 +115,10 @@ Partial Public Class CtlPPPImager
                                 TmpViewAdapter.ViewY = (TmpViewAdapter.ViewY - ViewAdapter.ViewY)
 
                                 If GroupObject.Width < 0 Then
-                                    TmpAngleRealWidth = -180
+                                    FlipAngleOffset = -180
                                     IsBiasedOnX = True
                                 Else
-                                    TmpAngleRealWidth = 0
+                                    FlipAngleOffset = 0
                                     IsBiasedOnX = False
                                 End If
 
@@ -134,12 +134,12 @@ Partial Public Class CtlPPPImager
                         ' pixels.
                         ObjectInfo_X = FindAngleDeg(e.X - TmpViewAdapter.ViewX, e.Y - TmpViewAdapter.ViewY)
 
-                        ' The angle recorded at mouse down is subtracted, so BiasBr is the
+                        ' The angle recorded at mouse down is subtracted, so SwingAngle is the
                         ' rotation since the drag started. A flipped width adds -180 so the handle
                         ' keeps turning the same way.
-                        ObjectInfo_Y = ObjectInfo_X - MouseInteractedInterfaceAngle + TmpAngleRealWidth
+                        ObjectInfo_Y = ObjectInfo_X - MouseInteractedInterfaceAngle + FlipAngleOffset
 
-                        BiasBr = ObjectInfo_Y
+                        SwingAngle = ObjectInfo_Y
                         ObjectInfo_X = MouseRealX
                         ObjectInfo_Y = MouseRealY
 
@@ -156,8 +156,8 @@ Partial Public Class CtlPPPImager
                         ObjectInfo_Y = ObjectInfo_NewY
                         ObjectInfo_X = ObjectInfo_NewX
 
-                        ObjectInfo_Angle_BiasDegreeRadian = ObjectInfo_X
-                        ObjectInfo_InterfaceSmoothZoom = ObjectInfo_Y
+                        DragDeltaX = ObjectInfo_X
+                        DragDeltaY = ObjectInfo_Y
 
 
                         ObjectInfo_X = MouseDown_RealX
@@ -172,10 +172,9 @@ Partial Public Class CtlPPPImager
                         ObjectInfo_X = ObjectInfo_NewX
 
                         ' From here on these two variables hold the X and Y drag delta in the
-                        ' object's own axes, measured from mouse down. They are not an angle or a
-                        ' zoom.
-                        ObjectInfo_Angle_BiasDegreeRadian = ObjectInfo_Angle_BiasDegreeRadian - ObjectInfo_X
-                        ObjectInfo_InterfaceSmoothZoom = ObjectInfo_InterfaceSmoothZoom - ObjectInfo_Y
+                        ' object's own axes, measured from mouse down.
+                        DragDeltaX = DragDeltaX - ObjectInfo_X
+                        DragDeltaY = DragDeltaY - ObjectInfo_Y
 
                         Select Case OptionalMouseMoveOrTransformAction
 
@@ -185,7 +184,7 @@ Partial Public Class CtlPPPImager
                                 ' The angle of the grabbed rotate handle at the current size is
                                 ' subtracted, so grabbing a corner does not snap the object round
                                 ' to it.
-                                RotateObjectByAngle_PreviewForMouseMoveEvent(BiasBr - GetNoneVisibleRotatePointAngle(OptionalMouseMoveOrTransformAction, TmpViewAdapter.RealWidth, TmpViewAdapter.RealHeight))
+                                RotateObjectByAngle_PreviewForMouseMoveEvent(SwingAngle - GetNoneVisibleRotatePointAngle(OptionalMouseMoveOrTransformAction, TmpViewAdapter.RealWidth, TmpViewAdapter.RealHeight))
 
                             Case ObjectResizeAndMoveModeEnum.MoveLeftLineEdgePoint
                                 ' Line end points move by the raw image-space offset from mouse
@@ -200,8 +199,8 @@ Partial Public Class CtlPPPImager
                                         ObjectResizeAndMoveModeEnum.ResizeObjectRight, ObjectResizeAndMoveModeEnum.ResizeObjectSE, _
                                        ObjectResizeAndMoveModeEnum.ResizeObjectDown, ObjectResizeAndMoveModeEnum.ResizeObjectSW, _
                                       ObjectResizeAndMoveModeEnum.ResizeObjectLeft 'base on translation
-                                ChangeObjectByWiHe_ByDelta_PreviewForMouseMoveEvent(ObjectInfo_Angle_BiasDegreeRadian, _
-                                            ObjectInfo_InterfaceSmoothZoom, True, OptionalMouseMoveOrTransformAction, IsBiasedOnX, IsBiasedOnY)
+                                ChangeObjectByWiHe_ByDelta_PreviewForMouseMoveEvent(DragDeltaX, _
+                                            DragDeltaY, True, OptionalMouseMoveOrTransformAction, IsBiasedOnX, IsBiasedOnY)
 
                         End Select
 
@@ -232,8 +231,8 @@ Partial Public Class CtlPPPImager
                                     ObjectLeftClip_ABS = LayerObject.BorderClipings.Cliping_BorderLeftABS
                                     ObjectRightClip_ABS = LayerObject.BorderClipings.Cliping_BorderRightABS
 
-                                    ChangeObjectClippings_ByDelta(ObjectInfo_I, ObjectInfo_Angle_BiasDegreeRadian, _
-                                                   ObjectInfo_InterfaceSmoothZoom, OptionalMouseMoveOrTransformAction, False, False, True, IsBiasedOnX, IsBiasedOnY, False)
+                                    ChangeObjectClippings_ByDelta(ObjectInfo_I, DragDeltaX, _
+                                                   DragDeltaY, OptionalMouseMoveOrTransformAction, False, False, True, IsBiasedOnX, IsBiasedOnY, False)
 
 
                                     ' The object interface stays visible while clipping so the
@@ -249,25 +248,25 @@ Partial Public Class CtlPPPImager
 
 
                                 Case ObjectResizeAndMoveModeEnum.EditStyle_Move
-                                    TransformVObjStyle(LayerObject, MouseDown_Interact_StyleTransforMode, MouseDown_InteractFillStyle, ObjectInfo_Angle_BiasDegreeRadian, ObjectInfo_InterfaceSmoothZoom)
+                                    TransformVObjStyle(LayerObject, MouseDown_Interact_StyleTransforMode, MouseDown_InteractFillStyle, DragDeltaX, DragDeltaY)
 
 
                                 Case ObjectResizeAndMoveModeEnum.EditStyle_Rotate
-                                    TransformVObjStyle(LayerObject, MouseDown_Interact_StyleTransforMode, MouseDown_InteractFillStyle, 0, 0, BiasBr)
+                                    TransformVObjStyle(LayerObject, MouseDown_Interact_StyleTransforMode, MouseDown_InteractFillStyle, 0, 0, SwingAngle)
 
 
                                 Case ObjectResizeAndMoveModeEnum.EditStyle_ScaleXY
-                                    TransformVObjStyle(LayerObject, MouseDown_Interact_StyleTransforMode, MouseDown_InteractFillStyle, 0, 0, 0, ObjectInfo_Angle_BiasDegreeRadian)
+                                    TransformVObjStyle(LayerObject, MouseDown_Interact_StyleTransforMode, MouseDown_InteractFillStyle, 0, 0, 0, DragDeltaX)
 
 
                                 Case ObjectResizeAndMoveModeEnum.EditStyle_ScaleX
-                                    TransformVObjStyle(LayerObject, MouseDown_Interact_StyleTransforMode, MouseDown_InteractFillStyle, 0, 0, 0, 0, 0, ObjectInfo_Angle_BiasDegreeRadian)
+                                    TransformVObjStyle(LayerObject, MouseDown_Interact_StyleTransforMode, MouseDown_InteractFillStyle, 0, 0, 0, 0, 0, DragDeltaX)
                                 Case ObjectResizeAndMoveModeEnum.EditStyle_ScaleY
-                                    TransformVObjStyle(LayerObject, MouseDown_Interact_StyleTransforMode, MouseDown_InteractFillStyle, 0, 0, 0, 0, ObjectInfo_InterfaceSmoothZoom)
+                                    TransformVObjStyle(LayerObject, MouseDown_Interact_StyleTransforMode, MouseDown_InteractFillStyle, 0, 0, 0, 0, DragDeltaY)
 
 
                                 Case ObjectResizeAndMoveModeEnum.EditStyle_MoveGradCenterPoint
-                                    TransformVObjStyle(LayerObject, MouseDown_Interact_StyleTransforMode, MouseDown_InteractFillStyle, 0, 0, 0, 0, 0, 0, ObjectInfo_Angle_BiasDegreeRadian, ObjectInfo_InterfaceSmoothZoom)
+                                    TransformVObjStyle(LayerObject, MouseDown_Interact_StyleTransforMode, MouseDown_InteractFillStyle, 0, 0, 0, 0, 0, 0, DragDeltaX, DragDeltaY)
 
 
                                 Case 100000 To 101000 'MovePointOfSinglePointCurve - FreeMove
@@ -275,8 +274,8 @@ Partial Public Class CtlPPPImager
 
                                     ' The new curve point position is the point's value at mouse
                                     ' down plus the delta since mouse down.
-                                    NewPointLocation.X = (OuseDown_CurPValue.X + ObjectInfo_Angle_BiasDegreeRadian)
-                                    NewPointLocation.Y = (OuseDown_CurPValue.Y + ObjectInfo_InterfaceSmoothZoom)
+                                    NewPointLocation.X = (OuseDown_CurPValue.X + DragDeltaX)
+                                    NewPointLocation.Y = (OuseDown_CurPValue.Y + DragDeltaY)
                                     LayerObject.SetCurvePointRealValue(OuseDown_InteractCurvePointIDX, NewPointLocation)
                                     ViewAdapter.ClonViewAdapterTo(TmpViewAdapter)
 
@@ -308,8 +307,8 @@ Partial Public Class CtlPPPImager
                                     ' width, so dragging has the opposite effect on a flipped
                                     ' object. With a thickness of 5 at mouse down and a delta of
                                     ' 2, a positive width gives 3 and a negative width gives 7.
-                                    If LayerObject.ObjectType = SelectionObjectType.type_Shape Then LayerObject.ShapeOutlineW = (MouseDown_SCLineThickness - ObjectInfo_Angle_BiasDegreeRadian * (LayerObject.Width / Math.Abs(LayerObject.Width)))
-                                    If LayerObject.ObjectType = SelectionObjectType.type_VectorialCurve Then LayerObject.LineW = (MouseDown_SCLineThickness - ObjectInfo_Angle_BiasDegreeRadian * (LayerObject.Width / Math.Abs(LayerObject.Width)))
+                                    If LayerObject.ObjectType = SelectionObjectType.type_Shape Then LayerObject.ShapeOutlineW = (MouseDown_SCLineThickness - DragDeltaX * (LayerObject.Width / Math.Abs(LayerObject.Width)))
+                                    If LayerObject.ObjectType = SelectionObjectType.type_VectorialCurve Then LayerObject.LineW = (MouseDown_SCLineThickness - DragDeltaX * (LayerObject.Width / Math.Abs(LayerObject.Width)))
 
                                     ViewAdapter.ClonViewAdapterTo(TmpViewAdapter)
 
@@ -346,10 +345,10 @@ Partial Public Class CtlPPPImager
             ' horizontal or vertical shows no selection preview.
             If (MouseDown_RealX <> MouseRealX And MouseDown_RealY <> MouseRealY) Then
                 Dim TmpViewAdapter As ClsViewAdapter
-                Dim wi As Integer
-                Dim he As Integer
-                Dim wiRo As Integer
-                Dim heTo As Integer
+                Dim StartX As Integer
+                Dim EndY As Integer
+                Dim EndX As Integer
+                Dim StartY As Integer
 
                 PicImgV.Image = Nothing
                 PicImgV.Image = CType(PicImgV_Image_Buffer.Clone, Image)
@@ -369,22 +368,22 @@ Partial Public Class CtlPPPImager
 
                 ' The start and end points are clamped to the frame, so the preview never reaches
                 ' past the image.
-                wi = CInt(LimitValue(MouseDown_RealX, 0, ActiveFrameWidthPx))
-                heTo = CInt(LimitValue(MouseDown_RealY, 0, ActiveFrameHeightPx))
+                StartX = CInt(LimitValue(MouseDown_RealX, 0, ActiveFrameWidthPx))
+                StartY = CInt(LimitValue(MouseDown_RealY, 0, ActiveFrameHeightPx))
 
 
-                wiRo = CInt(LimitValue(MouseRealX, 0, ActiveFrameWidthPx))
-                he = CInt(LimitValue(MouseRealY, 0, ActiveFrameHeightPx))
+                EndX = CInt(LimitValue(MouseRealX, 0, ActiveFrameWidthPx))
+                EndY = CInt(LimitValue(MouseRealY, 0, ActiveFrameHeightPx))
 
 
                 ViewAdapter.ClonViewAdapterTo(TmpViewAdapter)
 
-                TmpViewAdapter.RealX = wi
-                TmpViewAdapter.RealY = heTo
+                TmpViewAdapter.RealX = StartX
+                TmpViewAdapter.RealY = StartY
                 ' This can be negative when dragging left or up, and the preview object takes the
                 ' signed size.
-                TmpViewAdapter.RealWidth = wiRo - wi
-                TmpViewAdapter.RealHeight = he - heTo
+                TmpViewAdapter.RealWidth = EndX - StartX
+                TmpViewAdapter.RealHeight = EndY - StartY
 
                 ' Geometric shapes 1 and 3 are forced to equal sides, each 0.707 of the diagonal,
                 ' keeping the drag direction's sign. A drag of 30 by 40 has a diagonal of 50 and
@@ -427,19 +426,19 @@ Partial Public Class CtlPPPImager
 
                 Case SelectedAreasTransformMode.TransformSelection_Without_Content
                     Dim TMPViewAdapter As New ClsViewAdapter
-                    Dim TmpAngleRealWidth As Double
-                    Dim BiasBr As Double
+                    Dim FlipAngleOffset As Double
+                    Dim SwingAngle As Double
                     Dim IsBiasedOnX As Boolean
                     Dim IsBiasedOnY As Boolean
                     Dim ObjectInfo_X As Double
                     Dim ObjectInfo_Y As Double
                     Dim ObjectInfo_NewX As Double
                     Dim ObjectInfo_NewY As Double
-                    Dim ObjectInfo_Angle_BiasDegreeRadian As Double
-                    Dim ObjectInfo_InterfaceSmoothZoom As Double
+                    Dim DragDeltaX As Double
+                    Dim DragDeltaY As Double
 
 
-                    TmpAngleRealWidth = 0
+                    FlipAngleOffset = 0
                     IsBiasedOnY = False
                     IsBiasedOnX = False
 
@@ -462,10 +461,10 @@ Partial Public Class CtlPPPImager
                             TMPViewAdapter.ViewY = (TMPViewAdapter.ViewY - Me.ViewAdapter.ViewY)
 
                             If PPPSelectedAreas_Group.Width < 0 Then
-                                TmpAngleRealWidth = -180
+                                FlipAngleOffset = -180
                                 IsBiasedOnX = True
                             Else
-                                TmpAngleRealWidth = 0
+                                FlipAngleOffset = 0
                                 IsBiasedOnX = False
                             End If
 
@@ -478,7 +477,7 @@ Partial Public Class CtlPPPImager
 
                             ObjectInfo_X = FindAngleDeg(e.X - TMPViewAdapter.ViewX, e.Y - TMPViewAdapter.ViewY)
 
-                            BiasBr = ObjectInfo_X - MouseInteractedInterfaceAngle + TmpAngleRealWidth
+                            SwingAngle = ObjectInfo_X - MouseInteractedInterfaceAngle + FlipAngleOffset
                             ' The outputs are received as (NewY, NewX), and the swap below assigns
                             ' them back. ObjectInfo_X still receives the first output, the same as
                             ' in the object and crop branches.
@@ -490,8 +489,8 @@ Partial Public Class CtlPPPImager
                             ObjectInfo_Y = ObjectInfo_NewX
                             ObjectInfo_X = ObjectInfo_NewY
 
-                            ObjectInfo_Angle_BiasDegreeRadian = ObjectInfo_X
-                            ObjectInfo_InterfaceSmoothZoom = ObjectInfo_Y
+                            DragDeltaX = ObjectInfo_X
+                            DragDeltaY = ObjectInfo_Y
 
 
                             RotateSinglePoint(MouseInteractedInterfaceAngleCenterX, MouseInteractedInterfaceAngleCenterY, _
@@ -503,15 +502,15 @@ Partial Public Class CtlPPPImager
                             ObjectInfo_X = ObjectInfo_NewY
 
 
-                            ObjectInfo_Angle_BiasDegreeRadian = ObjectInfo_Angle_BiasDegreeRadian - ObjectInfo_X
-                            ObjectInfo_InterfaceSmoothZoom = ObjectInfo_InterfaceSmoothZoom - ObjectInfo_Y
+                            DragDeltaX = DragDeltaX - ObjectInfo_X
+                            DragDeltaY = DragDeltaY - ObjectInfo_Y
 
                             Select Case OptionalMouseMoveOrTransformAction
 
                                 Case ObjectResizeAndMoveModeEnum.Rotate_SelectedArea_Object, ObjectResizeAndMoveModeEnum.Rotate_SelectedArea_ObjectTopRight, _
                                             ObjectResizeAndMoveModeEnum.Rotate_SelectedArea_ObjectTopLeft, ObjectResizeAndMoveModeEnum.Rotate_SelectedArea_ObjectBottomLeft, _
                                             ObjectResizeAndMoveModeEnum.Rotate_SelectedArea_ObjectBottomRight
-                                    RotateSelectedAreaGroupByAngle_PreviewForMouseMoveEvent(BiasBr - GetNoneVisibleRotatePointAngle(OptionalMouseMoveOrTransformAction, TMPViewAdapter.RealWidth, TMPViewAdapter.RealHeight))
+                                    RotateSelectedAreaGroupByAngle_PreviewForMouseMoveEvent(SwingAngle - GetNoneVisibleRotatePointAngle(OptionalMouseMoveOrTransformAction, TMPViewAdapter.RealWidth, TMPViewAdapter.RealHeight))
 
                                 Case ObjectResizeAndMoveModeEnum.Resize_SelectedArea_ObjectNW, _
                                             ObjectResizeAndMoveModeEnum.Resize_SelectedArea_ObjectUp, ObjectResizeAndMoveModeEnum.Resize_SelectedArea_ObjectNE, _
@@ -521,8 +520,8 @@ Partial Public Class CtlPPPImager
 
                                     ' Subtracting 500000 turns the selected-area handle code into
                                     ' the object resize code that the resize routine expects.
-                                    ChangeSelectedAreaGrouByWiHe_ByDelta_PreviewForMouseMoveEvent(ObjectInfo_Angle_BiasDegreeRadian, _
-                                                ObjectInfo_InterfaceSmoothZoom, True, CType((OptionalMouseMoveOrTransformAction - 500000), ObjectResizeAndMoveModeEnum), IsBiasedOnX, IsBiasedOnY)
+                                    ChangeSelectedAreaGrouByWiHe_ByDelta_PreviewForMouseMoveEvent(DragDeltaX, _
+                                                DragDeltaY, True, CType((OptionalMouseMoveOrTransformAction - 500000), ObjectResizeAndMoveModeEnum), IsBiasedOnX, IsBiasedOnY)
 
                             End Select
 
@@ -544,12 +543,12 @@ Partial Public Class CtlPPPImager
 
                 Case Else
                     Dim TMPViewAdapter As New ClsViewAdapter
-                    Dim TmpAngleRealWidth As Double
+                    Dim FlipAngleOffset As Double
                     Dim IsBiasedOnY As Boolean
                     Dim IsBiasedOnX As Boolean
                     Dim CropRealRect As Cls2010VectorialObject
 
-                    TmpAngleRealWidth = 0
+                    FlipAngleOffset = 0
                     IsBiasedOnY = False
                     IsBiasedOnX = False
 
@@ -567,10 +566,10 @@ Partial Public Class CtlPPPImager
                     TMPViewAdapter.ViewY = (TMPViewAdapter.ViewY - ViewAdapter.ViewY)
 
                     If CropRealRect.Width < 0 Then
-                        TmpAngleRealWidth = -180
+                        FlipAngleOffset = -180
                         IsBiasedOnX = True
                     Else
-                        TmpAngleRealWidth = 0
+                        FlipAngleOffset = 0
                         IsBiasedOnX = False
                     End If
 
@@ -585,14 +584,14 @@ Partial Public Class CtlPPPImager
                     Dim ObjectInfo_Y As Double
                     Dim ObjectInfo_NewX As Double
                     Dim ObjectInfo_NewY As Double
-                    Dim ObjectInfo_Angle_BiasDegreeRadian As Double
-                    Dim ObjectInfo_InterfaceSmoothZoom As Double
-                    Dim BiasBr As Double
+                    Dim DragDeltaX As Double
+                    Dim DragDeltaY As Double
+                    Dim SwingAngle As Double
 
                     ObjectInfo_X = FindAngleDeg(e.X - TMPViewAdapter.ViewX, e.Y - TMPViewAdapter.ViewY)
-                    ObjectInfo_Y = ObjectInfo_X - MouseInteractedInterfaceAngle + TmpAngleRealWidth
+                    ObjectInfo_Y = ObjectInfo_X - MouseInteractedInterfaceAngle + FlipAngleOffset
 
-                    BiasBr = ObjectInfo_Y
+                    SwingAngle = ObjectInfo_Y
                     ObjectInfo_X = MouseRealX
                     ObjectInfo_Y = MouseRealY
 
@@ -605,8 +604,8 @@ Partial Public Class CtlPPPImager
                     ObjectInfo_Y = ObjectInfo_NewY
                     ObjectInfo_X = ObjectInfo_NewX
 
-                    ObjectInfo_Angle_BiasDegreeRadian = ObjectInfo_X
-                    ObjectInfo_InterfaceSmoothZoom = ObjectInfo_Y
+                    DragDeltaX = ObjectInfo_X
+                    DragDeltaY = ObjectInfo_Y
 
 
                     ObjectInfo_X = MouseDown_RealX
@@ -620,8 +619,8 @@ Partial Public Class CtlPPPImager
                     ObjectInfo_Y = ObjectInfo_NewY
                     ObjectInfo_X = ObjectInfo_NewX
 
-                    ObjectInfo_Angle_BiasDegreeRadian = ObjectInfo_Angle_BiasDegreeRadian - ObjectInfo_X
-                    ObjectInfo_InterfaceSmoothZoom = ObjectInfo_InterfaceSmoothZoom - ObjectInfo_Y
+                    DragDeltaX = DragDeltaX - ObjectInfo_X
+                    DragDeltaY = DragDeltaY - ObjectInfo_Y
 
 
                     Select Case OptionalMouseMoveOrTransformAction
@@ -629,11 +628,11 @@ Partial Public Class CtlPPPImager
                         Case ObjectResizeAndMoveModeEnum.Rotate_CropArea_Object, ObjectResizeAndMoveModeEnum.Rotate_CropArea_ObjectTopRight, _
                                         ObjectResizeAndMoveModeEnum.Rotate_CropArea_ObjectTopLeft, ObjectResizeAndMoveModeEnum.Rotate_CropArea_ObjectBottomLeft, _
                                         ObjectResizeAndMoveModeEnum.Rotate_CropArea_ObjectBottomRight
-                            ' RotateObjectToAngle sets an absolute angle, while BiasBr is only the
+                            ' RotateObjectToAngle sets an absolute angle, while SwingAngle is only the
                             ' change since mouse down. The angle held at mouse down is added back
                             ' here.
                             RotateObjectToAngle(CropRealRect, _
-                                BiasBr - GetNoneVisibleRotatePointAngle(OptionalMouseMoveOrTransformAction, TMPViewAdapter.RealWidth, TMPViewAdapter.RealHeight) + MouseInteractedInterfaceAngle, False, False)
+                                SwingAngle - GetNoneVisibleRotatePointAngle(OptionalMouseMoveOrTransformAction, TMPViewAdapter.RealWidth, TMPViewAdapter.RealHeight) + MouseInteractedInterfaceAngle, False, False)
 
                         Case ObjectResizeAndMoveModeEnum.Resize_CropArea_ObjectNW, _
                                         ObjectResizeAndMoveModeEnum.Resize_CropArea_ObjectUp, ObjectResizeAndMoveModeEnum.Resize_CropArea_ObjectNE, _
@@ -652,42 +651,42 @@ Partial Public Class CtlPPPImager
 
                             ' Subtracting 600000 turns the crop handle code into the object resize
                             ' code.
-                            ChangeObjectByWiHe_ByDelta(CropRealRect, ObjectInfo_Angle_BiasDegreeRadian, ObjectInfo_InterfaceSmoothZoom, _
+                            ChangeObjectByWiHe_ByDelta(CropRealRect, DragDeltaX, DragDeltaY, _
                                           CType((OptionalMouseMoveOrTransformAction - 600000), ObjectResizeAndMoveModeEnum), True, False, True, IsBiasedOnX, IsBiasedOnY)
 
 
-                            Dim __ObjectInfo_NewX As Long
+                            Dim CropNewX As Long
 
-                            Dim __ObjectInfo_NewWidth As Long
+                            Dim CropNewWidth As Long
 
                             ' Negative sizes are normalized so that x1 is the left edge and the
                             ' width is positive. x1 = 100 with width -30 becomes x1 = 70 with
                             ' width 30.
                             If CropRealRect.Width > 0 Then
-                                __ObjectInfo_NewX = CLng(CropRealRect.x1)
-                                __ObjectInfo_NewWidth = CLng(CropRealRect.Width)
+                                CropNewX = CLng(CropRealRect.x1)
+                                CropNewWidth = CLng(CropRealRect.Width)
                             Else
-                                __ObjectInfo_NewX = CLng(CropRealRect.x1 + CropRealRect.Width)
-                                __ObjectInfo_NewWidth = CLng(Math.Abs(CropRealRect.Width))
+                                CropNewX = CLng(CropRealRect.x1 + CropRealRect.Width)
+                                CropNewWidth = CLng(Math.Abs(CropRealRect.Width))
                             End If
 
-                            Dim __ObjectInfo_NewY As Long
+                            Dim CropNewY As Long
 
-                            Dim __ObjectInfo_NewHeight As Long
+                            Dim CropNewHeight As Long
 
                             If CropRealRect.Height > 0 Then
-                                __ObjectInfo_NewY = CLng(CropRealRect.y1)
-                                __ObjectInfo_NewHeight = CLng(CropRealRect.Height)
+                                CropNewY = CLng(CropRealRect.y1)
+                                CropNewHeight = CLng(CropRealRect.Height)
                             Else
-                                __ObjectInfo_NewY = CLng(CropRealRect.y1 + CropRealRect.Height)
-                                __ObjectInfo_NewHeight = CLng(Math.Abs(CropRealRect.Height))
+                                CropNewY = CLng(CropRealRect.y1 + CropRealRect.Height)
+                                CropNewHeight = CLng(Math.Abs(CropRealRect.Height))
                             End If
 
-                            CropRealRect.Width = __ObjectInfo_NewWidth
-                            CropRealRect.Height = __ObjectInfo_NewHeight
+                            CropRealRect.Width = CropNewWidth
+                            CropRealRect.Height = CropNewHeight
 
-                            CropRealRect.x1 = __ObjectInfo_NewX
-                            CropRealRect.y1 = __ObjectInfo_NewY
+                            CropRealRect.x1 = CropNewX
+                            CropRealRect.y1 = CropNewY
 
 
                     End Select
@@ -713,17 +712,17 @@ Partial Public Class CtlPPPImager
             ' redrawing the crop frame from the clamped press and pointer points.
             DrawCropFrameState = DrawObjectState.Drawing
 
-            Dim wi As Integer
-            Dim he As Integer
-            Dim wiRo As Integer
-            Dim heTo As Integer
+            Dim StartX As Integer
+            Dim EndY As Integer
+            Dim EndX As Integer
+            Dim StartY As Integer
 
-            wi = CInt(LimitValue(MouseDown_RealX, 0, ActiveFrameWidthPx))
-            heTo = CInt(LimitValue(MouseDown_RealY, 0, ActiveFrameHeightPx))
+            StartX = CInt(LimitValue(MouseDown_RealX, 0, ActiveFrameWidthPx))
+            StartY = CInt(LimitValue(MouseDown_RealY, 0, ActiveFrameHeightPx))
 
 
-            wiRo = CInt(LimitValue(MouseRealX, 0, ActiveFrameWidthPx))
-            he = CInt(LimitValue(MouseRealY, 0, ActiveFrameHeightPx))
+            EndX = CInt(LimitValue(MouseRealX, 0, ActiveFrameWidthPx))
+            EndY = CInt(LimitValue(MouseRealY, 0, ActiveFrameHeightPx))
 
             Dim TMPViewAdapter As ClsViewAdapter
             Dim NewX As Long
@@ -734,10 +733,10 @@ Partial Public Class CtlPPPImager
 
             ViewAdapter.ClonViewAdapterTo(TMPViewAdapter)
 
-            TMPViewAdapter.RealX = wi
-            TMPViewAdapter.RealY = heTo
-            TMPViewAdapter.RealWidth = wiRo - wi
-            TMPViewAdapter.RealHeight = he - heTo
+            TMPViewAdapter.RealX = StartX
+            TMPViewAdapter.RealY = StartY
+            TMPViewAdapter.RealWidth = EndX - StartX
+            TMPViewAdapter.RealHeight = EndY - StartY
 
 
             ' Dragging up or left gives a negative size, so the origin moves to the other corner.
@@ -829,30 +828,30 @@ Partial Public Class CtlPPPImager
         End If
 
         If (ActiveEditingTool = EditingToolType.ToolLine And (DrawLineState = DrawObjectState.DrawStarted Or DrawLineState = DrawObjectState.Drawing) And CurrentMouseAction = MouseActionType.Action_ObjectDrwaing) Then
-            Dim __X As Integer
-            Dim __Y As Integer
-            Dim wiRo As Integer
-            Dim heTo As Integer
+            Dim StartX As Integer
+            Dim StartY As Integer
+            Dim EndX As Integer
+            Dim EndY As Integer
 
             DrawLineState = DrawObjectState.Drawing
 
 
-            __X = CInt(LimitValue(MouseDown_RealX, 0, ActiveFrameWidthPx))
-            __Y = CInt(LimitValue(MouseDown_RealY, 0, ActiveFrameHeightPx))
+            StartX = CInt(LimitValue(MouseDown_RealX, 0, ActiveFrameWidthPx))
+            StartY = CInt(LimitValue(MouseDown_RealY, 0, ActiveFrameHeightPx))
 
 
-            wiRo = CInt(LimitValue(MouseRealX, 0, ActiveFrameWidthPx))
-            heTo = CInt(LimitValue(MouseRealY, 0, ActiveFrameHeightPx))
+            EndX = CInt(LimitValue(MouseRealX, 0, ActiveFrameWidthPx))
+            EndY = CInt(LimitValue(MouseRealY, 0, ActiveFrameHeightPx))
 
 
             Dim TMPViewAdapter As ClsViewAdapter
 
             ViewAdapter.ClonViewAdapterTo(TMPViewAdapter)
 
-            TMPViewAdapter.RealX = __X
-            TMPViewAdapter.RealY = __Y
-            TMPViewAdapter.RealWidth = (wiRo - __X)
-            TMPViewAdapter.RealHeight = (heTo - __Y)
+            TMPViewAdapter.RealX = StartX
+            TMPViewAdapter.RealY = StartY
+            TMPViewAdapter.RealWidth = (EndX - StartX)
+            TMPViewAdapter.RealHeight = (EndY - StartY)
 
             TMPViewAdapter.ViewX = (TMPViewAdapter.ViewX - Me.ViewAdapter.ViewX)
             TMPViewAdapter.ViewY = (TMPViewAdapter.ViewY - Me.ViewAdapter.ViewY)
@@ -895,29 +894,29 @@ Partial Public Class CtlPPPImager
         End If
 
         If (ActiveEditingTool = EditingToolType.ToolCurve Or ActiveEditingTool = EditingToolType.ToolContLines Or ActiveEditingTool = EditingToolType.ToolCustomShape) And (DrawCurveState = DrawObjectState.DrawStarted Or DrawCurveState = DrawObjectState.Drawing) And CurrentMouseAction = MouseActionType.Action_ObjectDrwaing Then
-            Dim __X As Integer
-            Dim __Y As Integer
-            Dim wiRo As Integer
-            Dim heTo As Integer
+            Dim StartX As Integer
+            Dim StartY As Integer
+            Dim EndX As Integer
+            Dim EndY As Integer
 
             DrawCurveState = DrawObjectState.Drawing
 
 
-            __X = CInt(LimitValue(MouseDown_RealX, 0, ActiveFrameWidthPx))
-            __Y = CInt(LimitValue(MouseDown_RealY, 0, ActiveFrameHeightPx))
+            StartX = CInt(LimitValue(MouseDown_RealX, 0, ActiveFrameWidthPx))
+            StartY = CInt(LimitValue(MouseDown_RealY, 0, ActiveFrameHeightPx))
 
 
-            wiRo = CInt(LimitValue(MouseRealX, 0, ActiveFrameWidthPx))
-            heTo = CInt(LimitValue(MouseRealY, 0, ActiveFrameHeightPx))
+            EndX = CInt(LimitValue(MouseRealX, 0, ActiveFrameWidthPx))
+            EndY = CInt(LimitValue(MouseRealY, 0, ActiveFrameHeightPx))
 
             Dim TMPViewAdapter As ClsViewAdapter
 
             ViewAdapter.ClonViewAdapterTo(TMPViewAdapter)
 
-            TMPViewAdapter.RealX = __X
-            TMPViewAdapter.RealY = __Y
-            TMPViewAdapter.RealWidth = (wiRo - __X)
-            TMPViewAdapter.RealHeight = (heTo - __Y)
+            TMPViewAdapter.RealX = StartX
+            TMPViewAdapter.RealY = StartY
+            TMPViewAdapter.RealWidth = (EndX - StartX)
+            TMPViewAdapter.RealHeight = (EndY - StartY)
 
             TMPViewAdapter.ViewX = (TMPViewAdapter.ViewX - Me.ViewAdapter.ViewX)
             TMPViewAdapter.ViewY = (TMPViewAdapter.ViewY - Me.ViewAdapter.ViewY)
@@ -953,25 +952,25 @@ Partial Public Class CtlPPPImager
 
             DrawShapeState = DrawObjectState.Drawing
 
-            Dim __X As Integer
-            Dim __Y As Integer
-            Dim wiRo As Integer
-            Dim heTo As Integer
+            Dim StartX As Integer
+            Dim StartY As Integer
+            Dim EndX As Integer
+            Dim EndY As Integer
 
-            __X = CInt(LimitValue(MouseDown_RealX, 0, ActiveFrameWidthPx))
-            __Y = CInt(LimitValue(MouseDown_RealY, 0, ActiveFrameHeightPx))
+            StartX = CInt(LimitValue(MouseDown_RealX, 0, ActiveFrameWidthPx))
+            StartY = CInt(LimitValue(MouseDown_RealY, 0, ActiveFrameHeightPx))
 
-            wiRo = CInt(LimitValue(MouseRealX, 0, ActiveFrameWidthPx))
-            heTo = CInt(LimitValue(MouseRealY, 0, ActiveFrameHeightPx))
+            EndX = CInt(LimitValue(MouseRealX, 0, ActiveFrameWidthPx))
+            EndY = CInt(LimitValue(MouseRealY, 0, ActiveFrameHeightPx))
 
             Dim TMPViewAdapter As ClsViewAdapter
 
             ViewAdapter.ClonViewAdapterTo(TMPViewAdapter)
 
-            TMPViewAdapter.RealX = __X
-            TMPViewAdapter.RealY = __Y
-            TMPViewAdapter.RealWidth = (wiRo - __X)
-            TMPViewAdapter.RealHeight = (heTo - __Y)
+            TMPViewAdapter.RealX = StartX
+            TMPViewAdapter.RealY = StartY
+            TMPViewAdapter.RealWidth = (EndX - StartX)
+            TMPViewAdapter.RealHeight = (EndY - StartY)
 
 
             If DrawnObjPrev.ShapeLibrary = MdlPaths.pathType.Geometric And (DrawnObjPrev.ShapeID = 1 Or DrawnObjPrev.ShapeID = 3) Then
@@ -1012,27 +1011,27 @@ Partial Public Class CtlPPPImager
         If (ActiveEditingTool = EditingToolType.RegularText) And (DrawRTFTextState = DrawObjectState.DrawStarted Or DrawRTFTextState = DrawObjectState.Drawing) And CurrentMouseAction = MouseActionType.Action_ObjectDrwaing Then
             DrawRTFTextState = DrawObjectState.Drawing
 
-            Dim __X As Integer
-            Dim __Y As Integer
-            Dim wiRo As Integer
-            Dim heTo As Integer
+            Dim StartX As Integer
+            Dim StartY As Integer
+            Dim EndX As Integer
+            Dim EndY As Integer
 
 
-            __X = CInt(LimitValue(MouseDown_RealX, 0, ActiveFrameWidthPx))
-            __Y = CInt(LimitValue(MouseDown_RealY, 0, ActiveFrameHeightPx))
+            StartX = CInt(LimitValue(MouseDown_RealX, 0, ActiveFrameWidthPx))
+            StartY = CInt(LimitValue(MouseDown_RealY, 0, ActiveFrameHeightPx))
 
-            wiRo = CInt(LimitValue(MouseRealX, 0, ActiveFrameWidthPx))
-            heTo = CInt(LimitValue(MouseRealY, 0, ActiveFrameHeightPx))
+            EndX = CInt(LimitValue(MouseRealX, 0, ActiveFrameWidthPx))
+            EndY = CInt(LimitValue(MouseRealY, 0, ActiveFrameHeightPx))
 
             Dim TMPViewAdapter As ClsViewAdapter
 
 
             ViewAdapter.ClonViewAdapterTo(TMPViewAdapter)
 
-            TMPViewAdapter.RealX = __X
-            TMPViewAdapter.RealY = __Y
-            TMPViewAdapter.RealWidth = (wiRo - __X)
-            TMPViewAdapter.RealHeight = (heTo - __Y)
+            TMPViewAdapter.RealX = StartX
+            TMPViewAdapter.RealY = StartY
+            TMPViewAdapter.RealWidth = (EndX - StartX)
+            TMPViewAdapter.RealHeight = (EndY - StartY)
 
 
             TMPViewAdapter.ViewX = (TMPViewAdapter.ViewX - Me.ViewAdapter.ViewX)
@@ -1058,28 +1057,28 @@ Partial Public Class CtlPPPImager
 
         If ActiveEditingTool = EditingToolType.TextOverPath And (DrawTextOverPathState = DrawObjectState.DrawStarted Or DrawTextOverPathState = DrawObjectState.Drawing) And CurrentMouseAction = MouseActionType.Action_ObjectDrwaing Then
 
-            Dim __X As Integer
-            Dim __Y As Integer
-            Dim wiRo As Integer
-            Dim heTo As Integer
+            Dim StartX As Integer
+            Dim StartY As Integer
+            Dim EndX As Integer
+            Dim EndY As Integer
 
             DrawTextOverPathState = DrawObjectState.Drawing
 
-            __X = CInt(LimitValue(MouseDown_RealX, 0, ActiveFrameWidthPx))
-            __Y = CInt(LimitValue(MouseDown_RealY, 0, ActiveFrameHeightPx))
+            StartX = CInt(LimitValue(MouseDown_RealX, 0, ActiveFrameWidthPx))
+            StartY = CInt(LimitValue(MouseDown_RealY, 0, ActiveFrameHeightPx))
 
 
-            wiRo = CInt(LimitValue(MouseRealX, 0, ActiveFrameWidthPx))
-            heTo = CInt(LimitValue(MouseRealY, 0, ActiveFrameHeightPx))
+            EndX = CInt(LimitValue(MouseRealX, 0, ActiveFrameWidthPx))
+            EndY = CInt(LimitValue(MouseRealY, 0, ActiveFrameHeightPx))
 
             Dim TMPViewAdapter As ClsViewAdapter
 
             ViewAdapter.ClonViewAdapterTo(TMPViewAdapter)
 
-            TMPViewAdapter.RealX = __X
-            TMPViewAdapter.RealY = __Y
-            TMPViewAdapter.RealWidth = (wiRo - __X)
-            TMPViewAdapter.RealHeight = (heTo - __Y)
+            TMPViewAdapter.RealX = StartX
+            TMPViewAdapter.RealY = StartY
+            TMPViewAdapter.RealWidth = (EndX - StartX)
+            TMPViewAdapter.RealHeight = (EndY - StartY)
 
 
             TMPViewAdapter.ViewX = (TMPViewAdapter.ViewX - Me.ViewAdapter.ViewX)
@@ -1149,18 +1148,18 @@ Partial Public Class CtlPPPImager
 
             ViewAdapter.ClonViewAdapterTo(TMPViewAdapter)
 
-            Dim __X As Long
+            Dim SamplerX As Long
             ' The sampler box is centered on the pointer, and a 1-pixel buffer gets no offset.
             ' With width 5 and the pointer at 100, X is 97.5, which the Long rounds to 98.
-            __X = MouseRealX - IIf(Me.ColorSamplerBmpBuffer.Width > 1, Me.ColorSamplerBmpBuffer.Width / 2, 0)
+            SamplerX = MouseRealX - IIf(Me.ColorSamplerBmpBuffer.Width > 1, Me.ColorSamplerBmpBuffer.Width / 2, 0)
 
 
-            Dim __Y As Long
-            __Y = MouseRealY - IIf(Me.ColorSamplerBmpBuffer.Height > 1, Me.ColorSamplerBmpBuffer.Height / 2, 0)
+            Dim SamplerY As Long
+            SamplerY = MouseRealY - IIf(Me.ColorSamplerBmpBuffer.Height > 1, Me.ColorSamplerBmpBuffer.Height / 2, 0)
 
 
-            TMPViewAdapter.RealX = __X
-            TMPViewAdapter.RealY = __Y
+            TMPViewAdapter.RealX = SamplerX
+            TMPViewAdapter.RealY = SamplerY
             TMPViewAdapter.RealWidth = Me.ColorSamplerBmpBuffer.Width
             TMPViewAdapter.RealHeight = Me.ColorSamplerBmpBuffer.Height
 

@@ -5,25 +5,25 @@ Partial Public Class CtlPPPImager
 
     Private Sub PicImgV_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles PicImgV.MouseUp
         Dim i As Integer
-        Dim k As Double
-        Dim m As Double
+        Dim ObjHeight As Double
+        Dim ObjWidth As Double
         Dim noAction As Boolean
-        Dim tActn As ClsChangeObjectPropertiesActionCommand
-        Dim n As Double
-        Dim o As Double
-        Dim distV As ClsActionCommand
-        Dim srvLoc As String
+        Dim MoveActionCommand As ClsChangeObjectPropertiesActionCommand
+        Dim DragDeltaX As Double
+        Dim DragDeltaY As Double
+        Dim HistoryActionCommand As ClsActionCommand
+        Dim HistoryScript As String
 
-        Dim q As Double
-        Dim r As Double
-        Dim psd As Boolean
-        Dim pst As Boolean
-        Dim s As Double
-        Dim tArr() As String
-        Dim t As Double
-        Dim u As Double
-        Dim ObjTyp As Cls2010VectorialObject
-        Dim GObjTyp As ClsGroupVObj
+        Dim FlipAngleOffset As Double
+        Dim PointerAngle As Double
+        Dim NegativeWi As Boolean
+        Dim NegativeHe As Boolean
+        Dim SwingAngle As Double
+        Dim KeyParts() As String
+        Dim RotatedX As Double
+        Dim RotatedY As Double
+        Dim LayerObject As Cls2010VectorialObject
+        Dim GroupObject As ClsGroupVObj
         Dim OldBmRect As Rectangle
         Dim NewBmRect As Rectangle
         Dim ObjIdx As Integer
@@ -33,42 +33,42 @@ Partial Public Class CtlPPPImager
         Dim y1 As Integer
         Dim y2 As Integer
         Dim mSelAreaMode2 As SelectAreaMode
-        Dim CAngle As Double
-        Dim DeltaValueH As Double
         Dim DeltaValueW As Double
+        Dim DeltaValueH As Double
+        Dim SelAreaFlipAngleOffset As Double
         Dim dWdth As Double
         Dim dHte As Double
-        Dim Ag As Double
-        Dim pComp1 As Double
-        Dim pComp3 As Double
-        Dim pComp4 As Double
-        Dim mColor As System.Drawing.Color
+        Dim SelAreaPointerAngle As Double
+        Dim RotationAngle As Double
+        Dim SelAreaRotatedX As Double
+        Dim SelAreaRotatedY As Double
+        Dim SampledColor As System.Drawing.Color
 
-        Dim a6 As PointF
+        Dim NewCurvePoint As PointF
         Dim FinalRect As Rectangle
-        Dim ShType As Cls2010VectorialObject
-        Dim FillStylee As Cls2010Styles
+        Dim FillToolProperties As Cls2010VectorialObject
+        Dim LineStyle As Cls2010Styles
 
-        Dim FillStylee1 As Cls2010Styles
-        Dim FillStylee2 As Cls2010Styles
-        Dim FillStylee3 As Cls2010Styles
-        Dim n2 As Integer
-        Dim m2 As Integer
-        Dim FillStylee4 As Cls2010Styles
-        Dim FillStylee5 As Cls2010Styles
-        Dim n6 As Long
-        Dim OutlineStylee1 As Cls2010Styles
-        Dim OutlineStylee2 As Cls2010Styles
-        Dim OutlineStylee3 As Cls2010Styles
-        Dim n4 As Integer
-        Dim n3R As Integer
+        Dim CustomShapeLineStyle As Cls2010Styles
+        Dim CustomShapeOutlineStyle As Cls2010Styles
+        Dim CurveLineStyle As Cls2010Styles
+        Dim ShapeHe, PathTextHe As Integer
+        Dim PathTextWi As Integer
+        Dim PathTextFillStyle As Cls2010Styles
+        Dim FloodFillStyle As Cls2010Styles
+        Dim SquareSide As Long
+        Dim ShapeFillStyle As Cls2010Styles
+        Dim ShapeOutlineStyle As Cls2010Styles
+        Dim TextFillStyle As Cls2010Styles
+        Dim TextWi As Integer
+        Dim ShapeWi, TextHe As Integer
         Dim LineLen As Integer
         Dim CurveLen As Integer
 
-        Dim FillStylee11 As Cls2010Styles
+        Dim MagicFillStyle As Cls2010Styles
 
-        Dim bd As Long
-        Dim OpGrp As ClsGroupVObj
+        Dim HitObjectIndex As Long
+        Dim SelAreaGroup As ClsGroupVObj
 
         ' While the global sampler is active, this release only switches it off. Nothing below
         ' runs, including the reset of CurrentMouseAction.
@@ -123,84 +123,85 @@ Partial Public Class CtlPPPImager
         If (CurrentMouseAction = MouseActionType.Action_MoveRotateResize Or (CurrentMouseAction = MouseActionType.Action_StandardSelection Or CurrentMouseAction = MouseActionType.Action_MagicWandSelection Or CurrentMouseAction = MouseActionType.Action_SuperWandSelection) And Not OptionalMouseMoveOrTransformAction = ObjectResizeAndMoveModeEnum.NoResizeOrMoveAction) _
            AndAlso (Not OptionalMouseMoveOrTransformAction = ObjectResizeAndMoveModeEnum.NoResizeOrMoveAction And OptionalMouseMoveOrTransformAction < 500000 And PPPImgActiveFrame_ActiveObject_DrawMoveResizeRotateInterface) Then
 
-            q = 0
-            psd = False
-            pst = False
+            FlipAngleOffset = 0
+            NegativeWi = False
+            NegativeHe = False
 
-            ' The key has the form Kind=ID. tArr(0) tells object from group, and tArr(1) is the
-            ' ID.
-            tArr = Split(OptionalMouseMoveOrTransformAction_RelatedObjOrGroupKey, "=")
-            Select Case tArr(0)
+            ' The key has the form Kind=ID. KeyParts(0) tells object from group, and KeyParts(1) is
+            ' the ID.
+            KeyParts = Split(OptionalMouseMoveOrTransformAction_RelatedObjOrGroupKey, "=")
+            Select Case KeyParts(0)
                 Case "VobjInnerCollection_KeyID"
-                    ObjTyp = PPPImgActiveFrame.GetLayerRef(tArr(1))
+                    LayerObject = PPPImgActiveFrame.GetLayerRef(KeyParts(1))
 
-                    m = ObjTyp.Width
-                    k = ObjTyp.Height
+                    ObjWidth = LayerObject.Width
+                    ObjHeight = LayerObject.Height
                     ' A negative width means the object is mirrored horizontally. The -180 offset
-                    ' corrects the swing angle, and psd passes the flip on to clipping and
+                    ' corrects the swing angle, and NegativeWi passes the flip on to clipping and
                     ' resizing.
-                    If ObjTyp.Width < 0 Then
-                        q = -180
-                        psd = True
+                    If LayerObject.Width < 0 Then
+                        FlipAngleOffset = -180
+                        NegativeWi = True
                     Else
-                        q = 0
-                        psd = False
+                        FlipAngleOffset = 0
+                        NegativeWi = False
                     End If
 
-                    ' pst marks a vertical mirror, which is passed on to clipping and resizing.
-                    If ObjTyp.Height < 0 Then
-                        pst = True
+                    ' NegativeHe marks a vertical mirror, which is passed on to clipping and resizing.
+                    If LayerObject.Height < 0 Then
+                        NegativeHe = True
                     Else
-                        pst = False
+                        NegativeHe = False
                     End If
 
 
                 Case "GroupInnerCollection_KeyID"
 
 
-                    GObjTyp = PPPImgActiveFrame.GetGroupRef(tArr(1))
+                    GroupObject = PPPImgActiveFrame.GetGroupRef(KeyParts(1))
 
-                    m = GObjTyp.Width
-                    k = GObjTyp.Height
+                    ObjWidth = GroupObject.Width
+                    ObjHeight = GroupObject.Height
 
 
-                    If GObjTyp.Width < 0 Then
-                        q = -180
-                        psd = True
+                    If GroupObject.Width < 0 Then
+                        FlipAngleOffset = -180
+                        NegativeWi = True
                     Else
-                        q = 0
-                        psd = False
+                        FlipAngleOffset = 0
+                        NegativeWi = False
                     End If
 
-                    If GObjTyp.Height < 0 Then
-                        pst = True
+                    If GroupObject.Height < 0 Then
+                        NegativeHe = True
                     Else
-                        pst = False
+                        NegativeHe = False
                     End If
 
 
             End Select
 
 
-            ' s is how far the pointer has swung around the centre since the press, plus the
-            ' mirror offset q. Example: r = 120, press angle 30 and q = -180 give s = -90.
-            r = FindAngleDeg((MouseRealX - (MouseInteractedInterfaceAngleCenterX)), (MouseRealY - (MouseInteractedInterfaceAngleCenterY)))
-            s = r - (MouseInteractedInterfaceAngle) + q
+            ' SwingAngle is how far the pointer has swung around the centre since the press, plus
+            ' the mirror offset FlipAngleOffset. Example: PointerAngle = 120, press angle 30 and
+            ' FlipAngleOffset = -180 give SwingAngle = -90.
+            PointerAngle = FindAngleDeg((MouseRealX - (MouseInteractedInterfaceAngleCenterX)), (MouseRealY - (MouseInteractedInterfaceAngleCenterY)))
+            SwingAngle = PointerAngle - (MouseInteractedInterfaceAngle) + FlipAngleOffset
 
             ' The release point and the press point are both turned back by the interface angle
-            ' around its centre. This makes n and o the drag measured along the object's own
-            ' unrotated axes. At angle 0 they equal the plain screen deltas.
-            RotateSinglePoint(MouseInteractedInterfaceAngleCenterX, MouseInteractedInterfaceAngleCenterY, MouseRealX, MouseRealY, -MouseInteractedInterfaceAngle, t, u, 0, False)
+            ' around its centre. This makes DragDeltaX and DragDeltaY the drag measured along the
+            ' object's own unrotated axes. At angle 0 they equal the plain screen deltas.
+            RotateSinglePoint(MouseInteractedInterfaceAngleCenterX, MouseInteractedInterfaceAngleCenterY, MouseRealX, MouseRealY, -MouseInteractedInterfaceAngle, RotatedX, RotatedY, 0, False)
 
 
-            n = t
-            o = u
+            DragDeltaX = RotatedX
+            DragDeltaY = RotatedY
 
-            RotateSinglePoint(MouseInteractedInterfaceAngleCenterX, MouseInteractedInterfaceAngleCenterY, MouseDown_RealX, MouseDown_RealY, -MouseInteractedInterfaceAngle, t, u, 0, False)
+            RotateSinglePoint(MouseInteractedInterfaceAngleCenterX, MouseInteractedInterfaceAngleCenterY, MouseDown_RealX, MouseDown_RealY, -MouseInteractedInterfaceAngle, RotatedX, RotatedY, 0, False)
 
 
-            n = n - t
-            o = o - u
+            DragDeltaX = DragDeltaX - RotatedX
+            DragDeltaY = DragDeltaY - RotatedY
 
             Select Case OptionalMouseMoveOrTransformAction
 
@@ -211,24 +212,24 @@ Partial Public Class CtlPPPImager
                     ' the last mouse-move is applied here.
                     Call MoveObjectCenterByXY(MouseRealX - Last_MouseMove_RealX, MouseRealY - Last_MouseMove_RealY, False, True)
 
-                    tActn = New ClsChangeObjectPropertiesActionCommand
+                    MoveActionCommand = New ClsChangeObjectPropertiesActionCommand
 
                     ' Undo and redo are recorded as a pair of opposite total offsets. Example: a
                     ' press at (10,10) and a release at (40,25) record (-30,-15) as Change_B and
                     ' (30,15) as Change_A.
-                    tActn.SetActionCommand(0, New PointF(0 - (MouseRealX - MouseDown_RealX), 0 - (MouseRealY - MouseDown_RealY)), ClsChangeObjectPropertiesActionCommand.ObjectPropertyType.ObjectLocation)
+                    MoveActionCommand.SetActionCommand(0, New PointF(0 - (MouseRealX - MouseDown_RealX), 0 - (MouseRealY - MouseDown_RealY)), ClsChangeObjectPropertiesActionCommand.ObjectPropertyType.ObjectLocation)
 
-                    Call AddActionToHistory(HistoryAddActionType.ObjectChangedByActionCommand_Change_B, "Move Objects", tActn, False)
+                    Call AddActionToHistory(HistoryAddActionType.ObjectChangedByActionCommand_Change_B, "Move Objects", MoveActionCommand, False)
 
-                    tActn = Nothing
+                    MoveActionCommand = Nothing
 
-                    tActn = New ClsChangeObjectPropertiesActionCommand
+                    MoveActionCommand = New ClsChangeObjectPropertiesActionCommand
 
-                    tActn.SetActionCommand(0, New PointF(MouseRealX - MouseDown_RealX, MouseRealY - MouseDown_RealY), ClsChangeObjectPropertiesActionCommand.ObjectPropertyType.ObjectLocation)
+                    MoveActionCommand.SetActionCommand(0, New PointF(MouseRealX - MouseDown_RealX, MouseRealY - MouseDown_RealY), ClsChangeObjectPropertiesActionCommand.ObjectPropertyType.ObjectLocation)
 
-                    Call AddActionToHistory(HistoryAddActionType.ObjectChangedByActionCommand_Change_A, "Move Objects", tActn, False)
+                    Call AddActionToHistory(HistoryAddActionType.ObjectChangedByActionCommand_Change_A, "Move Objects", MoveActionCommand, False)
 
-                    tActn = Nothing
+                    MoveActionCommand = Nothing
 
                     ' A click with no net movement leaves nothing to undo, so the last history
                     ' entry is dropped.
@@ -239,8 +240,8 @@ Partial Public Class CtlPPPImager
                 Case ObjectResizeAndMoveModeEnum.RotateObject, ObjectResizeAndMoveModeEnum.RotateObjectTopRight, ObjectResizeAndMoveModeEnum.RotateObjectTopLeft, ObjectResizeAndMoveModeEnum.RotateObjectBottomLeft, ObjectResizeAndMoveModeEnum.RotateObjectBottomRight
 
                     ' For the rotate handles, the angle of the handle's hidden rotate point,
-                    ' derived from width m and height k, is subtracted from the swing s.
-                    Call RotateObjectByAngle(s - GetNoneVisibleRotatePointAngle(OptionalMouseMoveOrTransformAction, m, k), True)
+                    ' derived from ObjWidth and ObjHeight, is subtracted from SwingAngle.
+                    Call RotateObjectByAngle(SwingAngle - GetNoneVisibleRotatePointAngle(OptionalMouseMoveOrTransformAction, ObjWidth, ObjHeight), True)
 
                 Case ObjectResizeAndMoveModeEnum.MoveLeftLineEdgePoint
 
@@ -255,14 +256,14 @@ Partial Public Class CtlPPPImager
                 Case ObjectResizeAndMoveModeEnum.ClipObjectLeft, ObjectResizeAndMoveModeEnum.ClipObjectRight, ObjectResizeAndMoveModeEnum.ClipObjectUp, ObjectResizeAndMoveModeEnum.ClipObjectDown
 
                     ' Clipping applies only to single vector objects. A group key is ignored.
-                    If tArr(0) = "VobjInnerCollection_KeyID" Then
+                    If KeyParts(0) = "VobjInnerCollection_KeyID" Then
 
-                        ObjTyp = PPPImgActiveFrame.GetLayerRef(tArr(1))
+                        LayerObject = PPPImgActiveFrame.GetLayerRef(KeyParts(1))
 
-                        ObjIdx = PPPImgActiveFrame.GetObjectIndex(ObjTyp)
+                        ObjIdx = PPPImgActiveFrame.GetObjectIndex(LayerObject)
 
 
-                        Call ChangeObjectClippings_ByDelta(ObjIdx, n, o, OptionalMouseMoveOrTransformAction, False, True, False, psd, pst, True)
+                        Call ChangeObjectClippings_ByDelta(ObjIdx, DragDeltaX, DragDeltaY, OptionalMouseMoveOrTransformAction, False, True, False, NegativeWi, NegativeHe, True)
                     End If
 
                 Case ObjectResizeAndMoveModeEnum.EditStyle_Move, ObjectResizeAndMoveModeEnum.EditStyle_Rotate, ObjectResizeAndMoveModeEnum.EditStyle_ScaleXY, ObjectResizeAndMoveModeEnum.EditStyle_ScaleX, ObjectResizeAndMoveModeEnum.EditStyle_ScaleY, ObjectResizeAndMoveModeEnum.EditStyle_MoveGradCenterPoint
@@ -272,10 +273,10 @@ Partial Public Class CtlPPPImager
                         Call RefreshObjectInterface_WitoutRefreshImage(True)
                     Else
 
-                        If tArr(0) = "VobjInnerCollection_KeyID" Then
-                            ObjTyp = PPPImgActiveFrame.GetLayerRef(tArr(1))
-                            ObjTyp.RenderObjectToInnerBuffers()
-                            Call RefresfPartOfViewRect_RefreshObjectRect(ObjTyp, True)
+                        If KeyParts(0) = "VobjInnerCollection_KeyID" Then
+                            LayerObject = PPPImgActiveFrame.GetLayerRef(KeyParts(1))
+                            LayerObject.RenderObjectToInnerBuffers()
+                            Call RefresfPartOfViewRect_RefreshObjectRect(LayerObject, True)
 
                         End If
 
@@ -287,25 +288,25 @@ Partial Public Class CtlPPPImager
 
                             ' The style script is read after the live edit, so the history entry
                             ' holds the edited style.
-                            srvLoc = GetSelectedObjectsFillStyleScript(True)
-                            distV = New ClsActionCommand
-                            distV.SetActionCommand("FillStyleTransform", "Change Objects Style", GeneralActionTypes.CustomHistoryActionSctipt, srvLoc, ExecuteActionMode.DefAutoExecute, 131)
-                            srvLoc = ""
+                            HistoryScript = GetSelectedObjectsFillStyleScript(True)
+                            HistoryActionCommand = New ClsActionCommand
+                            HistoryActionCommand.SetActionCommand("FillStyleTransform", "Change Objects Style", GeneralActionTypes.CustomHistoryActionSctipt, HistoryScript, ExecuteActionMode.DefAutoExecute, 131)
+                            HistoryScript = ""
 
-                            Call AddActionToHistory(HistoryAddActionType.ObjectChangedByActionCommand_Change_A, "Vectorial Effect(s) Added/Edit", distV, False)
-                            distV = Nothing
+                            Call AddActionToHistory(HistoryAddActionType.ObjectChangedByActionCommand_Change_A, "Vectorial Effect(s) Added/Edit", HistoryActionCommand, False)
+                            HistoryActionCommand = Nothing
 
                             RaiseEvent ActiveSelectedVObjFillStyleChanged()
 
                         Case StyleTransformMode.Transform_ShapeOutlineStyle
 
-                            srvLoc = GetSelectedObjectsOutlineStyleScript(True)
-                            distV = New ClsActionCommand
-                            distV.SetActionCommand("OulineStyleTransform", "Change Objects Style", GeneralActionTypes.CustomHistoryActionSctipt, srvLoc, ExecuteActionMode.DefAutoExecute, 133)
-                            srvLoc = ""
+                            HistoryScript = GetSelectedObjectsOutlineStyleScript(True)
+                            HistoryActionCommand = New ClsActionCommand
+                            HistoryActionCommand.SetActionCommand("OulineStyleTransform", "Change Objects Style", GeneralActionTypes.CustomHistoryActionSctipt, HistoryScript, ExecuteActionMode.DefAutoExecute, 133)
+                            HistoryScript = ""
 
-                            Call AddActionToHistory(HistoryAddActionType.ObjectChangedByActionCommand_Change_A, "Vectorial Effect(s) Added/Edit", distV, False)
-                            distV = Nothing
+                            Call AddActionToHistory(HistoryAddActionType.ObjectChangedByActionCommand_Change_A, "Vectorial Effect(s) Added/Edit", HistoryActionCommand, False)
+                            HistoryActionCommand = Nothing
 
                             RaiseEvent ActiveSelectedVObjOutlineStyleChanged()
 
@@ -319,29 +320,29 @@ Partial Public Class CtlPPPImager
                 Case 100000 To 101000
 
 
-                    If tArr(0) = "VobjInnerCollection_KeyID" Then
+                    If KeyParts(0) = "VobjInnerCollection_KeyID" Then
 
-                        ObjTyp = PPPImgActiveFrame.GetLayerRef(tArr(1))
+                        LayerObject = PPPImgActiveFrame.GetLayerRef(KeyParts(1))
 
                         ' The new point is its value at press time plus the whole drag in object
                         ' axes, not an increment on its current value.
-                        a6.X = OuseDown_CurPValue.X + n
-                        a6.Y = OuseDown_CurPValue.Y + o
+                        NewCurvePoint.X = OuseDown_CurPValue.X + DragDeltaX
+                        NewCurvePoint.Y = OuseDown_CurPValue.Y + DragDeltaY
 
-                        ObjTyp.SetCurvePointRealValue(OuseDown_InteractCurvePointIDX, a6)
-                        ObjTyp.RenderObjectToInnerBuffers()
+                        LayerObject.SetCurvePointRealValue(OuseDown_InteractCurvePointIDX, NewCurvePoint)
+                        LayerObject.RenderObjectToInnerBuffers()
 
-                        Call RefresfPartOfViewRect_RefreshObjectRect(ObjTyp, True)
+                        Call RefresfPartOfViewRect_RefreshObjectRect(LayerObject, True)
 
 
-                        srvLoc = GetSelectedObjectsRenderNEEDPropertiesScript(False)
+                        HistoryScript = GetSelectedObjectsRenderNEEDPropertiesScript(False)
 
-                        distV = New ClsActionCommand
-                        distV.SetActionCommand("CurveControlPointChange", "Curve Point Change", GeneralActionTypes.CustomHistoryActionSctipt, srvLoc, ExecuteActionMode.DefAutoExecute, 111)
-                        srvLoc = ""
+                        HistoryActionCommand = New ClsActionCommand
+                        HistoryActionCommand.SetActionCommand("CurveControlPointChange", "Curve Point Change", GeneralActionTypes.CustomHistoryActionSctipt, HistoryScript, ExecuteActionMode.DefAutoExecute, 111)
+                        HistoryScript = ""
 
-                        Call AddActionToHistory(HistoryAddActionType.ObjectChangedByActionCommand_Change_A, "Vectorial Effect(s) Added/Edit", distV, False)
-                        distV = Nothing
+                        Call AddActionToHistory(HistoryAddActionType.ObjectChangedByActionCommand_Change_A, "Vectorial Effect(s) Added/Edit", HistoryActionCommand, False)
+                        HistoryActionCommand = Nothing
 
                     End If
 
@@ -349,52 +350,52 @@ Partial Public Class CtlPPPImager
                 Case ObjectResizeAndMoveModeEnum.Change_ShapeOutlineThickness, ObjectResizeAndMoveModeEnum.Change_CurveLineThickness
 
 
-                    If tArr(0) = "VobjInnerCollection_KeyID" Then
+                    If KeyParts(0) = "VobjInnerCollection_KeyID" Then
 
-                        ObjTyp = PPPImgActiveFrame.GetLayerRef(tArr(1))
+                        LayerObject = PPPImgActiveFrame.GetLayerRef(KeyParts(1))
 
-                        OldBmRect = ObjTyp.Get_bmScreenRect
+                        OldBmRect = LayerObject.Get_bmScreenRect
 
-                        If ObjTyp.ObjectType = SelectionObjectType.type_Shape Then
+                        If LayerObject.ObjectType = SelectionObjectType.type_Shape Then
 
                             ' Width / Abs(Width) is +1 or -1, so the drag changes the thickness
                             ' the same way whether or not the object is mirrored. Example:
-                            ' starting thickness 5, n = 2 and width -100 give 5 - (2 * -1) = 7.
-                            ObjTyp.ShapeOutlineW = (MouseDown_SCLineThickness - (n * (ObjTyp.Width / Abs(ObjTyp.Width))))
+                            ' starting thickness 5, DragDeltaX = 2 and width -100 give 5 - (2 * -1) = 7.
+                            LayerObject.ShapeOutlineW = (MouseDown_SCLineThickness - (DragDeltaX * (LayerObject.Width / Abs(LayerObject.Width))))
 
                         End If
 
 
-                        If ObjTyp.ObjectType = SelectionObjectType.type_VectorialCurve Then
+                        If LayerObject.ObjectType = SelectionObjectType.type_VectorialCurve Then
 
-                            ObjTyp.LineW = (MouseDown_SCLineThickness - (n * (ObjTyp.Width / Abs(ObjTyp.Width))))
+                            LayerObject.LineW = (MouseDown_SCLineThickness - (DragDeltaX * (LayerObject.Width / Abs(LayerObject.Width))))
 
                         End If
 
-                        ObjTyp.RenderObjectToInnerBuffers()
+                        LayerObject.RenderObjectToInnerBuffers()
 
-                        NewBmRect = ObjTyp.Get_bmScreenRect
+                        NewBmRect = LayerObject.Get_bmScreenRect
 
                         ' The old and new screen rects are joined, so the area is repainted
                         ' whether the outline grew or shrank.
                         FinalRect = GetTotalRect(OldBmRect, NewBmRect, AdditionalFrameBorderToRefresh)
                         Call RefresfPartOfViewRect_ViaRealCoards(LimitAnyRealRectToViewRect(FinalRect), False)
-                        srvLoc = GetSelectedObjectsRenderNEEDPropertiesScript(False)
+                        HistoryScript = GetSelectedObjectsRenderNEEDPropertiesScript(False)
 
-                        distV = New ClsActionCommand
-                        distV.SetActionCommand("LineOrCurvePropertyChange", "Line(s)/Curve Property Change", GeneralActionTypes.CustomHistoryActionSctipt, srvLoc, ExecuteActionMode.DefAutoExecute, 111)
-                        srvLoc = ""
-                        Call AddActionToHistory(HistoryAddActionType.ObjectChangedByActionCommand_Change_A, "Vectorial Effect(s) Added/Edit", distV, False)
-                        distV = Nothing
+                        HistoryActionCommand = New ClsActionCommand
+                        HistoryActionCommand.SetActionCommand("LineOrCurvePropertyChange", "Line(s)/Curve Property Change", GeneralActionTypes.CustomHistoryActionSctipt, HistoryScript, ExecuteActionMode.DefAutoExecute, 111)
+                        HistoryScript = ""
+                        Call AddActionToHistory(HistoryAddActionType.ObjectChangedByActionCommand_Change_A, "Vectorial Effect(s) Added/Edit", HistoryActionCommand, False)
+                        HistoryActionCommand = Nothing
 
                     End If
 
 
                 Case Else
 
-                    ' Any other code under 500000 is a resize handle. n and o are applied as width
-                    ' and height deltas along the object's axes.
-                    Call ChangeObjectByWiHe_ByDelta(n, o, True, OptionalMouseMoveOrTransformAction, psd, pst, True)
+                    ' Any other code under 500000 is a resize handle. DragDeltaX and DragDeltaY are
+                    ' applied as width and height deltas along the object's axes.
+                    Call ChangeObjectByWiHe_ByDelta(DragDeltaX, DragDeltaY, True, OptionalMouseMoveOrTransformAction, NegativeWi, NegativeHe, True)
 
             End Select
 
@@ -408,18 +409,18 @@ Partial Public Class CtlPPPImager
             If MouseDown_RealX = MouseRealX And MouseDown_RealY = MouseRealY Then
                 If OptionalMouseMoveOrTransformAction = ObjectResizeAndMoveModeEnum.NoResizeOrMoveAction Then
 
-                    bd = GetFirstVisibleObjectIndex_ViaRealCoards(MouseDown_RealX, MouseDown_RealY, True)
+                    HitObjectIndex = GetFirstVisibleObjectIndex_ViaRealCoards(MouseDown_RealX, MouseDown_RealY, True)
 
                     ' ModifierKeys must equal exactly Control or exactly Shift. Holding both, or
                     ' adding Alt, counts as neither. i keeps the hit, so no new text is started
                     ' further down.
                     If (System.Windows.Forms.Control.ModifierKeys = System.Windows.Forms.Keys.Control Or System.Windows.Forms.Control.ModifierKeys = System.Windows.Forms.Keys.Shift) Then
-                        i = bd
+                        i = HitObjectIndex
 
                     ElseIf ActiveEditingTool = EditingToolType.RegularText Or ActiveEditingTool = EditingToolType.TextOverPath Then
-                        ObjTyp = PPPImgActiveFrame.GetLayerRef(bd)
-                        If ObjTyp.ObjectType = SelectionObjectType.type_RegularText Or ObjTyp.ObjectType = SelectionObjectType.type_TextOverPath Then
-                            i = bd
+                        LayerObject = PPPImgActiveFrame.GetLayerRef(HitObjectIndex)
+                        If LayerObject.ObjectType = SelectionObjectType.type_RegularText Or LayerObject.ObjectType = SelectionObjectType.type_TextOverPath Then
+                            i = HitObjectIndex
                         Else
                             noAction = True
                         End If
@@ -430,9 +431,9 @@ Partial Public Class CtlPPPImager
 
                         ' Only an index above 0 selects. Any other value means the click hit
                         ' nothing, and everything is deselected.
-                        If bd > 0 Then
+                        If HitObjectIndex > 0 Then
 
-                            Call SelectObjectsByIndex(bd, (System.Windows.Forms.Control.ModifierKeys = System.Windows.Forms.Keys.Control Or System.Windows.Forms.Control.ModifierKeys = System.Windows.Forms.Keys.Shift), True, True, True, True)
+                            Call SelectObjectsByIndex(HitObjectIndex, (System.Windows.Forms.Control.ModifierKeys = System.Windows.Forms.Keys.Control Or System.Windows.Forms.Control.ModifierKeys = System.Windows.Forms.Keys.Shift), True, True, True, True)
                             Call RefreshView(False)
 
                         Else
@@ -554,45 +555,45 @@ Partial Public Class CtlPPPImager
 
                 Case SelectedAreasTransformMode.TransformSelection_Without_Content
 
-                    DeltaValueW = 0
-                    psd = False
-                    pst = False
-                    OpGrp = PPPSelectedAreas_Group
+                    SelAreaFlipAngleOffset = 0
+                    NegativeWi = False
+                    NegativeHe = False
+                    SelAreaGroup = PPPSelectedAreas_Group
 
-                    dWdth = OpGrp.Width
-                    dHte = OpGrp.Height
+                    dWdth = SelAreaGroup.Width
+                    dHte = SelAreaGroup.Height
 
                     ' A negative width marks a mirrored group. It adds -180 to the swing angle and
-                    ' sets psd for the resize.
-                    If OpGrp.Width < 0 Then
-                        DeltaValueW = -180
-                        psd = True
+                    ' sets NegativeWi for the resize.
+                    If SelAreaGroup.Width < 0 Then
+                        SelAreaFlipAngleOffset = -180
+                        NegativeWi = True
                     Else
-                        DeltaValueW = 0
-                        psd = False
+                        SelAreaFlipAngleOffset = 0
+                        NegativeWi = False
                     End If
 
-                    If OpGrp.Height < 0 Then
-                        pst = True
+                    If SelAreaGroup.Height < 0 Then
+                        NegativeHe = True
                     Else
-                        pst = False
+                        NegativeHe = False
                     End If
 
 
-                    Ag = FindAngleDeg((MouseRealX - MouseInteractedInterfaceAngleCenterX), (MouseRealY - MouseInteractedInterfaceAngleCenterY))
-                    pComp1 = Ag - MouseInteractedInterfaceAngle + DeltaValueW
+                    SelAreaPointerAngle = FindAngleDeg((MouseRealX - MouseInteractedInterfaceAngleCenterX), (MouseRealY - MouseInteractedInterfaceAngleCenterY))
+                    RotationAngle = SelAreaPointerAngle - MouseInteractedInterfaceAngle + SelAreaFlipAngleOffset
 
 
-                    RotateSinglePoint(MouseInteractedInterfaceAngleCenterX, MouseInteractedInterfaceAngleCenterY, MouseRealX, MouseRealY, -MouseInteractedInterfaceAngle, pComp3, pComp4, 0, False)
+                    RotateSinglePoint(MouseInteractedInterfaceAngleCenterX, MouseInteractedInterfaceAngleCenterY, MouseRealX, MouseRealY, -MouseInteractedInterfaceAngle, SelAreaRotatedX, SelAreaRotatedY, 0, False)
 
 
-                    CAngle = pComp3
-                    DeltaValueH = pComp4
+                    DeltaValueW = SelAreaRotatedX
+                    DeltaValueH = SelAreaRotatedY
 
-                    RotateSinglePoint(MouseInteractedInterfaceAngleCenterX, MouseInteractedInterfaceAngleCenterY, MouseDown_RealX, MouseDown_RealY, -MouseInteractedInterfaceAngle, pComp3, pComp4, 0, False)
+                    RotateSinglePoint(MouseInteractedInterfaceAngleCenterX, MouseInteractedInterfaceAngleCenterY, MouseDown_RealX, MouseDown_RealY, -MouseInteractedInterfaceAngle, SelAreaRotatedX, SelAreaRotatedY, 0, False)
 
-                    CAngle = CAngle - pComp3
-                    DeltaValueH = DeltaValueH - pComp4
+                    DeltaValueW = DeltaValueW - SelAreaRotatedX
+                    DeltaValueH = DeltaValueH - SelAreaRotatedY
 
 
                     Select Case OptionalMouseMoveOrTransformAction
@@ -606,14 +607,14 @@ Partial Public Class CtlPPPImager
 
                         Case ObjectResizeAndMoveModeEnum.Rotate_SelectedArea_Object, ObjectResizeAndMoveModeEnum.Rotate_SelectedArea_ObjectTopRight, ObjectResizeAndMoveModeEnum.Rotate_SelectedArea_ObjectTopLeft, ObjectResizeAndMoveModeEnum.Rotate_SelectedArea_ObjectBottomLeft, ObjectResizeAndMoveModeEnum.Rotate_SelectedArea_ObjectBottomRight
 
-                            Call RotateSelectedAreaGroupByAngle(pComp1 - GetNoneVisibleRotatePointAngle(OptionalMouseMoveOrTransformAction, dWdth, dHte), True)
+                            Call RotateSelectedAreaGroupByAngle(RotationAngle - GetNoneVisibleRotatePointAngle(OptionalMouseMoveOrTransformAction, dWdth, dHte), True)
 
                         Case Else
 
 
                             ' Subtracting 500000 maps a selected-area handle onto the matching
                             ' object handle code, so the resize codes are shared.
-                            Call ChangeSelectedAreaGrouByWiHe_ByDelta(CAngle, DeltaValueH, True, OptionalMouseMoveOrTransformAction - 500000, psd, pst, True)
+                            Call ChangeSelectedAreaGrouByWiHe_ByDelta(DeltaValueW, DeltaValueH, True, OptionalMouseMoveOrTransformAction - 500000, NegativeWi, NegativeHe, True)
 
 
                     End Select
@@ -676,18 +677,18 @@ Partial Public Class CtlPPPImager
 
 
             ' The tilt is measured in view coordinates (e.X, e.Y), not in real coordinates.
-            pComp1 = FindAngleDeg(e.X - MouseDown_ViewX, e.Y - MouseDown_ViewY)
+            RotationAngle = FindAngleDeg(e.X - MouseDown_ViewX, e.Y - MouseDown_ViewY)
             ' Folding by 90 lets a near-vertical line count like a near-horizontal one. Example:
             ' 100 becomes 10.
-            pComp1 = pComp1 Mod 90
+            RotationAngle = RotationAngle Mod 90
 
             ' Angles past 45 become the small negative tilt toward the next axis. Example: 80
             ' becomes -10. VB Mod keeps the sign, so a negative input stays negative.
-            If pComp1 > 45 Then
-                pComp1 = -(90 - pComp1)
+            If RotationAngle > 45 Then
+                RotationAngle = -(90 - RotationAngle)
             End If
 
-            Call CreateAngleBasedCropRect(Math.Round(pComp1, 1), False)
+            Call CreateAngleBasedCropRect(Math.Round(RotationAngle, 1), False)
 
             Call RefresfALLViewRect(True, True, False)
 
@@ -710,24 +711,24 @@ Partial Public Class CtlPPPImager
 
             If LineLen > 3 Then
 
-                FillStylee = New Cls2010Styles(True)
+                LineStyle = New Cls2010Styles(True)
 
                 ' The left button asks the host for the fill style, any other button for the
                 ' outline style. Both requests fill the same style object.
                 If e.Button = System.Windows.Forms.MouseButtons.Left Then
 
-                    RaiseEvent FillStyleNeeded(FillStylee)
+                    RaiseEvent FillStyleNeeded(LineStyle)
 
                 Else
 
-                    RaiseEvent OutlineStyleNeeded(FillStylee)
+                    RaiseEvent OutlineStyleNeeded(LineStyle)
 
                 End If
 
 
                 If DrawnObjPrev IsNot Nothing Then
 
-                    DrawVectorialLine(DrawnObjPrev, CInt(MouseDown_RealX), CInt(MouseDown_RealY), CInt(Last_MouseMove_RealX), CInt(Last_MouseMove_RealY), FillStylee, Switch_DrawLinesCuvesMode)
+                    DrawVectorialLine(DrawnObjPrev, CInt(MouseDown_RealX), CInt(MouseDown_RealY), CInt(Last_MouseMove_RealX), CInt(Last_MouseMove_RealY), LineStyle, Switch_DrawLinesCuvesMode)
                     DrawnObjPrev = Nothing
 
                     ActiveIntractedObject = InteractObjectType.VectorialObjects
@@ -763,41 +764,41 @@ Partial Public Class CtlPPPImager
                     If ActiveEditingTool = EditingToolType.ToolCustomShape Then
 
 
-                        FillStylee1 = New Cls2010Styles(True)
-                        FillStylee2 = New Cls2010Styles(True)
+                        CustomShapeLineStyle = New Cls2010Styles(True)
+                        CustomShapeOutlineStyle = New Cls2010Styles(True)
 
-                        ' With the left button FillStylee1 gets the fill and FillStylee2 the
-                        ' outline. Any other button swaps them.
+                        ' With the left button CustomShapeLineStyle gets the fill and
+                        ' CustomShapeOutlineStyle the outline. Any other button swaps them.
                         If e.Button = System.Windows.Forms.MouseButtons.Left Then
 
-                            RaiseEvent FillStyleNeeded(FillStylee1)
+                            RaiseEvent FillStyleNeeded(CustomShapeLineStyle)
 
-                            RaiseEvent OutlineStyleNeeded(FillStylee2)
+                            RaiseEvent OutlineStyleNeeded(CustomShapeOutlineStyle)
 
                         Else
 
-                            RaiseEvent FillStyleNeeded(FillStylee2)
+                            RaiseEvent FillStyleNeeded(CustomShapeOutlineStyle)
 
-                            RaiseEvent OutlineStyleNeeded(FillStylee1)
+                            RaiseEvent OutlineStyleNeeded(CustomShapeLineStyle)
 
                         End If
 
-                        DrawVectorialCurve(DrawnObjPrev, CInt(MouseDown_RealX), CInt(MouseDown_RealY), CInt(Last_MouseMove_RealX), CInt(Last_MouseMove_RealY), FillStylee1, True, True, FillStylee2, Switch_DrawLinesCuvesMode)
+                        DrawVectorialCurve(DrawnObjPrev, CInt(MouseDown_RealX), CInt(MouseDown_RealY), CInt(Last_MouseMove_RealX), CInt(Last_MouseMove_RealY), CustomShapeLineStyle, True, True, CustomShapeOutlineStyle, Switch_DrawLinesCuvesMode)
 
                     Else
 
-                        FillStylee3 = New Cls2010Styles(True)
+                        CurveLineStyle = New Cls2010Styles(True)
 
                         If e.Button = System.Windows.Forms.MouseButtons.Left Then
 
-                            RaiseEvent FillStyleNeeded(FillStylee3)
+                            RaiseEvent FillStyleNeeded(CurveLineStyle)
 
                         Else
 
-                            RaiseEvent OutlineStyleNeeded(FillStylee3)
+                            RaiseEvent OutlineStyleNeeded(CurveLineStyle)
 
                         End If
-                        DrawVectorialCurve(DrawnObjPrev, CInt(MouseDown_RealX), CInt(MouseDown_RealY), CInt(Last_MouseMove_RealX), CInt(Last_MouseMove_RealY), FillStylee3, (IIf(ActiveEditingTool = EditingToolType.ToolContLines, True, False)), False, Nothing, Switch_DrawLinesCuvesMode)
+                        DrawVectorialCurve(DrawnObjPrev, CInt(MouseDown_RealX), CInt(MouseDown_RealY), CInt(Last_MouseMove_RealX), CInt(Last_MouseMove_RealY), CurveLineStyle, (IIf(ActiveEditingTool = EditingToolType.ToolContLines, True, False)), False, Nothing, Switch_DrawLinesCuvesMode)
 
                     End If
 
@@ -825,8 +826,8 @@ Partial Public Class CtlPPPImager
 
             DrawShapeState = DrawObjectState.DrawIdle
 
-            n3R = (Last_MouseMove_RealX - MouseDown_RealX)
-            n2 = (Last_MouseMove_RealY - MouseDown_RealY)
+            ShapeWi = (Last_MouseMove_RealX - MouseDown_RealX)
+            ShapeHe = (Last_MouseMove_RealY - MouseDown_RealY)
 
 
             If DrawnObjPrev.ShapeLibrary = pathType.Geometric Then
@@ -836,32 +837,32 @@ Partial Public Class CtlPPPImager
                     ' drag diagonal. Example: a drag of (30,40) has diagonal 50, giving 35.35,
                     ' stored as 35 in a Long. The side is never negative, so these shapes extend
                     ' right and down from the press point whatever the drag direction.
-                    n6 = 0.707 * Sqrt(((Last_MouseMove_RealX - MouseDown_RealX)) ^ 2 + ((Last_MouseMove_RealY - MouseDown_RealY)) ^ 2)
+                    SquareSide = 0.707 * Sqrt(((Last_MouseMove_RealX - MouseDown_RealX)) ^ 2 + ((Last_MouseMove_RealY - MouseDown_RealY)) ^ 2)
 
-                    n3R = n6
-                    n2 = n6
+                    ShapeWi = SquareSide
+                    ShapeHe = SquareSide
 
                 End If
             End If
 
             ' A shape is created if either side exceeds 3. Otherwise the view is only repainted.
-            If Abs(n3R) > 3 Or Abs(n2) > 3 Then
+            If Abs(ShapeWi) > 3 Or Abs(ShapeHe) > 3 Then
 
-                OutlineStylee1 = New Cls2010Styles(True)
-                OutlineStylee2 = New Cls2010Styles(True)
+                ShapeFillStyle = New Cls2010Styles(True)
+                ShapeOutlineStyle = New Cls2010Styles(True)
 
 
 
                 If e.Button = System.Windows.Forms.MouseButtons.Left Then
-                    RaiseEvent FillStyleNeeded(OutlineStylee1)
-                    RaiseEvent OutlineStyleNeeded(OutlineStylee2)
+                    RaiseEvent FillStyleNeeded(ShapeFillStyle)
+                    RaiseEvent OutlineStyleNeeded(ShapeOutlineStyle)
                 Else
-                    RaiseEvent FillStyleNeeded(OutlineStylee2)
-                    RaiseEvent OutlineStyleNeeded(OutlineStylee1)
+                    RaiseEvent FillStyleNeeded(ShapeOutlineStyle)
+                    RaiseEvent OutlineStyleNeeded(ShapeFillStyle)
                 End If
 
                 If DrawnObjPrev IsNot Nothing Then
-                    DrawVectorialShape(DrawnObjPrev, CInt(MouseDown_RealX), CInt(MouseDown_RealY), (n3R), (n2), OutlineStylee1, OutlineStylee2, Switch_DrawShapesMode)
+                    DrawVectorialShape(DrawnObjPrev, CInt(MouseDown_RealX), CInt(MouseDown_RealY), (ShapeWi), (ShapeHe), ShapeFillStyle, ShapeOutlineStyle, Switch_DrawShapesMode)
 
 
                     DrawnObjPrev = Nothing
@@ -888,19 +889,19 @@ Partial Public Class CtlPPPImager
 
             DrawRTFTextState = DrawObjectState.DrawIdle
 
-            n4 = (Last_MouseMove_RealX - MouseDown_RealX)
-            n3R = (Last_MouseMove_RealY - MouseDown_RealY)
+            TextWi = (Last_MouseMove_RealX - MouseDown_RealX)
+            TextHe = (Last_MouseMove_RealY - MouseDown_RealY)
 
-            OutlineStylee3 = New Cls2010Styles(True)
+            TextFillStyle = New Cls2010Styles(True)
 
             If e.Button = System.Windows.Forms.MouseButtons.Left Then
-                RaiseEvent FillStyleNeeded(OutlineStylee3)
+                RaiseEvent FillStyleNeeded(TextFillStyle)
             Else
-                RaiseEvent OutlineStyleNeeded(OutlineStylee3)
+                RaiseEvent OutlineStyleNeeded(TextFillStyle)
             End If
 
             If DrawnObjPrev IsNot Nothing Then
-                DrawVectorialRTFText(DrawnObjPrev, CInt(MouseDown_RealX), CInt(MouseDown_RealY), (n4), (n3R), OutlineStylee3)
+                DrawVectorialRTFText(DrawnObjPrev, CInt(MouseDown_RealX), CInt(MouseDown_RealY), (TextWi), (TextHe), TextFillStyle)
 
 
                 DrawnObjPrev = Nothing
@@ -921,24 +922,24 @@ Partial Public Class CtlPPPImager
             DrawTextOverPathState = DrawObjectState.DrawIdle
 
 
-            m2 = (Last_MouseMove_RealX - MouseDown_RealX)
-            n2 = (Last_MouseMove_RealY - MouseDown_RealY)
+            PathTextWi = (Last_MouseMove_RealX - MouseDown_RealX)
+            PathTextHe = (Last_MouseMove_RealY - MouseDown_RealY)
 
 
-            FillStylee4 = New Cls2010Styles(True)
+            PathTextFillStyle = New Cls2010Styles(True)
 
             If e.Button = System.Windows.Forms.MouseButtons.Left Then
 
-                RaiseEvent FillStyleNeeded(FillStylee4)
+                RaiseEvent FillStyleNeeded(PathTextFillStyle)
 
             Else
 
-                RaiseEvent OutlineStyleNeeded(FillStylee4)
+                RaiseEvent OutlineStyleNeeded(PathTextFillStyle)
 
             End If
 
             If DrawnObjPrev IsNot Nothing Then
-                DrawVectorialTextOverPath(DrawnObjPrev, CInt(MouseDown_RealX), CInt(MouseDown_RealY), (m2), (n2), FillStylee4)
+                DrawVectorialTextOverPath(DrawnObjPrev, CInt(MouseDown_RealX), CInt(MouseDown_RealY), (PathTextWi), (PathTextHe), PathTextFillStyle)
 
                 DrawnObjPrev = Nothing
 
@@ -954,26 +955,26 @@ Partial Public Class CtlPPPImager
         End If
 
         ' Fill runs only on a click with no action under way and inside the paintable area. The
-        ' host supplies ShType through the event, and its feather, opacity, density and blend mode
-        ' drive the fill.
+        ' host supplies FillToolProperties through the event, and its feather, opacity, density
+        ' and blend mode drive the fill.
         If ActiveEditingTool = EditingToolType.ToolFloodFill And CurrentMouseAction = MouseActionType.Action_Idle And l_MouseInsidePaintableArea Then
 
 
-            FillStylee5 = New Cls2010Styles(True)
+            FloodFillStyle = New Cls2010Styles(True)
 
             If e.Button = System.Windows.Forms.MouseButtons.Left Then
 
-                RaiseEvent FillStyleNeeded(FillStylee5)
+                RaiseEvent FillStyleNeeded(FloodFillStyle)
 
             Else
 
-                RaiseEvent OutlineStyleNeeded(FillStylee5)
+                RaiseEvent OutlineStyleNeeded(FloodFillStyle)
 
             End If
 
-            RaiseEvent FloodOrMagicFillObjectdNeeded(ShType)
+            RaiseEvent FloodOrMagicFillObjectdNeeded(FillToolProperties)
 
-            FloodFillPaintArea(MouseRealX, MouseRealY, Tool_FloodFill_Propetries.WandMatchMode, Tool_FloodFill_Propetries.WandTolerance, Tool_FloodFill_Propetries.WandAntiAlias, CInt(ShType.Feather), ShType.SharpFeather, Tool_FloodFill_Propetries.WandSelectAreaBy, Tool_FloodFill_Propetries.WandSelectMethod, Tool_FloodFill_Propetries.WandCloseHolesTreshHold, Tool_FloodFill_Propetries.WandSelectContourOnly, FillStylee5, CInt((ShType.FillOpacity)), CInt((ShType.Density)), (ShType.BlendMode), Tool_FloodFill_Propetries.FillAsContinuesPattren, True)
+            FloodFillPaintArea(MouseRealX, MouseRealY, Tool_FloodFill_Propetries.WandMatchMode, Tool_FloodFill_Propetries.WandTolerance, Tool_FloodFill_Propetries.WandAntiAlias, CInt(FillToolProperties.Feather), FillToolProperties.SharpFeather, Tool_FloodFill_Propetries.WandSelectAreaBy, Tool_FloodFill_Propetries.WandSelectMethod, Tool_FloodFill_Propetries.WandCloseHolesTreshHold, Tool_FloodFill_Propetries.WandSelectContourOnly, FloodFillStyle, CInt((FillToolProperties.FillOpacity)), CInt((FillToolProperties.Density)), (FillToolProperties.BlendMode), Tool_FloodFill_Propetries.FillAsContinuesPattren, True)
 
 
         End If
@@ -982,28 +983,28 @@ Partial Public Class CtlPPPImager
         If ActiveEditingTool = EditingToolType.ToolMagicFill And CurrentMouseAction = MouseActionType.Action_Idle And l_MouseInsidePaintableArea Then
 
 
-            FillStylee11 = New Cls2010Styles(True)
+            MagicFillStyle = New Cls2010Styles(True)
 
             If e.Button = System.Windows.Forms.MouseButtons.Left Then
-                RaiseEvent FillStyleNeeded(FillStylee11)
+                RaiseEvent FillStyleNeeded(MagicFillStyle)
             Else
-                RaiseEvent OutlineStyleNeeded(FillStylee11)
+                RaiseEvent OutlineStyleNeeded(MagicFillStyle)
             End If
 
-            RaiseEvent FloodOrMagicFillObjectdNeeded(ShType)
+            RaiseEvent FloodOrMagicFillObjectdNeeded(FillToolProperties)
 
 
-            FloodFillPaintArea(MouseRealX, MouseRealY, Tool_MagicFill_Propetries.WandMatchMode, Tool_MagicFill_Propetries.WandTolerance, Tool_MagicFill_Propetries.WandAntiAlias, CInt(ShType.Feather), ShType.SharpFeather, Tool_MagicFill_Propetries.WandSelectAreaBy, Tool_MagicFill_Propetries.WandSelectMethod, Tool_MagicFill_Propetries.WandCloseHolesTreshHold, Tool_MagicFill_Propetries.WandSelectContourOnly, FillStylee11, CInt((ShType.FillOpacity)), CInt((ShType.Density)), (ShType.BlendMode), Tool_MagicFill_Propetries.FillAsContinuesPattren, True)
+            FloodFillPaintArea(MouseRealX, MouseRealY, Tool_MagicFill_Propetries.WandMatchMode, Tool_MagicFill_Propetries.WandTolerance, Tool_MagicFill_Propetries.WandAntiAlias, CInt(FillToolProperties.Feather), FillToolProperties.SharpFeather, Tool_MagicFill_Propetries.WandSelectAreaBy, Tool_MagicFill_Propetries.WandSelectMethod, Tool_MagicFill_Propetries.WandCloseHolesTreshHold, Tool_MagicFill_Propetries.WandSelectContourOnly, MagicFillStyle, CInt((FillToolProperties.FillOpacity)), CInt((FillToolProperties.Density)), (FillToolProperties.BlendMode), Tool_MagicFill_Propetries.FillAsContinuesPattren, True)
 
         End If
 
         If ActiveEditingTool = EditingToolType.ToolColorSampler And CurrentMouseAction = MouseActionType.Action_Idle Then
 
 
-            mColor = SampleColorAt(MouseRealX, MouseRealY, Tool_Sampler_Properties.Tool_SamplerCommon_SampleAllLayers, Tool_Sampler_Properties.Tool_SamplerCommon_SampleWithAlphaChannel)
+            SampledColor = SampleColorAt(MouseRealX, MouseRealY, Tool_Sampler_Properties.Tool_SamplerCommon_SampleAllLayers, Tool_Sampler_Properties.Tool_SamplerCommon_SampleWithAlphaChannel)
 
             ' The second argument is True for any button other than left.
-            RaiseEvent ColorSamplerPicked(mColor, IIf(e.Button = System.Windows.Forms.MouseButtons.Left, False, True))
+            RaiseEvent ColorSamplerPicked(SampledColor, IIf(e.Button = System.Windows.Forms.MouseButtons.Left, False, True))
         End If
 
         Call RestoreSelectionAnimationAfterUserInteractFinished()
