@@ -46,19 +46,19 @@ Partial Public Class CtlPPPImager
             l_InfoStr = l_InfoStr & tmpStr & "yCenter" & HistoryInfoStringValueSplitter & obj.yCenter & HistoryInfoStringItemSplitter
         Next i
 
-        Dim agj As ClsGroupVObj
+        Dim l_Group As ClsGroupVObj
 
         l_InfoStr = l_InfoStr & "Groups.Count" & HistoryInfoStringValueSplitter & CStr(PPPImgActiveFrame.GetGroupssCount) & HistoryInfoStringItemSplitter
 
         For i = 1 To PPPImgActiveFrame.GetGroupssCount
-            agj = PPPImgActiveFrame.GetGroupRefByIndex(i)
+            l_Group = PPPImgActiveFrame.GetGroupRefByIndex(i)
 
             tmpStr = "Group.(" & CStr(i) & ")."
 
-            l_InfoStr = l_InfoStr & tmpStr & "GroupInnerCollection_KeyID" & HistoryInfoStringValueSplitter & agj.GroupInnerCollection_KeyID & HistoryInfoStringItemSplitter
-            l_InfoStr = l_InfoStr & tmpStr & "DataInfoStr" & HistoryInfoStringValueSplitter & agj.GetGroupDataToString & HistoryInfoStringItemSplitter
+            l_InfoStr = l_InfoStr & tmpStr & "GroupInnerCollection_KeyID" & HistoryInfoStringValueSplitter & l_Group.GroupInnerCollection_KeyID & HistoryInfoStringItemSplitter
+            l_InfoStr = l_InfoStr & tmpStr & "DataInfoStr" & HistoryInfoStringValueSplitter & l_Group.GetGroupDataToString & HistoryInfoStringItemSplitter
 
-            agj = Nothing
+            l_Group = Nothing
         Next i
 
         If IncludeFullBGLayerData Then
@@ -204,19 +204,19 @@ Partial Public Class CtlPPPImager
             l_InfoStr = l_InfoStr & tmpStr & "Angle" & HistoryInfoStringValueSplitter & obj.Angle & HistoryInfoStringItemSplitter
         Next i
 
-        Dim agj As ClsGroupVObj
+        Dim l_Group As ClsGroupVObj
 
         l_InfoStr = l_InfoStr & "Groups.Count" & HistoryInfoStringValueSplitter & CStr(PPPImgActiveFrame.GetGroupssCount) & HistoryInfoStringItemSplitter
 
         For i = 1 To PPPImgActiveFrame.GetGroupssCount
-            agj = PPPImgActiveFrame.GetGroupRefByIndex(i)
+            l_Group = PPPImgActiveFrame.GetGroupRefByIndex(i)
 
             tmpStr = "Group.(" & CStr(i) & ")."
 
-            l_InfoStr = l_InfoStr & tmpStr & "GroupInnerCollection_KeyID" & HistoryInfoStringValueSplitter & agj.GroupInnerCollection_KeyID & HistoryInfoStringItemSplitter
-            l_InfoStr = l_InfoStr & tmpStr & "DataInfoStr" & HistoryInfoStringValueSplitter & agj.GetGroupDataToString & HistoryInfoStringItemSplitter
+            l_InfoStr = l_InfoStr & tmpStr & "GroupInnerCollection_KeyID" & HistoryInfoStringValueSplitter & l_Group.GroupInnerCollection_KeyID & HistoryInfoStringItemSplitter
+            l_InfoStr = l_InfoStr & tmpStr & "DataInfoStr" & HistoryInfoStringValueSplitter & l_Group.GetGroupDataToString & HistoryInfoStringItemSplitter
 
-            agj = Nothing
+            l_Group = Nothing
         Next i
 
         GetAdjustCropScript = l_InfoStr

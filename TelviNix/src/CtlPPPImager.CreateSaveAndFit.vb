@@ -239,11 +239,11 @@ Partial Public Class CtlPPPImager
         End Set
     End Property
     Public Overloads Function LoadImageFromFile() As Boolean
-        Dim Actp_RsvFile As String = ""
+        Dim l_StartDir As String = ""
 
         Dim RtrnPths As String()
         With New ClsShellRelateds
-            RtrnPths = .FileOpenWithPreview(Actp_RsvFile, False, FileOpenDialogWP_GraphicFilterType.All_SupportedGraphicsAndProjects, 10, GlblSavePropertiesKey1)
+            RtrnPths = .FileOpenWithPreview(l_StartDir, False, FileOpenDialogWP_GraphicFilterType.All_SupportedGraphicsAndProjects, 10, GlblSavePropertiesKey1)
 
             ' If the dialog is cancelled or returns an empty first path, nothing is loaded and the
             ' function returns its default, False.
@@ -438,11 +438,11 @@ Partial Public Class CtlPPPImager
     End Function
 
     Public Overloads Function SaveImageToFile(Optional ByVal DlgFileFormats As FileOpenDialogWP_GraphicFilterType = FileOpenDialogWP_GraphicFilterType.All_SupportedGraphicsAndProjects)
-        Dim Actp_RsvFile As String = ""
+        Dim l_StartDir As String = ""
 
         Dim ActualSavePath As String
         With New ClsShellRelateds
-            ActualSavePath = .FileSaveWithPreview(Actp_RsvFile, DlgFileFormats, GlblSavePropertiesKey1)
+            ActualSavePath = .FileSaveWithPreview(l_StartDir, DlgFileFormats, GlblSavePropertiesKey1)
 
             If ActualSavePath <> "" Then
                 SaveImageToFile(ActualSavePath)

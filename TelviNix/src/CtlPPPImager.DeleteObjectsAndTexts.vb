@@ -57,23 +57,23 @@ Partial Public Class CtlPPPImager
 
                     l_VObj = Nothing
                 Next i
-                Dim ms() As String
-                ms = Split(Parms, vbCrLf)
+                Dim EntryLines() As String
+                EntryLines = Split(Parms, vbCrLf)
                 ' The active object is cleared first so no reference to a disposed object remains
                 ' until a new one is chosen below.
                 PPPImgActiveFrame_ActiveObject = Nothing
                 ' The loop stops at UBound - 1 because the trailing vbCrLf leaves an empty last
                 ' element. For example, two selected objects split into three strings, so only
                 ' indices 0 and 1 are read.
-                For i = 0 To UBound(ms) - 1
-                    Dim mst() As String
-                    mst = Split(ms(i), "<@>")
+                For i = 0 To UBound(EntryLines) - 1
+                    Dim EntryKeys() As String
+                    EntryKeys = Split(EntryLines(i), "<@>")
                     ' The reference is fetched before the object leaves the frame collection,
                     ' because it is still needed to leave its group, give its screen rectangle and
                     ' be disposed.
-                    l_VObj = PPPImgActiveFrame.GetLayerRef(mst(1))
-                    PPPSelectedObjectsClc.Remove(mst(0))
-                    PPPImgActiveFrame.ReomoveObjectFromCollection(mst(1))
+                    l_VObj = PPPImgActiveFrame.GetLayerRef(EntryKeys(1))
+                    PPPSelectedObjectsClc.Remove(EntryKeys(0))
+                    PPPImgActiveFrame.ReomoveObjectFromCollection(EntryKeys(1))
                     RemoveObjectFromGroup(l_VObj)
                     If l_RectInitialized = False Then
                         l_RectInitialized = True

@@ -33,35 +33,35 @@ Partial Public Class CtlPPPImager
         ' This count comes first so a reader knows how many numbered layer entries follow.
         rString = rString & "PPPImageObjectsClc.Count" & HistoryInfoStringValueSplitter & CStr(PPPImgActiveFrame.GetLayersCount) & HistoryInfoStringItemSplitter
         Dim i_layer As Integer
-        Dim N_reg_layer As Cls2010VectorialObject
+        Dim l_Layer As Cls2010VectorialObject
         For i_layer = 1 To PPPImgActiveFrame.GetLayersCount
-            N_reg_layer = PPPImgActiveFrame.GetLayerRef(CLng(i_layer))
+            l_Layer = PPPImgActiveFrame.GetLayerRef(CLng(i_layer))
             ' Each entry key names the layer by its 1-based position. For example,
             ' "PPPImageObjectsClc.(2).xCenter<HI_VAL>120.5<HI_ITM>" is the centre X of the second
             ' layer.
-            rString = rString & "PPPImageObjectsClc.(" & CStr(i_layer) & ").VobjInnerCollection_KeyID" & HistoryInfoStringValueSplitter & N_reg_layer.VobjInnerCollection_KeyID & HistoryInfoStringItemSplitter
-            rString = rString & "PPPImageObjectsClc.(" & CStr(i_layer) & ").Width" & HistoryInfoStringValueSplitter & CStr(N_reg_layer.Width) & HistoryInfoStringItemSplitter
-            rString = rString & "PPPImageObjectsClc.(" & CStr(i_layer) & ").Height" & HistoryInfoStringValueSplitter & CStr(N_reg_layer.Height) & HistoryInfoStringItemSplitter
-            rString = rString & "PPPImageObjectsClc.(" & CStr(i_layer) & ").xCenter" & HistoryInfoStringValueSplitter & CStr(N_reg_layer.xCenter) & HistoryInfoStringItemSplitter
-            rString = rString & "PPPImageObjectsClc.(" & CStr(i_layer) & ").yCenter" & HistoryInfoStringValueSplitter & CStr(N_reg_layer.yCenter) & HistoryInfoStringItemSplitter
-            rString = rString & "PPPImageObjectsClc.(" & CStr(i_layer) & ").Angle" & HistoryInfoStringValueSplitter & CStr(N_reg_layer.Angle) & HistoryInfoStringItemSplitter
-            rString = rString & "PPPImageObjectsClc.(" & CStr(i_layer) & ").BorderClipings" & HistoryInfoStringValueSplitter & N_reg_layer.BorderClipings.GetClassDataToString & HistoryInfoStringItemSplitter
-            rString = rString & "PPPImageObjectsClc.(" & CStr(i_layer) & ").CurveObjPointsString" & HistoryInfoStringValueSplitter & N_reg_layer.CurveObjPointsString & HistoryInfoStringItemSplitter
-            rString = rString & "PPPImageObjectsClc.(" & CStr(i_layer) & ").LineW" & HistoryInfoStringValueSplitter & CStr(N_reg_layer.LineW) & HistoryInfoStringItemSplitter
-            rString = rString & "PPPImageObjectsClc.(" & CStr(i_layer) & ").ShapeOutlineW" & HistoryInfoStringValueSplitter & CStr(N_reg_layer.ShapeOutlineW) & HistoryInfoStringItemSplitter
-            rString = rString & "PPPImageObjectsClc.(" & CStr(i_layer) & ").ObjectAlphaMaskEnabled" & HistoryInfoStringValueSplitter & N_reg_layer.ObjectAlphaMaskEnabled.ToString() & HistoryInfoStringItemSplitter
+            rString = rString & "PPPImageObjectsClc.(" & CStr(i_layer) & ").VobjInnerCollection_KeyID" & HistoryInfoStringValueSplitter & l_Layer.VobjInnerCollection_KeyID & HistoryInfoStringItemSplitter
+            rString = rString & "PPPImageObjectsClc.(" & CStr(i_layer) & ").Width" & HistoryInfoStringValueSplitter & CStr(l_Layer.Width) & HistoryInfoStringItemSplitter
+            rString = rString & "PPPImageObjectsClc.(" & CStr(i_layer) & ").Height" & HistoryInfoStringValueSplitter & CStr(l_Layer.Height) & HistoryInfoStringItemSplitter
+            rString = rString & "PPPImageObjectsClc.(" & CStr(i_layer) & ").xCenter" & HistoryInfoStringValueSplitter & CStr(l_Layer.xCenter) & HistoryInfoStringItemSplitter
+            rString = rString & "PPPImageObjectsClc.(" & CStr(i_layer) & ").yCenter" & HistoryInfoStringValueSplitter & CStr(l_Layer.yCenter) & HistoryInfoStringItemSplitter
+            rString = rString & "PPPImageObjectsClc.(" & CStr(i_layer) & ").Angle" & HistoryInfoStringValueSplitter & CStr(l_Layer.Angle) & HistoryInfoStringItemSplitter
+            rString = rString & "PPPImageObjectsClc.(" & CStr(i_layer) & ").BorderClipings" & HistoryInfoStringValueSplitter & l_Layer.BorderClipings.GetClassDataToString & HistoryInfoStringItemSplitter
+            rString = rString & "PPPImageObjectsClc.(" & CStr(i_layer) & ").CurveObjPointsString" & HistoryInfoStringValueSplitter & l_Layer.CurveObjPointsString & HistoryInfoStringItemSplitter
+            rString = rString & "PPPImageObjectsClc.(" & CStr(i_layer) & ").LineW" & HistoryInfoStringValueSplitter & CStr(l_Layer.LineW) & HistoryInfoStringItemSplitter
+            rString = rString & "PPPImageObjectsClc.(" & CStr(i_layer) & ").ShapeOutlineW" & HistoryInfoStringValueSplitter & CStr(l_Layer.ShapeOutlineW) & HistoryInfoStringItemSplitter
+            rString = rString & "PPPImageObjectsClc.(" & CStr(i_layer) & ").ObjectAlphaMaskEnabled" & HistoryInfoStringValueSplitter & l_Layer.ObjectAlphaMaskEnabled.ToString() & HistoryInfoStringItemSplitter
         Next
 
         Dim GRP_i As Integer
-        Dim N_reg As ClsGroupVObj
+        Dim l_Group As ClsGroupVObj
         ' The group count precedes the numbered group entries, the same way the layer count
         ' precedes the layer entries.
         rString = rString & "Groups.Count" & HistoryInfoStringValueSplitter & CStr(PPPImgActiveFrame.GetGroupssCount) & HistoryInfoStringItemSplitter
         For GRP_i = 1 To PPPImgActiveFrame.GetGroupssCount
-            N_reg = PPPImgActiveFrame.GetGroupRefByIndex(GRP_i)
-            rString = rString & "Group.(" & CStr(GRP_i) & ").GroupInnerCollection_KeyID" & HistoryInfoStringValueSplitter & N_reg.GroupInnerCollection_KeyID & HistoryInfoStringItemSplitter
-            rString = rString & "Group.(" & CStr(GRP_i) & ").DataInfoStr" & HistoryInfoStringValueSplitter & N_reg.GetGroupDataToString() & HistoryInfoStringItemSplitter
-            N_reg = Nothing
+            l_Group = PPPImgActiveFrame.GetGroupRefByIndex(GRP_i)
+            rString = rString & "Group.(" & CStr(GRP_i) & ").GroupInnerCollection_KeyID" & HistoryInfoStringValueSplitter & l_Group.GroupInnerCollection_KeyID & HistoryInfoStringItemSplitter
+            rString = rString & "Group.(" & CStr(GRP_i) & ").DataInfoStr" & HistoryInfoStringValueSplitter & l_Group.GetGroupDataToString() & HistoryInfoStringItemSplitter
+            l_Group = Nothing
         Next
 
         Return rString
@@ -77,22 +77,22 @@ Partial Public Class CtlPPPImager
         Dim GRP_c As Long
         Dim GRP_i As Integer
         Dim RectPackInit As Boolean = False
-        Dim PPro As Collection
+        Dim l_PharseResults As Collection
         Dim Layers_c As Integer
 
-        PharsePPP_INFO_STRING(l_SelectedObjectsNoRenderNeedPropertiesScript, PPro)
+        PharsePPP_INFO_STRING(l_SelectedObjectsNoRenderNeedPropertiesScript, l_PharseResults)
 
         ' Collection.Item throws when a key is absent, so every key the matching Get function
         ' writes must be present. A script from the centre-only writer lacks Width and the other
         ' render keys, so it cannot be passed to this restore.
-        Layers_c = CInt(PPro.Item("PPPImageObjectsClc.Count").FieldValue)
+        Layers_c = CInt(l_PharseResults.Item("PPPImageObjectsClc.Count").FieldValue)
 
         ' Board size and DPI are restored before any layer is touched.
-        PPPImgActiveFrame.AdjustBoardSize(CLng(PPro.Item("ActiveFrameWi").FieldValue), CLng(PPro.Item("ActiveFrameHe").FieldValue), 0, 0)
-        DPI = CDbl(PPro.Item("DPI").FieldValue)
+        PPPImgActiveFrame.AdjustBoardSize(CLng(l_PharseResults.Item("ActiveFrameWi").FieldValue), CLng(l_PharseResults.Item("ActiveFrameHe").FieldValue), 0, 0)
+        DPI = CDbl(l_PharseResults.Item("DPI").FieldValue)
 
         Dim i_layer As Integer
-        Dim N_reg_layer As Cls2010VectorialObject
+        Dim l_Layer As Cls2010VectorialObject
         Dim i_Id As String
         If Layers_c > 0 Then
             For i_layer = 1 To Layers_c
@@ -100,63 +100,63 @@ Partial Public Class CtlPPPImager
                 ' Layers are found by their key ID, not by position. The number in the key only
                 ' counts entries, so this restore never changes layer order, and every stored key
                 ' must still name a layer in the frame.
-                i_Id = CStr(PPro.Item("PPPImageObjectsClc.(" & CStr(i_layer) & ").VobjInnerCollection_KeyID").FieldValue)
+                i_Id = CStr(l_PharseResults.Item("PPPImageObjectsClc.(" & CStr(i_layer) & ").VobjInnerCollection_KeyID").FieldValue)
 
-                N_reg_layer = PPPImgActiveFrame.GetLayerRef(i_Id)
+                l_Layer = PPPImgActiveFrame.GetLayerRef(i_Id)
 
                 If RectPackInit = False Then
                     RectPackInit = True
-                    RectPack = N_reg_layer.Get_bmScreenRect
+                    RectPack = l_Layer.Get_bmScreenRect
                 Else
-                    RectPack = GetTotalRect(RectPack, N_reg_layer.Get_bmScreenRect, AdditionalFrameBorderToRefresh)
+                    RectPack = GetTotalRect(RectPack, l_Layer.Get_bmScreenRect, AdditionalFrameBorderToRefresh)
                 End If
 
                 ' Numbers were written with CStr and are read back with CDbl or CLng, both under
                 ' the current culture. A script must be restored under the culture it was written
                 ' in.
-                N_reg_layer.Width = CDbl(PPro.Item("PPPImageObjectsClc.(" & CStr(i_layer) & ").Width").FieldValue)
-                N_reg_layer.Height = CDbl(PPro.Item("PPPImageObjectsClc.(" & CStr(i_layer) & ").Height").FieldValue)
-                N_reg_layer.xCenter = CDbl(PPro.Item("PPPImageObjectsClc.(" & CStr(i_layer) & ").xCenter").FieldValue)
-                N_reg_layer.yCenter = CDbl(PPro.Item("PPPImageObjectsClc.(" & CStr(i_layer) & ").yCenter").FieldValue)
-                N_reg_layer.Angle = CDbl(PPro.Item("PPPImageObjectsClc.(" & CStr(i_layer) & ").Angle").FieldValue)
-                N_reg_layer.BorderClipings.SetClassDataFromString(CStr(PPro.Item("PPPImageObjectsClc.(" & CStr(i_layer) & ").BorderClipings").FieldValue))
-                N_reg_layer.CurveObjPointsString = CStr(PPro.Item("PPPImageObjectsClc.(" & CStr(i_layer) & ").CurveObjPointsString").FieldValue)
-                N_reg_layer.LineW = CDbl(PPro.Item("PPPImageObjectsClc.(" & CStr(i_layer) & ").LineW").FieldValue)
-                N_reg_layer.ShapeOutlineW = CLng(PPro.Item("PPPImageObjectsClc.(" & CStr(i_layer) & ").ShapeOutlineW").FieldValue)
-                N_reg_layer.ObjectAlphaMaskEnabled = CBool(PPro.Item("PPPImageObjectsClc.(" & CStr(i_layer) & ").ObjectAlphaMaskEnabled").FieldValue)
+                l_Layer.Width = CDbl(l_PharseResults.Item("PPPImageObjectsClc.(" & CStr(i_layer) & ").Width").FieldValue)
+                l_Layer.Height = CDbl(l_PharseResults.Item("PPPImageObjectsClc.(" & CStr(i_layer) & ").Height").FieldValue)
+                l_Layer.xCenter = CDbl(l_PharseResults.Item("PPPImageObjectsClc.(" & CStr(i_layer) & ").xCenter").FieldValue)
+                l_Layer.yCenter = CDbl(l_PharseResults.Item("PPPImageObjectsClc.(" & CStr(i_layer) & ").yCenter").FieldValue)
+                l_Layer.Angle = CDbl(l_PharseResults.Item("PPPImageObjectsClc.(" & CStr(i_layer) & ").Angle").FieldValue)
+                l_Layer.BorderClipings.SetClassDataFromString(CStr(l_PharseResults.Item("PPPImageObjectsClc.(" & CStr(i_layer) & ").BorderClipings").FieldValue))
+                l_Layer.CurveObjPointsString = CStr(l_PharseResults.Item("PPPImageObjectsClc.(" & CStr(i_layer) & ").CurveObjPointsString").FieldValue)
+                l_Layer.LineW = CDbl(l_PharseResults.Item("PPPImageObjectsClc.(" & CStr(i_layer) & ").LineW").FieldValue)
+                l_Layer.ShapeOutlineW = CLng(l_PharseResults.Item("PPPImageObjectsClc.(" & CStr(i_layer) & ").ShapeOutlineW").FieldValue)
+                l_Layer.ObjectAlphaMaskEnabled = CBool(l_PharseResults.Item("PPPImageObjectsClc.(" & CStr(i_layer) & ").ObjectAlphaMaskEnabled").FieldValue)
 
                 ' Width, height, angle, clipping, curve points and line widths change the rendered
                 ' look, so the inner buffers are rebuilt here. The centre-only restore below skips
                 ' this step.
-                N_reg_layer.RenderObjectToInnerBuffers(VObj_RenderState.VObj_RenderNormal, True, Nothing, False)
+                l_Layer.RenderObjectToInnerBuffers(VObj_RenderState.VObj_RenderNormal, True, Nothing, False)
 
-                N_reg_layer = Nothing
+                l_Layer = Nothing
             Next
         End If
 
-        GRP_c = CLng(PPro.Item("Groups.Count").FieldValue)
-        Dim N_reg As ClsGroupVObj
+        GRP_c = CLng(l_PharseResults.Item("Groups.Count").FieldValue)
+        Dim l_Group As ClsGroupVObj
 
 
-        Dim tS As String
+        Dim l_KeyID As String
 
         If GRP_c > 0 Then
             For GRP_i = 1 To GRP_c
 
-                tS = CStr(PPro.Item("Group.(" & CStr(GRP_i) & ").GroupInnerCollection_KeyID").FieldValue)
-                N_reg = PPPImgActiveFrame.GetGroupRef(tS)
+                l_KeyID = CStr(l_PharseResults.Item("Group.(" & CStr(GRP_i) & ").GroupInnerCollection_KeyID").FieldValue)
+                l_Group = PPPImgActiveFrame.GetGroupRef(l_KeyID)
 
                 ' A group whose key no longer exists in the frame is skipped, and its stored data
                 ' is ignored.
-                If (Not N_reg Is Nothing) Then
-                    N_reg.SetClassDataFromString(CStr(PPro.Item("Group.(" & CStr(GRP_i) & ").DataInfoStr").FieldValue), True, True)
+                If (Not l_Group Is Nothing) Then
+                    l_Group.SetClassDataFromString(CStr(l_PharseResults.Item("Group.(" & CStr(GRP_i) & ").DataInfoStr").FieldValue), True, True)
                 End If
 
-                N_reg = Nothing
+                l_Group = Nothing
             Next
         End If
 
-        PPro = Nothing
+        l_PharseResults = Nothing
 
         ' With RefreshScreen False nothing is redrawn and the texts are not refreshed, so the
         ' caller must do it.
@@ -182,22 +182,22 @@ Partial Public Class CtlPPPImager
 
         rString = rString & "PPPImageObjectsClc.Count" & HistoryInfoStringValueSplitter & CStr(PPPImgActiveFrame.GetLayersCount) & HistoryInfoStringItemSplitter
         Dim i_layer As Integer
-        Dim N_reg_layer As Cls2010VectorialObject
+        Dim l_Layer As Cls2010VectorialObject
         For i_layer = 1 To PPPImgActiveFrame.GetLayersCount
-            N_reg_layer = PPPImgActiveFrame.GetLayerRef(CLng(i_layer))
-            rString = rString & "PPPImageObjectsClc.(" & CStr(i_layer) & ").VobjInnerCollection_KeyID" & HistoryInfoStringValueSplitter & N_reg_layer.VobjInnerCollection_KeyID & HistoryInfoStringItemSplitter
-            rString = rString & "PPPImageObjectsClc.(" & CStr(i_layer) & ").xCenter" & HistoryInfoStringValueSplitter & CStr(N_reg_layer.xCenter) & HistoryInfoStringItemSplitter
-            rString = rString & "PPPImageObjectsClc.(" & CStr(i_layer) & ").yCenter" & HistoryInfoStringValueSplitter & CStr(N_reg_layer.yCenter) & HistoryInfoStringItemSplitter
+            l_Layer = PPPImgActiveFrame.GetLayerRef(CLng(i_layer))
+            rString = rString & "PPPImageObjectsClc.(" & CStr(i_layer) & ").VobjInnerCollection_KeyID" & HistoryInfoStringValueSplitter & l_Layer.VobjInnerCollection_KeyID & HistoryInfoStringItemSplitter
+            rString = rString & "PPPImageObjectsClc.(" & CStr(i_layer) & ").xCenter" & HistoryInfoStringValueSplitter & CStr(l_Layer.xCenter) & HistoryInfoStringItemSplitter
+            rString = rString & "PPPImageObjectsClc.(" & CStr(i_layer) & ").yCenter" & HistoryInfoStringValueSplitter & CStr(l_Layer.yCenter) & HistoryInfoStringItemSplitter
         Next
 
         Dim GRP_i As Integer
-        Dim N_reg As ClsGroupVObj
+        Dim l_Group As ClsGroupVObj
         rString = rString & "Groups.Count" & HistoryInfoStringValueSplitter & CStr(PPPImgActiveFrame.GetGroupssCount) & HistoryInfoStringItemSplitter
         For GRP_i = 1 To PPPImgActiveFrame.GetGroupssCount
-            N_reg = PPPImgActiveFrame.GetGroupRefByIndex(GRP_i)
-            rString = rString & "Group.(" & CStr(GRP_i) & ").GroupInnerCollection_KeyID" & HistoryInfoStringValueSplitter & N_reg.GroupInnerCollection_KeyID & HistoryInfoStringItemSplitter
-            rString = rString & "Group.(" & CStr(GRP_i) & ").DataInfoStr" & HistoryInfoStringValueSplitter & N_reg.GetGroupDataToString() & HistoryInfoStringItemSplitter
-            N_reg = Nothing
+            l_Group = PPPImgActiveFrame.GetGroupRefByIndex(GRP_i)
+            rString = rString & "Group.(" & CStr(GRP_i) & ").GroupInnerCollection_KeyID" & HistoryInfoStringValueSplitter & l_Group.GroupInnerCollection_KeyID & HistoryInfoStringItemSplitter
+            rString = rString & "Group.(" & CStr(GRP_i) & ").DataInfoStr" & HistoryInfoStringValueSplitter & l_Group.GetGroupDataToString() & HistoryInfoStringItemSplitter
+            l_Group = Nothing
         Next
 
         Return rString
@@ -208,62 +208,62 @@ Partial Public Class CtlPPPImager
         Dim GRP_c As Long
         Dim GRP_i As Integer
         Dim RectPackInit As Boolean = False
-        Dim PPro As Collection
+        Dim l_PharseResults As Collection
         Dim Layers_c As Integer
 
-        PharsePPP_INFO_STRING(l_SelectedObjectsNoRenderNeedPropertiesScript, PPro)
+        PharsePPP_INFO_STRING(l_SelectedObjectsNoRenderNeedPropertiesScript, l_PharseResults)
 
-        Layers_c = CInt(PPro.Item("PPPImageObjectsClc.Count").FieldValue)
-        PPPImgActiveFrame.AdjustBoardSize(CLng(PPro.Item("ActiveFrameWi").FieldValue), CLng(PPro.Item("ActiveFrameHe").FieldValue), 0, 0)
+        Layers_c = CInt(l_PharseResults.Item("PPPImageObjectsClc.Count").FieldValue)
+        PPPImgActiveFrame.AdjustBoardSize(CLng(l_PharseResults.Item("ActiveFrameWi").FieldValue), CLng(l_PharseResults.Item("ActiveFrameHe").FieldValue), 0, 0)
 
-        DPI = CDbl(PPro.Item("DPI").FieldValue)
+        DPI = CDbl(l_PharseResults.Item("DPI").FieldValue)
 
         Dim i_layer As Integer
-        Dim N_reg_layer As Cls2010VectorialObject
+        Dim l_Layer As Cls2010VectorialObject
         Dim i_Id As String
         If Layers_c > 0 Then
             For i_layer = 1 To Layers_c
 
-                i_Id = CStr(PPro.Item("PPPImageObjectsClc.(" & CStr(i_layer) & ").VobjInnerCollection_KeyID").FieldValue)
+                i_Id = CStr(l_PharseResults.Item("PPPImageObjectsClc.(" & CStr(i_layer) & ").VobjInnerCollection_KeyID").FieldValue)
 
-                N_reg_layer = PPPImgActiveFrame.GetLayerRef(i_Id)
+                l_Layer = PPPImgActiveFrame.GetLayerRef(i_Id)
 
                 If RectPackInit = False Then
                     RectPackInit = True
-                    RectPack = N_reg_layer.Get_bmScreenRect
+                    RectPack = l_Layer.Get_bmScreenRect
                 Else
-                    RectPack = GetTotalRect(RectPack, N_reg_layer.Get_bmScreenRect, AdditionalFrameBorderToRefresh)
+                    RectPack = GetTotalRect(RectPack, l_Layer.Get_bmScreenRect, AdditionalFrameBorderToRefresh)
                 End If
 
                 ' Only the centre is set, and no re-render follows.
-                N_reg_layer.xCenter = CDbl(PPro.Item("PPPImageObjectsClc.(" & CStr(i_layer) & ").xCenter").FieldValue)
-                N_reg_layer.yCenter = CDbl(PPro.Item("PPPImageObjectsClc.(" & CStr(i_layer) & ").yCenter").FieldValue)
+                l_Layer.xCenter = CDbl(l_PharseResults.Item("PPPImageObjectsClc.(" & CStr(i_layer) & ").xCenter").FieldValue)
+                l_Layer.yCenter = CDbl(l_PharseResults.Item("PPPImageObjectsClc.(" & CStr(i_layer) & ").yCenter").FieldValue)
 
-                N_reg_layer = Nothing
+                l_Layer = Nothing
             Next
         End If
 
-        GRP_c = CLng(PPro.Item("Groups.Count").FieldValue)
-        Dim N_reg As ClsGroupVObj
+        GRP_c = CLng(l_PharseResults.Item("Groups.Count").FieldValue)
+        Dim l_Group As ClsGroupVObj
 
 
-        Dim tS As String
+        Dim l_KeyID As String
 
         If GRP_c > 0 Then
             For GRP_i = 1 To GRP_c
 
-                tS = CStr(PPro.Item("Group.(" & CStr(GRP_i) & ").GroupInnerCollection_KeyID").FieldValue)
-                N_reg = PPPImgActiveFrame.GetGroupRef(tS)
+                l_KeyID = CStr(l_PharseResults.Item("Group.(" & CStr(GRP_i) & ").GroupInnerCollection_KeyID").FieldValue)
+                l_Group = PPPImgActiveFrame.GetGroupRef(l_KeyID)
 
-                If (Not N_reg Is Nothing) Then
-                    N_reg.SetClassDataFromString(CStr(PPro.Item("Group.(" & CStr(GRP_i) & ").DataInfoStr").FieldValue), True, True)
+                If (Not l_Group Is Nothing) Then
+                    l_Group.SetClassDataFromString(CStr(l_PharseResults.Item("Group.(" & CStr(GRP_i) & ").DataInfoStr").FieldValue), True, True)
                 End If
 
-                N_reg = Nothing
+                l_Group = Nothing
             Next
         End If
 
-        PPro = Nothing
+        l_PharseResults = Nothing
 
         If RefreshScreen = True Then
             FitAndRefreshCtl(-1, -1, True)
@@ -300,14 +300,14 @@ Partial Public Class CtlPPPImager
             rString = rString & "PPPSelectedObjectsClc.Count" & HistoryInfoStringValueSplitter & CStr(Me.PPPSelectedObjectsClc.Count) & HistoryInfoStringItemSplitter
             If Me.PPPSelectedObjectsClc.Count > 0 Then
                 Dim i_selected As Integer
-                Dim N_reg As Cls2010VectorialObject
+                Dim l_Group As Cls2010VectorialObject
                 For i_selected = 1 To Me.PPPSelectedObjectsClc.Count
 
                     ' Each item must be a Cls2010VectorialObject, or CType throws.
-                    N_reg = CType(Me.PPPSelectedObjectsClc.Item(i_selected), Cls2010VectorialObject)
+                    l_Group = CType(Me.PPPSelectedObjectsClc.Item(i_selected), Cls2010VectorialObject)
 
-                    rString = rString & "PPPSelectedObjectsClc.(" & CStr(i_selected) & ").VobjInnerCollection_KeyID" & HistoryInfoStringValueSplitter & N_reg.VobjInnerCollection_KeyID & HistoryInfoStringItemSplitter
-                    rString = rString & "PPPSelectedObjectsClc.(" & CStr(i_selected) & ").VObjEffects" & HistoryInfoStringValueSplitter & N_reg.VObjEffects.GetVObjEffectsDataToString(True) & HistoryInfoStringItemSplitter
+                    rString = rString & "PPPSelectedObjectsClc.(" & CStr(i_selected) & ").VobjInnerCollection_KeyID" & HistoryInfoStringValueSplitter & l_Group.VobjInnerCollection_KeyID & HistoryInfoStringItemSplitter
+                    rString = rString & "PPPSelectedObjectsClc.(" & CStr(i_selected) & ").VObjEffects" & HistoryInfoStringValueSplitter & l_Group.VObjEffects.GetVObjEffectsDataToString(True) & HistoryInfoStringItemSplitter
                 Next
             End If
         Else

@@ -63,16 +63,16 @@ Partial Public Class CtlPPPImager
     ''' Collection lookup throw.
     ''' </summary>
     Private Sub RestoreSelectedObjects_FULLDATA_RenderNEEDPropertiesFromHistoryScript(ByVal l_SelectedObjectsNoRenderNeedPropertiesScript As String, Optional ByVal RefreshScreen As Boolean = True)
-        Dim Adve_Get_LayerRECT As Rectangle
+        Dim TotalRefreshRect As Rectangle
         Dim CollectFirstRectItems As Boolean = False
 
-        Dim ls_values As Collection
-        Call PharsePPP_INFO_STRING(l_SelectedObjectsNoRenderNeedPropertiesScript, ls_values)
+        Dim l_PharseResults As Collection
+        Call PharsePPP_INFO_STRING(l_SelectedObjectsNoRenderNeedPropertiesScript, l_PharseResults)
 
 
-        Dim l_ActiveSelectedObjectKEY As String = ls_values("PPPImgActiveFrame_ActiveObject.VobjInnerCollection_KeyID").FieldValue
+        Dim l_ActiveSelectedObjectKEY As String = l_PharseResults("PPPImgActiveFrame_ActiveObject.VobjInnerCollection_KeyID").FieldValue
 
-        Dim l_InfoSelectedObjectCount As Integer = ls_values("PPPSelectedObjectsClc.Count").FieldValue
+        Dim l_InfoSelectedObjectCount As Integer = l_PharseResults("PPPSelectedObjectsClc.Count").FieldValue
 
 
         If l_InfoSelectedObjectCount > 0 Then
@@ -82,7 +82,7 @@ Partial Public Class CtlPPPImager
 
             For i = 1 To l_InfoSelectedObjectCount
 
-                l_KEY = ls_values("PPPSelectedObjectsClc.(" & i & ").VobjInnerCollection_KeyID").FieldValue
+                l_KEY = l_PharseResults("PPPSelectedObjectsClc.(" & i & ").VobjInnerCollection_KeyID").FieldValue
                 l_VObj = PPPImgActiveFrame.GetLayerRef(l_KEY)
 
                 If CollectFirstRectItems = False Then
@@ -90,12 +90,12 @@ Partial Public Class CtlPPPImager
 
                     ' The screen rect is read before the saved data is applied, so the redraw area
                     ' covers where the layer was drawn before the restore.
-                    Adve_Get_LayerRECT = l_VObj.Get_bmScreenRect
+                    TotalRefreshRect = l_VObj.Get_bmScreenRect
                 Else
-                    Adve_Get_LayerRECT = GetTotalRect(Adve_Get_LayerRECT, l_VObj.Get_bmScreenRect, AdditionalFrameBorderToRefresh)
+                    TotalRefreshRect = GetTotalRect(TotalRefreshRect, l_VObj.Get_bmScreenRect, AdditionalFrameBorderToRefresh)
                 End If
 
-                l_VObj.SetVObjDataFromString(ls_values("PPPSelectedObjectsClc.(" & i & ").GetVObjDataToString").FieldValue, False, False)
+                l_VObj.SetVObjDataFromString(l_PharseResults("PPPSelectedObjectsClc.(" & i & ").GetVObjDataToString").FieldValue, False, False)
                 ' The inner buffers are rebuilt from the restored data so the redraw shows the
                 ' restored state.
                 Call l_VObj.RenderObjectToInnerBuffers(, True, Nothing, False)
@@ -118,18 +118,18 @@ Partial Public Class CtlPPPImager
                     If CollectFirstRectItems = False Then
                         CollectFirstRectItems = True
 
-                        Adve_Get_LayerRECT = PPPImgActiveFrame.GetLayerRef(l_layer).Get_bmScreenRect
+                        TotalRefreshRect = PPPImgActiveFrame.GetLayerRef(l_layer).Get_bmScreenRect
                     Else
-                        Adve_Get_LayerRECT = GetTotalRect(Adve_Get_LayerRECT, PPPImgActiveFrame.GetLayerRef(l_layer).Get_bmScreenRect, AdditionalFrameBorderToRefresh)
+                        TotalRefreshRect = GetTotalRect(TotalRefreshRect, PPPImgActiveFrame.GetLayerRef(l_layer).Get_bmScreenRect, AdditionalFrameBorderToRefresh)
                     End If
 
 
                     'agar active object entehai kole editor nabayad kolan aan tagheer dade beshe
-                    If ls_values("PPPImgActiveFrame_ActiveObject.RestoreProperties").FieldValue <> "Yes" Then Exit For
+                    If l_PharseResults("PPPImgActiveFrame_ActiveObject.RestoreProperties").FieldValue <> "Yes" Then Exit For
 
                     ' Reached only when the script was saved with RestoreProperties "Yes", which
                     ' is the only case where the active object's data key was written.
-                    .SetVObjDataFromString(ls_values("PPPImgActiveFrame_ActiveObject.GetVObjDataToString").FieldValue, False, False)
+                    .SetVObjDataFromString(l_PharseResults("PPPImgActiveFrame_ActiveObject.GetVObjDataToString").FieldValue, False, False)
                     Call .RenderObjectToInnerBuffers(, True, Nothing, False)
                 End With
                 ' Keys are unique per layer, so the scan stops at the first match. If no layer
@@ -138,7 +138,7 @@ Partial Public Class CtlPPPImager
             End If
         Next l_layer
 
-        ls_values = Nothing
+        l_PharseResults = Nothing
 
         If RefreshScreen Then
             If l_HistoryFullViewRefreshMode = True Then
@@ -152,7 +152,7 @@ Partial Public Class CtlPPPImager
                 If (l_OldImage IsNot Nothing AndAlso l_OldImage IsNot PicImgV_Image_Buffer) Then l_OldImage.Dispose()
                 PicImgV.Image = PicImgV_Image_Buffer.Clone
 
-                Call RefresfPartOfViewRect_ViaRealCoards(LimitAnyRealRectToViewRect(Adve_Get_LayerRECT), False)
+                Call RefresfPartOfViewRect_ViaRealCoards(LimitAnyRealRectToViewRect(TotalRefreshRect), False)
             End If
         End If
     End Sub
@@ -211,22 +211,22 @@ Partial Public Class CtlPPPImager
     ''' refits the control and redraws all texts if RefreshScreen is set.
     ''' </summary>
     Private Sub RestoreEntireObjects_FULLDATA_RenderNEEDPropertiesScript(ByVal l_SelectedObjectsNoRenderNeedPropertiesScript As String, Optional ByVal RefreshScreen As Boolean = True)
-        Dim Adve_Get_LayerRECT As Rectangle
+        Dim TotalRefreshRect As Rectangle
         Dim CollectFirstRectItems As Boolean = False
 
 
-        Dim ls_values As Collection
-        Call PharsePPP_INFO_STRING(l_SelectedObjectsNoRenderNeedPropertiesScript, ls_values)
+        Dim l_PharseResults As Collection
+        Call PharsePPP_INFO_STRING(l_SelectedObjectsNoRenderNeedPropertiesScript, l_PharseResults)
 
         ' The board size is restored before any layer data, so the layers are rebuilt on a board
         ' of the saved size.
-        Call PPPImgActiveFrame.AdjustBoardSize(ls_values("ActiveFrameWi").FieldValue, ls_values("ActiveFrameHe").FieldValue, 0.0, 0.0)
+        Call PPPImgActiveFrame.AdjustBoardSize(l_PharseResults("ActiveFrameWi").FieldValue, l_PharseResults("ActiveFrameHe").FieldValue, 0.0, 0.0)
 
         ' DPI is taken from the script so later size calculations match the saved state.
-        DPI = CDbl(ls_values("DPI").FieldValue)
+        DPI = CDbl(l_PharseResults("DPI").FieldValue)
 
 
-        Dim LimgObjCount As Integer = CInt(ls_values("ImageObjectsCount").FieldValue)
+        Dim LimgObjCount As Integer = CInt(l_PharseResults("ImageObjectsCount").FieldValue)
 
 
         If LimgObjCount > 0 Then
@@ -235,17 +235,17 @@ Partial Public Class CtlPPPImager
 
             For i = 1 To LimgObjCount
 
-                LObjKey = ls_values("ImageObject.(" & i & ").VobjInnerCollection_KeyID").FieldValue
+                LObjKey = l_PharseResults("ImageObject.(" & i & ").VobjInnerCollection_KeyID").FieldValue
                 LObj = PPPImgActiveFrame.GetLayerRef(LObjKey)
                 If CollectFirstRectItems = False Then
                     CollectFirstRectItems = True
 
-                    Adve_Get_LayerRECT = LObj.Get_bmScreenRect
+                    TotalRefreshRect = LObj.Get_bmScreenRect
                 Else
-                    Adve_Get_LayerRECT = GetTotalRect(Adve_Get_LayerRECT, LObj.Get_bmScreenRect, AdditionalFrameBorderToRefresh)
+                    TotalRefreshRect = GetTotalRect(TotalRefreshRect, LObj.Get_bmScreenRect, AdditionalFrameBorderToRefresh)
                 End If
 
-                LObj.SetVObjDataFromString(ls_values("ImageObject.(" & i & ").GetVObjDataToString").FieldValue, False, False)
+                LObj.SetVObjDataFromString(l_PharseResults("ImageObject.(" & i & ").GetVObjDataToString").FieldValue, False, False)
                 Call LObj.RenderObjectToInnerBuffers(, True, Nothing, False)
                 LObj = Nothing
 
@@ -262,8 +262,8 @@ Partial Public Class CtlPPPImager
             ' These values were written by string concatenation and are read back by implicit
             ' conversion, both using the current culture, so a script must be read under the
             ' culture it was saved in.
-            Lxcent = ls_values("PPPSelectedAreas_Group.xCenter").FieldValue
-            Lycent = ls_values("PPPSelectedAreas_Group.yCenter").FieldValue
+            Lxcent = l_PharseResults("PPPSelectedAreas_Group.xCenter").FieldValue
+            Lycent = l_PharseResults("PPPSelectedAreas_Group.yCenter").FieldValue
 
             ' This moves the group by the difference between its current center and the saved one.
             ' For example, current 120 and saved 100 gives a move of -(120 - 100) = -20.
@@ -271,7 +271,7 @@ Partial Public Class CtlPPPImager
         End If
 
 
-        ls_values = Nothing
+        l_PharseResults = Nothing
 
 
         ' Group members are refreshed whether or not the screen is refreshed, because the restored
@@ -439,15 +439,15 @@ Partial Public Class CtlPPPImager
     ''' Empty values are passed through as they are.
     ''' </summary>
     Private Sub RestoreSelectedObjectsRasterizedScreenAreaStyleFromHistoryScript(ByVal l_SelectedObjectsNoRenderNeedPropertiesScript As String, Optional ByVal RefreshScreen As Boolean = True)
-        Dim Adve_Get_LayerRECT As Rectangle
+        Dim TotalRefreshRect As Rectangle
         Dim CollectFirstRectItems As Boolean = False
 
-        Dim ls_values As Collection
-        Call PharsePPP_INFO_STRING(l_SelectedObjectsNoRenderNeedPropertiesScript, ls_values)
+        Dim l_PharseResults As Collection
+        Call PharsePPP_INFO_STRING(l_SelectedObjectsNoRenderNeedPropertiesScript, l_PharseResults)
 
-        Dim l_ActiveSelectedObjectKEY As String = ls_values("PPPImgActiveFrame_ActiveObject.VobjInnerCollection_KeyID").FieldValue
+        Dim l_ActiveSelectedObjectKEY As String = l_PharseResults("PPPImgActiveFrame_ActiveObject.VobjInnerCollection_KeyID").FieldValue
 
-        Dim l_InfoSelectedObjectCount As Integer = ls_values("PPPSelectedObjectsClc.Count").FieldValue
+        Dim l_InfoSelectedObjectCount As Integer = l_PharseResults("PPPSelectedObjectsClc.Count").FieldValue
 
 
         If l_InfoSelectedObjectCount > 0 Then
@@ -457,20 +457,20 @@ Partial Public Class CtlPPPImager
 
             For i = 1 To l_InfoSelectedObjectCount
 
-                l_KEY = ls_values("PPPSelectedObjectsClc.(" & i & ").VobjInnerCollection_KeyID").FieldValue
+                l_KEY = l_PharseResults("PPPSelectedObjectsClc.(" & i & ").VobjInnerCollection_KeyID").FieldValue
                 l_VObj = PPPImgActiveFrame.GetLayerRef(l_KEY)
 
                 If CollectFirstRectItems = False Then
                     CollectFirstRectItems = True
 
-                    Adve_Get_LayerRECT = l_VObj.Get_bmScreenRect
+                    TotalRefreshRect = l_VObj.Get_bmScreenRect
 
                 Else
-                    Adve_Get_LayerRECT = GetTotalRect(Adve_Get_LayerRECT, l_VObj.Get_bmScreenRect, AdditionalFrameBorderToRefresh)
+                    TotalRefreshRect = GetTotalRect(TotalRefreshRect, l_VObj.Get_bmScreenRect, AdditionalFrameBorderToRefresh)
                 End If
 
-                l_VObj.FillStyle.SetCustomImageAreaFromStringData(ls_values("PPPSelectedObjectsClc.(" & i & ").FillStyle_Area").FieldValue)
-                l_VObj.VectBitmapMaskStyle.SetCustomImageAreaFromStringData(ls_values("PPPSelectedObjectsClc.(" & i & ").VectBitmapMaskStyle_Area").FieldValue)
+                l_VObj.FillStyle.SetCustomImageAreaFromStringData(l_PharseResults("PPPSelectedObjectsClc.(" & i & ").FillStyle_Area").FieldValue)
+                l_VObj.VectBitmapMaskStyle.SetCustomImageAreaFromStringData(l_PharseResults("PPPSelectedObjectsClc.(" & i & ").VectBitmapMaskStyle_Area").FieldValue)
                 ' The layer is re-rendered only after both the fill and the mask are set, so its
                 ' inner buffers reflect both.
                 Call l_VObj.RenderObjectToInnerBuffers(, True, Nothing, False)
@@ -491,18 +491,18 @@ Partial Public Class CtlPPPImager
                     If CollectFirstRectItems = False Then
                         CollectFirstRectItems = True
 
-                        Adve_Get_LayerRECT = PPPImgActiveFrame.GetLayerRef(l_layer).Get_bmScreenRect
+                        TotalRefreshRect = PPPImgActiveFrame.GetLayerRef(l_layer).Get_bmScreenRect
                     Else
-                        Adve_Get_LayerRECT = GetTotalRect(Adve_Get_LayerRECT, PPPImgActiveFrame.GetLayerRef(l_layer).Get_bmScreenRect, AdditionalFrameBorderToRefresh)
+                        TotalRefreshRect = GetTotalRect(TotalRefreshRect, PPPImgActiveFrame.GetLayerRef(l_layer).Get_bmScreenRect, AdditionalFrameBorderToRefresh)
                     End If
 
 
                     'agar active object entehai kole editor nabayad kolan aan tagheer dade beshe
-                    If ls_values("PPPImgActiveFrame_ActiveObject.RestoreProperties").FieldValue <> "Yes" Then Exit For
+                    If l_PharseResults("PPPImgActiveFrame_ActiveObject.RestoreProperties").FieldValue <> "Yes" Then Exit For
 
 
-                    .FillStyle.SetCustomImageAreaFromStringData(ls_values("PPPImgActiveFrame_ActiveObject.FillStyle_Area").FieldValue)
-                    .VectBitmapMaskStyle.SetCustomImageAreaFromStringData(ls_values("PPPImgActiveFrame_ActiveObject.VectBitmapMaskStyle_Area").FieldValue)
+                    .FillStyle.SetCustomImageAreaFromStringData(l_PharseResults("PPPImgActiveFrame_ActiveObject.FillStyle_Area").FieldValue)
+                    .VectBitmapMaskStyle.SetCustomImageAreaFromStringData(l_PharseResults("PPPImgActiveFrame_ActiveObject.VectBitmapMaskStyle_Area").FieldValue)
 
                     Call .RenderObjectToInnerBuffers(, True, Nothing, False)
                 End With
@@ -510,7 +510,7 @@ Partial Public Class CtlPPPImager
             End If
         Next l_layer
 
-        ls_values = Nothing
+        l_PharseResults = Nothing
 
         If RefreshScreen Then
             If l_HistoryFullViewRefreshMode = True Then
@@ -521,7 +521,7 @@ Partial Public Class CtlPPPImager
                 If (l_OldImage IsNot Nothing AndAlso l_OldImage IsNot PicImgV_Image_Buffer) Then l_OldImage.Dispose()
                 PicImgV.Image = PicImgV_Image_Buffer.Clone
 
-                Call RefresfPartOfViewRect_ViaRealCoards(LimitAnyRealRectToViewRect(Adve_Get_LayerRECT), False)
+                Call RefresfPartOfViewRect_ViaRealCoards(LimitAnyRealRectToViewRect(TotalRefreshRect), False)
             End If
         End If
     End Sub

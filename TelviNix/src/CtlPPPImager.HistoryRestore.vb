@@ -372,11 +372,11 @@ ExitErr:
         DeselectAllObjectsAndGroups(False, False, True)
 
         ' start filling objects into the collection
-        Dim ArmId As Integer
+        Dim SelIdx As Integer
         If PPPSelectedObjectsClcCount > 0 Then
-            For ArmId = 1 To PPPSelectedObjectsClcCount
+            For SelIdx = 1 To PPPSelectedObjectsClcCount
 
-                tmpItemLayerMaskOBJNew = PharsedSelectedStatesCollection.Item("PPPSelectedObjectsClc" & ".(" & ArmId & ")" & ".VobjInnerCollection_KeyID").FieldValue
+                tmpItemLayerMaskOBJNew = PharsedSelectedStatesCollection.Item("PPPSelectedObjectsClc" & ".(" & SelIdx & ")" & ".VobjInnerCollection_KeyID").FieldValue
                 ' Every layer is compared with each saved key. A key that no longer matches any
                 ' layer is skipped without error.
                 For ObjIDC = 1 To PPPImgActiveFrame.GetLayersCount

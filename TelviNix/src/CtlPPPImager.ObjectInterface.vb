@@ -16,7 +16,7 @@ Partial Public Class CtlPPPImager
         Dim l_ViewAdapter_MoveResizeRotateInterface As New ClsViewAdapter
         Dim LeftClipSecurityOffset As Integer
         Dim l_ObjectInterfaceColorSet As ClsInterfaceColorSet
-        Dim Mitjaamplada, mitjaAlcada, RotateBranchLine_AdditionalSize As Integer
+        Dim StyleBoxWi, StyleBoxHe, RotateBranchLine_AdditionalSize As Integer
         Dim MGraph As Graphics
         Dim l_TransformMode As StyleTransformMode
         Dim TopClipSecuthiryOffset, BottomClipSecuthiryOffset, LeftClipSecuthiryOffset, RightClipSecuthiryOffset As Integer
@@ -214,13 +214,13 @@ Partial Public Class CtlPPPImager
             l_Vobj.VObjVisualInterface.InterfaceMenuButtonPointY = l_Vobj.VObjVisualInterface.InterfaceSquarePointsY(1, 1) + 16
         End If
 
-        Mitjaamplada = 40 : MitjaAlcada = 40
-        RotateBranchLine_AdditionalSize = Mitjaamplada / 2
+        StyleBoxWi = 40 : StyleBoxHe = 40
+        RotateBranchLine_AdditionalSize = StyleBoxWi / 2
         ' With the values above, the style box centre lands 40 px right of and 15 px above the
         ' object centre: +20 +20 on x and -20 +5 on y. For an object locked against move, rotate
         ' and resize, the two adjustments below give +20 -20 and -20 +20, so the box sits exactly
         ' on the object centre.
-        MoveObjSeparationFromQuad = MitjaAlcada / 2 - 15
+        MoveObjSeparationFromQuad = StyleBoxHe / 2 - 15
         If l_Vobj.ObjectLock = Cls2010VectorialObject.VObj_Lock_Type.LockObject_MoveRotateResize Then
             RotateBranchLine_AdditionalSize *= -1
             MoveObjSeparationFromQuad += 15
@@ -229,27 +229,27 @@ Partial Public Class CtlPPPImager
             Case ExtraVObjectInterfaceType.EditStyleInterface
                 ' The style editor builds its own 3x3 grid around (2,2), with the four corners and
                 ' edge midpoints 20 px from the centre.
-                l_Vobj.VObjVisualInterface.ExtraTransformInterface_Style_SquarePointsX(2, 2) = l_Vobj.VObjVisualInterface.InterfaceSquarePointsX(2, 2) + (Mitjaamplada / 2) + RotateBranchLine_AdditionalSize
-                l_Vobj.VObjVisualInterface.ExtraTransformInterface_Style_SquarePointsY(2, 2) = l_Vobj.VObjVisualInterface.InterfaceSquarePointsY(2, 2) - (MitjaAlcada / 2) + MoveObjSeparationFromQuad
-                l_Vobj.VObjVisualInterface.ExtraTransformInterface_Style_SquarePointsX(1, 1) = l_Vobj.VObjVisualInterface.ExtraTransformInterface_Style_SquarePointsX(2, 2) - (Mitjaamplada / 2)
-                l_Vobj.VObjVisualInterface.ExtraTransformInterface_Style_SquarePointsY(1, 1) = l_Vobj.VObjVisualInterface.ExtraTransformInterface_Style_SquarePointsY(2, 2) - (MitjaAlcada / 2)
+                l_Vobj.VObjVisualInterface.ExtraTransformInterface_Style_SquarePointsX(2, 2) = l_Vobj.VObjVisualInterface.InterfaceSquarePointsX(2, 2) + (StyleBoxWi / 2) + RotateBranchLine_AdditionalSize
+                l_Vobj.VObjVisualInterface.ExtraTransformInterface_Style_SquarePointsY(2, 2) = l_Vobj.VObjVisualInterface.InterfaceSquarePointsY(2, 2) - (StyleBoxHe / 2) + MoveObjSeparationFromQuad
+                l_Vobj.VObjVisualInterface.ExtraTransformInterface_Style_SquarePointsX(1, 1) = l_Vobj.VObjVisualInterface.ExtraTransformInterface_Style_SquarePointsX(2, 2) - (StyleBoxWi / 2)
+                l_Vobj.VObjVisualInterface.ExtraTransformInterface_Style_SquarePointsY(1, 1) = l_Vobj.VObjVisualInterface.ExtraTransformInterface_Style_SquarePointsY(2, 2) - (StyleBoxHe / 2)
                 l_Vobj.VObjVisualInterface.ExtraTransformInterface_Style_SquarePointsX(2, 1) = l_Vobj.VObjVisualInterface.ExtraTransformInterface_Style_SquarePointsX(2, 2)
-                l_Vobj.VObjVisualInterface.ExtraTransformInterface_Style_SquarePointsY(2, 1) = l_Vobj.VObjVisualInterface.ExtraTransformInterface_Style_SquarePointsY(2, 2) - (MitjaAlcada / 2)
-                l_Vobj.VObjVisualInterface.ExtraTransformInterface_Style_SquarePointsX(3, 1) = l_Vobj.VObjVisualInterface.ExtraTransformInterface_Style_SquarePointsX(2, 2) + (Mitjaamplada / 2)
-                l_Vobj.VObjVisualInterface.ExtraTransformInterface_Style_SquarePointsY(3, 1) = l_Vobj.VObjVisualInterface.ExtraTransformInterface_Style_SquarePointsY(2, 2) - (MitjaAlcada / 2)
-                l_Vobj.VObjVisualInterface.ExtraTransformInterface_Style_SquarePointsX(1, 2) = l_Vobj.VObjVisualInterface.ExtraTransformInterface_Style_SquarePointsX(2, 2) - (Mitjaamplada / 2)
+                l_Vobj.VObjVisualInterface.ExtraTransformInterface_Style_SquarePointsY(2, 1) = l_Vobj.VObjVisualInterface.ExtraTransformInterface_Style_SquarePointsY(2, 2) - (StyleBoxHe / 2)
+                l_Vobj.VObjVisualInterface.ExtraTransformInterface_Style_SquarePointsX(3, 1) = l_Vobj.VObjVisualInterface.ExtraTransformInterface_Style_SquarePointsX(2, 2) + (StyleBoxWi / 2)
+                l_Vobj.VObjVisualInterface.ExtraTransformInterface_Style_SquarePointsY(3, 1) = l_Vobj.VObjVisualInterface.ExtraTransformInterface_Style_SquarePointsY(2, 2) - (StyleBoxHe / 2)
+                l_Vobj.VObjVisualInterface.ExtraTransformInterface_Style_SquarePointsX(1, 2) = l_Vobj.VObjVisualInterface.ExtraTransformInterface_Style_SquarePointsX(2, 2) - (StyleBoxWi / 2)
                 l_Vobj.VObjVisualInterface.ExtraTransformInterface_Style_SquarePointsY(1, 2) = l_Vobj.VObjVisualInterface.ExtraTransformInterface_Style_SquarePointsY(2, 2)
-                l_Vobj.VObjVisualInterface.ExtraTransformInterface_Style_SquarePointsX(3, 2) = l_Vobj.VObjVisualInterface.ExtraTransformInterface_Style_SquarePointsX(2, 2) + (Mitjaamplada / 2)
+                l_Vobj.VObjVisualInterface.ExtraTransformInterface_Style_SquarePointsX(3, 2) = l_Vobj.VObjVisualInterface.ExtraTransformInterface_Style_SquarePointsX(2, 2) + (StyleBoxWi / 2)
                 l_Vobj.VObjVisualInterface.ExtraTransformInterface_Style_SquarePointsY(3, 2) = l_Vobj.VObjVisualInterface.ExtraTransformInterface_Style_SquarePointsY(2, 2)
-                l_Vobj.VObjVisualInterface.ExtraTransformInterface_Style_SquarePointsX(1, 3) = l_Vobj.VObjVisualInterface.ExtraTransformInterface_Style_SquarePointsX(2, 2) - (Mitjaamplada / 2)
-                l_Vobj.VObjVisualInterface.ExtraTransformInterface_Style_SquarePointsY(1, 3) = l_Vobj.VObjVisualInterface.ExtraTransformInterface_Style_SquarePointsY(2, 2) + (MitjaAlcada / 2)
+                l_Vobj.VObjVisualInterface.ExtraTransformInterface_Style_SquarePointsX(1, 3) = l_Vobj.VObjVisualInterface.ExtraTransformInterface_Style_SquarePointsX(2, 2) - (StyleBoxWi / 2)
+                l_Vobj.VObjVisualInterface.ExtraTransformInterface_Style_SquarePointsY(1, 3) = l_Vobj.VObjVisualInterface.ExtraTransformInterface_Style_SquarePointsY(2, 2) + (StyleBoxHe / 2)
                 l_Vobj.VObjVisualInterface.ExtraTransformInterface_Style_SquarePointsX(2, 3) = l_Vobj.VObjVisualInterface.ExtraTransformInterface_Style_SquarePointsX(2, 2)
-                l_Vobj.VObjVisualInterface.ExtraTransformInterface_Style_SquarePointsY(2, 3) = l_Vobj.VObjVisualInterface.ExtraTransformInterface_Style_SquarePointsY(2, 2) + (MitjaAlcada / 2)
-                l_Vobj.VObjVisualInterface.ExtraTransformInterface_Style_SquarePointsX(3, 3) = l_Vobj.VObjVisualInterface.ExtraTransformInterface_Style_SquarePointsX(2, 2) + (Mitjaamplada / 2)
-                l_Vobj.VObjVisualInterface.ExtraTransformInterface_Style_SquarePointsY(3, 3) = l_Vobj.VObjVisualInterface.ExtraTransformInterface_Style_SquarePointsY(2, 2) + (MitjaAlcada / 2)
+                l_Vobj.VObjVisualInterface.ExtraTransformInterface_Style_SquarePointsY(2, 3) = l_Vobj.VObjVisualInterface.ExtraTransformInterface_Style_SquarePointsY(2, 2) + (StyleBoxHe / 2)
+                l_Vobj.VObjVisualInterface.ExtraTransformInterface_Style_SquarePointsX(3, 3) = l_Vobj.VObjVisualInterface.ExtraTransformInterface_Style_SquarePointsX(2, 2) + (StyleBoxWi / 2)
+                l_Vobj.VObjVisualInterface.ExtraTransformInterface_Style_SquarePointsY(3, 3) = l_Vobj.VObjVisualInterface.ExtraTransformInterface_Style_SquarePointsY(2, 2) + (StyleBoxHe / 2)
 
                 ' This rotate point lies at the same position as style grid point (3,2).
-                l_Vobj.VObjVisualInterface.ExtraTransformInterface_Style_RotatePointX = l_Vobj.VObjVisualInterface.ExtraTransformInterface_Style_SquarePointsX(2, 2) + (Mitjaamplada / 2)
+                l_Vobj.VObjVisualInterface.ExtraTransformInterface_Style_RotatePointX = l_Vobj.VObjVisualInterface.ExtraTransformInterface_Style_SquarePointsX(2, 2) + (StyleBoxWi / 2)
                 l_Vobj.VObjVisualInterface.ExtraTransformInterface_Style_RotatePointY = l_Vobj.VObjVisualInterface.ExtraTransformInterface_Style_SquarePointsY(2, 2)
                 If l_PosStyler.PosStyleType_SelectedStyle = PosStyleType.PosStyleType_Custom_Gradient Then
                     If l_PosStyler.PosStyleType_m_GradShape = PosStyleGradShapeMode.PosStyleGradShapeMode_GradMode_Circular Or l_PosStyler.PosStyleType_m_GradShape = PosStyleGradShapeMode.PosStyleGradShapeMode_GradMode_Radial Or l_PosStyler.PosStyleType_m_GradShape = PosStyleGradShapeMode.PosStyleGradShapeMode_GradMode_Rectangular Or l_PosStyler.PosStyleType_m_GradShape = PosStyleGradShapeMode.PosStyleGradShapeMode_GradMode_Shape Then

@@ -187,10 +187,10 @@ CONTINUEHERE:
             ' vectorial bitmap never triggers it, even with an alpha mask.
             If SelectedArea = True Then
                 If ObjectSelected = True Then
-                    Dim pov As Cls2010VectorialObject = Nothing
-                    Dim howman As Integer = 0
-                    While GetNextSelectedObject(howman, pov) = True
-                        If (pov.ObjectType <> SelectionObjectType.type_VectorialBitmap Or (pov.ObjectType = SelectionObjectType.type_VectorialBitmap And pov.ObjectHaveAlphaMask = True)) AndAlso pov.ObjectNeedRasterizeBeforeRasterChange = True Then rst = True : Exit While
+                    Dim l_Vobj As Cls2010VectorialObject = Nothing
+                    Dim l_GetNextObjPos As Integer = 0
+                    While GetNextSelectedObject(l_GetNextObjPos, l_Vobj) = True
+                        If (l_Vobj.ObjectType <> SelectionObjectType.type_VectorialBitmap Or (l_Vobj.ObjectType = SelectionObjectType.type_VectorialBitmap And l_Vobj.ObjectHaveAlphaMask = True)) AndAlso l_Vobj.ObjectNeedRasterizeBeforeRasterChange = True Then rst = True : Exit While
                     End While
 
                 Else
@@ -210,12 +210,12 @@ CONTINUEHERE:
         Get
             Dim rst As Boolean = False
             If ObjectSelected = True Then
-                Dim pov As Cls2010VectorialObject = Nothing
-                Dim howman As Integer = 0
-                While GetNextSelectedObject(howman, pov) = True
+                Dim l_Vobj As Cls2010VectorialObject = Nothing
+                Dim l_GetNextObjPos As Integer = 0
+                While GetNextSelectedObject(l_GetNextObjPos, l_Vobj) = True
                     ' Any object that is not a plain vectorial bitmap counts, and so does a bitmap
                     ' with an alpha mask. The active-object branch below ignores the alpha mask.
-                    If pov.ObjectType <> SelectionObjectType.type_VectorialBitmap Or (pov.ObjectType = SelectionObjectType.type_VectorialBitmap And pov.ObjectHaveAlphaMask = True) Then rst = True : Exit While
+                    If l_Vobj.ObjectType <> SelectionObjectType.type_VectorialBitmap Or (l_Vobj.ObjectType = SelectionObjectType.type_VectorialBitmap And l_Vobj.ObjectHaveAlphaMask = True) Then rst = True : Exit While
                 End While
 
             Else
@@ -231,12 +231,12 @@ CONTINUEHERE:
     Public ReadOnly Property ActiveFrameContainsVectorialObjects() As Boolean
         Get
             Dim rst As Boolean = False
-            Dim pov As Cls2010VectorialObject
+            Dim l_Vobj As Cls2010VectorialObject
             ' Layers are 1-based. An empty frame returns False.
-            For ljar As Long = 1 To ImageObjectsCount
-                pov = GetLayerVObjRef(ljar)
+            For l_LayerIdx As Long = 1 To ImageObjectsCount
+                l_Vobj = GetLayerVObjRef(l_LayerIdx)
 
-                If pov.ObjectType <> SelectionObjectType.type_VectorialBitmap Or (pov.ObjectType = SelectionObjectType.type_VectorialBitmap And pov.ObjectHaveAlphaMask = True) Then rst = True : Exit For
+                If l_Vobj.ObjectType <> SelectionObjectType.type_VectorialBitmap Or (l_Vobj.ObjectType = SelectionObjectType.type_VectorialBitmap And l_Vobj.ObjectHaveAlphaMask = True) Then rst = True : Exit For
             Next
 
             Return rst
@@ -277,10 +277,10 @@ CONTINUEHERE:
             Case CtlPPPImager.RasterActionType.ObjectOverlay, CtlPPPImager.RasterActionType.ObjectMASKOverlay
 
                 If ObjectSelected = True Then
-                    Dim pov As Cls2010VectorialObject = Nothing
-                    Dim howman As Integer = 0
-                    While GetNextSelectedObject(howman, pov) = True
-                        If pov.ObjectNeedRasterizeBeforeRasterChange = True Then rst = True : Exit While
+                    Dim l_Vobj As Cls2010VectorialObject = Nothing
+                    Dim l_GetNextObjPos As Integer = 0
+                    While GetNextSelectedObject(l_GetNextObjPos, l_Vobj) = True
+                        If l_Vobj.ObjectNeedRasterizeBeforeRasterChange = True Then rst = True : Exit While
                     End While
 
                 Else
@@ -302,10 +302,10 @@ CONTINUEHERE:
             ' only filled-and-outlined shapes do.
             If SelectedArea = True Then
                 If ObjectSelected = True Then
-                    Dim pov As Cls2010VectorialObject = Nothing
-                    Dim howman As Integer = 0
-                    While GetNextSelectedObject(howman, pov) = True
-                        If pov.ObjectNeedRasterizeBeforeRasterChange = True Then rst = True : Exit While
+                    Dim l_Vobj As Cls2010VectorialObject = Nothing
+                    Dim l_GetNextObjPos As Integer = 0
+                    While GetNextSelectedObject(l_GetNextObjPos, l_Vobj) = True
+                        If l_Vobj.ObjectNeedRasterizeBeforeRasterChange = True Then rst = True : Exit While
                     End While
 
                 Else
@@ -314,10 +314,10 @@ CONTINUEHERE:
 
             Else
                 If ObjectSelected = True Then
-                    Dim pov As Cls2010VectorialObject = Nothing
-                    Dim howman As Integer = 0
-                    While GetNextSelectedObject(howman, pov) = True
-                        If pov.ObjectType = SelectionObjectType.type_Shape And pov.ShapeDrawStyle = ShapeDrawStyle.ShapeDrawStyle_FilledAndOutlined Then rst = True : Exit While
+                    Dim l_Vobj As Cls2010VectorialObject = Nothing
+                    Dim l_GetNextObjPos As Integer = 0
+                    While GetNextSelectedObject(l_GetNextObjPos, l_Vobj) = True
+                        If l_Vobj.ObjectType = SelectionObjectType.type_Shape And l_Vobj.ShapeDrawStyle = ShapeDrawStyle.ShapeDrawStyle_FilledAndOutlined Then rst = True : Exit While
                     End While
 
                 Else
@@ -374,11 +374,11 @@ CONTINUEHERE:
 
     Public Function ApplyRasterAction(ByRef l_ActionCommand As ClsRasterActionCommand, Optional ByVal AddSelectActionToHistory As Boolean = False, Optional ByVal ActionHistoryDescription As String = "", Optional ByVal RefreshSelAreaMask As Boolean = True, Optional ByVal PreviewMode As Boolean = False, Optional ByVal RefreshView As Boolean = True) As RGBLut
 
-        Dim how As Integer = 0
+        Dim l_GetNextObjPos As Integer = 0
         Dim p_RedrawRect As Rectangle
         Dim l_rect As Rectangle
-        Dim roid As Boolean = False
-        Dim pov As Cls2010VectorialObject
+        Dim l_Initialized As Boolean = False
+        Dim l_Vobj As Cls2010VectorialObject
         Dim rst As RGBLut
 
         If RefreshSelAreaMask = True Then RefreshSelectedAreaRealMask()
@@ -430,13 +430,13 @@ CONTINUEHERE:
                 Else
                     ' For overlays, p_AdditionalAdvancedParams must hold the source
                     ' Cls2010VectorialObject. Its screen bounds become the history rectangle.
-                    Dim pov2 As Cls2010VectorialObject = l_ActionCommand.p_AdditionalAdvancedParams
+                    Dim l_OverlaySrcVObj As Cls2010VectorialObject = l_ActionCommand.p_AdditionalAdvancedParams
 
                     Dim rect As Rectangle
-                    rect.X = CInt(pov2.bmScreenLeft)
-                    rect.Y = CInt(pov2.bmScreenTop)
-                    rect.Width = CInt(pov2.bmScreenWidth)
-                    rect.Height = CInt(pov2.bmScreenHeight)
+                    rect.X = CInt(l_OverlaySrcVObj.bmScreenLeft)
+                    rect.Y = CInt(l_OverlaySrcVObj.bmScreenTop)
+                    rect.Width = CInt(l_OverlaySrcVObj.bmScreenWidth)
+                    rect.Height = CInt(l_OverlaySrcVObj.bmScreenHeight)
 
                     AddActionToHistory(HistoryAddActionType.Object_CustomRasterizedArea_Changed_B, ActionHistoryDescription, rect)
 
@@ -452,14 +452,14 @@ NOHISTORYADD:
         ' rectangle so the view is redrawn once. The first object seeds the rectangle, and rst
         ' keeps the last object's result.
         If ObjectSelected = True Then
-            While GetNextSelectedObject(how, pov)
-                rst = ApplyRasterAction(pov, False, False, l_ActionCommand.p_Texture, l_ActionCommand.RasterAction, l_ActionCommand.OutputBlendMode, l_ActionCommand.OutputOpacity, PreviewMode, l_ActionCommand.Param1, l_ActionCommand.Param2, l_ActionCommand.Param3, l_ActionCommand.Param4, l_ActionCommand.Param5, l_ActionCommand.Param6, l_ActionCommand.p_AdditionalAdvancedParams, l_ActionCommand.RunCommandMode, l_ActionCommand.ExtraModeParam1, l_ActionCommand.ExtraModeParam2, l_ActionCommand.ExtraModeParam3, l_ActionCommand.ExtraHQParam)
+            While GetNextSelectedObject(l_GetNextObjPos, l_Vobj)
+                rst = ApplyRasterAction(l_Vobj, False, False, l_ActionCommand.p_Texture, l_ActionCommand.RasterAction, l_ActionCommand.OutputBlendMode, l_ActionCommand.OutputOpacity, PreviewMode, l_ActionCommand.Param1, l_ActionCommand.Param2, l_ActionCommand.Param3, l_ActionCommand.Param4, l_ActionCommand.Param5, l_ActionCommand.Param6, l_ActionCommand.p_AdditionalAdvancedParams, l_ActionCommand.RunCommandMode, l_ActionCommand.ExtraModeParam1, l_ActionCommand.ExtraModeParam2, l_ActionCommand.ExtraModeParam3, l_ActionCommand.ExtraHQParam)
 
-                If roid = False Then
-                    p_RedrawRect = pov.Get_bmScreenRect
-                    roid = True
+                If l_Initialized = False Then
+                    p_RedrawRect = l_Vobj.Get_bmScreenRect
+                    l_Initialized = True
                 Else
-                    p_RedrawRect = GetTotalRect(p_RedrawRect, pov.Get_bmScreenRect, AdditionalFrameBorderToRefresh)
+                    p_RedrawRect = GetTotalRect(p_RedrawRect, l_Vobj.Get_bmScreenRect, AdditionalFrameBorderToRefresh)
 
                 End If
             End While

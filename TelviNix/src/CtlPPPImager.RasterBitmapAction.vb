@@ -323,31 +323,31 @@ Partial Public Class CtlPPPImager
                 End If
 
             Case RasterActionType.ObjectOverlay
-                Dim l_012Pic As System.Drawing.Bitmap
-                Dim l_012Msk As System.Drawing.Bitmap
+                Dim l_OverlayPic As System.Drawing.Bitmap
+                Dim l_OverlayMsk As System.Drawing.Bitmap
 
                 ' The overlay runs only when AdditionalAdvancedParams is a Cls2010VectorialObject.
                 ' It draws that object's picture buffer with its mask buffer, and Param1 and
                 ' Param2 are passed through.
                 If TypeOf (AdditionalAdvancedParams) Is Cls2010VectorialObject Then
-                    Call (CType(AdditionalAdvancedParams, Cls2010VectorialObject)).Get_PicBfr_Pointer(l_012Pic)
-                    Call (CType(AdditionalAdvancedParams, Cls2010VectorialObject)).Get_MskBfr_Pointer(l_012Msk)
-                    Call MdlBitmapFunctions.ApplyImageOverlay(l_Pic, l_012Pic, l_012Msk, Param1, Param2, l_Msk, xDes, yDes, OutputBlendMode, OutputOpacity, LQPreview)
+                    Call (CType(AdditionalAdvancedParams, Cls2010VectorialObject)).Get_PicBfr_Pointer(l_OverlayPic)
+                    Call (CType(AdditionalAdvancedParams, Cls2010VectorialObject)).Get_MskBfr_Pointer(l_OverlayMsk)
+                    Call MdlBitmapFunctions.ApplyImageOverlay(l_Pic, l_OverlayPic, l_OverlayMsk, Param1, Param2, l_Msk, xDes, yDes, OutputBlendMode, OutputOpacity, LQPreview)
 
                 End If
 
             Case RasterActionType.ObjectMASKOverlay
-                Dim l_011Msk As System.Drawing.Bitmap
-                Dim l_012Msk As System.Drawing.Bitmap
+                Dim l_OverlayMsk As System.Drawing.Bitmap
+                Dim l_OverlayMskCopy As System.Drawing.Bitmap
 
                 If TypeOf (AdditionalAdvancedParams) Is Cls2010VectorialObject Then
-                    Call (CType(AdditionalAdvancedParams, Cls2010VectorialObject)).Get_MskBfr_Pointer(l_011Msk)
+                    Call (CType(AdditionalAdvancedParams, Cls2010VectorialObject)).Get_MskBfr_Pointer(l_OverlayMsk)
                     ' The clone gives the overlay its own Bitmap for the picture argument, so the
                     ' same instance is never passed as both picture and mask. The object's mask
                     ' acts as both the colour source and the coverage.
-                    l_012Msk = CType(l_011Msk.Clone, System.Drawing.Bitmap)
-                    Call MdlBitmapFunctions.ApplyImageOverlay(l_Pic, l_012Msk, l_011Msk, Param1, Param2, l_Msk, xDes, yDes, OutputBlendMode, OutputOpacity, LQPreview)
-                    l_012Msk.Dispose()
+                    l_OverlayMskCopy = CType(l_OverlayMsk.Clone, System.Drawing.Bitmap)
+                    Call MdlBitmapFunctions.ApplyImageOverlay(l_Pic, l_OverlayMskCopy, l_OverlayMsk, Param1, Param2, l_Msk, xDes, yDes, OutputBlendMode, OutputOpacity, LQPreview)
+                    l_OverlayMskCopy.Dispose()
 
                 End If
             Case Else

@@ -359,8 +359,8 @@ Partial Public Class CtlPPPImager
         Dim OldAy As Double
 
         Dim ObjAng As Double
-        Dim nax As Double
-        Dim nay As Double
+        Dim GrpCenterX As Double
+        Dim GrpCenterY As Double
         Dim NewAngle As Double
 
         Dim mask As String = ""
@@ -430,8 +430,8 @@ Partial Public Class CtlPPPImager
 
                 G_Ref.Angle += ObjAngaleDiff
 
-                nax = G_Ref.xCenter
-                nay = G_Ref.yCenter
+                GrpCenterX = G_Ref.xCenter
+                GrpCenterY = G_Ref.yCenter
 
                 For j As Long = 1 To G_Ref.GroupObjectsCount
                     V_Obj = G_Ref.GetGroupedObjectByIdx(j)
@@ -444,7 +444,7 @@ Partial Public Class CtlPPPImager
                     NewAngle = V_Obj.Angle
 
 
-                    Call RotateSinglePointDBL(nax, nay, OldAx, OldAy, ObjAngaleDiff, l_G_Deltax, l_G_Deltay, 0, False)
+                    Call RotateSinglePointDBL(GrpCenterX, GrpCenterY, OldAx, OldAy, ObjAngaleDiff, l_G_Deltax, l_G_Deltay, 0, False)
                     V_Obj.xCenter = l_G_Deltax
                     V_Obj.yCenter = l_G_Deltay
 
@@ -557,9 +557,9 @@ Partial Public Class CtlPPPImager
             Else
                 Dim RAng As Long = Sqrt((ObjDelta_Wi) ^ 2 + (ObjDelta_He) ^ 2)
 
-                ' PreH holds the width before the resize. A zero starting width makes CoefMod
+                ' PreWi holds the width before the resize. A zero starting width makes CoefMod
                 ' infinite or NaN.
-                Dim PreH As Double = l_Vobj.Width
+                Dim PreWi As Double = l_Vobj.Width
 
                 Select Case TransformAction
                     Case ObjectResizeAndMoveModeEnum.ResizeObjectNE
@@ -579,14 +579,14 @@ Partial Public Class CtlPPPImager
                 Dim CoefMod As Double
                 ' The height is scaled by the same factor as the width. For example, a 100x50
                 ' object dragged by +20 becomes 120x60, a factor of 1.2.
-                CoefMod = l_Vobj.Width / PreH
+                CoefMod = l_Vobj.Width / PreWi
 
                 ' The deltas are recomputed as the actual change. ObjDelta_He becomes old height
                 ' minus new height, so growing from 50 to 60 gives -10, and the top edge moves up
                 ' 10 below.
                 ObjDelta_He = l_Vobj.Height
                 l_Vobj.Height *= CoefMod
-                ObjDelta_Wi = l_Vobj.Width - PreH
+                ObjDelta_Wi = l_Vobj.Width - PreWi
                 ObjDelta_He -= l_Vobj.Height
 
             End If

@@ -531,10 +531,10 @@ Partial Public Class CtlPPPImager
         Dim l_CurrentActiveVobjIdx As Integer
         Dim i As Long
         Dim j As Integer
-        Dim l_CSdModesOnHV() As Boolean
+        Dim l_WasSelected() As Boolean
 
         ' Indexed from 1 to the object count. Index 0 is unused.
-        ReDim l_CSdModesOnHV(Me.ImageObjectsCount)
+        ReDim l_WasSelected(Me.ImageObjectsCount)
 
         l_CurrentActiveVobjIdx = Me.GetActiveObjectIndex
 
@@ -544,7 +544,7 @@ Partial Public Class CtlPPPImager
             'We will select ALL none selectec Objects
             'We will create a temp arr. to keep the Selected state for each object
             For j = 1 To Me.ImageObjectsCount
-                l_CSdModesOnHV(j) = Me.GetLayerVObjRef(j).Selected
+                l_WasSelected(j) = Me.GetLayerVObjRef(j).Selected
             Next
 
             Me.DeselectAllObjectsAndGroups(False, False, False)
@@ -579,7 +579,7 @@ Partial Public Class CtlPPPImager
             ' object active again.
             Me.DeselectAllObjectsAndGroups(False, False, False)
             For i = 1 To Me.ImageObjectsCount
-                If l_CSdModesOnHV(i) Then
+                If l_WasSelected(i) Then
                     Me.SelectObjectsByIndex(i, True, False, False, False, False)
                 End If
             Next

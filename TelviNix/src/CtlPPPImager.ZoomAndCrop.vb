@@ -31,16 +31,16 @@ Partial Public Class CtlPPPImager
             Case RenderPreviewImageMode.ModeSelectedLayers
                 ' Only the bound of the active or selected objects is rendered, so both renders
                 ' start at its X,Y offset inside the frame rather than at 0,0.
-                Dim Pktx As Rectangle = GetActiveOrSelectedBound_bmRect()
-                ImageBm = New Bitmap(Pktx.Width, Pktx.Height, PixelFormat.Format24bppRgb)
-                PPPImgActiveFrame.RenderImageIntoBitmap(ImageBm, Pktx.X, Pktx.Y, ImageBm.Width, ImageBm.Height, _
+                Dim BoundRect As Rectangle = GetActiveOrSelectedBound_bmRect()
+                ImageBm = New Bitmap(BoundRect.Width, BoundRect.Height, PixelFormat.Format24bppRgb)
+                PPPImgActiveFrame.RenderImageIntoBitmap(ImageBm, BoundRect.X, BoundRect.Y, ImageBm.Width, ImageBm.Height, _
                                                 1, False, False, True)
 
                 ' Same call with the third flag from the end set. Origin and size must stay
                 ' identical to ImageBm's so the two bitmaps line up pixel for pixel when the alpha
                 ' channel is copied.
-                TransAlphaMaskBitmapBm = New Bitmap(Pktx.Width, Pktx.Height, PixelFormat.Format24bppRgb)
-                PPPImgActiveFrame.RenderImageIntoBitmap(TransAlphaMaskBitmapBm, Pktx.X, Pktx.Y, ImageBm.Width, ImageBm.Height, _
+                TransAlphaMaskBitmapBm = New Bitmap(BoundRect.Width, BoundRect.Height, PixelFormat.Format24bppRgb)
+                PPPImgActiveFrame.RenderImageIntoBitmap(TransAlphaMaskBitmapBm, BoundRect.X, BoundRect.Y, ImageBm.Width, ImageBm.Height, _
                                                 1, False, True, True)
 
             Case RenderPreviewImageMode.ModeEntireImage

@@ -24,7 +24,7 @@ Partial Public Class CtlPPPImager
         ' command record after it. This matches every other action in this region.
         If SaveActionToHistory Then AddActionToHistory(HistoryAddActionType.Object_SelectedObjectsRenderNEEDProperties_Changed_B, "Clip Object", Nothing, False)
 
-        Dim l_ClipBorder As Integer = l_ActionCommand.PropertyChangeParms2
+        Dim l_VObjIDX As Integer = l_ActionCommand.PropertyChangeParms2
 
         Dim l_Delta As Long = l_ActionCommand.NewSizeOrDelta.X
         Dim l_Delta2 As Long = l_ActionCommand.NewSizeOrDelta.Y
@@ -37,14 +37,14 @@ Partial Public Class CtlPPPImager
         Dim l_Neg2 As Boolean = l_ActionCommand.NewSize_SrcObj_NegativeHe
         Dim l_RefreshAfterQuickActions As Boolean = l_ActionCommand.PropertyChangeParms
 
-        Dim dsVobj As Cls2010VectorialObject
+        Dim l_Vobj As Cls2010VectorialObject
         Dim l_PreviousScreenRect, l_NewScreenRect, l_TotalRect As Rectangle
-        ' The clip border value from the command is used as the layer index to look up the object.
-        dsVobj = PPPImgActiveFrame.GetLayerRef(l_ClipBorder)
+        ' The command carries the layer index of the object to clip.
+        l_Vobj = PPPImgActiveFrame.GetLayerRef(l_VObjIDX)
 
         ' The old rectangle is captured first so the refreshed area covers both the old and the
         ' clipped extent.
-        l_PreviousScreenRect = dsVobj.Get_bmScreenRect      'Get Filled Rect before modifying object
+        l_PreviousScreenRect = l_Vobj.Get_bmScreenRect      'Get Filled Rect before modifying object
 
         Dim l_ResultX As Long = 1
         Dim l_ResultY As Long = 1
@@ -52,13 +52,13 @@ Partial Public Class CtlPPPImager
         ' The delta sign follows the object's current orientation. If the width sign no longer
         ' matches the recorded negative flag, the delta is inverted. Example: X delta 5,
         ' NegativeWi False, width now -20, so l_ResultX is -1 and the delta becomes -5.
-        If (Not l_Neg And (dsVobj.Width) >= 0) Or (l_Neg And (dsVobj.Width) < 0) Then
+        If (Not l_Neg And (l_Vobj.Width) >= 0) Or (l_Neg And (l_Vobj.Width) < 0) Then
             l_ResultX = 1
         Else
             l_ResultX = -1
         End If
 
-        If (Not l_Neg2 And dsVobj.Height >= 0) Or (l_Neg2 And dsVobj.Height < 0) Then
+        If (Not l_Neg2 And l_Vobj.Height >= 0) Or (l_Neg2 And l_Vobj.Height < 0) Then
             l_ResultY = 1
         Else
             l_ResultY = -1
@@ -74,24 +74,24 @@ Partial Public Class CtlPPPImager
                 ' one delta sign moves opposite edges in opposite numeric directions. Any other
                 ' action type changes no border, but the object is still re-rendered and
                 ' refreshed.
-                dsVobj.BorderClipings.Cliping_BorderLeftABS = dsVobj.BorderClipings.Cliping_BorderLeftABS + l_Delta
+                l_Vobj.BorderClipings.Cliping_BorderLeftABS = l_Vobj.BorderClipings.Cliping_BorderLeftABS + l_Delta
             Case ObjectResizeAndMoveModeEnum.ClipObjectRight
-                dsVobj.BorderClipings.Cliping_BorderRightABS = dsVobj.BorderClipings.Cliping_BorderRightABS - l_Delta
+                l_Vobj.BorderClipings.Cliping_BorderRightABS = l_Vobj.BorderClipings.Cliping_BorderRightABS - l_Delta
             Case ObjectResizeAndMoveModeEnum.ClipObjectUp
-                dsVobj.BorderClipings.Cliping_BorderTopABS = dsVobj.BorderClipings.Cliping_BorderTopABS + l_Delta2
+                l_Vobj.BorderClipings.Cliping_BorderTopABS = l_Vobj.BorderClipings.Cliping_BorderTopABS + l_Delta2
             Case ObjectResizeAndMoveModeEnum.ClipObjectDown
-                dsVobj.BorderClipings.Cliping_BorderBottomABS = dsVobj.BorderClipings.Cliping_BorderBottomABS - l_Delta2
+                l_Vobj.BorderClipings.Cliping_BorderBottomABS = l_Vobj.BorderClipings.Cliping_BorderBottomABS - l_Delta2
 
         End Select
 
         ' When the command flags quick actions, the inner buffers are not re-rendered here and
         ' only the view refresh below runs.
         If Not l_RefreshAfterQuickActions Then
-            dsVobj.RenderObjectToInnerBuffers(VObj_RenderState.VObj_RenderNormal, True, Nothing, False)
+            l_Vobj.RenderObjectToInnerBuffers(VObj_RenderState.VObj_RenderNormal, True, Nothing, False)
         End If
 
         If RefreshView Then
-            l_NewScreenRect = dsVobj.Get_bmScreenRect       'Get Filled Rect After modifying object
+            l_NewScreenRect = l_Vobj.Get_bmScreenRect       'Get Filled Rect After modifying object
             l_TotalRect = GetTotalRect(l_PreviousScreenRect, l_NewScreenRect, AdditionalFrameBorderToRefresh)
             RefresfPartOfViewRect_ViaRealCoards(LimitAnyRealRectToViewRect(l_TotalRect), False)
         End If
@@ -214,10 +214,10 @@ Partial Public Class CtlPPPImager
     ''' stored in history and replayed.
     ''' </summary>
     Public Function SetObjectStyle(ByRef l_NewStyle As Cls2010Styles, ByVal SetNewStyleAs As CtlStylePicker.HookStyleMode, Optional ByVal AddSetObjectStyleToHistory As Boolean = True, Optional ByVal SetStyleOnlyIfObjectIsLinkedToPicker As Boolean = True, Optional ByVal RefreshView As Boolean = True) As Boolean
-        Dim dsARC As New ClsChangeObjectPropertiesActionCommand
-        dsARC.SetActionCommand(l_NewStyle, SetNewStyleAs, SetStyleOnlyIfObjectIsLinkedToPicker)
-        SetObjectStyle = SetObjectStyle(dsARC, RefreshView, AddSetObjectStyleToHistory)
-        dsARC = Nothing
+        Dim l_ActionCommand As New ClsChangeObjectPropertiesActionCommand
+        l_ActionCommand.SetActionCommand(l_NewStyle, SetNewStyleAs, SetStyleOnlyIfObjectIsLinkedToPicker)
+        SetObjectStyle = SetObjectStyle(l_ActionCommand, RefreshView, AddSetObjectStyleToHistory)
+        l_ActionCommand = Nothing
     End Function
 
     Public Function SetObjectStyle(ByRef l_ActionCommand As ClsChangeObjectPropertiesActionCommand, Optional ByVal RefreshView As Boolean = True, Optional ByVal AddSetObjectStyleToHistory As Boolean = True)
@@ -232,12 +232,12 @@ Partial Public Class CtlPPPImager
             SetObjectStyleMode = .PropertyChangeParms
             SetStyleOnlyIfObjectIsLinkedToPicker = .PropertyChangeParms2
         End With
-        Dim dsVobj As Cls2010VectorialObject
+        Dim l_Vobj As Cls2010VectorialObject
         Dim l_PreviousScreenRect, l_NewScreenRect, l_TotalRect As Rectangle
 
-        Dim l_Holdr As ClsHourGlass
+        Dim l_HourGlass As ClsHourGlass
         ' The hourglass object is created only for styles with an enabled effects buffer.
-        If Not l_NewObjectStyle.PosStyle_RelatedEffectsBuffer Is Nothing And l_NewObjectStyle.PosStyle_RelatedEffectsBuffer_Enabled Then l_Holdr = New ClsHourGlass
+        If Not l_NewObjectStyle.PosStyle_RelatedEffectsBuffer Is Nothing And l_NewObjectStyle.PosStyle_RelatedEffectsBuffer_Enabled Then l_HourGlass = New ClsHourGlass
 
         If AddSetObjectStyleToHistory Then AddActionToHistory(HistoryAddActionType.Object_SelectedObjectsStylesAndEffects_Changed_B, "Change Objects Style", Nothing, False)
 
@@ -246,21 +246,21 @@ Partial Public Class CtlPPPImager
 
         Dim l_ChangeFlag As Boolean = False
         If ObjectSelected Then
-            Do While GetNextSelectedObject(l_GetNextObjPos, dsVobj)
+            Do While GetNextSelectedObject(l_GetNextObjPos, l_Vobj)
                 ' Objects not linked to the style picker are skipped when the command asks for
                 ' that, but their rectangles still join the refresh area.
-                If SetStyleOnlyIfObjectIsLinkedToPicker And Not dsVobj.LinkVObjToStylePicker Then
+                If SetStyleOnlyIfObjectIsLinkedToPicker And Not l_Vobj.LinkVObjToStylePicker Then
                 Else
-                    l_ChangeFlag = (l_ChangeFlag Or SetObjectStyle(dsVobj, l_NewObjectStyle, SetObjectStyleMode, False))
+                    l_ChangeFlag = (l_ChangeFlag Or SetObjectStyle(l_Vobj, l_NewObjectStyle, SetObjectStyleMode, False))
                 End If
                 If Not l_Initialized Then   'First object
                     l_Initialized = True
                     ' The rectangle is read after the object has been processed, so it reflects
                     ' the new state. Each object runs with its own refresh off, so one combined
                     ' refresh follows the loop.
-                    l_TotalRect = dsVobj.Get_bmScreenRect       'Get Filled Rect Before Modifications
+                    l_TotalRect = l_Vobj.Get_bmScreenRect       'Get Filled Rect Before Modifications
                 Else
-                    l_TotalRect = GetTotalRect(l_TotalRect, dsVobj.Get_bmScreenRect, AdditionalFrameBorderToRefresh)
+                    l_TotalRect = GetTotalRect(l_TotalRect, l_Vobj.Get_bmScreenRect, AdditionalFrameBorderToRefresh)
                 End If
             Loop
 
@@ -327,14 +327,14 @@ NoObject:
     ''' This wrapper returns the result of the command overload, which is always True.
     ''' </summary>
     Public Function SetObjectVisibility(Optional ByVal LayerVisibility As Boolean = True, Optional ByVal RefreshView As Boolean = True, Optional ByVal AddChangeToHistory As Boolean = True) As Boolean
-        Dim dsARC As New ClsChangeObjectPropertiesActionCommand
-        dsARC.SetActionCommand(ClsChangeObjectPropertiesActionCommand.ObjectPropertyType.LayerVisiblility, LayerVisibility)
-        SetObjectVisibility = SetObjectVisibility(dsARC, RefreshView, AddChangeToHistory)
-        dsARC = Nothing
+        Dim l_ActionCommand As New ClsChangeObjectPropertiesActionCommand
+        l_ActionCommand.SetActionCommand(ClsChangeObjectPropertiesActionCommand.ObjectPropertyType.LayerVisiblility, LayerVisibility)
+        SetObjectVisibility = SetObjectVisibility(l_ActionCommand, RefreshView, AddChangeToHistory)
+        l_ActionCommand = Nothing
     End Function
 
     Public Function SetObjectVisibility(ByRef l_ActionCommand As ClsChangeObjectPropertiesActionCommand, Optional ByVal RefreshView As Boolean = True, Optional ByVal AddChangeToHistory As Boolean = True) As Boolean
-        Dim dsVobj As Cls2010VectorialObject
+        Dim l_Vobj As Cls2010VectorialObject
         Dim l_PreviousScreenRect, l_NewScreenRect, l_TotalRect As Rectangle
 
         Dim l_GetNextObjPos As Integer = 0
@@ -345,15 +345,15 @@ NoObject:
         If AddChangeToHistory Then AddActionToHistory(HistoryAddActionType.Object_SelectedObjectsNoRenderNeedProperties_Changed_B, "Toggle Layer Visibility", Nothing, False)
 
         If ObjectSelected Then
-            Do While GetNextSelectedObject(l_GetNextObjPos, dsVobj)
+            Do While GetNextSelectedObject(l_GetNextObjPos, l_Vobj)
                 ' Each object runs with refresh off, so the union of rectangles is repainted once
                 ' after the loop.
-                SetObjectVisibility(dsVobj, l_LayerVisibility, False)
+                SetObjectVisibility(l_Vobj, l_LayerVisibility, False)
                 If Not l_Initialized Then   'First object
                     l_Initialized = True
-                    l_TotalRect = dsVobj.Get_bmScreenRect       'Get Filled Rect Before Modifications
+                    l_TotalRect = l_Vobj.Get_bmScreenRect       'Get Filled Rect Before Modifications
                 Else
-                    l_TotalRect = GetTotalRect(l_TotalRect, dsVobj.Get_bmScreenRect, AdditionalFrameBorderToRefresh)
+                    l_TotalRect = GetTotalRect(l_TotalRect, l_Vobj.Get_bmScreenRect, AdditionalFrameBorderToRefresh)
                 End If
             Loop
 
@@ -393,17 +393,17 @@ NoObject:
 
     End Sub
     Public Function SetObjectOpacity(Optional ByVal NewOpacity As Integer = 100, Optional ByVal RefreshView As Boolean = True, Optional ByVal AddChangeToHistory As Boolean = True) As Boolean
-        Dim dsARC As New ClsChangeObjectPropertiesActionCommand
-        dsARC.SetActionCommand(ClsChangeObjectPropertiesActionCommand.ObjectPropertyType.LayerOpacity, NewOpacity)
-        SetObjectOpacity = SetObjectOpacity(dsARC, RefreshView, AddChangeToHistory)
-        dsARC = Nothing
+        Dim l_ActionCommand As New ClsChangeObjectPropertiesActionCommand
+        l_ActionCommand.SetActionCommand(ClsChangeObjectPropertiesActionCommand.ObjectPropertyType.LayerOpacity, NewOpacity)
+        SetObjectOpacity = SetObjectOpacity(l_ActionCommand, RefreshView, AddChangeToHistory)
+        l_ActionCommand = Nothing
     End Function
 
     ''' <summary>
     ''' Always returns False, unlike visibility and blend mode, which return True.
     ''' </summary>
     Public Function SetObjectOpacity(ByRef l_ActionCommand As ClsChangeObjectPropertiesActionCommand, Optional ByVal RefreshView As Boolean = True, Optional ByVal AddChangeToHistory As Boolean = True) As Boolean
-        Dim dsVobj As Cls2010VectorialObject
+        Dim l_Vobj As Cls2010VectorialObject
         Dim l_PreviousScreenRect, l_NewScreenRect, l_TotalRect As Rectangle
 
         Dim l_GetNextObjPos As Integer = 0
@@ -414,15 +414,15 @@ NoObject:
         If AddChangeToHistory Then AddActionToHistory(HistoryAddActionType.Object_SelectedObjectsNoRenderNeedProperties_Changed_B, "Opacity Change", Nothing, False)
 
         If ObjectSelected Then
-            Do While GetNextSelectedObject(l_GetNextObjPos, dsVobj)
+            Do While GetNextSelectedObject(l_GetNextObjPos, l_Vobj)
 
-                SetObjectOpacity(dsVobj, l_FillOpacity, False)
+                SetObjectOpacity(l_Vobj, l_FillOpacity, False)
 
                 If Not l_Initialized Then   'First object
                     l_Initialized = True
-                    l_TotalRect = dsVobj.Get_bmScreenRect       'Get Filled Rect Before Modifications
+                    l_TotalRect = l_Vobj.Get_bmScreenRect       'Get Filled Rect Before Modifications
                 Else
-                    l_TotalRect = GetTotalRect(l_TotalRect, dsVobj.Get_bmScreenRect, AdditionalFrameBorderToRefresh)
+                    l_TotalRect = GetTotalRect(l_TotalRect, l_Vobj.Get_bmScreenRect, AdditionalFrameBorderToRefresh)
                 End If
             Loop
 
@@ -466,17 +466,17 @@ NoObject:
 
     End Sub
     Public Function ChangeObjectOpacityByDelta(Optional ByVal OpacityDelta As Integer = 0, Optional ByVal RefreshView As Boolean = True, Optional ByVal AddChangeToHistory As Boolean = True) As Boolean
-        Dim dsARC As New ClsChangeObjectPropertiesActionCommand
-        dsARC.SetActionCommand(ClsChangeObjectPropertiesActionCommand.ObjectPropertyType.LayerOpacityByDelta, OpacityDelta)
-        ChangeObjectOpacityByDelta = ChangeObjectOpacityByDelta(dsARC, RefreshView, AddChangeToHistory)
-        dsARC = Nothing
+        Dim l_ActionCommand As New ClsChangeObjectPropertiesActionCommand
+        l_ActionCommand.SetActionCommand(ClsChangeObjectPropertiesActionCommand.ObjectPropertyType.LayerOpacityByDelta, OpacityDelta)
+        ChangeObjectOpacityByDelta = ChangeObjectOpacityByDelta(l_ActionCommand, RefreshView, AddChangeToHistory)
+        l_ActionCommand = Nothing
     End Function
 
     Public Function ChangeObjectOpacityByDelta(ByRef l_ActionCommand As ClsChangeObjectPropertiesActionCommand, _
                                Optional ByVal RefreshView As Boolean = True, _
                                Optional ByVal AddChangeToHistory As Boolean = True) As Boolean
 
-        Dim dsVobj As Cls2010VectorialObject
+        Dim l_Vobj As Cls2010VectorialObject
         Dim l_PreviousScreenRect, l_NewScreenRect, l_TotalRect As Rectangle
 
         Dim l_GetNextObjPos As Integer = 0
@@ -488,16 +488,16 @@ NoObject:
         If AddChangeToHistory Then AddActionToHistory(HistoryAddActionType.Object_SelectedObjectsNoRenderNeedProperties_Changed_B, "Opacity Change", Nothing, False)
 
         If ObjectSelected Then
-            Do While GetNextSelectedObject(l_GetNextObjPos, dsVobj)
+            Do While GetNextSelectedObject(l_GetNextObjPos, l_Vobj)
                 ' Each selected object is shifted by the same delta from its own current opacity,
                 ' so objects with different opacities stay apart unless a bound is hit.
-                ChangeObjectOpacityByDelta(dsVobj, l_OpacityDelta, False)
+                ChangeObjectOpacityByDelta(l_Vobj, l_OpacityDelta, False)
 
                 If Not l_Initialized Then   'First object
                     l_Initialized = True
-                    l_TotalRect = dsVobj.Get_bmScreenRect       'Get Filled Rect Before Modifications
+                    l_TotalRect = l_Vobj.Get_bmScreenRect       'Get Filled Rect Before Modifications
                 Else
-                    l_TotalRect = GetTotalRect(l_TotalRect, dsVobj.Get_bmScreenRect, AdditionalFrameBorderToRefresh)
+                    l_TotalRect = GetTotalRect(l_TotalRect, l_Vobj.Get_bmScreenRect, AdditionalFrameBorderToRefresh)
                 End If
             Loop
 
@@ -539,15 +539,15 @@ NoObject:
 
     End Sub
     Public Function SetObjectBlendMode(Optional ByVal l_NewBlendMode As VObj_BlendMode = VObj_BlendMode.VObj_Blend_Normal, Optional ByVal RefreshView As Boolean = True, Optional ByVal AddChangeToHistory As Boolean = True) As Boolean
-        Dim dsARC As New ClsChangeObjectPropertiesActionCommand
-        dsARC.SetActionCommand(ClsChangeObjectPropertiesActionCommand.ObjectPropertyType.LayerBlendMode, l_NewBlendMode)
-        SetObjectBlendMode = SetObjectBlendMode(dsARC, RefreshView, AddChangeToHistory)
-        dsARC = Nothing
+        Dim l_ActionCommand As New ClsChangeObjectPropertiesActionCommand
+        l_ActionCommand.SetActionCommand(ClsChangeObjectPropertiesActionCommand.ObjectPropertyType.LayerBlendMode, l_NewBlendMode)
+        SetObjectBlendMode = SetObjectBlendMode(l_ActionCommand, RefreshView, AddChangeToHistory)
+        l_ActionCommand = Nothing
     End Function
 
     Public Function SetObjectBlendMode(ByRef l_ActionCommand As ClsChangeObjectPropertiesActionCommand, Optional ByVal RefreshView As Boolean = True, Optional ByVal AddChangeToHistory As Boolean = True) As Boolean
 
-        Dim dsVobj As Cls2010VectorialObject
+        Dim l_Vobj As Cls2010VectorialObject
         Dim l_PreviousScreenRect, l_NewScreenRect, l_TotalRect As Rectangle
 
         Dim l_GetNextObjPos As Integer = 0
@@ -558,15 +558,15 @@ NoObject:
         If AddChangeToHistory Then AddActionToHistory(HistoryAddActionType.Object_SelectedObjectsNoRenderNeedProperties_Changed_B, "Change Layer Blend Mode", Nothing, False)
 
         If ObjectSelected Then
-            Do While GetNextSelectedObject(l_GetNextObjPos, dsVobj)
+            Do While GetNextSelectedObject(l_GetNextObjPos, l_Vobj)
 
-                SetObjectBlendMode(dsVobj, l_BlendMode, False)
+                SetObjectBlendMode(l_Vobj, l_BlendMode, False)
 
                 If Not l_Initialized Then   'First object
                     l_Initialized = True
-                    l_TotalRect = dsVobj.Get_bmScreenRect       'Get Filled Rect Before Modifications
+                    l_TotalRect = l_Vobj.Get_bmScreenRect       'Get Filled Rect Before Modifications
                 Else
-                    l_TotalRect = GetTotalRect(l_TotalRect, dsVobj.Get_bmScreenRect, AdditionalFrameBorderToRefresh)
+                    l_TotalRect = GetTotalRect(l_TotalRect, l_Vobj.Get_bmScreenRect, AdditionalFrameBorderToRefresh)
                 End If
             Loop
 
@@ -610,15 +610,15 @@ NoObject:
 
     End Sub
     Public Function SetObjectAlphaMaskMode(Optional ByVal AlphaMaskEnbaled As Boolean = True, Optional ByVal RefreshView As Boolean = True, Optional ByVal AddChangeToHistory As Boolean = True) As Boolean
-        Dim dsARC As New ClsChangeObjectPropertiesActionCommand
-        dsARC.SetActionCommand(ClsChangeObjectPropertiesActionCommand.ObjectPropertyType.LayerAlphaMaskEnable, AlphaMaskEnbaled)
-        SetObjectAlphaMaskMode = SetObjectAlphaMaskMode(dsARC, RefreshView, AddChangeToHistory)
-        dsARC = Nothing
+        Dim l_ActionCommand As New ClsChangeObjectPropertiesActionCommand
+        l_ActionCommand.SetActionCommand(ClsChangeObjectPropertiesActionCommand.ObjectPropertyType.LayerAlphaMaskEnable, AlphaMaskEnbaled)
+        SetObjectAlphaMaskMode = SetObjectAlphaMaskMode(l_ActionCommand, RefreshView, AddChangeToHistory)
+        l_ActionCommand = Nothing
     End Function
 
     Public Function SetObjectAlphaMaskMode(ByRef l_ActionCommand As ClsChangeObjectPropertiesActionCommand, Optional ByVal RefreshView As Boolean = True, Optional ByVal AddChangeToHistory As Boolean = True) As Boolean
 
-        Dim dsVobj As Cls2010VectorialObject
+        Dim l_Vobj As Cls2010VectorialObject
         Dim l_PreviousScreenRect, l_NewScreenRect, l_TotalRect As Rectangle
 
         Dim l_GetNextObjPos As Integer = 0
@@ -631,14 +631,14 @@ NoObject:
         If AddChangeToHistory Then AddActionToHistory(HistoryAddActionType.Object_SelectedObjectsRenderNEEDProperties_Changed_B, "Toggle Layer Alpha Mask", Nothing, False)
 
         If ObjectSelected Then
-            Do While GetNextSelectedObject(l_GetNextObjPos, dsVobj)
-                SetObjectAlphaMaskMode(dsVobj, l_AlphaMaskEnabled, False)
+            Do While GetNextSelectedObject(l_GetNextObjPos, l_Vobj)
+                SetObjectAlphaMaskMode(l_Vobj, l_AlphaMaskEnabled, False)
 
                 If Not l_Initialized Then   'First object
                     l_Initialized = True
-                    l_TotalRect = dsVobj.Get_bmScreenRect       'Get Filled Rect Before Modifications
+                    l_TotalRect = l_Vobj.Get_bmScreenRect       'Get Filled Rect Before Modifications
                 Else
-                    l_TotalRect = GetTotalRect(l_TotalRect, dsVobj.Get_bmScreenRect, AdditionalFrameBorderToRefresh)
+                    l_TotalRect = GetTotalRect(l_TotalRect, l_Vobj.Get_bmScreenRect, AdditionalFrameBorderToRefresh)
                 End If
             Loop
 
@@ -682,10 +682,10 @@ NoObject:
     ''' when asked.
     ''' </summary>
     Public Function SetObjectMaskLockMode(Optional ByVal l_NewLockMaskValue As MaskLockOptions = MaskLockOptions.MaskIs_Unlocked, Optional ByVal RefreshView As Boolean = True, Optional ByVal AddChangeToHistory As Boolean = True) As Boolean
-        Dim dsARC As New ClsChangeObjectPropertiesActionCommand
-        dsARC.SetActionCommand(ClsChangeObjectPropertiesActionCommand.ObjectPropertyType.LayerMaskLockMode, l_NewLockMaskValue)
-        SetObjectMaskLockMode = SetObjectMaskLockMode(dsARC, RefreshView, AddChangeToHistory)
-        dsARC = Nothing
+        Dim l_ActionCommand As New ClsChangeObjectPropertiesActionCommand
+        l_ActionCommand.SetActionCommand(ClsChangeObjectPropertiesActionCommand.ObjectPropertyType.LayerMaskLockMode, l_NewLockMaskValue)
+        SetObjectMaskLockMode = SetObjectMaskLockMode(l_ActionCommand, RefreshView, AddChangeToHistory)
+        l_ActionCommand = Nothing
 
     End Function
 
