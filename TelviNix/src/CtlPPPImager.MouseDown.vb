@@ -191,7 +191,7 @@ Partial Public Class CtlPPPImager
                     End If
                 ' Codes 100000 to 101000 carry a curve point index as an offset. For example,
                 ' 100007 holds point 7, so indices 0 to 1000 fit.
-                Case 100000 To 101000
+                Case ObjectResizeAndMoveModeEnum.CurvePoint1 To ObjectResizeAndMoveModeEnum.CurvePoint1000
 
 
                     Dim SelKeyParts() As String = Split(OptionalMouseMoveOrTransformAction_RelatedObjOrGroupKey, "=")

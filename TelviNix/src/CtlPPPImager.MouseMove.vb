@@ -269,7 +269,7 @@ Partial Public Class CtlPPPImager
                                     TransformVObjStyle(LayerObject, MouseDown_Interact_StyleTransforMode, MouseDown_InteractFillStyle, 0, 0, 0, 0, 0, 0, DragDeltaX, DragDeltaY)
 
 
-                                Case 100000 To 101000 'MovePointOfSinglePointCurve - FreeMove
+                                Case ObjectResizeAndMoveModeEnum.CurvePoint1 To ObjectResizeAndMoveModeEnum.CurvePoint1000 'MovePointOfSinglePointCurve - FreeMove
                                     Dim NewPointLocation As PointF
 
                                     ' The new curve point position is the point's value at mouse

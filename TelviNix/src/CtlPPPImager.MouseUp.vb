@@ -317,7 +317,7 @@ Partial Public Class CtlPPPImager
 
                 ' Codes 100000 to 101000 are curve control-point handles. Only single vector
                 ' objects, not groups, are edited here.
-                Case 100000 To 101000
+                Case ObjectResizeAndMoveModeEnum.CurvePoint1 To ObjectResizeAndMoveModeEnum.CurvePoint1000
 
 
                     If KeyParts(0) = "VobjInnerCollection_KeyID" Then
