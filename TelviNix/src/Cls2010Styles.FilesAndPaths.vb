@@ -338,17 +338,17 @@ StdLoad:
         ' And binds tighter than Or, so this reads (both scales 100 and mode not 1000/1001) or
         ' Clamp. Clamp skips scaling even when a scale is set, and StyleCustomImageScaled stays
         ' Nothing.
-        If StyleCustomImageScaleX = 100! And StyleCustomImageScaleY = 100! And StyleCustomImageWrapMode <> 1000 And StyleCustomImageWrapMode <> 1001 Or StyleCustomImageWrapMode = System.Drawing.Drawing2D.WrapMode.Clamp Then
+        If StyleCustomImageScaleX = 100! And StyleCustomImageScaleY = 100! And StyleCustomImageWrapMode <> StyleWarpMode.WM_AutoFit And StyleCustomImageWrapMode <> StyleWarpMode.WM_AutoFit_MaxFill Or StyleCustomImageWrapMode = System.Drawing.Drawing2D.WrapMode.Clamp Then
             'NO NEED TO SCALE
             StyleCustomImageScaled = Nothing
 
-        ElseIf (StyleCustomImageWrapMode = 1000 Or StyleCustomImageWrapMode = 1001) And OutW > 0 And OutH > 0 Then
+        ElseIf (StyleCustomImageWrapMode = StyleWarpMode.WM_AutoFit Or StyleCustomImageWrapMode = StyleWarpMode.WM_AutoFit_MaxFill) And OutW > 0 And OutH > 0 Then
             ImageRatioWH = StyleCustomImage.Width / StyleCustomImage.Height
             RatioWH = OutW / OutH
             OutW = OutW
             OutH = OutH
 
-            If StyleCustomImageWrapMode = 1000 Then
+            If StyleCustomImageWrapMode = StyleWarpMode.WM_AutoFit Then
                 ' Mode 1000 fits the whole image inside the output. Image 400x200 (ratio 2) into
                 ' 100x100 (ratio 1) gives RealW 100 and RealH 50, with margins filled by the back
                 ' colour.

@@ -568,7 +568,7 @@ SkipPattern:
                 ' 1000 and 1001 are not members of WrapMode. For these two values the block is
                 ' first filled with StyleCustomImageBackColor, and the image is then drawn with no
                 ' angle, no offset and a scale of 100.
-                If (StyleCustomImageWrapMode = CType(1000, Drawing2D.WrapMode)) Or (StyleCustomImageWrapMode = CType(1001, Drawing2D.WrapMode)) Then
+                If (StyleCustomImageWrapMode = CType(StyleWarpMode.WM_AutoFit, Drawing2D.WrapMode)) Or (StyleCustomImageWrapMode = CType(StyleWarpMode.WM_AutoFit_MaxFill, Drawing2D.WrapMode)) Then
                     ''frist we must fill the pic with background color
                     GdiPDraw1.DrawRectangle(0, 0, InW, InH, 1, tEmptyColor, StyleCustomImageBackColor, False, True, System.Drawing.Drawing2D.PenAlignment.Inset, Drawing2D.DashStyle.Solid)
 
@@ -591,7 +591,7 @@ SkipPattern:
                                 ' image size at a scale of 100.
                                 GdiPDraw1.Draw_Bitmap_AsPattern(Me.StyleCustomImage, tInX, tInY, InW, InH, Me.StyleCustomImageAngle, Me.StyleCustomImageWrapMode, FlipH, FlipV, Me.StyleCustomImage_OffsetX_Prec * InW / 100, Me.StyleCustomImage_OffsetY_Prec * InH / 100, Me.StyleCustomImageScaleX / 100 * Me.StyleCustomImageScale, Me.StyleCustomImageScaleY / 100 * Me.StyleCustomImageScale)
 
-                            Case CType(1000, Drawing2D.WrapMode), CType(1001, Drawing2D.WrapMode)
+                            Case CType(StyleWarpMode.WM_AutoFit, Drawing2D.WrapMode), CType(StyleWarpMode.WM_AutoFit_MaxFill, Drawing2D.WrapMode)
                                 GdiPDraw1.Draw_Bitmap_AsPattern(Me.StyleCustomImage, tInX, tInY, InW, InH, 0, Me.StyleCustomImageWrapMode, FlipH, FlipV, 0, 0, 100, 100)
                             Case Else
 
@@ -604,7 +604,7 @@ SkipPattern:
 
                             GdiPDraw1.Draw_Bitmap_AsPattern(Me.StyleCustomImageScaled, tInX, tInY, InW, InH, Me.StyleCustomImageAngle, Me.StyleCustomImageWrapMode, FlipH, FlipV, Me.StyleCustomImage_OffsetX_Prec * InW / 100, Me.StyleCustomImage_OffsetY_Prec * InH / 100, Me.StyleCustomImageScaleX / 100 * Me.StyleCustomImageScale, Me.StyleCustomImageScaleY / 100 * Me.StyleCustomImageScale)
 
-                        Case CType(1000, Drawing2D.WrapMode), CType(1001, Drawing2D.WrapMode)
+                        Case CType(StyleWarpMode.WM_AutoFit, Drawing2D.WrapMode), CType(StyleWarpMode.WM_AutoFit_MaxFill, Drawing2D.WrapMode)
                             GdiPDraw1.Draw_Bitmap_AsPattern(Me.StyleCustomImageScaled, tInX, tInY, InW, InH, 0, Me.StyleCustomImageWrapMode, FlipH, FlipV, 0, 0, 100, 100)
                         Case Else
                             ' These offsets use the size of the scaled copy that is drawn, as the
