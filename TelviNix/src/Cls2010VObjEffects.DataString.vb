@@ -422,7 +422,7 @@ OnErr:
     Private Function ReadEffectsItem(ByVal Itms As Collection, ByVal ItemName As String) As String
         Dim l_Value As String
         Try
-            l_Value = CStr(CType(Itms.Item(ItemName), Cls2010VObjDataField).FieldValue)
+            l_Value = CType(Itms.Item(ItemName), Cls2010VObjDataField).FieldValue
         Catch ex As Exception
             Return ""
         End Try

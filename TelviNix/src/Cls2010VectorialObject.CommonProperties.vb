@@ -123,9 +123,9 @@ Partial Public Class Cls2010VectorialObject
             Case SelectionObjectType.type_Shape
                 Call vShape.RenderShapePreivewSemiTransTo_Bitmap(l_Bmp, l_xf, l_yf, l_xt, l_yt, l_ShProp_PenClr, l_ShProp_Opacity, l_AbsZoom)
             Case SelectionObjectType.type_RegularText
-                Call vRftText.RenderRtfTextPreivewSemiTransTo_Bitmap(l_Bmp, CLng(xCtr), CLng(yCtr), l_AbsZoom, l_ShProp_PenClr, l_ShProp_Opacity, , )
+                Call vRftText.RenderRtfTextPreivewSemiTransTo_Bitmap(l_Bmp, xCtr, yCtr, l_AbsZoom, l_ShProp_PenClr, l_ShProp_Opacity, , )
             Case SelectionObjectType.type_TextOverPath
-                Call vTextOverPath.RenderTextOverPathPreivewSemiTransTo_Bitmap(l_Bmp, CLng(xCtr), CLng(yCtr), l_AbsZoom, l_ShProp_PenClr, l_ShProp_Opacity)
+                Call vTextOverPath.RenderTextOverPathPreivewSemiTransTo_Bitmap(l_Bmp, xCtr, yCtr, l_AbsZoom, l_ShProp_PenClr, l_ShProp_Opacity)
             Case SelectionObjectType.type_Line
                 Call vLine.RenderLinePreivewSemiTransTo_Bitmap(l_Bmp, l_xf, l_yf, l_xt, l_yt, l_ShProp_PenClr, l_ShProp_Opacity, l_TargetLineW)
             Case SelectionObjectType.type_VectorialBitmap
