@@ -56,7 +56,7 @@ Partial Public Class DlgRasterActions1
                 ' The mouse position is read as a bitmap pixel position. Any failure, such as
                 ' GetPixel throwing for a point outside the bitmap, leaves the colour unchanged
                 ' and skips the preview.
-                CommonColorPicker.SelectedColor = CType(CType(sender, PictureBox).Image, System.Drawing.Bitmap).GetPixel(CType(e.X, Integer), CType(e.Y, Integer))
+                CommonColorPicker.SelectedColor = CType(CType(sender, PictureBox).Image, System.Drawing.Bitmap).GetPixel(e.X, e.Y)
                 PreformRasterActionPreview()
             Catch ex As System.Exception
 

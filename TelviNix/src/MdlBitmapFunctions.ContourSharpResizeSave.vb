@@ -27,7 +27,7 @@ Partial Public Module MdlBitmapFunctions
         End If
         ' The filter grows with the image so it keeps the same reach. The product is stored back
         ' into an Integer with round-half-to-even, so 3 at ratio 1.5 gives 4.5 and becomes 4.
-        FilterSize = CSng(FilterSize * s_Ratio)
+        FilterSize = FilterSize * s_Ratio
         Select Case l_FilterAlgorithm
             Case EdgeDetectFilterAlgorithm.Laplacian
                 ' The Laplacian routine has no curve input, so a supplied curve reroutes to the

@@ -287,8 +287,8 @@ Partial Public Module MdlBitmapFunctions
             ' Contrast pivots on 128. Positive levels multiply the distance from 128 by 1 +
             ' level/50; negative levels divide it by 1 + |level|/50. With level 50, entry 160
             ' becomes 192; with level -50, it becomes 144.
-            If ContrastLevel >= 0 Then TmpCompVal = CInt(CDbl(((TmpRednLUT(t) - 128) * (ContrastLevel / 50.0R + 1))) + 128)
-            If ContrastLevel < 0 Then TmpCompVal = CInt(CDbl(((TmpRednLUT(t) - 128) / (Math.Abs(ContrastLevel) / 50.0R + 1))) + 128)
+            If ContrastLevel >= 0 Then TmpCompVal = CInt(((TmpRednLUT(t) - 128) * (ContrastLevel / 50.0R + 1)) + 128)
+            If ContrastLevel < 0 Then TmpCompVal = CInt(((TmpRednLUT(t) - 128) / (Math.Abs(ContrastLevel) / 50.0R + 1)) + 128)
             If TmpCompVal >= 0 And TmpCompVal <= 255 Then
                 TmpRednLUT(t) = CByte(TmpCompVal)
             Else

@@ -234,12 +234,12 @@ Partial Public Module MdlBitmapFunctions
         ' against the first and iX against the second.
         BmpWidth = CShort(bmpDes.Height)
         BmpHeight = CShort(bmpDes.Width)
-        For Rx = CShort(iStartY) To CShort(h)
-            iY = CShort(Rx + y)
+        For Rx = iStartY To h
+            iY = Rx + y
 
             If iY >= 0 And iY < BmpWidth Then
-                For Cx = CShort(iStartX) To CShort(w)
-                    iX = CShort(Cx + x)
+                For Cx = iStartX To w
+                    iX = Cx + x
 
                     If iX >= 0 And iX < BmpHeight Then
                         '   Source and destination address of the lines:
@@ -338,8 +338,8 @@ Partial Public Module MdlBitmapFunctions
 
         BmpWidth = CShort(bmpDes.Height)
         BmpHeight = CShort(bmpDes.Width)
-        For Rx = CShort(iStartY) To CShort(h)
-            iY = CShort((Rx + y))
+        For Rx = iStartY To h
+            iY = Rx + y
             ' These are the row base offsets, and they are used only after iY passes the range
             ' check below.
             SrcXAdd = (Rx + sy) * SrcLock_BitmapData.Stride
@@ -349,10 +349,10 @@ Partial Public Module MdlBitmapFunctions
                 SrcXAdd += (iStartX + sx) * 3 + RGBChannel
                 ' With a negative x, iStartX + x is 0, so the first write goes to destination
                 ' column 0 and the source starts iStartX pixels in.
-                DesXAdd += CShort(iStartX + x) * 4 + 3
+                DesXAdd += (iStartX + x) * 4 + 3
 
-                For Cx = CShort(iStartX) To CShort(w)
-                    iX = CShort(Cx + x)
+                For Cx = iStartX To w
+                    iX = Cx + x
                     If iX >= 0 And iX < BmpHeight Then
                         '   The source and destination address of the lines:
                         '   is equal the destination pointer + the iY * Bitmap stride + the iX value * the number of bytes per pixel.
@@ -456,10 +456,10 @@ Partial Public Module MdlBitmapFunctions
 
         BmpWidth = CShort(bmpDes.Height)
         BmpHeight = CShort(bmpDes.Width)
-        For Rx = CShort(iStartY) To CShort(h)
-            For Cx = CShort(iStartX) To CShort(w)
-                iY = CShort(Rx + y)
-                iX = CShort(Cx + x)
+        For Rx = iStartY To h
+            For Cx = iStartX To w
+                iY = Rx + y
+                iX = Cx + x
                 If iY >= 0 And iY < BmpWidth And iX >= 0 And iX < BmpHeight Then
                     '   Destination address is the iY * Bitmap stride + the iX value * the number of bytes per pixel + the channel.
                     tmpBytes(iY * Lock_BitmapData.Stride + (iX * DesXAdd) + RGBChannel) = SrcBytes((Rx + sy) * SrcLock_BitmapData.Stride + (Cx + sx) * SrcBytesPixelBlock32 + 3)
