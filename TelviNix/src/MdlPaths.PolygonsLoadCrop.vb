@@ -534,8 +534,8 @@ ErrHand:
             ' If every point shares one x or one y, that maximum is 0 and neither axis is scaled,
             ' so the path stays at its shifted size.
             If MaxX > 0 And MaxY > 0 Then
-                MulX = 1000 / MaxX
-                MulY = 1000 / MaxY
+                MulX = MaxShapeByPathWidth / MaxX
+                MulY = MaxShapeByPathHeight / MaxY
 
                 For i = 1 To UBound(lPath)
                     If i > 0 Then
