@@ -10,7 +10,6 @@ Partial Public Module MdlBitmapFunctions
     ''' effects must be added to both Select blocks.
     ''' </summary>
     Private Function ApplyRasterEffectToBitmap(ByVal RasterAction As CtlPPPImager.RasterActionType, ByRef l_Bmp As Bitmap, Optional ByRef l_Msk As Bitmap = Nothing, Optional ByVal Msk_X As Long = 0, Optional ByVal Msk_Y As Long = 0, Optional ByVal BlendMode As VObj_BlendMode = VObj_BlendMode.[Vobj_Blend_Normal], Optional ByVal Opacity As Long = 255, Optional ByVal AsbZoom As Integer = 1, Optional ByVal Parm1 As Double = 0, Optional ByVal Parm2 As Double = 0, Optional ByVal Parm3 As Double = 0, Optional ByVal Parm4 As Double = 0, Optional ByVal Parm5 As Double = 0, Optional ByVal Parm6 As Double = 0, Optional ByVal AdditionalAdvancedParams As Object = Nothing, Optional ByVal ExtraModeParam1 As Double = 0, Optional ByVal ExtraModeParam2 As Double = 0, Optional ByVal ExtraModeParam3 As Double = 0, Optional ByVal ExtraHQParam As Double = 0)
-        Dim TempOpbj As Object
         Dim PTmpRender As New BelviVex.ClassBitmapFunctions1
         Dim redEyes_color As Color
         Dim Color_RGB As Color
@@ -32,8 +31,7 @@ Partial Public Module MdlBitmapFunctions
                     ' Any other value leaves the three colour arguments out, so ColorAnuReplace
                     ' falls back to its own defaults.
                     If TypeOf AdditionalAdvancedParams Is Color Then
-                        TempOpbj = AdditionalAdvancedParams
-                        Color_RGB = If(AdditionalAdvancedParams Is Nothing, Nothing, CType(TempOpbj, Color))
+                        Color_RGB = If(AdditionalAdvancedParams Is Nothing, Nothing, CType(AdditionalAdvancedParams, Color))
                         PTmpRender.ColorAnuReplace(l_Bmp, CInt(Parm1), CInt(Parm2), CInt(Parm3), CInt(Parm4), CInt(Parm5), CInt(Parm6), Color_RGB.R, Color_RGB.B, Color_RGB.G, CInt(ExtraModeParam1))
                     Else
                         PTmpRender.ColorAnuReplace(l_Bmp, CInt(Parm1), CInt(Parm2), CInt(Parm3), CInt(Parm4), CInt(Parm5), CInt(Parm6), , , , CInt(ExtraModeParam1))
@@ -108,8 +106,7 @@ Partial Public Module MdlBitmapFunctions
 
                 Case CtlPPPImager.RasterActionType.[ColorReplace]
                     If TypeOf AdditionalAdvancedParams Is Color Then
-                        TempOpbj = AdditionalAdvancedParams
-                        Color_RGB = If(AdditionalAdvancedParams Is Nothing, Nothing, CType(TempOpbj, Color))
+                        Color_RGB = If(AdditionalAdvancedParams Is Nothing, Nothing, CType(AdditionalAdvancedParams, Color))
                         PTmpRender.ColorAnuReplace(TmpBmp, CInt(Parm1), CInt(Parm2), CInt(Parm3), CInt(Parm4), CInt(Parm5), CInt(Parm6), Color_RGB.R, Color_RGB.B, Color_RGB.G, CInt(ExtraModeParam1))
                     Else
                         PTmpRender.ColorAnuReplace(TmpBmp, CInt(Parm1), CInt(Parm2), CInt(Parm3), CInt(Parm4), CInt(Parm5), CInt(Parm6), , , , CInt(ExtraModeParam1))
