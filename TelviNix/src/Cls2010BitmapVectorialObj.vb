@@ -458,8 +458,8 @@ Public Class Cls2010BitmapVectorialObj
 
         ' Cache value
         Dim l_RealAngle As Double = Angle
-        Dim l_RealWidth As Long = CLng(Width)
-        Dim l_RealHeight As Long = CLng(Height)
+        Dim l_RealWidth As Long = Width
+        Dim l_RealHeight As Long = Height
         ' Angle and size are swapped for preview values while the mask is built and restored
         ' before drawing. Rotation is then applied by the drawing transform around (xCtr, yCtr).
         Angle = 0

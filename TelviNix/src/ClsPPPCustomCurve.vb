@@ -446,7 +446,7 @@ ExitFunc:
         Dim ReturnStr As String
         Select Case l_Channel
             Case PPPCustomCurveChannel.Red, PPPCustomCurveChannel.Green, PPPCustomCurveChannel.Blue
-                ReturnStr = CType(l_Channel, PPPCustomCurveChannel).ToString() & " Channel"
+                ReturnStr = l_Channel.ToString() & " Channel"
 
             Case PPPCustomCurveChannel.Alpha
                 ReturnStr = "Alpha (Transparency)"
@@ -484,7 +484,7 @@ ExitFunc:
         Dim Cy As Double
         'Creating Path Of the Curve
         'White Channel Or Other Channels
-        CurvePath = CType(CurveVectorialPath.ClsPath, GraphicsPath).Clone
+        CurvePath = CurveVectorialPath.ClsPath.Clone
         ' Flattening turns the curve into short straight segments, so linear interpolation between
         ' consecutive path points follows the curve closely.
         CurvePath.Flatten(Nothing, 0.05)
