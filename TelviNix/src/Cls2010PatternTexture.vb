@@ -92,8 +92,7 @@ Public Class Cls2010PatternTexture : Implements IDisposable
     End Sub
     Public Property lImageFilePath() As String
         Get
-            Dim result As String = Replace(m_lImageFilePath, AppPath_Tag, System.Windows.Forms.Application.StartupPath)
-            Return result
+            Return Replace(m_lImageFilePath, AppPath_Tag, System.Windows.Forms.Application.StartupPath)
         End Get
         Set(ByVal value As String)
             m_lImageFilePath = value
@@ -109,8 +108,7 @@ Public Class Cls2010PatternTexture : Implements IDisposable
     ''' Returns the stored form, which still holds AppPath_Tag.
     ''' </summary>
     Public Function Get_lImageFilePath_InnerString() As String
-        Dim result As String = m_lImageFilePath
-        Return result
+        Return m_lImageFilePath
     End Function
     Public Sub ClonePattenTextureTo(ByRef DesPatternTextureCls As Cls2010PatternTexture)
         ' ByRef lets a Nothing destination be created here and handed back to the caller.
