@@ -1079,7 +1079,7 @@ Public Class Cls2010TextOverPathVectorialObj
     ''' name of the matching flat shape.
     ''' </summary>
     Public Function GetPathFriendlyNameForView(ByVal PathID As TextOverPath_PathType) As String
-        If PathID < 2000 Then
+        If PathID < CustomPath3D_StartNumber Then
             Select Case PathID
                 Case TextOverPath_PathType.CircleTransform
                     GetPathFriendlyNameForView = "Circle/Ellipse"
