@@ -1131,18 +1131,17 @@ End Sub
             If TextureBitmap.Width = Wi And TextureBitmap.Height = He Then
                 Related_Graphics.DrawImage(TextureBitmap, OffX, Offy, Wi * FX, He * FY)
             Else
-                ' The names are reversed by role. SourceRect is passed as the destination (OffX,
-                ' Offy, Wi, He) and DestRect as the source area, which is the bitmap less one
-                ' pixel in width and height.
-                DestRect.X = 0
-                DestRect.Y = 0
-                DestRect.Width = TextureBitmap.Width - 1
-                DestRect.Height = TextureBitmap.Height - 1
-                SourceRect.X = OffX
-                SourceRect.Y = Offy
-                SourceRect.Width = Wi
-                SourceRect.Height = He
-                Related_Graphics.DrawImage(TextureBitmap, SourceRect, DestRect, GraphicsUnit.Pixel)
+                ' DestRect is the destination (OffX, Offy, Wi, He) and SourceRect the source area,
+                ' which is the bitmap less one pixel in width and height.
+                SourceRect.X = 0
+                SourceRect.Y = 0
+                SourceRect.Width = TextureBitmap.Width - 1
+                SourceRect.Height = TextureBitmap.Height - 1
+                DestRect.X = OffX
+                DestRect.Y = Offy
+                DestRect.Width = Wi
+                DestRect.Height = He
+                Related_Graphics.DrawImage(TextureBitmap, DestRect, SourceRect, GraphicsUnit.Pixel)
 
             End If
             Exit Sub

@@ -171,21 +171,19 @@ Public Class Cls2010ShapeVectorialObj
 
         'Calculate Appropriate Draw Size
         If IsNumeric(Me.ShapeID) = True Then
-            ' From here ShapeDrawHeight carries the horizontal extent from l_Width and
-            ' ShapeDrawWidth the vertical one from l_Height, matching their use for X and Y below.
             ' Rectangles and circles lose a pixel only with a 1-pixel outline, and every other
             ' shape always loses one.
             If Me.ShapeLibrary = pathType.Geometric And (Me.ShapeID = 0 Or Me.ShapeID = 1) Then    'rectangle or circle
                 If OutlineW = 1 And Me.DrawStyle = ShapeDrawStyle.ShapeDrawStyle_OutLined Then
-                    ShapeDrawHeight = Math.Abs(Me.l_Width) - 1
-                    ShapeDrawWidth = Math.Abs(Me.l_Height) - 1
+                    ShapeDrawWidth = Math.Abs(Me.l_Width) - 1
+                    ShapeDrawHeight = Math.Abs(Me.l_Height) - 1
                 Else
-                    ShapeDrawHeight = Math.Abs(Me.l_Width)
-                    ShapeDrawWidth = Math.Abs(Me.l_Height)
+                    ShapeDrawWidth = Math.Abs(Me.l_Width)
+                    ShapeDrawHeight = Math.Abs(Me.l_Height)
                 End If
             Else
-                ShapeDrawHeight = Math.Abs(Me.l_Width) - 1
-                ShapeDrawWidth = Math.Abs(Me.l_Height) - 1
+                ShapeDrawWidth = Math.Abs(Me.l_Width) - 1
+                ShapeDrawHeight = Math.Abs(Me.l_Height) - 1
             End If
 
             If Me.Feather > 0 Then
@@ -193,16 +191,16 @@ Public Class Cls2010ShapeVectorialObj
 
             ShapeWHRatio = Math.Abs(Me.Width / Me.Height)
 
-            Dim ShapeHeight As Long = CLng(ShapeDrawHeight)
             Dim ShapeWidth As Long = CLng(ShapeDrawWidth)
+            Dim ShapeHeight As Long = CLng(ShapeDrawHeight)
 
             ' A negative stored size makes the extent negative, so X2 ends left of X1 (or Y2 above
             ' Y1) and the path is drawn flipped.
             If IsWidthSymmetric = True Then
-                ShapeDrawHeight = ShapeHeight * -1
+                ShapeDrawWidth = ShapeWidth * -1
             End If
             If IsHeightSymmetric = True Then
-                ShapeDrawWidth = ShapeWidth * -1
+                ShapeDrawHeight = ShapeHeight * -1
             End If
 
 
@@ -213,10 +211,10 @@ Public Class Cls2010ShapeVectorialObj
             ' The shape is centred in the bitmap, and values are rounded when stored into Long.
             ' Example: Width 100, filled rectangle, OutlineW 1, Angle 0 gives a DrawRectW of 106,
             ' so X1 = 53 - 50 = 3 and X2 = 103, leaving a 3-pixel border on each side.
-            ShapeDrawX1Larger = BmpCenterW - ShapeDrawHeight / 2
-            ShapeDrawY1Larger = BmpCenterH - ShapeDrawWidth / 2
-            ShapeDrawX2Larger = ShapeDrawX1Larger + ShapeDrawHeight
-            ShapeDrawY2Larger = ShapeDrawY1Larger + ShapeDrawWidth
+            ShapeDrawX1Larger = BmpCenterW - ShapeDrawWidth / 2
+            ShapeDrawY1Larger = BmpCenterH - ShapeDrawHeight / 2
+            ShapeDrawX2Larger = ShapeDrawX1Larger + ShapeDrawWidth
+            ShapeDrawY2Larger = ShapeDrawY1Larger + ShapeDrawHeight
 
 
             Select Case DrawStyle

@@ -17,13 +17,13 @@ Module PPPVObjPropertiesHandler
         GetObjectPropertiesDataString = GetObjectPropertiesDataString & "PPPMiscScriptType" & _
                 PPPMiscValueItemSplitter & "ObjectPropertiesDataString" & PPPMiscInfoItemSplitter  '脚注头信息开始
 
-        Dim ObjectsPropertiesStr As String = ""
+        Dim l_ShapeDrawStyleStr As String = ""
         Dim l_FillStyleStr As String = ""
         Dim l_ShapeOutlineStyleStr As String = ""
         Dim l_VObjEffectsStr As String = ""
 
         If Not (l_VObj.ShapeOutlineStyle Is Nothing) Then
-            ObjectsPropertiesStr = CInt(l_VObj.ShapeDrawStyle)
+            l_ShapeDrawStyleStr = CInt(l_VObj.ShapeDrawStyle)
         End If
         ' Style mode copies fill and outline, Effects mode copies only effects, and the draw style
         ' is written in every mode.
@@ -42,7 +42,7 @@ Module PPPVObjPropertiesHandler
         End If
 
         GetObjectPropertiesDataString = GetObjectPropertiesDataString & _
-                "ShapeDrawStyle" & PPPMiscValueItemSplitter & ObjectsPropertiesStr & PPPMiscInfoItemSplitter
+                "ShapeDrawStyle" & PPPMiscValueItemSplitter & l_ShapeDrawStyleStr & PPPMiscInfoItemSplitter
 
         GetObjectPropertiesDataString = GetObjectPropertiesDataString & _
                 "ObjFillStyle" & PPPMiscValueItemSplitter & _
@@ -57,8 +57,8 @@ Module PPPVObjPropertiesHandler
         If IncludeImagePreivew = True Then
             Dim l_TemPic As Bitmap
             Dim l_PreviewVobj As New Cls2010VectorialObject
-            Dim l_Valurea As Bitmap
-            Dim l_Valuree As Bitmap
+            Dim l_PreviewPicBfr As Bitmap
+            Dim l_PreviewPicMsk As Bitmap
             l_PreviewVobj.CreateVShape(200, 200, 1, 100, 0, 100, 100, 1, 0, 0, _
                         16, Nothing, Nothing, 0, DashStyle.Solid, _
                         DashCap.Flat)
@@ -67,19 +67,19 @@ Module PPPVObjPropertiesHandler
             ' 200x200 shape, so the preview shows what loading this record would produce.
             SetObjectsProperties_From_ObjectPropertiesDataString(l_PreviewVobj, GetObjectPropertiesDataString)
 
-            l_Valurea = l_PreviewVobj.hDC_PicBfr
+            l_PreviewPicBfr = l_PreviewVobj.hDC_PicBfr
             ' The copy is made in 32bpp ARGB so it has an alpha channel that the mask can be
             ' written into.
-            l_TemPic = CloneBitmapAreaToFormat(l_Valurea, New Rectangle(0, 0, l_PreviewVobj.hDC_PicBfr.Width, l_PreviewVobj.hDC_PicBfr.Height), Imaging.PixelFormat.Format32bppArgb)
-            l_Valuree = l_PreviewVobj.hDC_PicMsk
-            SetSrcBitmap_As_DesBitmap_AlphaChannel(l_TemPic, l_Valuree, 0, 0, l_TemPic.Width, l_TemPic.Height, 0, 0, 0)
+            l_TemPic = CloneBitmapAreaToFormat(l_PreviewPicBfr, New Rectangle(0, 0, l_PreviewVobj.hDC_PicBfr.Width, l_PreviewVobj.hDC_PicBfr.Height), Imaging.PixelFormat.Format32bppArgb)
+            l_PreviewPicMsk = l_PreviewVobj.hDC_PicMsk
+            SetSrcBitmap_As_DesBitmap_AlphaChannel(l_TemPic, l_PreviewPicMsk, 0, 0, l_TemPic.Width, l_TemPic.Height, 0, 0, 0)
 
             GetObjectPropertiesDataString = GetObjectPropertiesDataString & _
                     "PreviewImage" & PPPMiscValueItemSplitter & _
                     Get_Bitmap_ImagePNGString(l_TemPic, -1, -1, True) & PPPMiscInfoItemSplitter
             l_TemPic.Dispose()
-            l_Valurea.Dispose()
-            l_Valuree.Dispose()
+            l_PreviewPicBfr.Dispose()
+            l_PreviewPicMsk.Dispose()
             l_PreviewVobj = Nothing
         Else
             ' The PreviewImage key is always written, empty when there is no preview, so readers
