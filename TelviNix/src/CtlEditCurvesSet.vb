@@ -50,7 +50,7 @@ Public Class CtlEditCurvesSet
             l_CurveSet.CloneTo(ControlCurveSet)
         Else
             ' With no set passed, a default set is built so the editor has a curve to show.
-            ControlCurveSet = New ClsPPPCurvesSet("Custom Curves Set", "Default Curve", CType(2, PPPCommonCurveTypes), CType(0, PPPCustomCurveChannel), CType(0, PPPCustomCurveChannel), 0.5, True, Nothing)
+            ControlCurveSet = New ClsPPPCurvesSet("Custom Curves Set", "Default Curve", PPPCommonCurveTypes.S_ShapedCurve, PPPCustomCurveChannel.Brightness, PPPCustomCurveChannel.Brightness, 0.5, True, Nothing)
         End If
         ActiveCurveIDX = 1
         CurveSetWasEdit = False
