@@ -28,7 +28,7 @@ Public Class CtlCustomFunctionsBrowser
     ''' skin is still applied.
     ''' </summary>
     Public Sub BrowseCustomFunctionDirectory(ByVal l_BrowseDir As String, Optional ByVal l_RootFolder As String = "", Optional ByVal BrowseDynamicFunctionsType As CtlPosThumbMultiView.ThumbMultiView_GraphicFilterType = CtlPosThumbMultiView.ThumbMultiView_GraphicFilterType.FiltersOnly, Optional ByRef PrevImage As Bitmap = Nothing, Optional ByRef PrevMask As Bitmap = Nothing)
-        ApplySkin(CType(Me, Control), True)
+        ApplySkin(Me, True)
         If FileIO.FileSystem.DirectoryExists(l_BrowseDir) = False Then
             Exit Sub
         End If

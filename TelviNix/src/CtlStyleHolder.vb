@@ -49,7 +49,7 @@ Public Class CtlStyleHolder
         GdiPlusDraw.DrawTransparentBG_Bmp(0, 0, v_BgBmp.Width, v_BgBmp.Height, 1, 10, 10, Nothing, Nothing, 0, 0)
         GdiPlusDraw = Nothing
         Dim v_OldBg As Image = Me.PicStylePreview.BackgroundImage
-        Me.PicStylePreview.BackgroundImage = CType(v_BgBmp, Image)
+        Me.PicStylePreview.BackgroundImage = v_BgBmp
         If v_OldBg IsNot Nothing Then v_OldBg.Dispose()
         v_BgBmp = Nothing
 
