@@ -115,7 +115,7 @@ Public Class DlgMiniPreviewOnlyAction1
 
             ' The preview turns by the negated angle: a picker value of 90 gives 270, the same as
             ' -90, a quarter turn anticlockwise on screen.
-            GetOuterBlockRectWH(PrevBfr.Width, PrevBfr.Height, CSng(360 - NewAngleValue), TagretRecxWdth, TagretRecxWdthY)
+            GetOuterBlockRectWH(PrevBfr.Width, PrevBfr.Height, 360 - NewAngleValue, TagretRecxWdth, TagretRecxWdthY)
             ' A 32bpp RGB bitmap has no alpha channel, so the corners the rotated image does not
             ' cover are painted over first (libgdiplus shows a 24bpp one as nothing).
             nBfr = New Drawing.Bitmap(CInt(TagretRecxWdth), CInt(TagretRecxWdthY), Imaging.PixelFormat.Format32bppRgb)

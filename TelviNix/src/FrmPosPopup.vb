@@ -64,12 +64,12 @@ Public Class FrmPosPopup
             Dim l_WorkArea As Rectangle = Screen.FromControl(l_CallerCtl).WorkingArea
 
             If Me.Left + Me.Width > l_WorkArea.Right Then
-                Me.Left = CInt((l_WorkArea.Right) - Me.Width)
+                Me.Left = l_WorkArea.Right - Me.Width
 
             End If
 
             If Me.Top + Me.Height > l_WorkArea.Bottom Then
-                Me.Top = CInt((l_WorkArea.Bottom) - Me.Height)
+                Me.Top = l_WorkArea.Bottom - Me.Height
 
             End If
 

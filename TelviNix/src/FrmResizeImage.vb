@@ -51,7 +51,7 @@ Public Class FrmResizeImage
         l_SrcHePx = CInt(outNewBoardSize.SrcHePx)
 
         ' This is height over width, e.g. 600 / 800 = 0.75. SrcWiPx must be greater than zero.
-        l_AspectRatio = CDbl(l_SrcHePx / l_SrcWiPx)
+        l_AspectRatio = l_SrcHePx / l_SrcWiPx
 
         CtlUnitsCombo1.DPI = outNewBoardSize.DesDPI
 
@@ -149,7 +149,7 @@ Public Class FrmResizeImage
 
         CmbResizeAlgorithm.Items.Clear()
         Dim l_NewCmbComboItem As ClsPPPComboItem
-        l_NewCmbComboItem = New ClsPPPComboItem("Smart (Vectorial)", CInt(0))
+        l_NewCmbComboItem = New ClsPPPComboItem("Smart (Vectorial)", 0)
         CmbResizeAlgorithm.Items.Add(l_NewCmbComboItem)
         l_NewCmbComboItem = New ClsPPPComboItem("Nearest Neighbor", Drawing2D.InterpolationMode.NearestNeighbor)
         CmbResizeAlgorithm.Items.Add(l_NewCmbComboItem)
@@ -279,8 +279,8 @@ Public Class FrmResizeImage
                 If FitCtlWiHeValues Then
                     ' This turns the pixel size back into a percent with two decimals, e.g. 400 /
                     ' 800 * 100 gives "50.00".
-                    CtlWiVal.Text = Format(CDbl(l_DesWiPx / l_SrcWiPx * 100), "0.00")
-                    CtlHeVal.Text = Format(CDbl(l_DesHePx / l_SrcHePx * 100), "0.00")
+                    CtlWiVal.Text = Format(l_DesWiPx / l_SrcWiPx * 100, "0.00")
+                    CtlHeVal.Text = Format(l_DesHePx / l_SrcHePx * 100, "0.00")
                 End If
 
         End Select
