@@ -37,7 +37,7 @@ Public Class FrmBoardSize
         l_OKPressed = False
         ' Handlers are detached while the controls are filled in, so setting the mode, checkbox
         ' and sizes below does not run RefreshSizeMode on half-set state. Removing them first also
-        ' keeps repeated calls from attaching them twice at 546-548.
+        ' keeps repeated calls from attaching them twice.
         RemoveHandler CtlUnitsCombo1.UpdateRelatedControls, AddressOf CtlUnitsCombo1_UpdateRelatedControls
         RemoveHandler CmbChangeMode.SelectedIndexChanged, AddressOf CmbChangeMode_SelectedIndexChanged
         RemoveHandler ChkPreserveAspectRatio.CheckedChanged, AddressOf ChkPreserveAspectRatio_CheckedChanged
@@ -51,7 +51,7 @@ Public Class FrmBoardSize
             GBImageStyle.Visible = True
         End If
         ChkPreserveAspectRatio.Checked = False
-        ' The combo index and ImageSizingMode are used interchangeably here and at 558.
+        ' The combo index and ImageSizingMode are used interchangeably here and when OK is read back.
         ' CmbChangeMode_SelectedIndexChanged maps 0 to Absolute, 1 to Expand, 2 to Contract and 3
         ' to Relative, so the combo items must stay in that order.
         CmbChangeMode.SelectedIndex = outNewBoardSize.SizingMode
@@ -168,7 +168,7 @@ Public Class FrmBoardSize
                     If FitCtlWiHeValues Then
                         If l_CurSizeMode = ImageSizingMode.Expand Then
                             ' For example, a 1000 px target over an 800 px source shows 200.
-                            ' Contract at 597 shows 200 for a 600 px target.
+                            ' Contract shows 200 for a 600 px target.
                             CtlWiVal.Text = CtlUnitsCombo1.WiInDefUnits - Tmp.x_InCurrentUnits
                             CtlHeVal.Text = CtlUnitsCombo1.HeInDefUnits - Tmp.y_InCurrentUnits
                         End If
@@ -258,7 +258,7 @@ Public Class FrmBoardSize
                 End Select
 
             Case ImageSizingMode.ModeRelativPepercentage
-                ' Relative offsets are percent of the source size, matching the preview at 746.
+                ' Relative offsets are percent of the source size, matching RefreshPreview.
                 ' For example, a 150% width at center gives an offset of 25.
                 DistX = 100
                 DistY = 100
@@ -302,7 +302,7 @@ Public Class FrmBoardSize
     End Sub
 
     Private Sub RefreshPreview()
-        ' Any runtime error, such as a zero-sized bitmap at 751, abandons the redraw and leaves
+        ' Any runtime error, such as a zero-sized bitmap, abandons the redraw and leaves
         ' the previous preview in place.
         On Error GoTo L0
         If CtlCombinedPicker1.SelectedStyle Is Nothing Then Exit Sub
@@ -456,7 +456,7 @@ L0:
                 CtlUnitsCombo1.HeInPixels = l_DesHePx
         End Select
         If ChkPreserveAspectRatio.Checked Then
-            ' Width follows height. This is the inverse of the ratio used at 826.
+            ' Width follows height. This is the inverse of the width handler's ratio.
             l_DesWiPx = l_DesHePx / l_AspectRatio
             CtlUnitsCombo1.WiInPixels = l_DesWiPx
         End If

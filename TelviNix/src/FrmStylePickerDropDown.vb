@@ -499,7 +499,7 @@ Public Class FrmStylePickerDropDown
     End Sub
 
     ''' <summary>
-    ''' Preview applies the loaded file live and leaves the drop-down open. OpenStyle at 899 applies
+    ''' Preview applies the loaded file live and leaves the drop-down open. OpenStyle applies
     ''' it and closes.
     ''' </summary>
     Private Sub CtlStyleBrowser1_PreviewStyle(ByRef l_StylePath As String) Handles CtlStyleBrowser1.PreviewStyle
