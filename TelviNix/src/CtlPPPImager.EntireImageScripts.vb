@@ -300,14 +300,14 @@ Partial Public Class CtlPPPImager
             rString = rString & "PPPSelectedObjectsClc.Count" & HistoryInfoStringValueSplitter & CStr(Me.PPPSelectedObjectsClc.Count) & HistoryInfoStringItemSplitter
             If Me.PPPSelectedObjectsClc.Count > 0 Then
                 Dim i_selected As Integer
-                Dim l_Group As Cls2010VectorialObject
+                Dim l_Vobj As Cls2010VectorialObject
                 For i_selected = 1 To Me.PPPSelectedObjectsClc.Count
 
                     ' Each item must be a Cls2010VectorialObject, or CType throws.
-                    l_Group = CType(Me.PPPSelectedObjectsClc.Item(i_selected), Cls2010VectorialObject)
+                    l_Vobj = CType(Me.PPPSelectedObjectsClc.Item(i_selected), Cls2010VectorialObject)
 
-                    rString = rString & "PPPSelectedObjectsClc.(" & CStr(i_selected) & ").VobjInnerCollection_KeyID" & HistoryInfoStringValueSplitter & l_Group.VobjInnerCollection_KeyID & HistoryInfoStringItemSplitter
-                    rString = rString & "PPPSelectedObjectsClc.(" & CStr(i_selected) & ").VObjEffects" & HistoryInfoStringValueSplitter & l_Group.VObjEffects.GetVObjEffectsDataToString(True) & HistoryInfoStringItemSplitter
+                    rString = rString & "PPPSelectedObjectsClc.(" & CStr(i_selected) & ").VobjInnerCollection_KeyID" & HistoryInfoStringValueSplitter & l_Vobj.VobjInnerCollection_KeyID & HistoryInfoStringItemSplitter
+                    rString = rString & "PPPSelectedObjectsClc.(" & CStr(i_selected) & ").VObjEffects" & HistoryInfoStringValueSplitter & l_Vobj.VObjEffects.GetVObjEffectsDataToString(True) & HistoryInfoStringItemSplitter
                 Next
             End If
         Else

@@ -49,7 +49,7 @@ Partial Public Class CtlPPPImager
         Dim FillToolProperties As Cls2010VectorialObject
         Dim LineStyle As Cls2010Styles
 
-        Dim CustomShapeLineStyle As Cls2010Styles
+        Dim CustomShapeFillStyle As Cls2010Styles
         Dim CustomShapeOutlineStyle As Cls2010Styles
         Dim CurveLineStyle As Cls2010Styles
         Dim ShapeHe, PathTextHe As Integer
@@ -764,14 +764,14 @@ Partial Public Class CtlPPPImager
                     If ActiveEditingTool = EditingToolType.ToolCustomShape Then
 
 
-                        CustomShapeLineStyle = New Cls2010Styles(True)
+                        CustomShapeFillStyle = New Cls2010Styles(True)
                         CustomShapeOutlineStyle = New Cls2010Styles(True)
 
-                        ' With the left button CustomShapeLineStyle gets the fill and
+                        ' With the left button CustomShapeFillStyle gets the fill and
                         ' CustomShapeOutlineStyle the outline. Any other button swaps them.
                         If e.Button = System.Windows.Forms.MouseButtons.Left Then
 
-                            RaiseEvent FillStyleNeeded(CustomShapeLineStyle)
+                            RaiseEvent FillStyleNeeded(CustomShapeFillStyle)
 
                             RaiseEvent OutlineStyleNeeded(CustomShapeOutlineStyle)
 
@@ -779,11 +779,11 @@ Partial Public Class CtlPPPImager
 
                             RaiseEvent FillStyleNeeded(CustomShapeOutlineStyle)
 
-                            RaiseEvent OutlineStyleNeeded(CustomShapeLineStyle)
+                            RaiseEvent OutlineStyleNeeded(CustomShapeFillStyle)
 
                         End If
 
-                        DrawVectorialCurve(DrawnObjPrev, CInt(MouseDown_RealX), CInt(MouseDown_RealY), CInt(Last_MouseMove_RealX), CInt(Last_MouseMove_RealY), CustomShapeLineStyle, True, True, CustomShapeOutlineStyle, Switch_DrawLinesCuvesMode)
+                        DrawVectorialCurve(DrawnObjPrev, CInt(MouseDown_RealX), CInt(MouseDown_RealY), CInt(Last_MouseMove_RealX), CInt(Last_MouseMove_RealY), CustomShapeFillStyle, True, True, CustomShapeOutlineStyle, Switch_DrawLinesCuvesMode)
 
                     Else
 
