@@ -1099,7 +1099,7 @@ End Sub
         Dim DestRect As Rectangle
 
     ' 1000 and 1001 lie outside the WrapMode enumeration and take the direct-draw branch below.
-    If l_WrapMode = Drawing2D.WrapMode.Clamp Or l_WrapMode = 1000 Or l_WrapMode = 1001 Then ' (Add) or (Substract)
+    If l_WrapMode = Drawing2D.WrapMode.Clamp Or l_WrapMode = StyleWarpMode.WM_AutoFit Or l_WrapMode = StyleWarpMode.WM_AutoFit_MaxFill Then ' (Add) or (Substract)
         If l_WrapMode = Drawing2D.WrapMode.Clamp Then
             ' Clamp stretches the bitmap to Wi x He and then tiles that copy, so each Wi x He cell
             ' holds one whole image.

@@ -368,9 +368,9 @@ Public Class CtlCombinedPicker
             If l_ResizeMode = SetVobjBitmap_AspectRatioMode.AutoFit Then
                 ' 1000 and 1001 lie outside the defined WrapMode members; whatever reads
                 ' StyleCustomImageWrapMode must handle them.
-                l_Vobj.FillStyle.StyleCustomImageWrapMode = CType(1000, System.Drawing.Drawing2D.WrapMode)
+                l_Vobj.FillStyle.StyleCustomImageWrapMode = CType(StyleWarpMode.WM_AutoFit, System.Drawing.Drawing2D.WrapMode)
             ElseIf l_ResizeMode = SetVobjBitmap_AspectRatioMode.AutoFit_MaxFill Then
-                l_Vobj.FillStyle.StyleCustomImageWrapMode = CType(1001, System.Drawing.Drawing2D.WrapMode)
+                l_Vobj.FillStyle.StyleCustomImageWrapMode = CType(StyleWarpMode.WM_AutoFit_MaxFill, System.Drawing.Drawing2D.WrapMode)
             Else
                 l_Vobj.FillStyle.StyleCustomImageWrapMode = Drawing2D.WrapMode.Clamp
             End If

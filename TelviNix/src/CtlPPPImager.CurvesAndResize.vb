@@ -595,9 +595,9 @@ Partial Public Class CtlPPPImager
                 ' CType lets values outside WrapMode's defined members through. 1000 and 1001 mark
                 ' the two fit modes, so whatever reads StyleCustomImageWrapMode must handle them
                 ' before using the value as a GDI+ wrap mode.
-                l_Vobj.FillStyle.StyleCustomImageWrapMode = CType(1000, Drawing2D.WrapMode)
+                l_Vobj.FillStyle.StyleCustomImageWrapMode = CType(StyleWarpMode.WM_AutoFit, Drawing2D.WrapMode)
             ElseIf FinalResizeMode = SetVobjBitmap_AspectRatioMode.AutoFit_MaxFill Then
-                l_Vobj.FillStyle.StyleCustomImageWrapMode = CType(1001, Drawing2D.WrapMode)
+                l_Vobj.FillStyle.StyleCustomImageWrapMode = CType(StyleWarpMode.WM_AutoFit_MaxFill, Drawing2D.WrapMode)
             Else
                 l_Vobj.FillStyle.StyleCustomImageWrapMode = Drawing2D.WrapMode.Clamp
             End If
