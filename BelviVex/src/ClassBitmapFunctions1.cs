@@ -1977,8 +1977,8 @@ namespace BelviVex
                     POut = (byte*)(factor + (long)POut);
                 }
 
-                PSrc = (byte*)(bits.Stride * i + (long)PSrcX);
-                POut = (byte*)(bout.Stride * (i - 1) - factor + (long)POutX);
+                PSrc = (byte*)(bits.Stride * i + (long)PSrcX + RGBChannel);
+                POut = (byte*)(bout.Stride * (i - 1) - factor + (long)POutX + RGBChannel);
 
             }
 

@@ -90,6 +90,18 @@ public class ClassBitmapFunctions1Tests
         }
     }
 
+    [Fact]
+    public void Blur_OneChannel_BlursThatChannelOnEveryRow()
+    {
+        // A green column, three pixels wide box: a third of it on the column and on each side.
+        using (var bmp = ClassBitmapFunctions1_FiltersAndSelectionTests.Paint(9, 9, (x, y) => Color.FromArgb(0, x == 4 ? 90 : 0, 0)))
+        {
+            f.FastRegularBlurImage(bmp, 0, 0, 9, 9, 3, 1);
+            Assert.Equal(30, bmp.GetPixel(4, 4).G);
+            Assert.Equal(30, bmp.GetPixel(5, 4).G);
+        }
+    }
+
     // Each routine must reach every row once: the first row not twice, the last row too.
     [Theory]
     [InlineData("NegativeBitmap_Area", 155)]
