@@ -2337,8 +2337,8 @@ namespace BelviVex
                     PCache = PCache + factor;
                 }
 
-                PSrc = PSrcX + bits.Stride * i;
-                PCache = PCacheX + ((i - 1) * imageW - factor);
+                PSrc = PSrcX + bits.Stride * i + RGBChannel;
+                PCache = PCacheX + ((i - 1) * imageW - factor + RGBChannel);
             }
 
 
@@ -2381,7 +2381,7 @@ namespace BelviVex
                     // Reads the original pixel from the bitmap while the box sum comes from the
                     // cache, so writing results into the bitmap does not disturb later sums, which
                     // only read the cache.
-                    val = *(PCol + bits.Stride * i) * pf + pctmp;
+                    val = *(PCol + bits.Stride * i + RGBChannel) * pf + pctmp;
 
                     if (val < 0)
                         val = 0;

@@ -102,6 +102,18 @@ public class ClassBitmapFunctions1Tests
         }
     }
 
+    [Fact]
+    public void EdgeDetect_OneChannel_FindsTheEdgeInThatChannel()
+    {
+        // Green steps from 0 to 90 at x 4 over a flat blue: the dark side of the step lights up.
+        using (var bmp = ClassBitmapFunctions1_FiltersAndSelectionTests.Paint(9, 9, (x, y) => Color.FromArgb(0, x >= 4 ? 90 : 0, 200)))
+        {
+            f.FastEdgeDetectImage(bmp, 0, 0, 9, 9, 3, 0, 1);
+            Assert.Equal(255, bmp.GetPixel(3, 4).G);
+            Assert.Equal(0, bmp.GetPixel(5, 4).G);
+        }
+    }
+
     // Each routine must reach every row once: the first row not twice, the last row too.
     [Theory]
     [InlineData("NegativeBitmap_Area", 155)]
