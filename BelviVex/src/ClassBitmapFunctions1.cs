@@ -783,9 +783,9 @@ namespace BelviVex
             int imageW = bmp.Width * factor;
             int imageStride = bits.Stride;
 
-            // pscan is the row start already shifted to the chosen channel. Reloading from it each
-            // row keeps only that byte of every pixel inverted.
-            byte* pscan = (byte*)((long)p_scan0 + RGBChannel);
+            // pscan is the row start already shifted to the chosen channel, and the walk starts
+            // there. Reloading from it each row keeps only that byte of every pixel inverted.
+            byte* pscan = p_scan0 = (byte*)((long)p_scan0 + RGBChannel);
 
             for (i = 0; i < imageH; i++)
             {
@@ -2961,7 +2961,7 @@ namespace BelviVex
             int imageH = bmp.Height;
             int imageW = bmp.Width * factor;
 
-            byte* pscan0 = (byte*)((long)p_scan0 + RGBChannel);
+            byte* pscan0 = p_scan0 = (byte*)((long)p_scan0 + RGBChannel);
 
             byte tv;
 
@@ -3029,7 +3029,7 @@ namespace BelviVex
             int imageH = bmp.Height;
             int imageW = bmp.Width * factor;
 
-            byte* pscan0 = (byte*)((long)p_scan0 + RGBChannel);
+            byte* pscan0 = p_scan0 = (byte*)((long)p_scan0 + RGBChannel);
 
 
 
@@ -3092,7 +3092,7 @@ namespace BelviVex
             int imageH = bmp.Height;
             int imageW = bmp.Width * factor;
 
-            byte* pscan0 = (byte*)((long)p_scan0 + RGBChannel);
+            byte* pscan0 = p_scan0 = (byte*)((long)p_scan0 + RGBChannel);
 
 
 
@@ -3153,7 +3153,7 @@ namespace BelviVex
             int imageH = bmp.Height;
             int imageW = bmp.Width * factor;
 
-            byte* pscan0 = (byte*)((long)p_scan0 + RGBChannel);
+            byte* pscan0 = p_scan0 = (byte*)((long)p_scan0 + RGBChannel);
 
 
 

@@ -150,4 +150,29 @@ public class ClassBitmapFunctions1Tests
             Assert.Equal(expected, bottom);
         }
     }
+
+    // With a chosen channel the first row too works on that channel and leaves the others alone.
+    [Theory]
+    [InlineData("NegativeBitmap", 155)]
+    [InlineData("NegativeActiveMaskArea", 155)]
+    [InlineData("ApplayMaskChannelAutoTH", 255)]
+    [InlineData("ApplayMaskChannelCustomTH", 0)]
+    [InlineData("ApplayChannelCutDownTH", 0)]
+    public void ChannelRowWalk_FirstRowTakesTheChosenChannel(string routine, int expected)
+    {
+        using (var bmp = Fill(3, 2, Color.FromArgb(100, 100, 100)))
+        {
+            switch (routine)
+            {
+                case "NegativeBitmap": f.NegativeBitmap(bmp, 1); break;
+                case "NegativeActiveMaskArea": f.NegativeActiveMaskArea(bmp, 1, 50); break;
+                case "ApplayMaskChannelAutoTH": f.ApplayMaskChannelAutoTH(bmp, 1); break;
+                case "ApplayMaskChannelCustomTH": f.ApplayMaskChannelCustomTH(bmp, 1, 150); break;
+                case "ApplayChannelCutDownTH": f.ApplayChannelCutDownTH(bmp, 1, 150); break;
+            }
+
+            Assert.Equal(expected, bmp.GetPixel(0, 0).G);
+            Assert.Equal(100, bmp.GetPixel(0, 0).B);
+        }
+    }
 }
