@@ -515,9 +515,9 @@ EndMagicWand:
             If l_SelectedAreaObj IsNot Nothing Then
                 ' Adding or subtracting an area whose angle differs from the group's first merges
                 ' all existing areas into one flat bitmap area. FlatSelectionAreaGroup records its
-                ' own history entries regardless of AddSelectActionToHistory.
+                ' own history entries only when AddSelectActionToHistory is set.
                 If (Not l_SelectedAreaObj.Angle = PPPSelectedAreas_Group.Angle) And Not (SelectMode = SelectAreaMode.StartNewSelection) And Not (SelectMode = SelectAreaMode.SelectNone) Then
-                    FlatSelectionAreaGroup()
+                    FlatSelectionAreaGroup(AddSelectActionToHistory)
                 End If
             End If
         End If
@@ -634,7 +634,7 @@ EndMagicWand:
             WS = Nothing
             newVObj = Nothing
             If AddSelectActionToHistory Then
-                AddActionToHistory(HistoryAddActionType.SelectedAreas_Change_B, "Select Area", Nothing, False)
+                AddActionToHistory(HistoryAddActionType.SelectedAreas_Change_A, "Select Area", Nothing, False)
             End If
         End If
     End Sub

@@ -85,6 +85,22 @@ Public Class EditingJobsTests
     End Sub
 
     <Fact>
+    Public Sub AddingARotatedArea_RecordsEachStepAsABeforeAndAnAfter()
+        Dim Imager As CtlPPPImager = Nothing
+        Using Main = ShowMain(Imager)
+            NewImage(Main, "60 x 40")
+            Imager.SelectShapedArea(0, 0, 20, 20)
+            ' An area at another angle merges the selection into one area first, a step of its own.
+            Imager.SelectShapedArea(30, 10, 20, 20, SelAngle:=30, SelectMode:=CtlPPPImager.SelectAreaMode.AddToCurrentSelection)
+            Dim History = CType(GetType(CtlPPPImager).GetField("HistoryClc", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(Imager), Collection)
+            ' Each step is a "before" entry (even value) followed by its "after" entry (odd value).
+            For Idx As Integer = 1 To History.Count
+                Assert.Equal((Idx + 1) Mod 2, CInt(CType(History(Idx), ClsHistoryItem).ItemHistoryAction) Mod 2)
+            Next
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub TextOverPathEditor_OpensAtTheCanvasCorner()
         Dim Imager As CtlPPPImager = Nothing
         Using Main = ShowMain(Imager), Editor As New DlgTextOverPath
