@@ -406,7 +406,7 @@ Partial Public Class DlgVectorialActions
         CtlPerspectiveWidth.DefaultValue = 15
         CtlPerspectiveHeight.Value = l_RelatedEffectsClass.Prespective_ParmHe
         CtlPerspectiveHeight.DefaultValue = -15
-        CtlPerspectiveScale.Value = l_RelatedEffectsClass.Prespective_HighQuality
+        CtlPerspectiveScale.Value = l_RelatedEffectsClass.Prespective_ParmScale
         CtlPerspectiveScale.DefaultValue = 100
         RemoveHandler ChkPerspectiveHQ.CheckedChanged, AddressOf ChkPerspectiveHQ_CheckedChanged
 

@@ -43,6 +43,18 @@ Public Class PanelsAndPopupsTests
     End Sub
 
     <Fact>
+    Public Sub EffectsDialogShowsThePerspectiveScaleOfTheLayer()
+        Using Imager As New CtlPPPImager()
+            Assert.True(Imager.CreateNewImage(120, 80, Color.White, 255))
+            Imager.ActiveVObjRef.VObjEffects.Prespective_ParmScale = 60
+            Dim Scale As Single
+            Answering(Sub() Imager.ApplyVectorialActionViaUserInterface(VectorialEffectTypes.Prespective),
+                      Sub(Dlg) Scale = Find(Of CtlCombSilder)(Dlg, "CtlPerspectiveScale").Value)
+            Assert.Equal(60.0!, Scale)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub LayerLineTogglesShowTheStateTheUserClicked()
         Using Line As New CtlSingleLayerLine()
             Dim Visibility = Find(Of CheckBox)(Line, "ChkLayerVisibility"), Mask = Find(Of CheckBox)(Line, "ChkDisableAlphaMask")
