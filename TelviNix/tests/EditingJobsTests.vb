@@ -110,6 +110,16 @@ Public Class EditingJobsTests
     End Sub
 
     <Fact>
+    Public Sub TextOverPath_SecondHorse_IsNotTheContourOfThePathBefore()
+        Dim Text As New Cls2010TextOverPathVectorialObj
+        Dim Contour As Func(Of Double) = Function() CType(GetType(Cls2010TextOverPathVectorialObj).GetField("l_CustomPath", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(Text), Cls2010PathVectorial).ContourLen
+        Text.pathType = Cls2010TextOverPathVectorialObj.TextOverPath_PathType.CustomPath_Star1
+        Dim StarLength As Double = Contour()
+        Text.pathType = Cls2010TextOverPathVectorialObj.TextOverPath_PathType.CustomPath_Horse2
+        Assert.NotEqual(StarLength, Contour())
+    End Sub
+
+    <Fact>
     Public Sub RegularText_TypedIntoADraggedBox_IsTheLayersText()
         Dim Imager As CtlPPPImager = Nothing
         Dim Errors As New List(Of Exception)
