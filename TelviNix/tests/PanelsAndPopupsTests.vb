@@ -115,6 +115,31 @@ Public Class PanelsAndPopupsTests
     End Sub
 
     <Fact>
+    Public Sub GradientPathPickerOpenedOnALinearStyleShowsARadialOneNext()
+        Using Host As New Form(), Picker As New CtlPosPopupVectorPathSelect With {.PopupType = CtlPosPopupVectorPathSelect.PopUpSelectPath_Mode.Mode_SelectGradientPath}
+            Host.Controls.Add(Picker) : Host.Show()
+            Dim Style As New Cls2010Styles(True)
+            Assert.False(Find(Of CheckBox)(OpenGradientPaths(Picker, Style), "ChkRadialGradient").Checked)
+            Style.PosStyleType_m_GradShape = MdlPosStyler.PosStyleGradShapeMode.PosStyleGradShapeMode_GradMode_Radial
+            Dim Paths = OpenGradientPaths(Picker, Style)
+            Assert.True(Find(Of CheckBox)(Paths, "ChkRadialGradient").Checked)
+            Paths.Dispose()
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' Gives Picker the style, opens its path list and closes it again, and gives back the list.
+    ''' </summary>
+    Private Shared Function OpenGradientPaths(ByVal Picker As CtlPosPopupVectorPathSelect, ByVal Style As Cls2010Styles) As CtlPosVectorPathSelect
+        Picker.GradientPathSetStyle = Style
+        Picker.OpenSelectGradientPathPopup()
+        Dim PopupForm = Application.OpenForms.OfType(Of FrmPosPopup)().Last(Function(F) F.Visible)
+        Dim Paths = PopupForm.Controls.OfType(Of CtlPosVectorPathSelect)().Single()
+        PopupForm.Hide()
+        Return Paths
+    End Function
+
+    <Fact>
     Public Sub PasswordBoxReturnsTypedTextOrEmptyWhenCancelled()
         Using Box As New FrmPasswordInput()
             Dim Typing As Action = Sub() Find(Of TextBox)(Box, "TxtPassword").Text = "s3cret"
