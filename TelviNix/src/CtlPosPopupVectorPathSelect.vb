@@ -289,7 +289,7 @@ Public Class CtlPosPopupVectorPathSelect
                 If l_GradientPathSetStyle IsNot Nothing Then
                     If l_GradientPathSetStyle.PosStyleType_m_GradShape <> value.PosStyleType_m_GradShape Then l_CtlPathPicker_WasInit = False
 
-                    If l_GradientPathSetStyle.PosStyleType_m_GradShape = PosStyleGradShapeMode.PosStyleGradShapeMode_GradMode_Shape And l_GradientPathSetStyle.PosStyleType_ShapePath_Lib <> value.PosStyleType_ShapePath_Lib Then
+                    If l_GradientPathSetStyle.PosStyleType_m_GradShape = PosStyleGradShapeMode.PosStyleGradShapeMode_GradMode_Shape And l_GradientPathSetStyle.PosStyleType_GradShapePath_Lib <> value.PosStyleType_GradShapePath_Lib Then
                         l_CtlPathPicker_WasInit = False
                     End If
 

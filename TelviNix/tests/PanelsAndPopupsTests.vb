@@ -127,6 +127,19 @@ Public Class PanelsAndPopupsTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub GradientPathPickerShowsTheLibraryOfTheNextShapeGradient()
+        Using Host As New Form(), Picker As New CtlPosPopupVectorPathSelect With {.PopupType = CtlPosPopupVectorPathSelect.PopUpSelectPath_Mode.Mode_SelectGradientPath}
+            Host.Controls.Add(Picker) : Host.Show()
+            Dim Style As New Cls2010Styles(True) With {.PosStyleType_m_GradShape = MdlPosStyler.PosStyleGradShapeMode.PosStyleGradShapeMode_GradMode_Shape}
+            OpenGradientPaths(Picker, Style)
+            Style.PosStyleType_GradShapePath_Lib = MdlPaths.pathType.Arrows
+            Dim Paths = OpenGradientPaths(Picker, Style)
+            Assert.Equal(MdlPaths.pathType.Arrows, Find(Of ComboBox)(Paths, "CmbPathLib").SelectedItem.ShapeLib_Id)
+            Paths.Dispose()
+        End Using
+    End Sub
+
     ''' <summary>
     ''' Gives Picker the style, opens its path list and closes it again, and gives back the list.
     ''' </summary>
