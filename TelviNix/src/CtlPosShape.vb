@@ -26,9 +26,10 @@ Public Class CtlPosShape
 
     Public FlipH As Boolean = False
     Public FlipV As Boolean = False
-    Private Sub PosShape_Load(sender As System.Object, e As System.EventArgs) Handles MyBase.Load
-        ' Replaces the object made when the field was initialised, so anything set on it before
-        ' Load is lost.
+    Public Sub New()
+        InitializeComponent()
+        ' Replaces the object made when the field was initialised. This runs before a host can set
+        ' the shape, so what the host sets afterwards is kept.
         l_VObj = New Cls2010VectorialObject
         l_VObj.CreateVShape(100, 100, 1, 100, 0, 100, 100, 1, ShapeDrawStyle.ShapeDrawStyle_Filled, MdlPaths.pathType.Geometric, "0", Nothing, Nothing, 0, Drawing2D.DashStyle.Solid, Drawing2D.DashCap.Flat)
         l_VObj.ShapeLibrary = MdlPaths.pathType.Geometric

@@ -153,6 +153,15 @@ Public Class PanelsAndPopupsTests
     End Function
 
     <Fact>
+    Public Sub ShapeKeepsTheShapeItsHostSetBeforeItLoads()
+        Using Host As New Form(), Shape As New CtlPosShape With {.ShapeLibrary = MdlPaths.pathType.Stars, .ShapeID = 2}
+            Host.Controls.Add(Shape) : Host.Show()
+            Assert.Equal(MdlPaths.pathType.Stars, Shape.ShapeLibrary)
+            Assert.Equal(2, Shape.ShapeID)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub PasswordBoxReturnsTypedTextOrEmptyWhenCancelled()
         Using Box As New FrmPasswordInput()
             Dim Typing As Action = Sub() Find(Of TextBox)(Box, "TxtPassword").Text = "s3cret"
