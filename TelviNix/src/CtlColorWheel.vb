@@ -39,13 +39,15 @@ Public Class CtlColorWheel
             i += 1
         Loop
         ' 32-bit with no alpha, so every pixel read back is opaque; libgdiplus shows a 24-bit one
-        ' as nothing.
+        ' as nothing. The bitmap it replaces is disposed.
+        Dim l_PrevImage As Image = Me.PicColorWheel.Image
         Me.PicColorWheel.Image = New System.Drawing.Bitmap(PicColorWheel.Width, PicColorWheel.Height, System.Drawing.Imaging.PixelFormat.Format32bppRgb)
+        If l_PrevImage IsNot Nothing Then l_PrevImage.Dispose()
         Dim g As Graphics
         g = Graphics.FromImage(PicColorWheel.Image)
         g.SmoothingMode = SmoothingMode.AntiAlias
         ' This background colour is the one the mouse handlers treat as "not on the wheel".
-        g.FillRectangle(New SolidBrush(SystemColors.Control), -1, -1, PicColorWheel.Image.Width + 1, PicColorWheel.Image.Height + 1) 'Clear graphics object
+        g.FillRectangle(SystemBrushes.Control, -1, -1, PicColorWheel.Image.Width + 1, PicColorWheel.Image.Height + 1) 'Clear graphics object
         Dim brush As New PathGradientBrush(pts)
         brush.CenterColor = System.Drawing.Color.FromArgb(255, 255, 255, 255)
         brush.CenterPoint = New PointF(rx + l_WheelMargins, ry + l_WheelMargins)
@@ -59,6 +61,7 @@ Public Class CtlColorWheel
         Dim y0 As Integer = CInt((PicColorWheel.Image.Height - dia) / 2)
         g.FillEllipse(brush, x0, y0, dia, dia)
         g.DrawEllipse(pen, x0, y0, dia, dia)
+        pen.Dispose() : brush.Dispose() : g.Dispose()
     End Sub
 
     Public Sub RedrawColorWheel()
