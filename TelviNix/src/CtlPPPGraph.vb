@@ -241,7 +241,10 @@ Public Class CtlPPPGraph
             Exit Sub
         End If
         ' 32-bit, because libgdiplus shows a 24-bit image in a PictureBox as nothing on screen.
+        ' The bitmap it replaces is disposed.
+        Dim l_PrevImage As Image = PicGraph.Image
         PicGraph.Image = New Bitmap(PicGraph.Width, PicGraph.Height, Imaging.PixelFormat.Format32bppRgb)
+        If l_PrevImage IsNot Nothing Then l_PrevImage.Dispose()
         Dim g As Drawing.Graphics
         g = Drawing.Graphics.FromImage(PicGraph.Image)
         ' 1.5 times the offset leaves a full margin on the near side and a half margin on the far
