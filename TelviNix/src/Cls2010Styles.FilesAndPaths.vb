@@ -517,7 +517,7 @@ StdLoad:
         End Set
     End Property
 
-    Public ReadOnly Property StyleCustomImageMaskPath As Integer
+    Public ReadOnly Property StyleCustomImageMaskPath As String
         Get
             StyleCustomImageMaskPath = "~Mask" & StyleCustomImagePath
         End Get
