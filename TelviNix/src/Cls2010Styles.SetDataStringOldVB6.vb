@@ -9,9 +9,8 @@ Partial Public Class Cls2010Styles
 
 #Region "Load and Save Class Data"
     Public Function SetClassDataFromString_OLDVB6(ByVal ClsStylesStringData As String, Optional ByVal SaveStylePrevImageFileName As String = "") As Boolean
-        ' Any failing statement, such as a missing field index or a bad conversion, is skipped and
-        ' the next line runs, so a short or damaged record still returns True and raises
-        ' NewStyleLoaded.
+        ' Any failing statement, such as a missing field index or a bad conversion, ends the load:
+        ' a short or damaged record returns False and raises no NewStyleLoaded.
         On Error GoTo L3
         
         Dim i As Long
@@ -387,8 +386,7 @@ Partial Public Class Cls2010Styles
        
         End If
         
-        ' Set before the preview save and the event, so a failing preview save does not change the
-        ' result.
+        ' Set once every field has been read, before the preview save and the event.
         SetClassDataFromString_OLDVB6 = True
         
         ' The preview is written only when a file name is given.
@@ -398,7 +396,7 @@ Partial Public Class Cls2010Styles
         
         Exit Function
 L3:
-        Resume Next
+        SetClassDataFromString_OLDVB6 = False
     End Function
 #End Region
 

@@ -56,6 +56,35 @@ Public Class DataStringsAndFillTests
     End Sub
 
     <Fact>
+    Public Sub CustomImageStyle_InTheOlderRecord_LoadsItsMaskFile_AndACutRecordIsRefused()
+        ' Without embedded bitmaps the older record names the image file; its mask is the file of
+        ' the same name with "~Mask" in front.
+        Dim SavedDir As String = Environment.CurrentDirectory
+        Dim Dir As String = IO.Path.Combine(IO.Path.GetTempPath(), "tnx-old-" & Guid.NewGuid().ToString("N"))
+        IO.Directory.CreateDirectory(Dir)
+        Environment.CurrentDirectory = Dir
+        Try
+            StripesBitmap(Color.Red, Color.Blue).Save("tnx.png", Imaging.ImageFormat.Png)
+            StripesBitmap(Color.White, Color.Black).Save("~Masktnx.png", Imaging.ImageFormat.Png)
+            Dim Style As New Cls2010Styles(True)
+            Style.PosStyleType_SelectedStyle = PosStyleType.PosStyleType_Custom_Image
+            Style.StyleCustomImagePath = "tnx.png"
+            Style.SaveAllBitmapsToFile = False
+            Dim Data As String = Style.GetClassDataToString_OLDVB6()
+
+            Dim Copy As New Cls2010Styles(True)
+            Assert.True(Copy.SetClassDataFromString_OLDVB6(Data))
+            AssertColor(Color.Blue, Copy.StyleCustomImage.GetPixel(15, 4))
+            AssertColor(Color.Black, Copy.StyleCustomImageMask.GetPixel(15, 4))
+
+            Assert.False(New Cls2010Styles(True).SetClassDataFromString_OLDVB6(Left(Data, 200)))
+        Finally
+            Environment.CurrentDirectory = SavedDir
+            IO.Directory.Delete(Dir, True)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub PatternFromAGif_WrittenAndRead_KeepsItsPixels()
         ' A GIF loads with a palette (indexed) pixel format, as a pattern picked from a GIF file does.
         Dim Gif As New IO.MemoryStream()
