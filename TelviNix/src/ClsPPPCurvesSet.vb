@@ -113,7 +113,7 @@ Public Class ClsPPPCurvesSet
     ''' <summary>
     ''' This makes a deep copy by writing this set to a string and reading it back. No curve objects
     ''' are shared with the destination. A new destination starts with a default curve, but
-    ''' SetClassDataFromString clears it.
+    ''' SetClassDataFromString replaces it.
     ''' </summary>
     Public Sub CloneTo(ByRef DesCurveSet As ClsPPPCurvesSet)
         If DesCurveSet Is Nothing Then DesCurveSet = New ClsPPPCurvesSet
@@ -135,8 +135,9 @@ Public Class ClsPPPCurvesSet
     End Function
 
     ''' <summary>
-    ''' Errors jump to ExitPoint, and the function then returns False. If parsing fails, the set is
-    ''' left unchanged. The name is assigned before the old curves are cleared.
+    ''' Errors jump to ExitPoint, and the function then returns False. The curves are replaced only
+    ''' once every entry has been read, so a failed load leaves them unchanged. The name is assigned
+    ''' before the entries are read.
     ''' </summary>
     Public Function SetClassDataFromString(ByVal ClsStringData As String) As Boolean
         On Error GoTo ExitPoint
@@ -144,18 +145,19 @@ Public Class ClsPPPCurvesSet
         If PharsePPP_INFO_STRING(ClsStringData, PPPFileInfoItemsCollectionRef) = False Then Exit Function
         l_CurvesSetName = PPPFileInfoItemsCollectionRef.Item("l_CurvesSetName").FieldValue
         Dim FilterLayersCount As Integer = PPPFileInfoItemsCollectionRef.Item("CurvesCount").FieldValue
-        CurvesSetClc.Clear()
+        Dim l_NewCurvesClc As New Collection
         Dim LayerIDX As Integer
         Dim NewCurvePtr As ClsPPPCustomCurve
 
         For LayerIDX = 1 To FilterLayersCount
             NewCurvePtr = New ClsPPPCustomCurve
 
-            NewCurvePtr.SetClassDataFromString(PPPFileInfoItemsCollectionRef.Item("Curve" & LayerIDX).FieldValue)
+            If NewCurvePtr.SetClassDataFromString(PPPFileInfoItemsCollectionRef.Item("Curve" & LayerIDX).FieldValue) = False Then Exit Function
 
-            CurvesSetClc.Add(NewCurvePtr)
+            l_NewCurvesClc.Add(NewCurvePtr)
             NewCurvePtr = Nothing
         Next
+        CurvesSetClc = l_NewCurvesClc
         SetClassDataFromString = True
         Exit Function
 ExitPoint:

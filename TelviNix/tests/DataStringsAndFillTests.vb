@@ -257,6 +257,22 @@ Public Class DataStringsAndFillTests
     End Sub
 
     <Fact>
+    Public Sub CurvesSet_WithADamagedCurveEntry_IsRefused_AndKeepsItsCurves()
+        Dim Target As New ClsPPPCurvesSet("Mine", "First")
+        Target.AddCurve(New ClsPPPCustomCurve("Second", PPPCommonCurveTypes.Bell_ShapedCurve1, PPPCustomCurveChannel.Red, PPPCustomCurveChannel.Red, 0.3, True))
+        Dim Other As New ClsPPPCurvesSet("Other", "Third")
+        Other.AddCurve(New ClsPPPCustomCurve("Fourth", PPPCommonCurveTypes.S_ShapedCurve, PPPCustomCurveChannel.Blue, PPPCustomCurveChannel.Blue, 0.5, True))
+        ' The second curve entry no longer starts as a curve record does.
+        Dim Data As String = Other.GetClassDataToString()
+        Dim At As Integer = Data.IndexOf("Curve2" & ClsPPPCurvesSet.ClsPPPCurvesSetInfoStringValueSplitter, StringComparison.Ordinal)
+        Data = Data.Substring(0, At) & Data.Substring(At).Replace("PPP_INFO_STR_FORMAT_", "damaged")
+
+        Assert.False(Target.SetClassDataFromString(Data))
+        Assert.Equal(2, Target.CurvesCount)
+        Assert.Equal("Second", Target.GetCurveRef(2).CurveName)
+    End Sub
+
+    <Fact>
     Public Sub ConvolutionFilter_ShortFileOrKernel_IsRefused_AndTheNextFilterStillSavesAndLoads()
         Dim Good As New ClsConvolutionFilter("Good", 3, 3, 1, 9, 0, 1)
         ' A filter file in the older layout that ends inside its kernel.
