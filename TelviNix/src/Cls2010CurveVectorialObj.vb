@@ -760,10 +760,10 @@ Public Class Cls2010CurveVectorialObj
             Dim lIdx As Long
             Dim tmpBuff As String = ""
             For lIdx = 0 To UBound(Me.CurvePointsPre)
-                ' Format is "x,y,x,y,...", and the Mid below cuts the trailing comma. Numbers use
-                ' the current culture's formatting, and the setter reads them back with CSng,
-                ' which uses it too.
-                tmpBuff = tmpBuff & Me.CurvePointsPre(lIdx).X & "," & Me.CurvePointsPre(lIdx).Y & ","
+                ' Format is "x,y,x,y,...", and the Mid below cuts the trailing comma. Numbers are
+                ' written in the invariant culture, with a decimal point, so they never hold the
+                ' comma that separates them; the setter reads them back the same way.
+                tmpBuff = tmpBuff & Me.CurvePointsPre(lIdx).X.ToString(Globalization.CultureInfo.InvariantCulture) & "," & Me.CurvePointsPre(lIdx).Y.ToString(Globalization.CultureInfo.InvariantCulture) & ","
             Next lIdx
             CurvePointsString = Mid(tmpBuff, 1, Len(tmpBuff) - 1)
         End Get
@@ -781,21 +781,21 @@ Public Class Cls2010CurveVectorialObj
             For lVar = 0 To UBound(tmpSplitRes) Step 2
                 ReDim Preserve Me.CurvePointsPre(lPntIdx)
                 If Me.Width > 0 Then
-                    Me.CurvePointsPre(lPntIdx).X = CSng(tmpSplitRes(lVar))
+                    Me.CurvePointsPre(lPntIdx).X = Single.Parse(tmpSplitRes(lVar), Globalization.CultureInfo.InvariantCulture)
                     If Me.CurvePointsPre(lPntIdx).X < 0 Then Me.CurvePointsPre(lPntIdx).X = 0
                     If Me.CurvePointsPre(lPntIdx).X > Me.Width Then Me.CurvePointsPre(lPntIdx).X = Me.Width
                 Else
-                    Me.CurvePointsPre(lPntIdx).X = CSng(tmpSplitRes(lVar))
+                    Me.CurvePointsPre(lPntIdx).X = Single.Parse(tmpSplitRes(lVar), Globalization.CultureInfo.InvariantCulture)
                     If Me.CurvePointsPre(lPntIdx).X > 0 Then Me.CurvePointsPre(lPntIdx).X = 0
                     If Me.CurvePointsPre(lPntIdx).X < Me.Width Then Me.CurvePointsPre(lPntIdx).X = Me.Width
                 End If
                 '-----------
                 If Me.Height > 0 Then
-                    Me.CurvePointsPre(lPntIdx).Y = CSng(tmpSplitRes(lVar + 1))
+                    Me.CurvePointsPre(lPntIdx).Y = Single.Parse(tmpSplitRes(lVar + 1), Globalization.CultureInfo.InvariantCulture)
                     If Me.CurvePointsPre(lPntIdx).Y < 0 Then Me.CurvePointsPre(lPntIdx).Y = 0
                     If Me.CurvePointsPre(lPntIdx).Y > Me.Height Then Me.CurvePointsPre(lPntIdx).Y = Me.Height
                 Else
-                    Me.CurvePointsPre(lPntIdx).Y = CSng(tmpSplitRes(lVar + 1))
+                    Me.CurvePointsPre(lPntIdx).Y = Single.Parse(tmpSplitRes(lVar + 1), Globalization.CultureInfo.InvariantCulture)
                     If Me.CurvePointsPre(lPntIdx).Y > 0 Then Me.CurvePointsPre(lPntIdx).Y = 0
                     If Me.CurvePointsPre(lPntIdx).Y < Me.Height Then Me.CurvePointsPre(lPntIdx).Y = Me.Height
                 End If

@@ -193,6 +193,24 @@ Public Class DataStringsAndFillTests
     End Sub
 
     <Fact>
+    Public Sub CurvePoints_WrittenAndRead_UnderADecimalCommaCulture_StayInPlace()
+        Dim SavedCulture As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("de-DE")
+        Try
+            ' Widening the default curve by half puts its second point at x 52.5.
+            Dim Curve As New Cls2010CurveVectorialObj
+            Curve.Width = 150
+            Dim Copy As New Cls2010CurveVectorialObj
+            Copy.Width = 150
+            Copy.CurvePointsString = Curve.CurvePointsString
+            Assert.Equal(4, Copy.CurvePointsCount)
+            Assert.Equal(New PointF(52.5F, 25), Copy.GetCurvePointRealValue(1))
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = SavedCulture
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub FloodFill_PaintsExactlyTheClickedRegion_AndUndoTakesItBack()
         Using Imager As New CtlPPPImager()
             ' Red, white and red again: the two red stripes do not touch.
