@@ -1518,7 +1518,7 @@ SetClassData_Err:
             l_PosStyleType_SelectedStyle = value
         End Set
     End Property
-    Public ReadOnly Property StyleCustomImageMaskPath As Integer
+    Public ReadOnly Property StyleCustomImageMaskPath As String
         Get
             StyleCustomImageMaskPath = "~Mask" & StyleCustomImagePath
         End Get
