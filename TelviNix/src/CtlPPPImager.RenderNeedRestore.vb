@@ -67,7 +67,8 @@ Partial Public Class CtlPPPImager
                 If brctFlag = False Then
                     brctFlag = True
                     ' The rectangle is read before the saved values are applied, so the redraw
-                    ' area covers where the object sat before this restore.
+                    ' area covers where the object sat before this restore. Its rectangle after the
+                    ' re-render below is added as well, for where the restore puts it.
                     brct = l_PPPImgObj.Get_bmScreenRect()
                 Else
                     brct = MdlMain.GetTotalRect(brct, l_PPPImgObj.Get_bmScreenRect(), AdditionalFrameBorderToRefresh)
@@ -104,6 +105,7 @@ Partial Public Class CtlPPPImager
                 ' Re-rendered into its inner buffers after every property is set, so the buffers
                 ' show the restored state, drawn as active.
                 l_PPPImgObj.RenderObjectToInnerBuffers(VObj_RenderState.VObj_RenderNormal, True, Nothing, False)
+                brct = MdlMain.GetTotalRect(brct, l_PPPImgObj.Get_bmScreenRect(), AdditionalFrameBorderToRefresh)
                 l_PPPImgObj = Nothing
             Next
         End If
@@ -120,7 +122,8 @@ Partial Public Class CtlPPPImager
                 If brctFlag = False Then
                     brctFlag = True
                     ' As with the selected objects, this rectangle is taken before the active
-                    ' object's saved properties are written back.
+                    ' object's saved properties are written back, and its rectangle after them is
+                    ' added once it is re-rendered.
                     brct = PPPImgActiveFrame.GetLayerRef(i).Get_bmScreenRect()
                 Else
                     brct = MdlMain.GetTotalRect(brct, PPPImgActiveFrame.GetLayerRef(i).Get_bmScreenRect, AdditionalFrameBorderToRefresh)
@@ -157,6 +160,7 @@ Partial Public Class CtlPPPImager
                     l_PPPImgActiveObj.PathInsetPre = l_PPPDataCollection("PPPImgActiveFrame_ActiveObject.PathInsetPre").FieldValue
                     l_PPPImgActiveObj.PathTensPre = l_PPPDataCollection("PPPImgActiveFrame_ActiveObject.PathTensPre").FieldValue
                     l_PPPImgActiveObj.RenderObjectToInnerBuffers(VObj_RenderState.VObj_RenderNormal, True, Nothing, False)
+                    brct = MdlMain.GetTotalRect(brct, l_PPPImgActiveObj.Get_bmScreenRect(), AdditionalFrameBorderToRefresh)
                     l_PPPImgActiveObj = Nothing
                 End If
                 ' Only the first layer with a matching key is used. If no layer matches, no object

@@ -1,6 +1,6 @@
 ''' <summary>
 ''' The canvas as it reaches the screen: the opened image shown in the view, the Rotate dialog's
-''' angle dial, and zooming out to the lowest zoom.
+''' angle dial, the view repainted after an undo, and zooming out to the lowest zoom.
 ''' </summary>
 Public Class CanvasDisplayTests
 
@@ -62,6 +62,32 @@ Public Class CanvasDisplayTests
                 End Sub)
         End Using
         Assert.True(Dark > 50, "the dial shows " & Dark & " dark pixels on screen")
+    End Sub
+
+    ''' <summary>
+    ''' Where the view is redrawn in part after an undo (a speed setting of 3 or more), undoing a
+    ''' quarter turn of the active layer, nothing selected, repaints it where it is back to: a row
+    ''' across the black 300 x 200 image is as dark as before the turn.
+    ''' </summary>
+    <Fact>
+    Public Sub UndoOfAQuarterTurn_RepaintsWhereTheLayerIsBack()
+        Dim Speed = GetType(FrmMain).Assembly.GetType("TelviNix.MdlMain").GetProperty("SpeedControlVSQuqlity")
+        Dim Imager As CtlPPPImager = Nothing
+        Speed.SetValue(Nothing, 3L)
+        Try
+            Using Main = ShowMain(Imager)
+                NewImage(Main, "300 x 200")
+                Click(Main, "MnuNegativeBitmap")
+                Dim View = Find(Of PictureBox)(Imager, "PicImgV")
+                Dim Row = Function() Enumerable.Range(0, View.Image.Width).Count(Function(X) CType(View.Image, Bitmap).GetPixel(X, View.Image.Height \ 2 + 40).GetBrightness() < 0.2)
+                Dim Before As Integer = Row()
+                Imager.RotateByAngle(90, ExecuteActionMode.SelectedLayres)
+                Click(Main, "MnuUndo")
+                Assert.Equal(Before, Row())
+            End Using
+        Finally
+            Speed.SetValue(Nothing, 0L)
+        End Try
     End Sub
 
     <Fact>
