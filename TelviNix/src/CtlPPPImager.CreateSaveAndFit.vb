@@ -861,6 +861,7 @@ RestoreVisibility:
         End If
 
         g.DrawImage(TmpBmp, RectB, RectA, GraphicsUnit.Pixel)
+        g.Dispose()
 
         ' The buffer is copied after the image is drawn but before the selection and crop
         ' overlays, so it holds the plain image.
