@@ -862,6 +862,7 @@ RestoreVisibility:
 
         g.DrawImage(TmpBmp, RectB, RectA, GraphicsUnit.Pixel)
         g.Dispose()
+        TmpBmp.Dispose()
 
         ' The buffer is copied after the image is drawn but before the selection and crop
         ' overlays, so it holds the plain image.
