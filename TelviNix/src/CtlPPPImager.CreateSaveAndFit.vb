@@ -866,6 +866,7 @@ RestoreVisibility:
 
         ' The buffer is copied after the image is drawn but before the selection and crop
         ' overlays, so it holds the plain image.
+        If PicImgV_Image_Buffer IsNot Nothing Then PicImgV_Image_Buffer.Dispose()
         PicImgV_Image_Buffer = Nothing
         PicImgV_Image_Buffer = CType(PicImgV.Image.Clone, Bitmap)
 
