@@ -731,6 +731,7 @@ Partial Public Class CtlPPPImager
         ' A 32-bit view buffer with no alpha channel: libgdiplus shows a 24-bit one as nothing.
         Dim TmpBmp As New Bitmap(FitedWidth, FitedHeight, PixelFormat.Format32bppRgb)
 
+        If PicImgV.Image IsNot Nothing AndAlso PicImgV.Image IsNot PicImgV_Image_Buffer Then PicImgV.Image.Dispose()
         PicImgV.Image = Nothing
 
         CX += TmpRulerWiHe
