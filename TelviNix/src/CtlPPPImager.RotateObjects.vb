@@ -370,6 +370,7 @@ Partial Public Class CtlPPPImager
 
         ' Each call starts from a fresh copy of the buffer, so preview frames from earlier mouse
         ' moves do not pile up.
+        If PicImgV.Image IsNot Nothing AndAlso PicImgV.Image IsNot PicImgV_Image_Buffer Then PicImgV.Image.Dispose()
         PicImgV.Image = Nothing
         PicImgV.Image = DirectCast(PicImgV_Image_Buffer.Clone, Bitmap)
 
