@@ -751,7 +751,8 @@ Partial Public Class CtlPPPImager
 
     '*********************************************
     Public Sub ApplyCrop(ByRef l_CropRealRectInfo As Cls2010CurveVectorialObj)
-        If VirtualCropRealRect Is Nothing = False Then ApplyCrop(l_CropRealRectInfo)
+        ' A curve has no place on the canvas, so the crop takes the frame's.
+        If VirtualCropRealRect Is Nothing = False Then ApplyCrop(VirtualCropRealRect)
     End Sub
 
     '*********************************************

@@ -184,6 +184,17 @@ Public Class MainFormTests
     End Sub
 
     <Fact>
+    Public Sub Crop_GivenACurve_CropsToTheFrame()
+        Dim Imager As CtlPPPImager = Nothing
+        Using Main = ShowMain(Imager)
+            NewImage(Main, "60 x 40")
+            Imager.CreateCropRect(10, 10, 30, 20)
+            Imager.ApplyCrop(New Cls2010CurveVectorialObj)
+            Assert.Equal(30, Frame(Imager).ImageRealWidth)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub SquareSelection_DrawnAsAStraightLine_IsSelected()
         Dim Imager As CtlPPPImager = Nothing
         Using Main = ShowMain(Imager)
