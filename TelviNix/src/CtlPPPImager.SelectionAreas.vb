@@ -173,9 +173,10 @@ Partial Public Class CtlPPPImager
                         End Select
 
 
-                        ' Hole closing blurs WandBitmap in place and runs the same wand a second
-                        ' time on the blurred pixels. HitPointColor and HitBw were read before the
-                        ' blur, so the second pass still matches against the unblurred hit colour.
+                        ' Hole closing points WandBitmap at a blurred copy, leaving the layer's own buffer as it
+                        ' is, and runs the same wand a second time on the blurred pixels. HitPointColor and
+                        ' HitBw were read before the blur, so the second pass still matches against the
+                        ' unblurred hit colour.
                         If W_CloseHolesTreshHold > 0 Then
 
                             ' Blur 
