@@ -752,7 +752,7 @@ Partial Public Class CtlPPPImager
     '*********************************************
     Public Sub ApplyCrop(ByRef l_CropRealRectInfo As Cls2010CurveVectorialObj)
         ' A curve has no place on the canvas, so the crop takes the frame's.
-        If VirtualCropRealRect Is Nothing = False Then ApplyCrop(VirtualCropRealRect)
+        ApplyCrop()
     End Sub
 
     '*********************************************
