@@ -2809,9 +2809,11 @@ namespace BelviVex
                         val_blue = 255;
 
 
-                    *(sbyte*)(PDes + 0) = (sbyte)val_red;
-                    *(sbyte*)(PDes + 1) = (sbyte)val_green;
-                    *(sbyte*)(PDes + 2) = (sbyte)val_blue;
+                    // Written inverted, as the whole bitmap still is, so the closing inversion
+                    // gives the sharpened value here and the original pixels everywhere else.
+                    *(sbyte*)(PDes + 0) = (sbyte)(255 - val_red);
+                    *(sbyte*)(PDes + 1) = (sbyte)(255 - val_green);
+                    *(sbyte*)(PDes + 2) = (sbyte)(255 - val_blue);
 
                     PCache = PCache + imageW;
                     PDes = PDes + bits.Stride;
@@ -2820,6 +2822,8 @@ namespace BelviVex
 
 
             bmp.UnlockBits(bits);
+
+            NegativeBitmap(bmp);
 
             Module1.delete((void*)i_cache);
 
@@ -2910,7 +2914,7 @@ namespace BelviVex
                         pc = (byte*)(factor + (long)pc);
                     }
 
-                    pc = (byte*)(stride * ypoz + (long)tempC);
+                    pc = (byte*)(stride * (ypoz + 1) + (long)tempC);
                 }
 
 

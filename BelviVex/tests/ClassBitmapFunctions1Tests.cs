@@ -114,6 +114,19 @@ public class ClassBitmapFunctions1Tests
         }
     }
 
+    [Fact]
+    public void Sharp_OfAPart_SharpensThatPart_AndLeavesTheRestAsItWas()
+    {
+        // A step from 100 to 150 at x 3: the bright side of the step rises by a tenth of the
+        // nine-pixel difference.
+        using (var bmp = ClassBitmapFunctions1_FiltersAndSelectionTests.Paint(20, 20, (x, y) => x >= 3 ? Color.FromArgb(150, 150, 150) : Color.FromArgb(100, 100, 100)))
+        {
+            f.FastSharpImage(bmp, 0, 0, 10, 10, 3, 10);
+            Assert.Equal(165, bmp.GetPixel(3, 4).R);
+            Assert.Equal(150, bmp.GetPixel(15, 15).R);
+        }
+    }
+
     // Each routine must reach every row once: the first row not twice, the last row too.
     [Theory]
     [InlineData("NegativeBitmap_Area", 155)]
@@ -126,6 +139,7 @@ public class ClassBitmapFunctions1Tests
     [InlineData("ApplayMaskChannelCustomTH", 0)]
     [InlineData("ApplayChannelCutDownTH", 0)]
     [InlineData("ApplyBrightness", 120)]
+    [InlineData("ApplyEffectIntensity", 22)]
     public void RowWalk_ProcessesEveryRowOnce(string routine, int expected)
     {
         using (var bmp = Fill(3, 4, Color.FromArgb(100, 100, 100)))
@@ -142,6 +156,7 @@ public class ClassBitmapFunctions1Tests
                 case "ApplayMaskChannelCustomTH": f.ApplayMaskChannelCustomTH(bmp, 0, 150); break;
                 case "ApplayChannelCutDownTH": f.ApplayChannelCutDownTH(bmp, 0, 150); break;
                 case "ApplyBrightness": f.ApplyBrightness(bmp, 20); break;
+                case "ApplyEffectIntensity": f.ApplyEffectIntensity(bmp, 50); break;
             }
 
             int top = routine == "CopyBlueCHtoGreenAndRedCH" ? bmp.GetPixel(0, 0).R : bmp.GetPixel(0, 0).B;
