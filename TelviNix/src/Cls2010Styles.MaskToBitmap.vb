@@ -412,6 +412,7 @@ Partial Public Class Cls2010Styles
         ' never drawn into itself.
         If l_Bitmap Is l_StylePrevImageMask Then Exit Sub
         '
+        If l_StylePrevImageMask IsNot Nothing Then l_StylePrevImageMask.Dispose()
         l_StylePrevImageMask = Nothing
         ' The preview is rebuilt on every call at PrevImageW x PrevImageH, which is 200x200 by
         ' default. The caller's drawn area is stretched to fit without keeping its aspect ratio.

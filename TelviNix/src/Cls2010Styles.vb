@@ -649,6 +649,7 @@ SkipPattern:
         If l_Bitmap Is l_StylePrevImage Then
         Else
 
+            If l_StylePrevImage IsNot Nothing Then l_StylePrevImage.Dispose()
             l_StylePrevImage = Nothing
 
             ' PrevImageW and PrevImageH must both be positive, or the Bitmap constructor throws
