@@ -956,7 +956,9 @@ Public Class Cls2010CurveVectorialObj
         lPointIdx = 0
         Dim ArrayDefined As Boolean
         ReDim CurvePointsPre(PolygonCornersCount - 1)
-        For aAng = 0 To 360 - (360 / PolygonCornersCount) Step 360 / PolygonCornersCount
+        ' The loop ends half a step past the last corner, so the rounding of the summed steps (with
+        ' seven corners, for one) cannot drop that corner.
+        For aAng = 0 To 360 - (180 / PolygonCornersCount) Step 360 / PolygonCornersCount
             '-------------------------------------------------------
             radAng = PI * aAng / 180
             ' Corners lie on an ellipse at 90% of the half size, keeping them inside the box, and

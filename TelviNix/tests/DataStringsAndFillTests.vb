@@ -211,6 +211,23 @@ Public Class DataStringsAndFillTests
     End Sub
 
     <Fact>
+    Public Sub PolygonCurve_WithSevenCorners_PlacesTheLastCorner()
+        ' Seven steps of 360 / 7 do not add up exactly; the last corner is at six sevenths of the
+        ' turn, left of and below the centre of the 100 x 100 box.
+        Dim Layer As New Cls2010VectorialObject
+        Layer.CreateVPolygonBasedClosedCurve(7)
+        Dim Last As PointF = Layer.GetCurvePointRealValue(6)
+        Assert.InRange(Last.X, 14.0F, 16.0F)
+        Assert.InRange(Last.Y, 77.0F, 79.0F)
+    End Sub
+
+    <Fact>
+    Public Sub VarPtr_GivesAnAddressPastTheIntegerRange()
+        Dim VarPtr = GetType(FrmMain).Assembly.GetType("TelviNix.MdlMain").GetMethod("VarPtr")
+        Assert.NotEqual(0L, VarPtr.Invoke(Nothing, {New Byte(9) {}}))
+    End Sub
+
+    <Fact>
     Public Sub FloodFill_PaintsExactlyTheClickedRegion_AndUndoTakesItBack()
         Using Imager As New CtlPPPImager()
             ' Red, white and red again: the two red stripes do not touch.
