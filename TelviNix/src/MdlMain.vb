@@ -214,7 +214,7 @@ l0:
 
     End Function
 
-    Public Function VarPtr(ByVal e As Object) As Integer
+    Public Function VarPtr(ByVal e As Object) As Long
         ' A pinned handle needs an object with only blittable data; otherwise Alloc throws.
         Dim gch As GCHandle = GCHandle.Alloc(e, GCHandleType.Pinned)
         If Environment.Is64BitProcess = True Then
