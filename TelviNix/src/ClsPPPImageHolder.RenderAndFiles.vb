@@ -220,7 +220,11 @@ Partial Public Class ClsPPPImageHolder
         End If
 
         If DPIx > 0 And DPIy > 0 Then l_Out.SetResolution(CSng(DPIx), CSng(DPIy))
-        l_Out.Save(l_SavePath, GetImageFormatFromFileExtension(l_SavePath))
+        If GetImageFormatFromFileExtension(l_SavePath).Equals(Imaging.ImageFormat.Icon) Then
+            SaveBitmapAsICO(l_Out, l_SavePath)
+        Else
+            l_Out.Save(l_SavePath, GetImageFormatFromFileExtension(l_SavePath))
+        End If
         l_Out.Dispose()
         Return True
     End Function

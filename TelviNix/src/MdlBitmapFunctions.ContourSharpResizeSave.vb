@@ -623,7 +623,16 @@ Rep1:
     End Function
 
     Public Function SaveBitmapAsICO(ByRef l_Bitmap As Bitmap, ByVal OutputFilePath As String) As Object
-        l_Bitmap.Save(OutputFilePath, System.Drawing.Imaging.ImageFormat.Icon)
+        ' GDI+ has no icon encoder and writes PNG data for the Icon format, so an icon is written
+        ' through an Icon made from the bitmap. The format holds at most 256 x 256 pixels; a larger
+        ' image is still written as PNG data.
+        If l_Bitmap.Width <= 256 And l_Bitmap.Height <= 256 Then
+            Using IconFile As New IO.FileStream(OutputFilePath, IO.FileMode.Create), BitmapIcon As Icon = Icon.FromHandle(l_Bitmap.GetHicon())
+                BitmapIcon.Save(IconFile)
+            End Using
+        Else
+            l_Bitmap.Save(OutputFilePath, System.Drawing.Imaging.ImageFormat.Icon)
+        End If
     End Function
 
     Public Function SaveBitmapAsEMF(ByRef l_Bitmap As Bitmap, ByVal OutputFilePath As String) As Object

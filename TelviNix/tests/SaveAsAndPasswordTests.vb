@@ -48,6 +48,19 @@ Public Class SaveAsAndPasswordTests
     End Sub
 
     <Fact>
+    Public Sub SaveAs_AnIconPath_WritesAnIcon()
+        Dim Path As String = IO.Path.Combine(Dir, "small.ico")
+        Dim Imager As CtlPPPImager = Nothing
+        Using Main = ShowMain(Imager)
+            NewImage(Main, "30 x 20")
+            Imager.SaveImageToFile(Path)
+            Using Saved As New Icon(Path)
+                Assert.Equal(New Size(30, 20), Saved.Size)
+            End Using
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub ProjectPassword_FromTheFileMenu_IsAskedForOnOpening_AndOpensTheProject()
         Dim Project As String = IO.Path.Combine(Dir, "locked.fpos")
         Dim Imager As CtlPPPImager = Nothing
