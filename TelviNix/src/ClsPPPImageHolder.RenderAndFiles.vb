@@ -220,10 +220,11 @@ Partial Public Class ClsPPPImageHolder
         End If
 
         If DPIx > 0 And DPIy > 0 Then l_Out.SetResolution(CSng(DPIx), CSng(DPIy))
-        If GetImageFormatFromFileExtension(l_SavePath).Equals(Imaging.ImageFormat.Icon) Then
+        Dim l_Format As Imaging.ImageFormat = GetImageFormatFromFileExtension(l_SavePath)
+        If l_Format.Equals(Imaging.ImageFormat.Icon) Then
             SaveBitmapAsICO(l_Out, l_SavePath)
         Else
-            l_Out.Save(l_SavePath, GetImageFormatFromFileExtension(l_SavePath))
+            l_Out.Save(l_SavePath, l_Format)
         End If
         l_Out.Dispose()
         Return True
